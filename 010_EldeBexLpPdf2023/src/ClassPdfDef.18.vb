@@ -3,8 +3,6 @@ Option Explicit On
 
 
 Partial Friend Class ClassPdfDef
-    Private Const mlMUSI_ON_THIS_FIRST As Integer = &H10
-    Private Const mlMUSI_ON_THIS_JYOKEN As Integer = &H20
 
     '---------------------------------------------------------------------------
     ' 	機能 : ドキュメント名配列を取得する

@@ -339,6 +339,13 @@ _SELECT_:
         erepDaika9
         erepOther '枚数計算、工事数量総括表、内訳書、物件リスト
         erepEnd
+        erepDaicho = erepOther
+        erepIsReportIndexMax = erepOther
+        erepOn5 = erepMeisai
+        erepHeadDef = erepUtiwake
+        erepSyouhizei = erepMeisai
+        Report_Youshiki4b = erepDaika1
+        Report_Youshiki6 = erepDaika2
     End Enum
 
     ''' <summary>
@@ -402,6 +409,8 @@ _SELECT_:
         ecolTemp16                       'テンプ16
         ecolTableColEnd                  'テーブル列列数
         eColEnd                          '最終列
+        ecolUserCodePrice = ecolTableColEnd
+        ecolReportColIsPackage = ecolTableColEnd
 
     End Enum
 
@@ -424,6 +433,7 @@ _SELECT_:
         esttJoken3    '条件タイプ3
         esttValue3    '条件値タイプ3
         esttEnd
+        esttEraseStack = esttValue3
     End Enum
 #End Region
 

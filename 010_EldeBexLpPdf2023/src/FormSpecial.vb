@@ -184,7 +184,7 @@ Friend Class FormSpecial
 		Dim Cancel As Boolean = eventArgs.Cancel
 		Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
 		Dim oRange As C1.Win.C1FlexGrid.CellRange
-		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing Then
+		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing And Visible Then
 			With GridList
 				If .Rows.Count > .Rows.Fixed Then
 					oRange = .GetCellRange(.Rows.Fixed, .Cols("Price1").Index, .Rows.Count - 1, .Cols("Price1").Index)

@@ -4,11 +4,11 @@ Option Explicit On
 Imports C1.Win.C1FlexGrid
 Imports System.Globalization
 
-Module ModuleGridConvert
+Public Module ModuleGridConvert
     ''' <summary>
     ''' Exact, case-sensitive name comparison; returns False when no column matches.
     ''' </summary>
-    Friend Function CheckExistColName(ByVal colsTarget As ColumnCollection, ByVal sName As String) As Boolean
+    Public Function CheckExistColName(ByVal colsTarget As ColumnCollection, ByVal sName As String) As Boolean
         Dim c As Column
         For Each c In colsTarget
             If c.Name = sName Then
@@ -19,7 +19,7 @@ Module ModuleGridConvert
     ''' <summary>
     ''' True only for a cell inside the grid and outside the fixed rows and columns.
     ''' </summary>
-    Friend Function CheckGridEnablePos(ByVal gridTarget As C1.Win.C1FlexGrid.C1FlexGrid,
+    Public Function CheckGridEnablePos(ByVal gridTarget As C1.Win.C1FlexGrid.C1FlexGrid,
                             ByVal lRow As Integer, ByVal lCol As Integer) As Boolean
         Try
             Return lRow >= gridTarget.Rows.Fixed And lRow <= gridTarget.Rows.Count - 1 And lCol >= gridTarget.Cols.Fixed And lCol <= gridTarget.Cols.Count - 1
@@ -28,17 +28,17 @@ Module ModuleGridConvert
             Return False
         End Try
     End Function
-    Friend Sub SetGridForeColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal oleColor As Integer)
+    Public Sub SetGridForeColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal oleColor As Integer)
         SetGridForeColor(grid, r1, c1, r2, c2, ColorTranslator.FromOle(oleColor))
     End Sub
-    Friend Sub SetGridForeColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal oleColor As Integer)
+    Public Sub SetGridForeColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal oleColor As Integer)
         SetGridForeColor(grid, r1, c1, r1, c1, ColorTranslator.FromOle(oleColor))
     End Sub
     ''' <summary>
     ''' The colour is stored in the style name as its OLE integer, for example Color.Red becomes
     ''' "_FC:255".
     ''' </summary>
-    Friend Sub SetGridForeColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal systemColor As Color)
+    Public Sub SetGridForeColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal systemColor As Color)
         Dim r As Integer
         Dim c As Integer
         ' An end index of 0 means "same as start", so r1=5, r2=0 touches only row 5; row 0 can
@@ -53,14 +53,14 @@ Module ModuleGridConvert
             Next
         Next
     End Sub
-    Friend Sub SetGridForeColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal systemColor As Color)
+    Public Sub SetGridForeColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal systemColor As Color)
         SetGridForeColor(grid, r1, c1, r1, c1, systemColor)
     End Sub
     ''' <summary>
     ''' Clears the fore colour on the cell's named style. That style is shared by every cell
     ''' carrying the same name, so all of them lose it, while the name still holds its FC: token.
     ''' </summary>
-    Friend Sub SetGridForeColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridForeColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                                ByVal r2 As Integer, ByVal c2 As Integer)
         Dim r As Integer
         Dim c As Integer
@@ -80,13 +80,13 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridBackColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal oleColor As Integer)
+    Public Sub SetGridBackColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal oleColor As Integer)
         SetGridBackColor(grid, r1, c1, r2, c2, ColorTranslator.FromOle(oleColor))
     End Sub
-    Friend Sub SetGridBackColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal oleColor As Integer)
+    Public Sub SetGridBackColorOLE(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal oleColor As Integer)
         SetGridBackColor(grid, r1, c1, r1, c1, ColorTranslator.FromOle(oleColor))
     End Sub
-    Friend Sub SetGridBackColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal systemColor As Color)
+    Public Sub SetGridBackColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal systemColor As Color)
         Dim r As Integer
         Dim c As Integer
         If r2 = 0 Then r2 = r1
@@ -103,10 +103,10 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridBackColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal systemColor As Color)
+    Public Sub SetGridBackColor(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal systemColor As Color)
         SetGridBackColor(grid, r1, c1, r1, c1, systemColor)
     End Sub
-    Friend Sub SetGridBackColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridBackColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                                ByVal r2 As Integer, ByVal c2 As Integer)
         Dim r As Integer
         Dim c As Integer
@@ -126,13 +126,13 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridBackColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer)
+    Public Sub SetGridBackColorClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer)
         SetGridBackColorClear(grid, r1, c1, r1, c1)
     End Sub
     ''' <summary>
     ''' Writes the same Decimal value to every cell. Columns use i because c is the value.
     ''' </summary>
-    Friend Sub SetGridNumeric(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridNumeric(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                         ByVal r2 As Integer, ByVal c2 As Integer, ByVal c As Decimal)
         Dim r As Integer
         Dim i As Integer
@@ -146,7 +146,7 @@ Module ModuleGridConvert
             Next
         Next
     End Sub
-    Friend Sub SetGridDataType(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridDataType(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                          ByVal r2 As Integer, ByVal c2 As Integer, ByVal sType As String)
         Dim r As Integer
         Dim c As Integer
@@ -164,10 +164,10 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridDataType(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sType As String)
+    Public Sub SetGridDataType(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sType As String)
         SetGridDataType(grid, r1, c1, r1, c1, sType)
     End Sub
-    Friend Sub SetGridText(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridText(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                      ByVal r2 As Integer, ByVal c2 As Integer, ByVal s As String)
         Dim r As Integer
         Dim c As Integer
@@ -181,11 +181,11 @@ Module ModuleGridConvert
             Next
         Next
     End Sub
-    Friend Sub SetGridTextAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridTextAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                          ByVal textAlignValue As TextAlignEnum)
         SetGridTextAlign(grid, r1, c1, r1, c1, textAlignValue)
     End Sub
-    Friend Sub SetGridTextAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
+    Public Sub SetGridTextAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
                          ByVal textAlignValue As TextAlignEnum)
         Dim sAlign As String = ""
         Dim r As Integer
@@ -230,10 +230,10 @@ Module ModuleGridConvert
             Next
         Next
     End Sub
-    Friend Sub SetGridTextEffect(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal textEffectValue As TextEffectEnum)
+    Public Sub SetGridTextEffect(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal textEffectValue As TextEffectEnum)
         SetGridTextEffect(grid, r1, c1, r1, c1, textEffectValue)
     End Sub
-    Friend Sub SetGridTextEffect(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
+    Public Sub SetGridTextEffect(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
                           ByVal textEffectValue As TextEffectEnum)
         Dim sEffect As String = ""
         Dim r As Integer
@@ -259,10 +259,10 @@ Module ModuleGridConvert
             Next
         Next
     End Sub
-    Friend Sub SetGridImageAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal ImageAlignValue As ImageAlignEnum)
+    Public Sub SetGridImageAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal ImageAlignValue As ImageAlignEnum)
         SetGridImageAlign(grid, r1, c1, r1, c1, ImageAlignValue)
     End Sub
-    Friend Sub SetGridImageAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal ImageAlignValue As ImageAlignEnum)
+    Public Sub SetGridImageAlign(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer, ByVal ImageAlignValue As ImageAlignEnum)
         Dim sAlign As String = ""
         Dim r As Integer
         Dim c As Integer
@@ -302,7 +302,7 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridFont(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridFont(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                 Optional ByVal sFontName As String = "", Optional ByVal wFontSize As Single = -1, Optional ByVal nFontStyle As Integer = -1)
         SetGridFont(grid, r1, c1, r1, c1, sFontName, wFontSize, nFontStyle)
     End Sub
@@ -311,7 +311,7 @@ Module ModuleGridConvert
     ''' every cell in the range gets that same font. nFontStyle is FontStyle flags, for example 3 is
     ''' Bold plus Italic.
     ''' </summary>
-    Friend Sub SetGridFont(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
+    Public Sub SetGridFont(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal r2 As Integer, ByVal c2 As Integer,
                         Optional ByVal sFontName As String = "", Optional ByVal wFontSize As Single = -1, Optional ByVal nFontStyle As Integer = -1)
         Dim r As Integer
         Dim c As Integer
@@ -345,24 +345,24 @@ Module ModuleGridConvert
     ''' <summary>
     ''' r2 or c2 of 0 means the start cell; the whole range is assigned in one call.
     ''' </summary>
-    Friend Sub SetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                           ByVal r2 As Integer, ByVal c2 As Integer, ByVal sUserData As String)
         If r2 = 0 Then r2 = r1
         If c2 = 0 Then c2 = c1
         Dim cr As CellRange = grid.GetCellRange(r1, c1, r2, c2)
         cr.UserData = sUserData
     End Sub
-    Friend Sub SetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sUserData As String)
+    Public Sub SetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sUserData As String)
         SetGridUserData(grid, r1, c1, r1, c1, sUserData)
     End Sub
-    Friend Function GetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer) As String
+    Public Function GetGridUserData(ByVal grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer) As String
         Return ThatsNull(grid.GetCellRange(r1, c1, r1, c1).UserData)
     End Function
     ''' <summary>
     ''' Matches the row's UserData, not a cell's, and starts at rowStart including fixed rows.
     ''' Returns -1 when nothing matches.
     ''' </summary>
-    Friend Function FindRowUserData(ByVal grid As C1FlexGrid, ByVal strFind As String, ByVal rowStart As Integer,
+    Public Function FindRowUserData(ByVal grid As C1FlexGrid, ByVal strFind As String, ByVal rowStart As Integer,
                               ByVal caseSensitive As Boolean, ByVal fullMatch As Boolean,
                               ByVal wrap As Boolean) As Integer
         If wrap Then MsgBox("wrap未作成")
@@ -392,43 +392,43 @@ Module ModuleGridConvert
     ''' <summary>
     ''' Nothing is ignored. Indexing from 0 includes the fixed columns.
     ''' </summary>
-    Friend Sub SetGridAllColAllowMerging(ByVal colCollection As ColumnCollection, ByVal bColAllowMerging As Boolean)
+    Public Sub SetGridAllColAllowMerging(ByVal colCollection As ColumnCollection, ByVal bColAllowMerging As Boolean)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).AllowMerging = bColAllowMerging
         Next
     End Sub
-    Friend Sub SetGridAllColSort(ByVal colCollection As ColumnCollection, ByVal e As SortFlags)
+    Public Sub SetGridAllColSort(ByVal colCollection As ColumnCollection, ByVal e As SortFlags)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).Sort = e
         Next
     End Sub
-    Friend Sub SetGridAllColTextAlignFixed(ByVal colCollection As ColumnCollection, ByVal e As TextAlignEnum)
+    Public Sub SetGridAllColTextAlignFixed(ByVal colCollection As ColumnCollection, ByVal e As TextAlignEnum)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).TextAlignFixed = e
         Next
     End Sub
-    Friend Sub SetGridAllColTextAlign(ByVal colCollection As ColumnCollection, ByVal e As TextAlignEnum)
+    Public Sub SetGridAllColTextAlign(ByVal colCollection As ColumnCollection, ByVal e As TextAlignEnum)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).TextAlign = e
         Next
     End Sub
-    Friend Sub SetGridAllColWidth(ByVal colCollection As ColumnCollection, ByVal lColWidth As Integer)
+    Public Sub SetGridAllColWidth(ByVal colCollection As ColumnCollection, ByVal lColWidth As Integer)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).Width = lColWidth
         Next
     End Sub
-    Friend Sub SetGridAllColVisible(ByVal colCollection As ColumnCollection, ByVal bColVisible As Boolean)
+    Public Sub SetGridAllColVisible(ByVal colCollection As ColumnCollection, ByVal bColVisible As Boolean)
         If colCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To colCollection.Count - 1
             colCollection(i).Visible = bColVisible
         Next
     End Sub
-    Friend Sub SetGridAllRowAllowMerging(ByVal rowCollection As RowCollection, ByVal bRowAllowMerging As Boolean)
+    Public Sub SetGridAllRowAllowMerging(ByVal rowCollection As RowCollection, ByVal bRowAllowMerging As Boolean)
         If rowCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To rowCollection.Count - 1
             rowCollection(i).AllowMerging = bRowAllowMerging
@@ -437,19 +437,19 @@ Module ModuleGridConvert
     ''' <summary>
     ''' Indexing from 0 includes the fixed rows.
     ''' </summary>
-    Friend Sub SetGridAllRowHeight(ByVal rowCollection As RowCollection, ByVal lRowHeight As Integer)
+    Public Sub SetGridAllRowHeight(ByVal rowCollection As RowCollection, ByVal lRowHeight As Integer)
         If rowCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To rowCollection.Count - 1
             rowCollection(i).Height = lRowHeight
         Next
     End Sub
-    Friend Sub SetGridAllRowIsNode(ByVal rowCollection As RowCollection, ByVal bRowIsNode As Boolean)
+    Public Sub SetGridAllRowIsNode(ByVal rowCollection As RowCollection, ByVal bRowIsNode As Boolean)
         If rowCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To rowCollection.Count - 1
             rowCollection(i).IsNode = bRowIsNode
         Next
     End Sub
-    Friend Sub SetGridAllRowVisible(ByVal rowCollection As RowCollection, ByVal bRowVisible As Boolean)
+    Public Sub SetGridAllRowVisible(ByVal rowCollection As RowCollection, ByVal bRowVisible As Boolean)
         If rowCollection Is Nothing Then Exit Sub
         For i As Integer = 0 To rowCollection.Count - 1
             rowCollection(i).Visible = bRowVisible
@@ -459,7 +459,7 @@ Module ModuleGridConvert
     ''' Only a cell with its own style reports StyleDisplay. Other cells report the Normal style
     ''' colour, and any error returns the window colour.
     ''' </summary>
-    Friend Function GetGridCellBackColor(ByRef gridTarget As C1FlexGrid, ByVal lRow As Integer,
+    Public Function GetGridCellBackColor(ByRef gridTarget As C1FlexGrid, ByVal lRow As Integer,
                         ByVal lCol As Integer) As Color
         Dim cr As CellRange
         Try
@@ -474,7 +474,7 @@ Module ModuleGridConvert
             Return SystemColors.Window
         End Try
     End Function
-    Friend Function GetGridCellForeColor(ByRef gridTarget As C1FlexGrid, ByVal lRow As Integer,
+    Public Function GetGridCellForeColor(ByRef gridTarget As C1FlexGrid, ByVal lRow As Integer,
                             ByVal lCol As Integer) As Color
         Dim cr As CellRange
         Try
@@ -492,7 +492,7 @@ Module ModuleGridConvert
     ''' <summary>
     ''' Returns an empty string when the cell cannot be read.
     ''' </summary>
-    Friend Function GetGridCellUserData(ByRef grid As C1FlexGrid, ByVal lRow As Integer, ByVal lCol As Integer) As String
+    Public Function GetGridCellUserData(ByRef grid As C1FlexGrid, ByVal lRow As Integer, ByVal lCol As Integer) As String
         Dim str As String = ""
         Try
             str = ThatsNull(grid.GetCellRange(lRow, lCol).UserData)
@@ -504,7 +504,7 @@ Module ModuleGridConvert
     ''' <summary>
     ''' Border thickness on one side in pixels: 0 for None, 2 for Fixed3D, 1 otherwise.
     ''' </summary>
-    Friend Function GetGridEdgeWidth(ByRef gridTarget As C1FlexGrid) As Integer
+    Public Function GetGridEdgeWidth(ByRef gridTarget As C1FlexGrid) As Integer
         On Error Resume Next
         Select Case gridTarget.BorderStyle
             Case C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.None
@@ -515,7 +515,7 @@ Module ModuleGridConvert
                 GetGridEdgeWidth = 1
         End Select
     End Function
-    Friend Function GetGridEdgeHeight(ByRef gridTarget As C1FlexGrid) As Integer
+    Public Function GetGridEdgeHeight(ByRef gridTarget As C1FlexGrid) As Integer
         On Error Resume Next
         Select Case gridTarget.BorderStyle
             Case C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.None
@@ -530,7 +530,7 @@ Module ModuleGridConvert
     ''' Sums visible rows, fixed rows included, plus the border on both sides. Example: three rows
     ''' of 20 with Fixed3D gives 60 + 2*2 = 64.
     ''' </summary>
-    Friend Function GetGridHeight(ByRef gridTarget As C1FlexGrid) As Integer
+    Public Function GetGridHeight(ByRef gridTarget As C1FlexGrid) As Integer
         On Error Resume Next
         Dim R As Integer
         Dim lHeight As Integer
@@ -543,7 +543,7 @@ Module ModuleGridConvert
         End With
         GetGridHeight = lHeight + GetGridEdgeHeight(gridTarget) * 2
     End Function
-    Friend Function GetGridTotalColWidth(ByRef gridTarget As C1FlexGrid) As Integer
+    Public Function GetGridTotalColWidth(ByRef gridTarget As C1FlexGrid) As Integer
         On Error Resume Next
         Dim C As Integer
         Dim totalColWidth As Integer
@@ -560,7 +560,7 @@ Module ModuleGridConvert
     ''' Acts only when editing is allowed and the cursor is on a non-fixed cell. e.Handled is never
     ''' set, so the caller decides whether the grid also gets the key.
     ''' </summary>
-    Friend Sub HandleGridClipBoard(ByVal gridTarget As C1FlexGrid, ByVal e As System.Windows.Forms.KeyEventArgs, Optional ByVal bAllowTab As Boolean = False)
+    Public Sub HandleGridClipBoard(ByVal gridTarget As C1FlexGrid, ByVal e As System.Windows.Forms.KeyEventArgs, Optional ByVal bAllowTab As Boolean = False)
         Dim clipText As String
         Dim clipBoolean As Boolean = False
         If Not gridTarget.AllowEditing Then
@@ -647,7 +647,7 @@ Module ModuleGridConvert
     ''' The default cell is drawn first, then dashes go on the target column's right edge for
     ''' non-fixed rows. e.Handled is set for every cell so the grid does not draw it again.
     ''' </summary>
-    Friend Sub DrawGridQuantDotedLine(ByVal gridTarget As C1FlexGrid, ByVal e As OwnerDrawCellEventArgs, ByVal lColTarget As Integer)
+    Public Sub DrawGridQuantDotedLine(ByVal gridTarget As C1FlexGrid, ByVal e As OwnerDrawCellEventArgs, ByVal lColTarget As Integer)
         e.DrawCell()
         If e.Col = lColTarget And e.Row >= gridTarget.Rows.Fixed Then
             ' The pen uses the cell's own back colour, so the dashes blank out parts of the right
@@ -671,7 +671,7 @@ Module ModuleGridConvert
     ''' A width of 0 or less skips that side. The default cell is drawn first, so these lines go on
     ''' top.
     ''' </summary>
-    Friend Sub DrawGridLine(ByVal gridTarget As C1FlexGrid, ByVal e As OwnerDrawCellEventArgs,
+    Public Sub DrawGridLine(ByVal gridTarget As C1FlexGrid, ByVal e As OwnerDrawCellEventArgs,
                       ByVal lineColor As Color, ByVal lineWidthTop As Integer, ByVal lineWidthLeft As Integer, ByVal lineWidthBottom As Integer, ByVal lineWidthRight As Integer)
         e.DrawCell()
         If e.Col >= 0 AndAlso e.Col <= gridTarget.Cols.Count - 1 AndAlso e.Row >= 0 AndAlso e.Row <= gridTarget.Rows.Count - 1 Then
@@ -728,7 +728,7 @@ Module ModuleGridConvert
     ''' "FC:255" or "TA:CC". All cells with the same combination share one style in grid.Styles, and
     ''' every new combination adds a style.
     ''' </summary>
-    Friend Sub SetGridStyle(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridStyle(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                         ByVal r2 As Integer, ByVal c2 As Integer, ByVal sStyleName As String)
         Dim r As Integer
         Dim cr As CellRange
@@ -794,10 +794,10 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridStyle(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sStyleName As String)
+    Public Sub SetGridStyle(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, ByVal sStyleName As String)
         SetGridStyle(grid, r1, c1, r1, c1, sStyleName)
     End Sub
-    Friend Sub SetGridStyleClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
+    Public Sub SetGridStyleClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer,
                            ByVal r2 As Integer, ByVal c2 As Integer)
         Dim r As Integer
         Dim c As Integer
@@ -819,7 +819,7 @@ Module ModuleGridConvert
             Err.Clear()
         End Try
     End Sub
-    Friend Sub SetGridStyleClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer)
+    Public Sub SetGridStyleClear(ByRef grid As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer)
         SetGridStyleClear(grid, r1, c1, r1, c1)
     End Sub
 #Region "グリッドマトリックスのスタイルを変更する"

@@ -107,6 +107,20 @@ Friend Module ModuleStreamTf
         ecmpNoneToUnicode36
         ecmpError
         ecmpEnd                                     '88
+        ' CMaps that take the code as Unicode for widths (ClassW.CidToW); they have no gcCmap slot.
+        ecmpHojo
+        ecmpNec
+        ecmpNecV
+        ecmpEtenms
+        ecmpEtenmsV
+        ecmpFive
+        ecmpFiveV
+        ecmpJis78
+        ecmpJis78V
+        ecmpJis78ms1
+        ecmpJis78ms2
+        ecmpJis90H
+        ecmpJis90V
     End Enum
 
     ''' <summary>
