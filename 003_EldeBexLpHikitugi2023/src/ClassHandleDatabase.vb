@@ -5,12 +5,12 @@ Imports System.Globalization
 ''' <summary>
 ''' DB操作用クラス
 ''' </summary>
-Friend Class ClassHandleDatabase
+Public Class ClassHandleDatabase
     ''' <summary>
     ''' Values follow the OLE DB connect-mode numbers written into the connection string by
     ''' SetConnectionPath.
     ''' </summary>
-    Friend Enum enumDbOpenMode
+    Public Enum enumDbOpenMode
         eUnknown = 0
         eReadOnly = 1
         eWriteOnly = 2
@@ -52,14 +52,14 @@ Friend Class ClassHandleDatabase
     Private meDbOpenMode As enumDbOpenMode = enumDbOpenMode.eShareDenyNone
     Private mbNotCloseConnection As Boolean
 
-    Friend Sub New()
+    Public Sub New()
         con = New OleDbConnection
     End Sub
 
     ''' <summary>
     ''' コネクションパスの取得
     ''' </summary>
-    Friend Property ConnectionPath() As String
+    Public Property ConnectionPath() As String
         Get
             Return msPath
         End Get
@@ -69,7 +69,7 @@ Friend Class ClassHandleDatabase
         End Set
     End Property
 
-    Friend Property ConnectionMode() As enumDbOpenMode
+    Public Property ConnectionMode() As enumDbOpenMode
         Get
             Return meDbOpenMode
         End Get
@@ -125,14 +125,14 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' コネクション・オープン
     ''' </summary>
-    Friend Sub ConnectionOpen()
+    Public Sub ConnectionOpen()
         ConnectionOpen("", False)
     End Sub
 
     ''' <summary>
     ''' コネクション・オープン
     ''' </summary>
-    Friend Sub ConnectionOpen(ByVal vKey As Object)
+    Public Sub ConnectionOpen(ByVal vKey As Object)
         ConnectionOpen(vKey, False)
     End Sub
 
@@ -141,7 +141,7 @@ Friend Class ClassHandleDatabase
     ''' different key neither reopens nor takes ownership while a key is held; with bForce the key
     ''' is replaced even if the connection was already open.
     ''' </summary>
-    Friend Sub ConnectionOpen(ByVal vKey As Object, ByVal bForce As Boolean)
+    Public Sub ConnectionOpen(ByVal vKey As Object, ByVal bForce As Boolean)
         If Not bForce Then
             If con.State <> ConnectionState.Open AndAlso mvConnectionCloseKey Is Nothing Then
                 ConnectionOpenProc()
@@ -192,11 +192,11 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' コネクション・クローズ
     ''' </summary>
-    Friend Sub ConnectionClose()
+    Public Sub ConnectionClose()
         ConnectionClose("", False)
     End Sub
 
-    Friend Sub ConnectionClose(ByVal vKey As Object)
+    Public Sub ConnectionClose(ByVal vKey As Object)
         ConnectionClose(vKey, False)
     End Sub
 
@@ -205,7 +205,7 @@ Friend Class ClassHandleDatabase
     ''' ConnectionOpen. With bForce, any pending transaction is rolled back and all add and edit
     ''' objects are disposed before closing.
     ''' </summary>
-    Friend Sub ConnectionClose(ByVal vKey As Object, ByVal bForce As Boolean)
+    Public Sub ConnectionClose(ByVal vKey As Object, ByVal bForce As Boolean)
         On Error Resume Next
         If Not bForce Then
             If con.State <> 0 Then
@@ -263,7 +263,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' コネクション・ディスポーズ（破棄）
     ''' </summary>
-    Friend Sub ConnectionDispose()
+    Public Sub ConnectionDispose()
         ' A connection still open is force-closed first, so a pending transaction is rolled back
         ' before disposal.
         If Not (con Is Nothing) Then
@@ -278,7 +278,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' トランザクション開始
     ''' </summary>
-    Friend Sub BeginTrans()
+    Public Sub BeginTrans()
         ' Starting a transaction rolls back any one still pending. mbTransactionOpenCon records
         ' whether the connection was opened here, so Commit and Rollback close it only in that
         ' case.
@@ -298,7 +298,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' コミット終了
     ''' </summary>
-    Friend Sub CommitTrans()
+    Public Sub CommitTrans()
         If mOleDbTransaction IsNot Nothing Then
             mOleDbTransaction.Commit()
             mOleDbTransaction.Dispose()
@@ -313,7 +313,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' ロールバック
     ''' </summary>
-    Friend Sub Rollback()
+    Public Sub Rollback()
         If mOleDbTransaction IsNot Nothing Then
             mOleDbTransaction.Rollback()
             mOleDbTransaction.Dispose()
@@ -328,7 +328,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' SQL文実行
     ''' </summary>
-    Friend Sub Execute(ByVal sQuery As String)
+    Public Sub Execute(ByVal sQuery As String)
         ' Execution errors are swallowed; the connection is closed afterwards only if this call
         ' opened it.
         Dim bOpenCon As Boolean
@@ -351,7 +351,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' SELECT文実行
     ''' </summary>
-    Friend Function DataAdapter(ByVal sQuery As String, ByRef newCon As OleDbConnection) As OleDbDataAdapter
+    Public Function DataAdapter(ByVal sQuery As String, ByRef newCon As OleDbConnection) As OleDbDataAdapter
         ' The connection is left open and handed back through newCon; closing it is up to the
         ' caller.
         DataAdapter = New OleDbDataAdapter
@@ -370,7 +370,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' SELECT文実行
     ''' </summary>
-    Friend Function DataTable(ByVal sQuery As String) As DataTable
+    Public Function DataTable(ByVal sQuery As String) As DataTable
         Dim retTable As New DataTable
         retTable.Locale = CultureInfo.InvariantCulture
         Dim bOpenCon As Boolean
@@ -434,7 +434,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' SELECT文実行
     ''' </summary>
-    Friend Function DataSet(ByVal sQuery As String) As DataSet
+    Public Function DataSet(ByVal sQuery As String) As DataSet
         On Error Resume Next
         Dim retDataSet As New DataSet
         retDataSet.Locale = CultureInfo.InvariantCulture
@@ -463,7 +463,7 @@ Friend Class ClassHandleDatabase
         Return retDataSet
     End Function
 
-    Friend Function ExecuteReader(ByVal sQuery As String) As OleDbDataReader
+    Public Function ExecuteReader(ByVal sQuery As String) As OleDbDataReader
         On Error Resume Next
         ExecuteReader = Nothing
         If con.State <> ConnectionState.Open Then
@@ -484,7 +484,7 @@ Friend Class ClassHandleDatabase
         If Err.Number Then Err.Clear()
     End Function
 
-    Friend Function ExecuteScalarDecimal(ByVal sQuery As String) As Decimal
+    Public Function ExecuteScalarDecimal(ByVal sQuery As String) As Decimal
         On Error Resume Next
         ' 0 is returned when the command fails.
         Dim resultDb As Decimal = 0
@@ -511,11 +511,11 @@ Friend Class ClassHandleDatabase
         Return resultDb
     End Function
 
-    Friend Function ExecuteScalarInteger(ByVal sQuery As String) As Integer
+    Public Function ExecuteScalarInteger(ByVal sQuery As String) As Integer
         Return ThatsNullInt(ExecuteScalarDecimal(sQuery))
     End Function
 
-    Friend Function ExecuteScalarString(ByVal sQuery As String) As String
+    Public Function ExecuteScalarString(ByVal sQuery As String) As String
         On Error Resume Next
         ' "" is returned when the command fails.
         Dim resultDb As String = ""
@@ -545,7 +545,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' テーブルが存在するか調べる
     ''' </summary>
-    Friend Function IsExistTable(ByVal sTableName As String) As Boolean
+    Public Function IsExistTable(ByVal sTableName As String) As Boolean
         On Error Resume Next
         Dim bOpenCon As Boolean
         Dim rs As DataRow
@@ -582,7 +582,7 @@ Friend Class ClassHandleDatabase
     ''' <param name="sFieldName">調査するフィールド名</param>
     ''' <returns>存在する場合:TRUE
     ''' 存在しない場合:FALSE</returns>
-    Friend Function IsExistDbField(ByVal sTableName As String, ByVal sFieldName As String) As Boolean
+    Public Function IsExistDbField(ByVal sTableName As String, ByVal sFieldName As String) As Boolean
         On Error Resume Next
         Dim bOpenCon As Boolean
         Dim rs As DataRow
@@ -612,7 +612,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' DB内に存在するテーブル名のリストを取得
     ''' </summary>
-    Friend Function GetDbTableNames() As String()
+    Public Function GetDbTableNames() As String()
         On Error Resume Next
         Dim Tables() As String
         Dim bOpenCon As Boolean
@@ -660,7 +660,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' DB内のテーブル数を返す
     ''' </summary>
-    Friend Function GetDbTableCount() As Integer
+    Public Function GetDbTableCount() As Integer
         On Error Resume Next
         Dim bOpenCon As Boolean
         If con.State <> ConnectionState.Open Then
@@ -684,7 +684,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' テーブルのフィールド名一覧を取得
     ''' </summary>
-    Friend Function GetDbFieldNames(ByVal sTableName As String) As String()
+    Public Function GetDbFieldNames(ByVal sTableName As String) As String()
         On Error Resume Next
         Dim FieldNames() As String
         Dim bOpenCon As Boolean
@@ -720,7 +720,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' インデックスからフィールド名を取得
     ''' </summary>
-    Friend Function GetDbFieldName(ByVal sTableName As String, ByVal nIndex As Integer) As String
+    Public Function GetDbFieldName(ByVal sTableName As String, ByVal nIndex As Integer) As String
         On Error Resume Next
         Dim bOpenCon As Boolean
 
@@ -747,7 +747,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' テーブルのフィールド数を返す
     ''' </summary>
-    Friend Function GetDbFieldCount(ByVal sTableName As String) As Integer
+    Public Function GetDbFieldCount(ByVal sTableName As String) As Integer
         On Error Resume Next
         Dim num As Integer = 0
         Dim bOpenCon As Boolean
@@ -776,7 +776,7 @@ Friend Class ClassHandleDatabase
     ''' <param name="FieldMaxSize">未定</param>
     ''' <returns>フィールドが存在する場合:TRUE
     ''' フィールドが存在しない場合:FALSE</returns>
-    Friend Function GetDbFieldInfo(ByVal sTableName As String, ByVal sFieldName As String, ByRef FieldType As Integer, ByRef FieldNotNull As Boolean, ByRef FieldMaxSize As Integer) As Boolean
+    Public Function GetDbFieldInfo(ByVal sTableName As String, ByVal sFieldName As String, ByRef FieldType As Integer, ByRef FieldNotNull As Boolean, ByRef FieldMaxSize As Integer) As Boolean
         On Error Resume Next
         Dim bOpenCon As Boolean
         Dim i As Integer
@@ -819,7 +819,7 @@ Friend Class ClassHandleDatabase
     ''' テーブルにレコードを追加する用意をする
     ''' </summary>
     ''' <param name="sTableName">追加するテーブル名</param>
-    Friend Sub AddNew(ByVal sTableName As String)
+    Public Sub AddNew(ByVal sTableName As String)
         On Error Resume Next
         ' Switching to a different table discards the pending add objects, including any rows
         ' queued by AddLoopBegin, and leaves loop mode.
@@ -869,7 +869,7 @@ Friend Class ClassHandleDatabase
     ''' </summary>
     ''' <param name="sFields">フィールド名</param>
     ''' <param name="vData">データ</param>
-    Friend Sub AddData(ByVal sFields As String, ByVal vData As Object)
+    Public Sub AddData(ByVal sFields As String, ByVal vData As Object)
         On Error Resume Next
         mAddRow(sFields) = vData
         If Err.Number Then
@@ -882,7 +882,7 @@ Friend Class ClassHandleDatabase
     ''' </summary>
     ''' <param name="lIndex">フィールドのインデックス</param>
     ''' <param name="vData">データ</param>
-    Friend Sub AddData(ByVal lIndex As Integer, ByVal vData As Object)
+    Public Sub AddData(ByVal lIndex As Integer, ByVal vData As Object)
         On Error Resume Next
         mAddRow(lIndex) = vData
         If Err.Number Then
@@ -890,7 +890,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Function GetAddData(ByVal sFields As String) As Object
+    Public Function GetAddData(ByVal sFields As String) As Object
         On Error Resume Next
         Return mAddRow(sFields)
         If Err.Number Then
@@ -903,7 +903,7 @@ Friend Class ClassHandleDatabase
     ''' the table, adapter and command are disposed, and the connection is closed if AddNew opened
     ''' it. Inside a loop the row is only queued in mAddTable until AddLoopEnd.
     ''' </summary>
-    Friend Sub AddUpdate()
+    Public Sub AddUpdate()
         Dim oleCommandBuilder As OleDbCommandBuilder = Nothing
         Try
             mAddTable.Rows.Add(mAddRow)
@@ -934,7 +934,7 @@ Friend Class ClassHandleDatabase
         End Try
     End Sub
 
-    Friend Sub AddCancel()
+    Public Sub AddCancel()
         On Error Resume Next
         If mAddAdapter IsNot Nothing Then
             mAddTable.Dispose()
@@ -957,7 +957,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' ループされていなかったときの以下の処理
     ''' </summary>
-    Friend Sub AddLoopBegin(ByVal sTableName As String)
+    Public Sub AddLoopBegin(ByVal sTableName As String)
         On Error Resume Next
         mbAddLoopBegin = True
         mAddCommand = New OleDbCommand()
@@ -983,7 +983,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Sub AddLoopEnd()
+    Public Sub AddLoopEnd()
         On Error Resume Next
         Dim cb As OleDbCommandBuilder = Nothing
         If mAddAdapter IsNot Nothing Then
@@ -1015,7 +1015,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Sub AddLoopBeginQuery(ByVal sTableName As String)
+    Public Sub AddLoopBeginQuery(ByVal sTableName As String)
         On Error Resume Next
         mbAddLoopBegin = True
         mAddCommand = New OleDbCommand()
@@ -1059,7 +1059,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Sub AddLoopDataQuery(ByVal sFieldName As String, ByVal vData As Object)
+    Public Sub AddLoopDataQuery(ByVal sFieldName As String, ByVal vData As Object)
         On Error Resume Next
         ' An unknown field name throws and is swallowed, so the value is silently not set.
         mAddCommand.Parameters("@" & sFieldName).Value = vData
@@ -1068,7 +1068,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Sub AddLoopUpdateQuery()
+    Public Sub AddLoopUpdateQuery()
         On Error Resume Next
         mAddCommand.ExecuteNonQuery()
         If Err.Number Then
@@ -1076,7 +1076,7 @@ Friend Class ClassHandleDatabase
         End If
     End Sub
 
-    Friend Sub AddLoopEndQuery()
+    Public Sub AddLoopEndQuery()
         On Error Resume Next
         If mOleDbTransaction IsNot Nothing Then
             mAddCommand.Transaction = Nothing
@@ -1097,7 +1097,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' 編集するためのテーブル取得
     ''' </summary>
-    Friend Function EditTable(ByVal sSql As String) As DataTable
+    Public Function EditTable(ByVal sSql As String) As DataTable
         On Error Resume Next
         '古いテーブルがある場合消し去る
         If mEditAdapter IsNot Nothing Then
@@ -1140,7 +1140,7 @@ Friend Class ClassHandleDatabase
     ''' <summary>
     ''' 編集をための専用のテーブルに対して行ったデータ更新をテーブル名指定せずに行う
     ''' </summary>
-    Friend Sub EditTableUpdate()
+    Public Sub EditTableUpdate()
         Dim cb As OleDbCommandBuilder = Nothing
         Try
             cb = New OleDbCommandBuilder(mEditAdapter)
@@ -1168,24 +1168,24 @@ Friend Class ClassHandleDatabase
         End Try
     End Sub
 
-    Friend ReadOnly Property GetLastErrNumber() As Integer
+    Public ReadOnly Property GetLastErrNumber() As Integer
         Get
             GetLastErrNumber = mlLastErrNumber
         End Get
     End Property
 
-    Friend ReadOnly Property GetLastErrDescription() As String
+    Public ReadOnly Property GetLastErrDescription() As String
         Get
             GetLastErrDescription = msLastErrDescription
         End Get
     End Property
 
-    Friend Sub ClearErr()
+    Public Sub ClearErr()
         mlLastErrNumber = 0
         msLastErrDescription = ""
     End Sub
 
-    Friend Function GetCon() As OleDbConnection
+    Public Function GetCon() As OleDbConnection
         GetCon = con
     End Function
 
@@ -1193,7 +1193,7 @@ Friend Class ClassHandleDatabase
     ''' Adopts a connection created elsewhere and takes msPath from its DataSource without
     ''' rebuilding the connection string.
     ''' </summary>
-    Friend Sub SetCon(ByRef value As OleDbConnection)
+    Public Sub SetCon(ByRef value As OleDbConnection)
         con = value
         mbNotCloseConnection = True
         msPath = con.DataSource

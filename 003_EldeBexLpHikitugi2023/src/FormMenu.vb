@@ -25,7 +25,7 @@ Friend Class FormMenu
         Dim sFiles() As String
         ' Restore is offered only when an LpSet20*.Old backup exists in File\. If the folder is
         ' missing, GetFiles raises, sFiles stays Nothing and the Else branch disables the button.
-        sFiles = Directory.GetFiles(gsTargetAppPath & "File\", "LpSet20*.Old")
+        sFiles = Directory.GetFiles(gsTargetAppPath & "File\", "LpSet20*.?ld")
         If sFiles IsNot Nothing AndAlso sFiles.Length > 0 Then
             cmdMove1.Enabled = True
             lblMove1.ForeColor = System.Drawing.SystemColors.ControlText

@@ -226,7 +226,7 @@ ErrorHandler:
     Private Sub RefreshFukugen()
         On Error Resume Next
         ListFukugen.Items.Clear()
-        Dim asFilesPath() As String = System.IO.Directory.GetFiles(gsTargetAppPath & "File\", "LpSet20*.Old")
+        Dim asFilesPath() As String = System.IO.Directory.GetFiles(gsTargetAppPath & "File\", "LpSet20*.?ld")
         For I = 0 To asFilesPath.Length - 1
             If asFilesPath(I).Length > 0 Then
                 asFilesPath(I) = System.IO.Path.GetFileName(asFilesPath(I))

@@ -846,8 +846,8 @@ ErrHandle:
 
         '※データ引継ぎの方は変換を行う(Txtは除く)
         clsVal.IsHikitugiUserVal = gbSaveVal
-        clsVal.IsHikitugiSyokusai = gbSavePlantManure
-        clsVal.IsHikitugiKairyouzai = gbSavePlantBugakari
+        clsVal.IsHikitugiSyokusai = gbSavePlantBugakari
+        clsVal.IsHikitugiKairyouzai = gbSavePlantManure
 
 
         '▽全年度データの適用(gbSaveAllLastYear=Trueなら総合年度も適用)

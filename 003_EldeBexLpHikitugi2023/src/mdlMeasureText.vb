@@ -5,7 +5,7 @@ Imports System.Drawing.Text
 ''' Pixel measurements of text for layout. Results stay cached until ClearTextWidthData, and each
 ''' key holds only text, font and mode.
 ''' </summary>
-Friend Module mdlMeasureText
+Public Module mdlMeasureText
 
     ''' <summary>
     ''' Keyed by the Integer hash of text, font and a suffix per measure kind, so each kind keeps
@@ -18,12 +18,12 @@ Friend Module mdlMeasureText
     Private canvas As New Bitmap(1, 1)
 
     '行の高さと文字列の幅を取得するfunction
-    Friend Function GetTextCorrectLineHeight(ByVal fnt As Font) As Integer
+    Public Function GetTextCorrectLineHeight(ByVal fnt As Font) As Integer
         ' The same sample string is used by all three line-height helpers.
         Return GetTextCorrectHeight("あいうえお￥①｜□", fnt)
     End Function
 
-    Friend Function GetTextCorrectHeight(ByVal s As String, ByVal fnt As Font) As Integer
+    Public Function GetTextCorrectHeight(ByVal s As String, ByVal fnt As Font) As Integer
         ' Empty text falls back to one character, so a line height is still returned.
         If ThatsNull(s).Length = 0 Then s = "①"
 
@@ -51,11 +51,11 @@ Friend Module mdlMeasureText
 
 
     '文字列の幅を取得するfunction
-    Friend Function GetTextCorrectWidth(ByVal s As String, ByVal fnt As Font) As Integer
+    Public Function GetTextCorrectWidth(ByVal s As String, ByVal fnt As Font) As Integer
         Return GetTextCorrectWidth(s, fnt, True)
     End Function
 
-    Friend Function GetTextCorrectWidth(ByVal s As String, ByVal fnt As Font, ByVal bNormal As Boolean) As Integer
+    Public Function GetTextCorrectWidth(ByVal s As String, ByVal fnt As Font, ByVal bNormal As Boolean) As Integer
         ' Empty text returns 0 without caching.
         If ThatsNull(s).Length = 0 Then Return 0
 
@@ -93,7 +93,7 @@ Friend Module mdlMeasureText
         Return nRet
     End Function
 
-    Friend Function GetTextCorrectWidthWithSpace(ByVal s As String, ByVal fnt As Font, ByVal bGetSpacing As Boolean) As Integer
+    Public Function GetTextCorrectWidthWithSpace(ByVal s As String, ByVal fnt As Font, ByVal bGetSpacing As Boolean) As Integer
         Dim nRet As Integer = GetTextCorrectWidth(s, fnt)
         ' Adds the padding MeasureString puts around text, taken as the padded width of "_" minus
         ' its tight width.
@@ -223,13 +223,13 @@ Friend Module mdlMeasureText
     End Function
 
     '行の高さと文字列の幅を取得するfunction
-    Friend Function GetTextLineHeight(ByVal fnt As Font) As Integer
+    Public Function GetTextLineHeight(ByVal fnt As Font) As Integer
         ' The Single height is converted to Integer by rounding, with halves going to the even
         ' value, so 18.5 becomes 18.
         Return GetTextHeight("あいうえお￥①｜□", fnt)
     End Function
 
-    Friend Function GetTextHeight(ByVal s As String, ByVal fnt As Font) As Single
+    Public Function GetTextHeight(ByVal s As String, ByVal fnt As Font) As Single
         If ThatsNull(s).Length = 0 Then s = "あ"
 
         Dim size As String = s & fnt.Name & fnt.Size.ToString & _
@@ -251,7 +251,7 @@ Friend Module mdlMeasureText
     End Function
 
     '文字列の幅を取得するfunction
-    Friend Function GetTextWidth(ByVal s As String, ByVal fnt As Font) As Single
+    Public Function GetTextWidth(ByVal s As String, ByVal fnt As Font) As Single
         If ThatsNull(s).Length = 0 Then Return 0
 
         Dim size As String = s & fnt.Name & fnt.Size.ToString & _
@@ -287,11 +287,11 @@ Friend Module mdlMeasureText
         Return nRet
     End Function
 
-    Friend Function GetTextClientLineHeight(ByVal fnt As Font) As Integer
+    Public Function GetTextClientLineHeight(ByVal fnt As Font) As Integer
         Return GetTextClientHeight("あいうえお￥①｜□", fnt)
     End Function
 
-    Friend Function GetTextClientHeight(ByVal s As String, ByVal fnt As Font) As Single
+    Public Function GetTextClientHeight(ByVal s As String, ByVal fnt As Font) As Single
         If ThatsNull(s).Length = 0 Then s = "あ"
 
         Dim size As String = s & fnt.Name & fnt.Size.ToString & _
@@ -321,7 +321,7 @@ Friend Module mdlMeasureText
         End Using
     End Function
 
-    Friend Function GetTextClientWidth(ByVal s As String, ByVal fnt As Font) As Single
+    Public Function GetTextClientWidth(ByVal s As String, ByVal fnt As Font) As Single
         If ThatsNull(s).Length = 0 Then Return 0
 
         Dim size As String = s & fnt.Name & fnt.Size.ToString & _
@@ -368,8 +368,22 @@ Friend Module mdlMeasureText
     ''' <summary>
     ''' Empties the cache for every measure kind.
     ''' </summary>
-    Friend Sub ClearTextWidthData()
+    Public Sub ClearTextWidthData()
         textWidths.Clear()
     End Sub
+
+    ''' <summary>Pixels per inch of the screen, across.</summary>
+    Public Function GetDPIHorizontal() As Single
+        Using g As Graphics = Graphics.FromImage(canvas)
+            Return g.DpiX
+        End Using
+    End Function
+
+    ''' <summary>Pixels per inch of the screen, down.</summary>
+    Public Function GetDPIVertical() As Single
+        Using g As Graphics = Graphics.FromImage(canvas)
+            Return g.DpiY
+        End Using
+    End Function
 
 End Module

@@ -660,6 +660,8 @@ PROC_ERR:
                            Environment.SpecialFolder.System)
         ' The parent of the system folder: "C:\Windows\System32" gives "C:\Windows".
         sPath = sPath.Substring(0, sPath.LastIndexOf("\"))
+        ' Linux/Mono has no system folder; system-wide settings files live in /etc there.
+        If sPath.Length = 0 Then sPath = "/etc"
       End If
     End If
 

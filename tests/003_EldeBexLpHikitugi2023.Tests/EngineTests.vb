@@ -1,0 +1,55 @@
+Imports System.IO
+
+''' <summary>The carry-over engine (steps S1-S8) and the restore, run as the wizard's last page runs them.</summary>
+Public Class EngineTests
+
+    <Fact>
+    Public Sub EightSteps_CarryA2022SourceInto2023()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Dim d As String = src & "File/2022年度/"
+        Exec(src & "Cover/LpCover.mdb", "INSERT INTO CoverItem (CoverID, Name) VALUES (102, '旧表紙項目');")
+        Exec(src & "File/LpSet.mdb", "INSERT INTO Setting ([Type], [Name], StrValue) VALUES (1, '旧設定', 'x');")
+        File.WriteAllText(src & "LandSetting.xml", "<Root><旧設定><幅>12</幅></旧設定></Root>")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstIndex (EstCode, EstFileName) VALUES (7, '旧見積.ml8');")
+        Exec(d & "LpBox.mdb", "INSERT INTO Val (Code) VALUES ('旧ボックス');")
+        Exec(d & "LpExp.mdb", "INSERT INTO Expenses ([ID], Big, Mdl, Sml, Name1) VALUES (900, 11, 1, 1, '旧経費');")
+        Exec(d & "LpCri.mdb", "INSERT INTO Cri (Code, cName) VALUES ('U00000000001', '旧単価');")
+        Exec(tgt & "File/2023年度/LpCri.mdb", "INSERT INTO Cri (Code, cName) VALUES ('U00000000001', '新単価');")
+        Exec(d & "LpVal.mdb", "INSERT INTO PlantTable ([ID], Kind, Col, HC, Code) VALUES (50, '901', 1, 0.1, 'A');")
+        Exec(d & "LpFind.mdb", "INSERT INTO FindDictionary ([ID], Word, DefaultValue) VALUES (5, '旧語句', 0);")
+        SaveAll(True)
+
+        Carry(src, tgt)
+
+        Dim n As String = tgt & "File/2023年度/"
+        Assert.Equal("旧表紙項目", Scalar(tgt & "Cover/LpCover.mdb", "SELECT Name FROM CoverItem WHERE CoverID=102"))
+        Assert.Equal("x", Scalar(tgt & "File/LpSet.mdb", "SELECT StrValue FROM Setting WHERE [Name]='旧設定'"))
+        Assert.Contains("<幅>12</幅>", File.ReadAllText(tgt & "LandSetting.xml"))
+        Assert.Equal("旧見積.ml8", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT EstFileName FROM EstIndex WHERE EstCode=7"))
+        Assert.Equal(1L, Scalar(n & "LpBox.mdb", "SELECT COUNT(*) FROM Val WHERE Code='旧ボックス'"))
+        Assert.Equal("旧経費", Scalar(n & "LpExp.mdb", "SELECT Name1 FROM Expenses WHERE [ID]=900"))
+        Assert.Equal("旧単価", Scalar(n & "LpCri.mdb", "SELECT cName FROM Cri WHERE Code='U00000000001'"))
+        Assert.Equal("A", Scalar(n & "LpVal.mdb", "SELECT Code FROM PlantTable WHERE Kind='901'"))
+        Assert.Equal("旧語句", Scalar(n & "LpFind.mdb", "SELECT Word FROM FindDictionary WHERE [ID]=5"))
+        Assert.Single(Directory.GetFiles(tgt & "File", "LpSet20*.old"))
+    End Sub
+
+    <Fact>
+    Public Sub EstimateIndex_From2019_ReadsEachEstimateFileInAWorkerTask()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "見積.ml8", "CREATE TABLE SaveData ([ID] INTEGER, Field1 TEXT(255), Field2 TEXT(255), Field3 TEXT(255));" &
+             "INSERT INTO SaveData VALUES (4, '6', '', 'No.15'), (4, '39', '', '緑化建設'), (4, '999', '12', '');")
+        Exec(src & "File/LpEstWork.mdb", "INSERT INTO EstIndex (EstCode, EstPath, EstFileName) VALUES (3, '" & src & "', '見積.ml8');")
+        SaveAll(False)
+        gbSaveSetting = True
+        UseTarget(tgt)
+        gnSourceYear = 2019
+        gsSourceAppPath = src
+        geHikitugiType = genmHikitugiType.insHikitugi
+        gbCommandNoMessage = True
+        HikitugiFukugen()
+        Dim w As String = tgt & "File/LpEstWork.mdb"
+        Assert.Equal("No.15 緑化建設", Scalar(w, "SELECT EstData1 || ' ' || EstData2 FROM EstIndex WHERE EstFileName='見積.ml8'"))
+        Assert.Equal("緑化建設", Scalar(w, "SELECT Data FROM EstContents WHERE [ID]=39"))
+    End Sub
+End Class
