@@ -25,3 +25,11 @@ CREATE TABLE [_CriBaseInd] ([PrefId] INTEGER, [Kind] INTEGER, [Used] INTEGER);
 INSERT INTO [_CriBaseInd] VALUES (1, 1, 1);
 ALTER TABLE [_Public] ADD COLUMN [LclStr1] TEXT(255);
 INSERT INTO [_Public] ([ID], [Result]) VALUES (30, 1);
+-- 006 LpXls (見積書Excel/CSV → 作業DB): ClassXls.XlsToMdb/CsvToMdb empty both tables and write the workbook's lines to
+-- PdfStreamHead (format rows with ReportNo/LineNo/PageNo -1, table heads LineNo 0, lines LineNo >= 1); PdfStreamTj is only emptied.
+CREATE TABLE [PdfStreamHead] ([ReportId] INTEGER, [ReportNo] INTEGER, [LineNo] INTEGER, [PageNo] INTEGER,
+  [MUSI] INTEGER, [BODYDELIMITER] INTEGER, [LEVEL0] TEXT(255), [LEVEL1] TEXT(255), [LEVEL2] TEXT(255), [LEVEL3] TEXT(255),
+  [HNAME] TEXT(255), [HSTAND] MEMO, [HUNIT] TEXT(255), [QUANTITY1] DOUBLE, [QUANTITY2] DOUBLE, [PRICE1] DOUBLE, [PRICE2] DOUBLE,
+  [TOTAL1] DOUBLE, [TOTAL2] DOUBLE, [USERCODE] INTEGER, [USERCODETYPE] INTEGER, [OUTLINE1] MEMO, [KANRICODE] TEXT(255),
+  [TEMP1] MEMO, [TEMP2] MEMO, [TEMP3] MEMO, [ISPACKAGE] TEXT(255));
+CREATE TABLE [PdfStreamTj] ([ReportId] INTEGER, [PageNo] INTEGER, [Tj] MEMO);

@@ -1,14 +1,14 @@
-Friend Class ClassComboBoxItem
+Public Class ClassComboBoxItem
     Private msName As String = ""
     Private mnItemData As Integer
 
     ' コンストラクタ
-    Friend Sub New()
+    Public Sub New()
     End Sub
     ''' <summary>
     ''' Both values are stored as given, with no null or duplicate check.
     ''' </summary>
-    Friend Sub New(sName As String, nItemData As Integer)
+    Public Sub New(sName As String, nItemData As Integer)
         MyBase.New()
         Me.msName = sName
         Me.mnItemData = nItemData
@@ -16,7 +16,7 @@ Friend Class ClassComboBoxItem
     ''' <summary>
     ''' アイテム名
     ''' </summary>
-    Friend Property Name As String
+    Public Property Name As String
         Get
             Return msName
         End Get
@@ -27,7 +27,7 @@ Friend Class ClassComboBoxItem
     ''' <summary>
     ''' アイテムデータ(一般にID)
     ''' </summary>
-    Friend Property ItemData As Integer
+    Public Property ItemData As Integer
         Get
             Return mnItemData
         End Get

@@ -992,6 +992,44 @@ Friend Class DialogCoverEditItem
 		If Err.Number <> 0 Then Err.Clear()
 	End Sub
 
+	''' <summary>
+	''' The inverse of ReadCoverItem: the panel's values go back into the content-grid row whose ID is
+	''' TextName.Tag. Nothing is written while no item is loaded.
+	''' </summary>
+	Private Sub WriteCoverItem()
+		On Error Resume Next
+		Dim lRow As Integer
+		Dim lIndex As Integer
+		Dim strTemp() As String
+
+		If Len(TextName.Tag) = 0 Then Exit Sub
+		For Each gridTarget As C1.Win.C1FlexGrid.C1FlexGrid In {GridContentA, GridContentB}
+			With gridTarget
+				For lRow = .Rows.Fixed To .Rows.Count - 1
+					If ThatsNull(.Item(lRow, "ID")) = ThatsNull(TextName.Tag) Then
+						.Item(lRow, "Name") = TextName.Text
+						For lIndex = 1 To 6
+							.Item(lRow, "Word" + lIndex.ToString) = GridTitle.Item(lIndex, 1)
+							.Item(lRow, "WordT" + lIndex.ToString) = GridTitle.Item(lIndex, 2)
+						Next
+						If GetGridCellBackColor(gridTarget, lRow, .Cols.Item("Line").Index) <> ColorTranslator.FromOle(mlNotEditableColor) Then
+							.Item(lRow, "Line") = numupValueLine.Value
+						End If
+						If ThatsNullInt(TextName.Tag) >= 100 Then
+							ReDim strTemp(GridValueList.Rows.Count - 1)
+							For lIndex = 0 To GridValueList.Rows.Count - 1
+								strTemp(lIndex) = ThatsNull(GridValueList.Item(lIndex, 0))
+							Next
+							.Item(lRow, "ValueList") = Join(strTemp, vbTab)
+						End If
+						Exit Sub
+					End If
+				Next
+			End With
+		Next
+		If Err.Number <> 0 Then Err.Clear()
+	End Sub
+
 	Private Sub ReadCoverItem(ByRef gridTarget As C1.Win.C1FlexGrid.C1FlexGrid)
 		On Error Resume Next
 		Dim lReadIndex As Integer

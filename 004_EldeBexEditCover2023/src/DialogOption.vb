@@ -327,6 +327,10 @@ L0:
 			Err.Clear()
 		End If
 	End Sub
+	'グリッドに合わせた座標を取得する（表示倍率を掛けた画面上の座標）
+	Friend Function RoundUnit(ByVal nValue As Integer, Optional ByVal cPlusMM As Decimal = 0) As Integer
+		RoundUnit = RoundUnitReal(nValue / gcZoomEditPer, cPlusMM) * gcZoomEditPer
+	End Function
 	'グリッドに合わせた座標を取得する
 	Friend Function RoundUnitReal(ByVal nValue As Integer, Optional ByVal cPlusMM As Decimal = 0) As Integer
 		On Error Resume Next

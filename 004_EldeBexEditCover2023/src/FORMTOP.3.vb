@@ -332,7 +332,7 @@ Partial Friend Class FormTop
 
                     .SourceCtrWidth = uCovers(nSelectCtr).Width
                     .SourceCtrHeight = uCovers(nSelectCtr).Height
-                    .MultiLine = uCovers(nSelectCtr).MultiLine
+                    .MultiLine = uCovers(nSelectCtr).MulitiLine
                     .Left = uCovers(nSelectCtr).Left - 2
                     .Top = uCovers(nSelectCtr).Top - 2
                     Select Case uCovers(nSelectCtr).Align
@@ -345,7 +345,7 @@ Partial Friend Class FormTop
                         Case Else
                             .Alignment = HorizontalAlignment.Left
                     End Select
-                    .ShowHideWindow(1) = False
+                    .TextVisible(1) = False
                     .Mode = genumUserTextMode.eDesign
                     .Parent = picPaper
                     .Visible = True

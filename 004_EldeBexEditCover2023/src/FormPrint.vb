@@ -386,11 +386,11 @@ Friend Class FormPrint
                 Case 0, 1, 2
                     ' Line breaks are inserted only for alignments 0 to 2. Distributed text (3)
                     ' keeps only the breaks already in the text.
-                    If uCoverTarget.Wordwrap Then
+                    If uCoverTarget.MulitiLine Then
                         sText = CheckWordWrap(sText, uCoverTarget.X2Inch, uCoverTarget.Y2Inch)
                     End If
             End Select
-            textStyle.WordWrap = uCoverTarget.Wordwrap(sText)
+            textStyle.WordWrap = uCoverTarget.MulitiLine(sText)
 
             aText = Split(sText, vbCrLf)
 
@@ -819,6 +819,15 @@ Friend Class FormPrint
 
     Private Function GetTextWidthPrinter(ByVal s As String) As Double
         Return GetTextWidthPrinter(s, 1.02)
+    End Function
+
+    ' The width of s in doc.Style.Font, in inches, times wFactor (the counterpart of GetTextHeightPrinter).
+    Private Function GetTextWidthPrinter(ByVal s As String, ByVal wFactor As Double) As Double
+        If s = "" Then Return 0
+        Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp), fmt As New StringFormat(StringFormat.GenericTypographic)
+            fmt.FormatFlags = fmt.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
+            Return g.MeasureString(s, doc.Style.Font, PointF.Empty, fmt).Width / g.DpiX * wFactor
+        End Using
     End Function
 
     Private Function GetTextHeightPrinter(ByVal s As String, Optional bUnderLine As Boolean = False) As Double

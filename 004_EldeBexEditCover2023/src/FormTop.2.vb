@@ -155,7 +155,6 @@ Partial Friend Class FormTop
             ' XOR with white inverts the background colour so the grid dots contrast with it; on a
             ' white page they are black.
             GridPen = New System.Drawing.Pen(ColorTranslator.FromOle(dlgOption(0) Xor ColorTranslator.ToOle(Color.White)), 1)
-            Try
                 ' Grid spacing in screen pixels is the drag unit converted from millimetres and
                 ' scaled by the edit zoom.
                 cGrid = GetScaleMmToPixels(dlgOption.DragUnit) * gcZoomEditPer
@@ -180,10 +179,8 @@ Partial Friend Class FormTop
                         wy = wy + cGrid
                     Loop
                 End If
-            Finally
                 ' The pen is freed even if drawing fails.
                 If GridPen IsNot Nothing Then DirectCast(GridPen, IDisposable).Dispose()
-            End Try
         End If
 
         If Err.Number <> 0 Then

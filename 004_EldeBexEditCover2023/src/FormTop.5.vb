@@ -572,7 +572,6 @@ Partial Friend Class FormTop
 
         rsCover = clsDb.DataTable(sSQL)
 
-        Try
             For Each rs In rsCover.Rows
                 ' Rows whose sixth column is 1000 or more are not loaded, and iKind does not
                 ' advance for them, so uCovers stays without gaps.
@@ -706,10 +705,8 @@ Partial Friend Class FormTop
                     End With
                 End If
             Next rs
-        Finally
             ' The table is disposed even when the loop leaves early.
             If rsCover IsNot Nothing Then rsCover.Dispose()
-        End Try
 
         '一時ファイル削除
         DeleteCoverTempFile()

@@ -48,7 +48,7 @@ Partial Friend Class FormTop
                         ' up from the current kind with the new flag.
                         Select Case ClassifyKind(.Kind)
                             Case genumCoverItemKind.eTextDB
-                                .Data = gclsCover.Value(.Kind, ThatsNullInt(vValue))
+                                .Data = gclsCover.Value(.Kind, ThatsNullInt(vValue), 0, 0)
                                 .Value(genumCovProp.eItemTitle) = gclsCover.Title(.Kind, ThatsNullInt(vValue))
                                 frmProp.Data = .Data
                         End Select
@@ -59,7 +59,7 @@ Partial Friend Class FormTop
                         ' updated until the .Value assignment below. The current Flg is kept.
                         Select Case ClassifyKind(vValue)
                             Case genumCoverItemKind.eTextDB
-                                .Data = gclsCover.Value(ThatsNullInt(vValue), .Flg)
+                                .Data = gclsCover.Value(ThatsNullInt(vValue), .Flg, 0, 0)
                                 .Value(genumCovProp.eItemTitle) = gclsCover.Title(ThatsNullInt(vValue), .Flg)
                                 frmProp.Data = .Data
                             Case genumCoverItemKind.eText

@@ -604,8 +604,8 @@ L0:
         Dim nY As Integer
         ' Scrolling happens at most once every 0.1 second, so holding the mouse at an edge scrolls
         ' at a steady pace.
-        If Timer - mwDragTime > 0.1 Then
-            mwDragTime = Timer
+        If DateAndTime.Timer - mwDragTime > 0.1 Then
+            mwDragTime = DateAndTime.Timer
             If mdlProc.GetMousePos(nX, nY) Then
                 Dim bMove As Boolean = False
                 ' The scroll zone is two scrollbar widths at the right and bottom and one width at

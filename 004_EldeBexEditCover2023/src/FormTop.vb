@@ -288,7 +288,9 @@ Partial Friend Class FormTop
 
 		' Each array starts with a single element at index 0, created here before any cover is
 		' loaded.
-		ReDim uCovers(0)
+		' Mono raises Load again when the splash makes this an MDI child (the handle is made anew),
+		' so loaded items are kept.
+		If uCovers Is Nothing Then ReDim uCovers(0)
 		MakeUCoverInstance(0)
 
 		ReDim uTextBoxs(0)

@@ -511,6 +511,10 @@ ErrorTrap:
         eGridMerge = 49
         eGridDataMode = 50
         eCovPropEnd = 51
+        ' The text-valued properties among 0..27 (undo and copy keep them as text).
+        ePrintText = eFont
+        eFrameColor = eData
+        eBackColor = eFont
     End Enum
 
     ' 「表紙」関連----------------------------------
@@ -578,6 +582,20 @@ ErrorTrap:
         ePicture = 98     ' Picture
         eText = 99     ' Text
         eEnd = 100     ' 番人
+        ' Kinds of the other estimate products; numbered past 899, so no item of this program is one.
+        eBuf = 901
+        eZenhanText = 902
+        eKouhanText = 903
+        eGridH = 904
+        eGridP = 905
+        eSyuruiDef1 = 906
+        eSyuruiDef2 = 907
+        eDpfNo = 908
+        eSyukanNo = 909
+        eOption = 910
+        eLogo = 911
+        eVB_99 = 912
+        eSyubetu99 = 913
     End Enum
     Public Enum genumCoverItemLineFlg
         eNone = 0       ' Lineなし(Text)
@@ -638,6 +656,8 @@ ErrorTrap:
         eJikou = 3
         eItaku = 4
         eUke = 5
+        ' S_DATA5 11 (by its place before 12..16 = eSeikyu..eUke)
+        eAll = eMitumori
     End Enum
 
     Public Enum genumDragFlag
@@ -854,6 +874,7 @@ ErrorTrap:
         eGridDB = 7
         ePage = 8
         eEnd = 9
+        eSelect = ePointer
     End Enum
 
     Public Enum genumUndoFlag
@@ -868,6 +889,51 @@ ErrorTrap:
     Public Enum genumUserMode
         eModeUser = 1
         eModeDev = 2
+    End Enum
+
+    ' Handle bits of FormTop.ShowEdge: 2 = top-left, 32 = bottom-right, the rest between them.
+    Public Enum genumEdgeDirection
+        eTopLeft = 2
+        eCentral = 477
+        eBottomRight = 32
+    End Enum
+
+    ' LineStyle 0..4 = 実線/破線/点線/一点鎖線/二点鎖線
+    Public Enum eBorderStyle
+        FbsSolid = 0
+        FbsDash = 1
+        FbsDot = 2
+        FbsDashDot = 3
+        FbsDashDotDot = 4
+        FbsNull = 5
+        FbsInsideSolid = 6
+    End Enum
+
+    ' Align 0..3 = 左/右/中央/均等
+    Public Enum eCoverAlign
+        eaLeft = 0
+        eaRight = 1
+        eaCenter = 2
+        eaAvg = 3
+    End Enum
+
+    ' A line's Align: 0 top-left to bottom-right, otherwise bottom-left to top-right.
+    Public Enum eLineMuki
+        eLeftRight = 0
+        eUpDown = 1
+    End Enum
+
+    ' Flg of a line item: 2 a straight line (3 a box).
+    Public Enum eCoverPicLine
+        eplLines = 2
+    End Enum
+
+    Public Enum genumDispMode
+        eNormal = genumWorkMode.eDesign
+    End Enum
+
+    Public Enum genumCoverItemAlign
+        eLeft = 0
     End Enum
 
     Public Enum genumWorkMode

@@ -486,7 +486,7 @@ Module mdlProc
 
                     nCnt = nCnt + 1
                     ReDim Preserve GetFontList(nCnt - 1)
-                    GetFontList(nCnt - 1) = sName
+                    GetFontList.SetValue(sName, nCnt - 1)
 
                 Else
 
@@ -2150,6 +2150,8 @@ ErrLine:
         eCoverCorpo
         eSetOption
         e255
+        eNameW
+        eTaxDivW
 
         ''' <summary>
         ''' eEnd has no case in GetWordLength, so it maps to a limit of 0.
@@ -2200,6 +2202,8 @@ ErrLine:
                 lLength = 64
             Case GEnumWordLengthIndex.e255
                 lLength = 255
+            Case GEnumWordLengthIndex.eNameW, GEnumWordLengthIndex.eTaxDivW
+                lLength = 50
         End Select
 
         GetWordLength = lLength

@@ -1,0 +1,403 @@
+Imports System.IO
+Imports C1.Win.C1FlexGrid
+
+''' <summary>One test per job of 表紙編集, each from the program's start (DialogSplash, its Load running mdlMain.Main).</summary>
+Public Class JobTests
+
+    <Fact>
+    Public Sub StartLoadsTheChosenStyle()
+        Using ui As New Ui
+            Start(ui)
+            Assert.Equal(12, Items().Length)
+            Assert.Equal("表紙 ｽﾀｲﾙ1 横", dlgStyle.StyleShortName)
+            Assert.Contains("株式会社サンプル建設", Item(2).Data)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleNameIsRenamedAndCutAt25()
+        Using ui As New Ui
+            Start(ui, before:=Sub(d) EditCell(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, New String("名"c, 30) & "  "))
+            Assert.Equal(New String("名"c, 25), Scalar(CoverMdb, "SELECT Ptn_Nm FROM 印刷 WHERE Ptn1=2 AND Ptn3=0 AND Flg=1"))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveBacksUpAndRewritesTheRows()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Click(u)
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Right))
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "上書き保存"))
+            frmMain.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            Assert.Contains("上書き保存が完了しました", ui.Messages)
+            Assert.True(File.Exists(Path.Combine(AppDir, "Backup", "LpCover_" & Now.ToString("yyyyMMdd") & ".mdb")))
+            Assert.Equal(12L, Scalar(CoverMdb, "SELECT COUNT(*) FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1"))
+            Assert.Equal(CLng(u.X1Twip), Scalar(CoverMdb, "SELECT X1 FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1 AND [種別]=99"))
+            Assert.NotEqual(1134L, Scalar(CoverMdb, "SELECT X1 FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1 AND [種別]=99"))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemsOfEachKindAreAdded()
+        Using ui As New Ui
+            Start(ui)
+            Dim paper = frmTop.picPaper
+            For Each tool In {genumToolButton.eText, genumToolButton.eLine, genumToolButton.eRect, genumToolButton.eTextDB}
+                If tool = genumToolButton.eTextDB Then ui.OnDialog(Of DialogEditCoverItemKind)(Sub(d) PickKind(d, "工事名"))
+                frmTool.ButtonIndex = tool
+                Mouse(paper, "Down", 300, 400)
+            Next
+            Dim added = Items().Skip(12).ToArray()
+            Assert.Equal({99, 0, 0, 6}, added.Select(Function(u) CInt(u.Kind)).ToArray())
+            Assert.Equal({2, 3}, {added(1).Flg, added(2).Flg})
+            Assert.Equal("テキスト", added(0).Data)
+            ' The click point snaps to the 5 mm grid.
+            Assert.Equal(0D, Decimal.Round(added(0).X1mm) Mod 5)
+            Assert.Equal(1, glNeedSave0)
+            Quit()
+        End Using
+    End Sub
+
+    Private Shared Sub PickKind(d As DialogEditCoverItemKind, name As String)
+        Dim g = Ctl(Of C1FlexGrid)(d, "grid")
+        g.Select(g.FindRow(name, g.Rows.Fixed, g.Cols("Name").Index, False, True, False), g.Cols("TD").Index)
+        ClickButton(d, "OK")
+    End Sub
+
+    <Fact>
+    Public Sub ItemsMoveAndResizeByMouseAndKeys()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Dim x = u.X1Twip
+            Mouse(u, "Down", 2, 2)
+            Mouse(u, "Move", 80, 2)
+            Mouse(u, "Up", 80, 2)
+            Assert.True(u.X1Twip > x)
+            Dim y = u.Y1Twip
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Down))
+            Assert.True(u.Y1Twip > y)
+            Dim w = u.Width
+            Dim edge = frmTop.picPaper.Controls.OfType(Of Label)().First(Function(l) TypeOf l.Tag Is Integer AndAlso CInt(l.Tag) = 3)
+            Mouse(edge, "Down", 1, 1)
+            Mouse(edge, "Move", 60, 1)
+            Mouse(edge, "Up", 60, 1)
+            Assert.True(u.Width > w)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PropertyGridEditsTheItem()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Click(u)
+            Assert.True(EditCell(Ctl(Of C1FlexGrid)(frmProp, "grid"), 18, 2, "20"))
+            Assert.Equal(20.0F, u.FontSize)
+            Assert.Equal(1, glNeedSave0 + glNeedSave1)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditMenuCopiesDeletesAndUndoes()
+        Using ui As New Ui
+            Start(ui)
+            Click(Item(99))
+            frmMain.mnuEditItemCopy_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(13, Items().Count(Function(u) u.Visible))
+            Assert.Equal(2, Items().Count(Function(u) u.Kind = 99 AndAlso u.Data = "下記の通り御見積申し上げます。"))
+            ui.Answers.Enqueue(DialogResult.Yes)
+            frmMain.mnuEditDel_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(12, Items().Count(Function(u) u.Visible))
+            frmMain.mnuEditUndo_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(13, Items().Count(Function(u) u.Visible))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditMenuLaysOutTheSelection()
+        Using ui As New Ui
+            Start(ui)
+            Dim a = Item(6), b = Item(7), c = Item(8)
+            b.X1Twip += 567
+            ' A frame drawn round the three items selects them.
+            Drag(frmTop.picPaper, a.Left - 10, a.Top - 10, b.Right + 10, c.Bottom + 10)
+            frmMain.mnuEditFormLineLRLeft_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(a.X1Twip, b.X1Twip)
+            frmMain.mnuEditIntervalTBNone_Click(Nothing, EventArgs.Empty)
+            Assert.True(c.Y1Twip - b.Y1Twip <= b.Y2Twip + 1)
+            frmMain.mnuEditSizeWidth_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(a.X2Twip, c.X2Twip)
+            frmMain.mnuEditUCoverZOrder0_Click(Nothing, EventArgs.Empty)
+            Dim papr = frmTop.picPaper.Controls
+            Assert.True(papr.GetChildIndex(c) < papr.GetChildIndex(Item(99)))
+            frmMain.mnuEditCenter_Click(Nothing, EventArgs.Empty)
+            Assert.InRange(a.Left - (frmTop.picPaper.Width - a.Width) \ 2, -1, 1)
+            frmMain.mnuEditLock_Click(Nothing, EventArgs.Empty)
+            Dim x = c.X1Twip
+            Mouse(c, "Down", 2, 2) : Mouse(c, "Move", 80, 2) : Mouse(c, "Up", 80, 2)
+            Assert.Equal(x, c.X1Twip)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextIsEditedInPlace()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Click(u)
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.F2))
+            Dim box = frmTop.picPaper.Controls.OfType(Of UserTextBox)().First(Function(t) t.Visible)
+            box.Text(0) = "御請求申し上げます。"
+            box.Mode = genumUserTextMode.eNone
+            Assert.Equal("御請求申し上げます。", u.Data)
+            Assert.Equal(1, glNeedSave1)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DocumentTypeChangesTheWords()
+        Using ui As New Ui
+            Start(ui)
+            Dim price = Item(3, 4)
+            Assert.StartsWith("御見積金額", price.Data)
+            frmMain.cboSyoruiCover.SelectedIndex = 1
+            Assert.StartsWith("御請求金額", price.Data)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomScalesThePaper()
+        Using ui As New Ui
+            Start(ui)
+            Dim w = frmTop.picPaper.Width
+            frmMain.mnuViewZoom_Click(frmMain.mnuViewZoom1, EventArgs.Empty)
+            Assert.Equal(1.25D, gcZoomEditPer)
+            Assert.True(frmTop.picPaper.Width > w)
+            frmMain.mnuViewZoom_Click(frmMain.mnuViewZoom0, EventArgs.Empty)
+            frmMain.mnuViewZoom_Click(frmMain.mnuViewZoom0, EventArgs.Empty)
+            Assert.Equal(0.9D, gcZoomEditPer)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SidePanesToggle()
+        Using ui As New Ui
+            Start(ui)
+            Assert.True(frmTool.Visible AndAlso frmProp.Visible)
+            frmMain.mnuViewTool_Click(Nothing, EventArgs.Empty)
+            Assert.False(frmTool.Visible OrElse frmProp.Visible OrElse frmBar.Visible)
+            frmMain.mnuViewTool_Click(Nothing, EventArgs.Empty)
+            Assert.True(frmTool.Visible AndAlso frmProp.Visible)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsAreSavedAndValuesLoadFromAnEstimate()
+        Using ui As New Ui
+            Start(ui)
+            Dim mit As String = Path.Combine(AppDir, "File", "test.ML8")
+            File.Copy(Path.Combine(AppDir, "File", "LpWork.mdb"), mit, True)
+            ui.OnDialog(Of DialogOption)(
+                Sub(d)
+                    Ctl(Of TextBox)(d, "txtDragUnit").Text = "2"
+                    ui.OnFileDialog(mit)
+                    Ctl(Of Button)(d, "cmdLoadMituFile").PerformClick()
+                    Ctl(Of Button)(d, "cmdOK").PerformClick()
+                End Sub)
+            frmMain.mnuViewOption_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(2L, Scalar(Path.Combine(AppDir, "File", "LpSet.mdb"), "SELECT num FROM SetEditCover WHERE ID=1001"))
+            Assert.Equal(2D, dlgOption.DragUnit)
+            Assert.Contains("△△不動産株式会社", Item(2).Data)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CoverItemEditorAddsItemsAndSavesWording()
+        Using ui As New Ui
+            Start(ui)
+            ui.OnDialog(Of DialogCoverEditItem)(
+                Sub(d)
+                    Ctl(Of TabControl)(d, "vstTab").SelectedIndex = 2
+                    ui.OnInputBox("現場代理人")
+                    Ctl(Of Button)(d, "ButtonExAdd").PerformClick()
+                    Ctl(Of TextBox)(d, "TextTaxNoneWord").Text = "税別"
+                    ' The panel of a standard item writes back into its row.
+                    Ctl(Of TabControl)(d, "vstTab").SelectedIndex = 1
+                    Dim g = Ctl(Of C1FlexGrid)(d, "GridContentA")
+                    g.Row = g.FindRow("工事名", g.Rows.Fixed, g.Cols("Name").Index, False, True, False)
+                    Ctl(Of TextBox)(d, "TextName").Text = "工事件名"
+                    Ctl(Of Button)(d, "ButtonOK").PerformClick()
+                End Sub)
+            frmMain.mnuViewCoverItems_Click(Nothing, EventArgs.Empty)
+            Assert.Equal("現場代理人", Scalar(CoverMdb, "SELECT Name FROM CoverItem WHERE CoverID=100"))
+            Assert.Equal("工事件名", Scalar(CoverMdb, "SELECT Name FROM CoverItem WHERE CoverID=9"))
+            Assert.Contains("<消費税表示含まず>税別</消費税表示含まず>", File.ReadAllText(Path.Combine(AppDir, "LandSetting.xml")))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewPrintsAndReturns()
+        Using ui As New Ui
+            Start(ui)
+            frmMain.mnuFilePreview_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(genumWorkMode.ePreview, geWorkMode)
+            Assert.True(frmPrint.Visible)
+            Assert.Equal(1, frmPrint.prev.PreviewPane.Pages.Count)
+            Dim pdf = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+            Dim jobs = If(Directory.Exists(pdf), Directory.GetFiles(pdf).Length, 0)
+            frmMain.mnuFilePrint_Click(Nothing, EventArgs.Empty)
+            If Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
+                Assert.Contains("プリンタが接続されていません。", ui.Messages)
+            Else
+                ' The CUPS PDF printer writes the job to ~/PDF.
+                Dim t = Now.AddSeconds(20)
+                Do Until Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Length > jobs OrElse Now > t
+                    Threading.Thread.Sleep(200)
+                Loop
+                Assert.True(Directory.GetFiles(pdf).Length > jobs)
+            End If
+            frmMain.mnuFileReturn_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(genumWorkMode.eDesign, geWorkMode)
+            Assert.True(frmTop.Visible)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrinterSettingKeepsThePaper()
+        Using ui As New Ui
+            Start(ui)
+            frmMain.mnuFilePreview_Click(Nothing, EventArgs.Empty)
+            ' The driver's properties turn the paper; OK puts it back as the style has it.
+            ui.OnDialog(Of DialogPrinterSetting)(Sub(d)
+                                                      frmPrint.prev.PreviewPane.PrinterSettings.DefaultPageSettings.Landscape = False
+                                                      ClickButton(d, "OK")
+                                                  End Sub)
+            frmMain.mnuFilePrinterSetting_Click(Nothing, EventArgs.Empty)
+            Assert.Contains(ui.Messages, Function(m) m.StartsWith("用紙サイズと用紙の向きは変更できません。"))
+            Assert.True(frmPrint.prev.PreviewPane.PrinterSettings.DefaultPageSettings.Landscape)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VersionInfoShowsTheTitle()
+        Using ui As New Ui
+            Start(ui)
+            Dim text As String = Nothing
+            ui.OnDialog(Of DialogVersionInfo)(Sub(d)
+                                                   text = Ctl(Of Label)(d, "lblInfo0").Text
+                                                   d.Close()
+                                               End Sub)
+            frmMain.mnuHelpVersion_Click(Nothing, EventArgs.Empty)
+            Assert.Equal("表紙管理2023 Version 1.0.0", text)
+            frmMain.mnuHelpHelp_Click(Nothing, EventArgs.Empty)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StaffDialogListsTheStyle()
+        Using ui As New Ui
+            File.WriteAllText(Path.Combine(AppDir, "LpStaff"), "")
+            Try
+                Start(ui)
+                Assert.EndsWith("スタッフモード", gsTitle)
+                Dim rows As Integer
+                ui.OnDialog(Of DialogStaff)(Sub(d)
+                                                 rows = d.Controls.OfType(Of DataGridView)().First().Rows.Count
+                                                 d.Close()
+                                             End Sub)
+                frmMain.GetTlbButton("STAFF").PerformClick()
+                Assert.Equal(12, rows)
+                Quit()
+            Finally
+                File.Delete(Path.Combine(AppDir, "LpStaff"))
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksToSaveAndCompacts()
+        Using ui As New Ui
+            Start(ui)
+            Click(Item(99))
+            ui.Answers.Enqueue(DialogResult.Yes)
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Delete))
+            ui.Answers.Enqueue(DialogResult.No)
+            frmMain.mnuFileClose_Click(Nothing, EventArgs.Empty)
+            Assert.Contains(ui.Messages, Function(m) m.Contains("変更を保存しますか"))
+            Assert.True(File.Exists(Path.Combine(AppDir, "Cover", "LpCoverBackup.mdb")))
+            Assert.Equal(12L, Scalar(CoverMdb, "SELECT COUNT(*) FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1"))
+        End Using
+    End Sub
+
+    ' ---- rules and error paths the jobs rest on ----
+
+    <Fact>
+    Public Sub SaveToAnotherSlotWritesThatStyle()
+        Using ui As New Ui
+            Start(ui)
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "保存先を選択"))
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "表紙3横"))
+            frmMain.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            Assert.Contains("保存が完了しました", ui.Messages)
+            Assert.Equal(12L, Scalar(CoverMdb, "SELECT COUNT(*) FROM 印刷 WHERE Ptn1=3 AND Ptn2=2 AND Ptn3=1"))
+            Assert.Equal(12L, Scalar(CoverMdb, "SELECT COUNT(*) FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1"))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EstimateWithoutCoverRowsIsRefused()
+        Using ui As New Ui
+            Start(ui)
+            Dim mit As String = Path.Combine(AppDir, "File", "empty.ML8")
+            File.Copy(Path.Combine(AppDir, "File", "LpWork.mdb"), mit, True)
+            Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & mit), cmd = con.CreateCommand()
+                con.Open()
+                cmd.CommandText = "DELETE FROM SaveData WHERE ID=4"
+                cmd.ExecuteNonQuery()
+            End Using
+            ui.OnDialog(Of DialogOption)(Sub(d)
+                                              ui.OnFileDialog(mit)
+                                              Ctl(Of Button)(d, "cmdLoadMituFile").PerformClick()
+                                              Ctl(Of Button)(d, "cmdCancel").PerformClick()
+                                          End Sub)
+            frmMain.mnuViewOption_Click(Nothing, EventArgs.Empty)
+            Assert.Contains("指定ファイルから表紙データを読み込めませんでした。", ui.Messages)
+            Assert.Contains("株式会社サンプル建設", Item(2).Data)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UndoPutsAMovedItemBack()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Dim x = u.X1Twip
+            Drag(u, 2, 2, 80, 2)
+            Assert.NotEqual(x, u.X1Twip)
+            frmMain.mnuEditUndo_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(x, u.X1Twip)
+            Quit()
+        End Using
+    End Sub
+End Class
