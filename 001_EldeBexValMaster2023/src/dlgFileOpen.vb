@@ -195,7 +195,7 @@ NEXTDIR:
 		On Error Resume Next
 		
 		' Closing from the window frame counts as a cancel, the same as the Cancel button.
-		If eventArgs.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then mbCancel = True
+		If eventArgs.CloseReason = System.Windows.Forms.CloseReason.UserClosing And DialogResult <> DialogResult.OK Then mbCancel = True
 		
 		If Err.Number <> 0 Then Err.Clear()
 	End Sub

@@ -24,7 +24,7 @@ Partial Friend Class frmMain
         On Error Resume Next
 
         '右クリック
-        If e.Button = CType(2, System.Windows.Forms.MouseButtons) Then
+        If e.Button = MouseButtons.Right Then
             ' Moves the current cell to the one under the pointer so menu commands act on it.
             gridValList.Row = gridValList.MouseRow
             gridValList.Col = gridValList.MouseCol
@@ -46,7 +46,7 @@ Partial Friend Class frmMain
                     menuRightClick.Items.Add(mnuEditCalcPrice)
                     menuRightClick.TopLevel = True
 
-                    gridValList.ContextMenuStrip = menuRightClick
+                    menuRightClick.Show(Cursor.Position)
 
                     menuRightClick.Focus()
                     mbMenuRightClickClose = False

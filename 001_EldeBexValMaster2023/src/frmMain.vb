@@ -294,7 +294,7 @@ PROC_ERR:
         If mdlProc.ThatsNull(lblCaution.Tag) <> "" Then
             ' The first 3 characters of the code stored in Tag select the table. Clearing Tag
             ' makes a second click do nothing.
-            Call SetGridRowSearchCode(CShort(Left(mdlProc.ThatsNull(lblCaution.Tag), 3)), mdlProc.ThatsNull(lblCaution.Tag))
+            Call SetGridRowSearchCode(CShort(Strings.Left(mdlProc.ThatsNull(lblCaution.Tag), 3)), mdlProc.ThatsNull(lblCaution.Tag))
             lblCaution.Tag = ""
         End If
     End Sub
@@ -327,13 +327,13 @@ PROC_ERR:
         With gridValList
             '挿入
             nLen = Len(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 1)))
-            sSelStr = Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 1)), 6)
+            sSelStr = Strings.Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 1)), 6)
             ' With the cursor on a fixed row there is no row above, so the lower bound comes from
             ' column 1 of the selected small index row.
             If .Row < .Rows.Fixed Then
-                sVal1 = Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 1)), nLen)
+                sVal1 = Strings.Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 1)), nLen)
             Else
-                sVal1 = Left(mdlProc.ThatsNull(.Item(.Row, 1)), nLen)
+                sVal1 = Strings.Left(mdlProc.ThatsNull(.Item(.Row, 1)), nLen)
             End If
             ' Only the part after the 6-character prefix is numeric, so CDec is applied to that
             ' part alone.
@@ -341,9 +341,9 @@ PROC_ERR:
             sKey1 = CDec(sVal1)
             '次行
             If .Row >= .Rows.Count - 1 Then
-                sVal2 = Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 2)), nLen)
+                sVal2 = Strings.Left(mdlProc.ThatsNull(gridSmlValIndex.Item(gridSmlValIndex.Row, 2)), nLen)
             Else
-                sVal2 = Left(mdlProc.ThatsNull(.Item(.Row + 1, 1)), nLen)
+                sVal2 = Strings.Left(mdlProc.ThatsNull(.Item(.Row + 1, 1)), nLen)
             End If
             sVal2 = Strings.Right(sVal2, Len(sVal2) - 6)
             sKey2 = CDec(sVal2)

@@ -41,9 +41,9 @@ Module mdlMain
         ' Every path below is built by plain concatenation, so the folder must end with a
         ' backslash.
         If Right(gsAppPath, 1) <> "\" Then gsAppPath = gsAppPath & "\"
-        ' A UNC path starting with "\\" has no drive letter for ChDrive, so only ChDir is
-        ' applied there.
-        If Left(gsAppPath, 2) <> "\\" Then ChDrive(Left(gsAppPath, 2))
+        ' A path with no drive letter (a UNC path starting with "\\", or a Unix path) has nothing
+        ' for ChDrive, so only ChDir is applied there.
+        If Mid(gsAppPath, 2, 1) = ":" Then ChDrive(Left(gsAppPath, 2))
         ChDir(gsAppPath)
 
         ' Either marker file next to the executable turns on staff mode, which skips the

@@ -1,4 +1,4 @@
-Friend Class ClassComboBoxItem
+Public Class ClassComboBoxItem
 	Private sName As String = ""
 	Private nID As Integer = 0
 	Public Sub New()

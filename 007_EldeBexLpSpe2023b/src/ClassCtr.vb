@@ -68,6 +68,15 @@ Friend Class ClassCtr
 		End Set
 	End Property
 	
+	Public Property Item(ByVal Index As Integer) As String
+		Get
+			Return FancyValue(Index)
+		End Get
+		Set(ByVal Value As String)
+			FancyValue(Index) = Value
+		End Set
+	End Property
+
 	Public Property FancyCondition(ByVal Index As Integer) As String
 		Get
 			FancyCondition = msFancyCondition(Index)

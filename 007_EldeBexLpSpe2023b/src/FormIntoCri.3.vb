@@ -99,7 +99,7 @@ Err_Renamed:
 
         ' Only a UserClosing close clears the result. Other close reasons keep whatever
         ' ButtonOK_Click stored.
-        If e.CloseReason = Windows.Forms.CloseReason.UserClosing Then
+        If e.CloseReason = Windows.Forms.CloseReason.UserClosing AndAlso DialogResult <> DialogResult.OK Then
             msCriDetail = ""
             mnFindStop = VbMsgBoxResult.Cancel
         End If

@@ -129,6 +129,9 @@ Partial Public Class FormPackageSpe
 		eCriGridHosei 'Enumの表現力が不足しているため'2014/04/09
 		eLabel 'Enumの表現力が不足しているため'2014/04/09
 		eLabelHelp 'Enumの表現力が不足しているため'2014/04/09
+		eSelectBox = eComboBox
+		eGrid = eCriGrid
+		eDataGrid = eCriGrid2
 
 		'2014(取消) 流用元からコピー
 		ePropCriCode = 25

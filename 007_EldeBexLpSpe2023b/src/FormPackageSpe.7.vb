@@ -96,7 +96,6 @@ Partial Public Class FormPackageSpe
         ' History rows are narrowed to those sharing the first 22 characters; single quotes are
         ' doubled so the value stays a string literal.
         datTemp = gclsDbVal.DataTable("SELECT Code,Vals FROM SpeHistory WHERE LEFT([Code],22)='" & Replace(sNewValCode.Substring(0, 22), "'", "''") & "' ORDER BY Code;")
-        Try
             If Not (datTemp Is Nothing) Then
                 For i = 0 To datTemp.Rows.Count - 1
                     ' sCode keeps the Code of the last row read; rows come ordered by Code, so
@@ -133,9 +132,7 @@ Partial Public Class FormPackageSpe
                     End If
                 Next i
             End If
-        Finally
             If Not (datTemp Is Nothing) Then datTemp.Dispose()
-        End Try
 
         If bAlreadyExists = False Then
             ' データベースに登録されていないデータの場合、新しいFinalCode("00001")を採番する
@@ -167,7 +164,7 @@ Partial Public Class FormPackageSpe
         On Error Resume Next
         ' Only a close started by the user marks the result as cancelled; other close reasons keep
         ' msResultCode as it is.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso DialogResult <> DialogResult.OK Then
             msResultCode = "-2"
         End If
         If Err.Number <> 0 Then Err.Clear()

@@ -139,7 +139,7 @@ Partial Friend Class FormSpe
         On Error Resume Next
         ' A user close is turned into Cancel; if Cancel is disabled outside staff mode the form
         ' only beeps and stays open.
-        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing AndAlso Visible Then
             e.Cancel = True
             If ButtonCancel.Enabled Or gbStaffMode Then
                 ButtonCancel_Click(ButtonCancel, New System.EventArgs())

@@ -531,10 +531,10 @@ Partial Friend Class FormSpe
                     ' Count is set to the index about to be filled, so after storing it equals the
                     ' last index. The third value of a property gives Count 2.
                     mcCtr(nSheetIndex, ePropety).Count = nCounts(nSheetIndex, ePropety)
-                    If (ThatsNull(tbl.Rows(nRowIndex).Item(2)) = Chr(&H8168) & Chr(&H8168)) Then
+                    If (ThatsNull(tbl.Rows(nRowIndex).Item(2)) = ChrW(&H201D) & ChrW(&H201D)) Then
                         tbl.Rows(nRowIndex).Item(2) = Chr(&H22) & Chr(&H22)
                     End If
-                    If (ThatsNull(tbl.Rows(nRowIndex).Item(3)) = Chr(&H8168) & Chr(&H8168)) Then
+                    If (ThatsNull(tbl.Rows(nRowIndex).Item(3)) = ChrW(&H201D) & ChrW(&H201D)) Then
                         tbl.Rows(nRowIndex).Item(3) = Chr(&H22) & Chr(&H22)
                     End If
                     mcCtr(nSheetIndex, ePropety)(nCounts(nSheetIndex, ePropety)) = ThatsNull(tbl.Rows(nRowIndex).Item(2))

@@ -117,7 +117,7 @@ Partial Friend Class FormSpe
         Next
     End Sub
 
-    Private Function GetCtrNo2Object(ByRef nCtrNo As Integer, ByRef eProperty As genmProperty) As Object
+    Private Function GetCtrNo2Object(ByRef nCtrNo As Integer, Optional ByRef eProperty As genmProperty = genmProperty.eValue) As Object
         Dim newObj As Object
         Dim i, nC2, nF, nG As Integer
         Dim eType As genmControl

@@ -34,6 +34,22 @@ Module ModuleSpe
         eValContent
 
         eControlEnd
+
+        ' 別名（同じ種類の呼び方違い）
+        eComboUserText = eCboList
+        elabelCombo = eCboList
+        eUserCombo = eCboText
+        eDateText = eCboText
+        eUserOptionGroup = eOptionBox
+        eTextInformation = eTextBox
+        ELABELHIKISU = eTextBox
+        eCheck = eCheckBox
+        eList = eListBox
+        eFilebox = eListBox
+        eUserCris = eGrid
+        eButton = eCommandButton
+        eTextPassword = eValInfo
+        eLink = eValContent
     End Enum
     Friend Enum genmProperty
         ePropertyStart
@@ -86,6 +102,33 @@ Module ModuleSpe
         eHistory
 
         ePropertyEnd
+
+        ' 別名（mcCtr の列 0～45 の呼び方違い）
+        eText2 = eInfo2
+        [eNum] = eNo
+        eRows = eListIndex
+        ePrecision = eRound
+        eCondition = eLimit
+        eBoxType = eNumOnly
+        eInNum = eNumOnly
+        eCoes = eText
+        eObject = eType
+        ethisGridLine = eEditable
+        ecEdit = eOther2
+        eEdition = eAns1
+        eCommandButton = eAns10
+        eAnother = eAns1
+        eAnother2 = eAns2
+        eAnother3 = eAns3
+        eAnother4 = eAns4
+        eAnother5 = eAns5
+        eAnother6 = eAns6
+        eAnother7 = eAns7
+        eAnother8 = eAns8
+        eAnother9 = eAns9
+        eAnother10 = eAns10
+        eFieldSize = eHistory
+        eCoeffi = eHistory
     End Enum
     Friend gePropertyOrder(genmProperty.ePropertyEnd) As genmProperty
     Friend Const gnCodeKeta工種 As Integer = 5
@@ -243,6 +286,9 @@ Module ModuleSpe
     Friend Enum genumSettingType
         eSave = 1
         eTemp = 2
+        eSetWIN = 3
+        eSpeWindow = 4
+        in_oRegSpe = eSpeWindow
     End Enum
     Friend gbStaffMode As Boolean
 

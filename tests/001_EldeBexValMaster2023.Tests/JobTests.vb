@@ -1,0 +1,276 @@
+Imports System.IO
+Imports C1.Win.C1FlexGrid
+
+''' <summary>One test per job of 代価管理, each from the program's start (frmMain, its Load running mdlMain.Main).</summary>
+Public Class JobTests
+    Private ReadOnly mVal As String = Path.Combine(SetDir, "LpVal.mdb")
+
+    <Fact>
+    Public Sub StartAndOpenPassTheVersionGate()
+        Using ui As New Ui
+            MakeData()
+            For Each d In {"2022年度", "2024年度"}
+                Directory.CreateDirectory(Path.Combine(AppDir, "File", d))
+                File.Copy(mVal, Path.Combine(AppDir, "File", d, "LpVal.mdb"))
+            Next
+            Dim old As New classHandleDatabase
+            old.ConnectionPath = Path.Combine(AppDir, "File", "2022年度", "LpVal.mdb")
+            old.Execute("UPDATE Version SET Ver='2022,1,0'")
+            ' Three folders: the start asks; the old one is refused, the default one opens.
+            ui.OnDialog(Of dlgFileOpen)(Sub(d) Pick(d, "2022年度", "2023年度"))
+            Fresh()
+            Dim f As frmMain = Global.EldeBex.ValMaster2023.My.MyProject.Forms.frmMain
+            f.Show()
+            Assert.Contains(ui.Messages, Function(m) m.Contains("LpVal.mdb (代価)") AndAlso m.Contains("バージョンが違う"))
+            Assert.Equal("2023年度", gsMdbDir)
+            ' 開く switches to another folder and reloads the list from it.
+            ui.OnDialog(Of dlgFileOpen)(Sub(d) Pick(d, "2024年度"))
+            f.mnuFileOpen_Click(Nothing, EventArgs.Empty)
+            Assert.Equal("2024年度", gsMdbDir)
+            Assert.EndsWith("File\2024年度", f.Text)
+            Assert.Equal("機械掘削", Grid(f, "gridValList")(2, 2))
+        End Using
+    End Sub
+
+    Private Shared Sub Pick(d As Form, ParamArray names() As String)
+        For Each n In names
+            Ctl(Of ListBox)(d, "lst").SelectedItem = n
+            Ctl(Of Button)(d, "cmdOK").PerformClick()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SaveCommitsTheSession()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Assert.True(EditCell(Grid(f, "gridValList"), 2, 5, "1200"))
+            Assert.True(gbNeedSave)
+            Assert.Equal(1000D, CDec(Saved(mVal, "SELECT ValPrice1 FROM Val150 WHERE Code='1501000000100010'")))
+            f.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(1200D, CDec(Saved(mVal, "SELECT ValPrice1 FROM Val150 WHERE Code='1501000000100010'")))
+            Assert.False(gbNeedSave)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksAndNoRollsBack()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            EditCell(Grid(f, "gridValList"), 2, 5, "1200")
+            ui.Answers.Enqueue(DialogResult.Cancel)
+            f.Close()
+            Assert.True(f.Visible)
+            ui.Answers.Enqueue(DialogResult.No)
+            f.mnuFileExit_Click(Nothing, EventArgs.Empty)
+            Assert.All(ui.Messages, Sub(m) Assert.Contains("変更を保存しますか", m))
+            Assert.Equal(2, ui.Messages.Count)
+            Assert.Null(gclsDbVal)
+            Assert.Equal(1000D, CDec(Saved(mVal, "SELECT ValPrice1 FROM Val150 WHERE Code='1501000000100010'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BrowseDownToTheUserItems()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Assert.Equal("機械掘削", Grid(f, "gridValList")(2, 2))
+            Ctl(Of ComboBox)(f, "cboSuperTopValIndex").SelectedIndex = 1
+            Assert.Equal("ユーザー設定", Ctl(Of ComboBox)(f, "cboTopValIndex").Text)
+            Assert.Equal("ユーザー大分類", Grid(f, "gridBigValIndex")(1, 1))
+            Dim list = Grid(f, "gridValList")
+            Assert.Equal({"ユーザー代価A", "ユーザー代価B"}, {list(2, 2), list(3, 2)})
+            Assert.Equal("23,000", list(2, 5))
+            Assert.True(Ctl(Of Button)(f, "cmdIndexAdd1").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditPricesAndRateWithRangeChecks()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim list = Grid(f, "gridValList")
+            Assert.False(EditCell(list, 2, 5, "200000000"))
+            Assert.Contains("0～100,000,000の範囲で入力してください", ui.Messages)
+            Assert.True(EditCell(list, 2, 6, "1234567"))
+            Assert.Equal("1,234,567", list(2, 6))
+            Assert.True(EditCell(list, 2, 7, "85.6"))
+            Assert.False(EditCell(list, 2, 8, "ABCDEFGHIJKLMNOP"))
+            Assert.Equal(1234567D, CDec(Live("SELECT ValPrice2 FROM Val150 WHERE Code='1501000000100010'")))
+            Assert.Equal(85L, CLng(Live("SELECT JPer FROM Val150 WHERE Code='1501000000100010'")))
+            Assert.Equal("U-001", Live("SELECT UserCode FROM Val150 WHERE Code='1501000000100010'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StaffMovesAnItemBetweenItsNeighbours()
+        Using ui As New Ui
+            Dim f As frmMain = Start(staff:=True)
+            Assert.True(gbStaffMode)
+            Dim list = Grid(f, "gridValList")
+            ' 移動元指定 from the menu a right click on the item opens, then 移動実行 on the same row.
+            Dim cut As ToolStripItem = DirectCast(Ctl(Of MenuStrip)(f, "mnuMain").Items("mnuEdit"), ToolStripMenuItem).DropDownItems("mnuEditLineCut")
+            Dim pick As New Timer With {.Interval = 300, .Enabled = True}
+            AddHandler pick.Tick,
+                Sub()
+                    pick.Stop()
+                    cut.PerformClick()
+                    DirectCast(cut.Owner, ToolStripDropDown).Close()
+                End Sub
+            Mouse(list, "OnMouseMove", MouseButtons.None, 2, 3)
+            Mouse(list, "OnMouseUp", MouseButtons.Right, 2, 3)
+            f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
+            ' Midway between its own code and the end of the small group: 100010 and 200000 give 150005.
+            Assert.Equal("1501000000150005", list(2, 1))
+            Assert.Equal(1L, CLng(Live("SELECT COUNT(*) FROM Val150s WHERE Code='1501000000150005'")))
+            Assert.Equal("1501000000150005;1", Saved(Path.Combine(AppDir, "File", "LpSet.mdb"), "SELECT Code FROM PlantTable"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithTwoKeywords()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim found As New List(Of String)
+            ui.OnDialog(Of dlgFilter)(
+                Sub(d)
+                    For Each w In {({"掘削", "AND", "人力"}), ({"タンパ", "OR", "人力"})}
+                        Ctl(Of ComboBox)(d, "_cbo_0").Text = w(0)
+                        Ctl(Of ComboBox)(d, "cboJoken").Text = w(1)
+                        Ctl(Of ComboBox)(d, "_cbo_1").Text = w(2)
+                        Ctl(Of Button)(d, "cmdFind").PerformClick()
+                        found.Add(CStr(Grid(d, "grid")(1, 1)))
+                    Next
+                    ' A double click on the second hit (埋戻し) shows it in the main window.
+                    Mouse(Grid(d, "grid"), "OnMouseMove", MouseButtons.None, 3, 1)
+                    Raise(Grid(d, "grid"), "OnDoubleClick", EventArgs.Empty)
+                    d.Close()
+                End Sub)
+            f.mnuEditFind_Click(Nothing, EventArgs.Empty)
+            Assert.Equal({"一般代価 (1件)", "一般代価 (2件)"}, found)
+            Dim list = Grid(f, "gridValList")
+            Assert.Equal("1501000000300010", list(list.Row, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompoundPricesAreCalculatedAndCleared()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim price = Function(t As String, c As String) Live("SELECT ValPrice1 FROM " & t & " WHERE Code='" & c & "'")
+            ui.OnDialog(Of dlgCalcPrice)(Sub(d)
+                Ctl(Of Button)(d, "cmdCalc").PerformClick()
+                d.Close()
+            End Sub)
+            f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
+            ' Labour/machine from LpCri Cri, a same-table composite, a Val190 composite and a Woody price.
+            Assert.Equal(1100D, CDec(price("Val150", "1501000000100010")))
+            Assert.Equal(5250D, CDec(price("Val150", "1501000000300010")))
+            Assert.Equal(7050D, CDec(price("Val190", "1901000000100010")))
+            Assert.Equal(16395D, CDec(price("Val150", "1502000000100010")))
+            Assert.Equal("1,100", Grid(f, "gridValList")(2, 5))
+            ui.OnDialog(Of dlgCalcPrice)(Sub(d)
+                Ctl(Of Button)(d, "cmdDel").PerformClick()
+                d.Close()
+            End Sub)
+            f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(0L, CLng(Live("SELECT COUNT(ValPrice1) FROM Val150")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UserIndexAddRenameMoveDelete()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Ctl(Of ComboBox)(f, "cboSuperTopValIndex").SelectedIndex = 1
+            Dim sml = Grid(f, "gridSmlValIndex")
+            Dim count = Function() CLng(Live("SELECT COUNT(*) FROM Val160_Ind"))
+            Ctl(Of Button)(f, "cmdIndexAdd3").PerformClick()
+            ' The new small group goes in above the current one, which moves down a place.
+            Assert.Equal(3L, count())
+            Assert.Equal({"-", "ユーザー小分類"}, {sml(1, 3), sml(2, 3)})
+            Assert.True(EditCell(sml, 1, 3, "新しい小分類"))
+            Assert.Equal(10001L, CLng(Live("SELECT ID FROM Val160_Ind WHERE SmlIndex='新しい小分類'")))
+            Ctl(Of Button)(f, "cmdIndexLower3").PerformClick()
+            Assert.Equal(10002L, CLng(Live("SELECT ID FROM Val160_Ind WHERE SmlIndex='新しい小分類'")))
+            ui.Answers.Enqueue(DialogResult.Yes)
+            Ctl(Of Button)(f, "cmdIndexDelete3").PerformClick()
+            Assert.Equal(2L, count())
+            Assert.Equal(0L, CLng(Live("SELECT COUNT(*) FROM Val160_Ind WHERE SmlIndex='新しい小分類'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewAndPrintTheCurrentGroup()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim since As Date = Date.Now.AddSeconds(-1)
+            Dim pages As Integer = -1
+            ui.OnDialog(Of dlgPrintSet)(Sub(d) Ctl(Of Button)(d, "cmdPrint1").PerformClick())
+            ui.OnDialog(Of frmPrint)(
+                Sub(p)
+                    pages = p.doc.Pages.Count
+                    p.tlbPrintAll.PerformClick()
+                    p.tlbClose.PerformClick()
+                End Sub)
+            f.mnuFilePrint_Click(Nothing, EventArgs.Empty)
+            Assert.True(pages > 0)
+            ' cups-pdf, the printer stand-in, writes each job to ~/PDF.
+            Dim outDir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+            Dim printed As Boolean = False
+            For i = 1 To 60
+                If Directory.Exists(outDir) Then
+                    printed = Directory.GetFiles(outDir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) >= since AndAlso PdfText(pdf).Contains("機械掘削"))
+                End If
+                If printed Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Assert.True(printed)
+        End Using
+    End Sub
+
+    Private Shared Function PdfText(pdf As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+            Return p.StandardOutput.ReadToEnd()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PrinterSetupListsInstalledPrinters()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim listed As Integer = -1
+            ui.OnDialog(Of dlgPrinterSetting)(Sub(d)
+                listed = Ctl(Of ComboBox)(d, "ComboBox1").Items.Count
+                Ctl(Of Button)(d, "cmdOK").PerformClick()
+            End Sub)
+            f.mnuFilePrinter_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(Drawing.Printing.PrinterSettings.InstalledPrinters.Count, listed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VersionInfoShowsTheFileVersion()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim shown As String = ""
+            ui.OnDialog(Of dlgVersion)(Sub(d)
+                shown = Ctl(Of Label)(d, "_lbl_0").Text & "/" & Ctl(Of Label)(d, "_lbl_1").Text
+                d.Close()
+            End Sub)
+            f.mnuHelpVersion_Click(Nothing, EventArgs.Empty)
+            ' The version is the running executable's (the test host here).
+            Assert.Matches("^代価管理2023 Version [0-9.]+/for 見積ランド2023$", shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceHeaderShowsItsTip()
+        Using ui As New Ui
+            Dim f As frmMain = Start()
+            Dim list = Grid(f, "gridValList")
+            Mouse(list, "OnMouseMove", MouseButtons.None, 0, 9)
+            Assert.True(Ctl(Of Panel)(f, "PicTip").Visible)
+            Assert.Contains("[IndB] → 大分類", Ctl(Of Label)(f, "LabelTip").Text)
+        End Using
+    End Sub
+End Class
