@@ -18,3 +18,5 @@ INSERT INTO [PrintWidth] ([ID], [Ptn], [pData1], [pData2], [pData3], [pData4], [
 -- 001 ValMaster (代価管理): plant table whose codes follow a renamed unit-price (代価) code.
 CREATE TABLE [PlantTable] ([ID] INTEGER PRIMARY KEY, [Code] TEXT(255));
 INSERT INTO [PlantTable] ([ID], [Code]) VALUES (1, '1501000000100010;1');
+-- 007 LpSpe: the unit prices picked most often for each package special (施工パッケージ型 favourites).
+CREATE TABLE [FavoriteSpecial] ([SpecialCode] TEXT(50), [CriCode] TEXT(20), [UsedCount] INTEGER);

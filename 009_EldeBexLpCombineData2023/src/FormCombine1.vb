@@ -20,7 +20,7 @@ Public Class FormCombine1
                 If (ThatsNull(vFileArry(wIndex)).Length > 0) Then       '２７．０４．２６（ＵＰＤ）
                     wFindIndex = vFileArry(wIndex).IndexOf("\")
                     If (wFindIndex > -1) Then
-                        wLen = vFileArry(wIndex).LastIndexOf("\")
+                        wLen = vFileArry(wIndex).LastIndexOfAny("\/".ToCharArray)
                         ' Keeps only the text after the last backslash, e.g.
                         ' "C:\App\File\Rates2015" is listed as "Rates2015".
                         gridUsedName.AddItem(vFileArry(wIndex).Substring(wLen + 1, vFileArry(wIndex).Length - wLen - 1))   'ファイル名（フォルダ名）を表示する

@@ -94,7 +94,7 @@ Public Class FormCombine2
             For iIndex = 0 To asFolder.GetUpperBound(0)
                 If ThatsNull(asFolder(iIndex)).Length > 0 Then
                     If asFolder(iIndex).IndexOf("\") > -1 Then
-                        Dim iPos As Integer = asFolder(iIndex).LastIndexOf("\")
+                        Dim iPos As Integer = asFolder(iIndex).LastIndexOfAny("\/".ToCharArray)
                         ' Keeps only the folder name after the last backslash, e.g. "...\File\A"
                         ' gives "A".
                         Dim sDir As String = asFolder(iIndex).Substring(iPos + 1, asFolder(iIndex).Length - iPos - 1)

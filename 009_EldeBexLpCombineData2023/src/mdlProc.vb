@@ -343,7 +343,7 @@ Module mdlProc
                     If bShowMessage = True Then
                         ' Refresh repaints the label at once, since the copy loop does not give
                         ' the form a chance to repaint.
-                        frmCombine3.lbl1.Text = nUpperFile(i) & "をインストール中..."
+                        frmCombine3.ProgressLabel.Text = nUpperFile(i) & "をインストール中..."
                         frmCombine3.Refresh()
                     End If
                     File.Copy(sMotoPath & sDummy, sSakiFileFullDir & sDummy, True)

@@ -60,3 +60,7 @@ ALTER TABLE [Cri_Base] ADD COLUMN [Price7] DOUBLE;
 ALTER TABLE [Cri_Base] ADD COLUMN [Price8] DOUBLE;
 ALTER TABLE [Cri_Base] ADD COLUMN [Price9] DOUBLE;
 ALTER TABLE [Cri_Base] ADD COLUMN [Price10] DOUBLE;
+-- 007: the land price code each package standard stands for.
+ALTER TABLE [Cri_PackageStand] ADD COLUMN [LandCode] TEXT(20);
+UPDATE [Cri_PackageStand] SET [LandCode] = '8100000001' WHERE [PStandCode] = '10001';
+UPDATE [Cri_PackageStand] SET [LandCode] = '8101000001' WHERE [PStandCode] = '10002';

@@ -6,5 +6,50 @@ CREATE TABLE [Expenses] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Mdl] INTEGER,
   [Name1] TEXT(255), [Name2] TEXT(255), [Name3] TEXT(255), [Name4] TEXT(255), [Line] INTEGER,
   [経費Name] TEXT(255), [経費ToolTip] TEXT(255), [式Name] TEXT(255), [経費環境] BIT);
 CREATE TABLE [ExpOption] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Mdl] INTEGER, [Kind] INTEGER, [Result] INTEGER,
-  [LclStr1] TEXT(255), [Contents] TEXT(255), [Comment] TEXT(255));
-CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] BIT, [SortOrder] INTEGER, [Text1] TEXT(255));
+  [LclStr1] TEXT(255), [Contents] TEXT(255), [Comment] TEXT(255), [Sml] INTEGER, [Total] DOUBLE, [LclStr2] TEXT(255), [LclStr3] TEXT(255));
+CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] BIT, [SortOrder] INTEGER, [Text1] TEXT(255), [Memo1] MEMO, [Explain] MEMO, [MakedLand] BIT);
+
+-- 008 MinPrice (制限価格逆算): expense standards (Exp_Ind), rounding rows (Exp_Marume) and the rows of one standard, Big=1
+-- (国土交通省), enough for one calculation end to end. Rate rows (Expenses Mdl 1/2/3, Sml = class): the rate is Field1 up to
+-- the amount Field5, Field2 × P ^ Field3 (rounded to 2 places) up to Field6, and Field4 above it. Mdl 99: the lines of
+-- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). Figures are sample values.
+CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
+INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
+CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Name1] TEXT(255),
+  [LclStr1] TEXT(255), [LclStr2] TEXT(255), [LclStr3] TEXT(255), [LclStr4] TEXT(255));
+INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Name1], [Field1], [Field2], [Field3], [Field4], [Field5], [Field6]) VALUES
+ (1, 1, 2, -1, '工種区分', '工事の種類を選びます', '', '', '', '', '', '', ''),
+ (2, 1, 2, 1, '一般土木工事', '', '', '20.93', '100', '-0.1', '12.59', '6000000', '1000000000'),
+ (3, 1, 2, 2, '舗装工事', '', '', '18.84', '90', '-0.1', '11.33', '6000000', '1000000000'),
+ (4, 1, 1, 1, '一般土木工事', '', '', '41.86', '200', '-0.1', '25.18', '6000000', '1000000000'),
+ (5, 1, 1, 2, '舗装工事', '', '', '37.67', '180', '-0.1', '22.66', '6000000', '1000000000'),
+ (6, 1, 3, 1, '一般管理費', '', '', '23.00', '60', '-0.06', '10.00', '5000000', '3000000000'),
+ (7, 1, 5, -1, '工事場所', '施工地域を選びます', '', '', '', '', '', '', ''),
+ (8, 1, 5, 1, '一般', '', '', '0', '', '', '', '', ''),
+ (9, 1, 7, -1, '前払金', '前払金の支出割合', '', '', '', '', '', '', ''),
+ (10, 1, 7, 1, '前払金支出割合が35%を超え40%以下', '', '', '0', '', '', '', '', ''),
+ (11, 1, 10, -1, '契約保証', '契約の保証の方法', '', '', '', '', '', '', ''),
+ (12, 1, 10, 1, '保証なし', '', '', '0', '', '', '', '', ''),
+ (20, 1, 99, 1, '', '', '', '', '直接工事費', '1', '4', '1000', ''),
+ (21, 1, 99, 2, '', '', '', '', '共通仮設費（率分）', '1', '5', '1001', ''),
+ (22, 1, 99, 3, '', '', '', '', '共通仮設費（積上分）', '0', '5', '1003', ''),
+ (23, 1, 99, 4, '', '', '', '', '共通仮設費計', '1', '4', '1999', ''),
+ (24, 1, 99, 5, '', '', '', '', '純工事費', '1', '4', '2000', ''),
+ (25, 1, 99, 6, '', '', '', '', '現場管理費（率分）', '1', '5', '2001', ''),
+ (26, 1, 99, 7, '', '', '', '', '現場管理費（積上分）', '0', '5', '2003', ''),
+ (27, 1, 99, 8, '', '', '', '', '現場管理費計', '1', '4', '2999', ''),
+ (28, 1, 99, 9, '', '', '', '', '工事原価', '1', '4', '3000', ''),
+ (29, 1, 99, 10, '', '', '', '', '一般管理費等（率分）', '1', '5', '3001', ''),
+ (30, 1, 99, 11, '', '', '', '', '一般管理費等（積上分）', '0', '5', '3003', ''),
+ (31, 1, 99, 12, '', '', '', '', '一般管理費等計', '1', '4', '3999', ''),
+ (32, 1, 99, 13, '', '', '', '', '工事価格', '1', '4', '4000', ''),
+ (33, 1, 99, 14, '', '', '', '', '消費税等相当額', '1', '4', '4001', ''),
+ (34, 1, 99, 15, '', '', '', '', '工事費計（税込）', '1', '4', '5000', '');
+INSERT INTO [ExpOption] ([ID], [Big], [Mdl], [Kind], [Result], [LclStr1]) VALUES
+ (1, 1, 2, -1, 1, ''), (2, 1, 5, -1, 1, ''), (3, 1, 7, -1, 1, ''), (4, 1, 10, -1, 1, '');
+INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [MakedLand]) VALUES
+ (-1, 0, 0, '2', 0, 0, 0),
+ (1, 0, 0, '基準（例）', 1, 0, 0),
+ (1, 1, 0, '制限価格', 0, 0, 0),
+ (1, 1, 100, '答え=直接工事費計*0.97+共通仮設費*0.9+現場管理費計*0.9+一般管理費等計*0.68', 0, 0, 0),
+ (1, 1, 300, '工事価格（税抜）', 0, 0, 0);

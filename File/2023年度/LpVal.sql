@@ -90,7 +90,7 @@ INSERT INTO [SpeExe] VALUES
  ('150100000001', 400005, 19, 'TRUE', 'TRUE'),
  ('150100000001', 400006, 23, '2', 'TRUE'),
  ('150100000001', 500000, 1, '12', ''),
- ('150100000001', 500001, 42, char(1) || '$0.32' || char(1) || '$2.9' || replace('.............', '.', char(1)), 'TRUE'),
+ ('150100000001', 500001, 42, char(1) || '$0.32' || char(1) || char(1) || '$2.9' || replace('............', '.', char(1)), 'TRUE'),
  ('150100000001', 600000, 1, '13', ''),
  ('150100000001', 600001, 42, char(1) || char(1) || char(1) || '"8100000001"' || char(1) || char(1) || char(1) || char(1) || '$3.9' || char(1) || char(1), '$2.5' || char(9) || '0' || char(9) || '='),
  ('150100000001', 600002, 42, char(1) || char(1) || char(1) || '"8101000001"' || char(1) || char(1) || char(1) || char(1) || '$3.9' || char(9) || '2' || char(9) || '*' || char(1) || char(1), '$2.5' || char(9) || '1' || char(9) || '='),
@@ -119,3 +119,21 @@ INSERT INTO [PlantTable] ([Kind], [HC], [Col], [Code], [Number], [Disp], [Zappi]
  ('0100', 0, 50, '夜間', '1', '夜間作業', ''),
  ('0100', 3.0, 50, '8101000001', '0.6;1;1', '', '');
 INSERT INTO [Val150] ([Code], [vName], [vStand], [vUnit], [ValPrice1], [SortOrder], [vQuite], [Zappi]) VALUES ('15010000030000001', '高木植栽', 'H3.0', '本', 0, 7, 1, '');
+-- 007 construction package ("P" codes: SpecialCode = the number after P): DataOrder 0 J5 = name<tab>spec<tab>spec2<tab>unit,
+-- 1 = the labels, 2 = the kinds (COMBO, OPTION, INPUT, CRI…), rows over 100 = one answer each (J1… the choices) with its
+-- standard price and its components: KPer → 0000000101, every other *Per between KPer and SPer → the land code of its
+-- *CODE (Cri_PackageStand), SPer → 0000000104.
+ALTER TABLE [Special_Package] ADD COLUMN [J3] TEXT(255);
+ALTER TABLE [Special_Package] ADD COLUMN [J4] TEXT(255);
+ALTER TABLE [Special_Package] ADD COLUMN [J5] TEXT(255);
+ALTER TABLE [Special_Package] ADD COLUMN [K1CODE] TEXT(20);
+ALTER TABLE [Special_Package] ADD COLUMN [KPer] DOUBLE;
+ALTER TABLE [Special_Package] ADD COLUMN [K1Per] DOUBLE;
+ALTER TABLE [Special_Package] ADD COLUMN [SPer] DOUBLE;
+ALTER TABLE [Special_Package] ADD COLUMN [StandardPrice] CURRENCY;
+INSERT INTO [Special_Package] ([SpecialCode], [DataOrder], [J1], [J5]) VALUES (1, 0, '', '土工 掘削' || char(9) || '土砂' || char(9) || '' || char(9) || 'm3');
+INSERT INTO [Special_Package] ([SpecialCode], [DataOrder], [J1]) VALUES (1, 1, '土質'), (1, 2, 'COMBO');
+INSERT INTO [Special_Package] ([SpecialCode], [DataOrder], [J1], [K1CODE], [KPer], [K1Per], [SPer], [StandardPrice]) VALUES
+ (1, 101, '土砂', '10001', 0.3, 1, 0, 520),
+ (1, 102, '岩塊', '10002', 0.4, 1, 0, 1800);
+INSERT INTO [Val150] ([Code], [vName], [vStand], [vUnit], [vQuite], [SortOrder]) VALUES ('15010000004000001', '土工 掘削', '施工パッケージ', 'm3', 1, 8);

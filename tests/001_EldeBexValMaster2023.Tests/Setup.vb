@@ -20,9 +20,6 @@ Friend Module Setup
         Dim dst As String = Path.Combine(AppDir, "File")
         If Directory.Exists(dst) Then Directory.Delete(dst, True)
         For Each sql As String In Directory.GetFiles(src, "*.sql", SearchOption.AllDirectories)
-            ' One install holds one year's data set: other shipped sets (for 009) stay out.
-            Dim setName As String = Path.GetFileName(Path.GetDirectoryName(sql))
-            If setName.Contains("年度") AndAlso setName <> "2023年度" Then Continue For
             Dim mdb As String = Path.Combine(dst, Path.ChangeExtension(sql.Substring(src.Length + 1), ".mdb"))
             Directory.CreateDirectory(Path.GetDirectoryName(mdb))
             Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()

@@ -32,9 +32,6 @@ Friend Module Setup
         For Each sub_ As String In {"File", "Cover"}
             Dim src As String = Path.Combine(Root, sub_)
             For Each sql As String In Directory.GetFiles(src, "*.sql", SearchOption.AllDirectories)
-                ' One install holds one year's data set: other shipped sets (for 009) stay out.
-                Dim setName As String = Path.GetFileName(Path.GetDirectoryName(sql))
-                If setName.Contains("年度") AndAlso setName <> "2023年度" Then Continue For
                 Dim rel As String = Path.ChangeExtension(sql.Substring(Root.Length + 1), ".mdb").Replace("2023年度", yearFolder)
                 Directory.CreateDirectory(Path.GetDirectoryName(dst & rel))
                 Exec(dst & rel, File.ReadAllText(sql))

@@ -1,4 +1,4 @@
--- LpCri.mdb of a second, older 歩掛・経費 data set beside 2023年度 (009 CombineData): the unit-price tables 009's
+-- (test data) LpCri.mdb of a second, older 歩掛・経費 data set beside 2023年度 (009 CombineData): the unit-price tables 009's
 -- labour/material/machine/market/package/county copies read, with prices that differ from 2023年度. It has no
 -- 建設物価 prices (Cri_KB empty), so with it as the base 009 hides the county-price (県単価) row.
 CREATE TABLE [Version] ([Ver] TEXT(50), [Comment] TEXT(255));
