@@ -1,6 +1,6 @@
 Imports System.Data.OleDb
 Imports System.Windows.Forms
-Partial Friend Class ClassXls
+Partial Public Class ClassXls
     Inherits ClassXlsExcept
 
 #Region "メンバ変数"

@@ -36,8 +36,8 @@ Public Class EstimateSheetImporter
         sDocumentNames(0, 4) = "経費計算書"
 
         ' 内訳書
-        sDocumentNames(0, 7) = "内訳書"
-        sDocumentNames(1, 7) = "第,号内訳書"
+        sDocumentNames(0, 6) = "内訳書"
+        sDocumentNames(1, 6) = "第,号内訳書"
 
         ' 代価表
         sDocumentNames(0, 7) = "代価表"
@@ -93,6 +93,10 @@ Public Class EstimateSheetImporter
             Err.Clear()
         End If
 
+    End Function
+
+    Public Function XlsToMdb(ByRef xlsBook As C1XLBook, ByRef sSheetName As String) As Integer
+        XlsToMdb = ImportWorkbook(xlsBook, sSheetName)
     End Function
 
     Public Function ImportWorkbook(ByRef xlsBook As C1XLBook, ByRef sSheetName As String) As Integer

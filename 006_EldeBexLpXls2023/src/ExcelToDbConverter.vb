@@ -37,8 +37,8 @@ Public Class ExcelToDbConverter
         On Error Resume Next
 
         sDocumentNames(0, genumReport.eKeihi) = "経費計算書"
-        sDocumentNames(0, genumReport.eDaika2) = "内訳書"
-        sDocumentNames(1, genumReport.eDaika2) = "第,号内訳書"
+        sDocumentNames(0, genumReport.eDaika1) = "内訳書"
+        sDocumentNames(1, genumReport.eDaika1) = "第,号内訳書"
         sDocumentNames(0, genumReport.eDaika2) = "代価表"
         sDocumentNames(1, genumReport.eDaika2) = "第,号代価表"
 

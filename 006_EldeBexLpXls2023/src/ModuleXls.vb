@@ -40,6 +40,7 @@ Module ModuleXls
         eCover = 2
         eKutiwake = 3
         eUtiwake = 4
+        eKeihi = 4 '経費計算書（内訳書と同じ帳表）
         eMeisai = 5
         eDaika1 = 6
         eDaika2 = 7
@@ -139,6 +140,49 @@ Module ModuleXls
     '導入するにあたり追加したcContextID
     Friend Enum genumHelpContextID As Integer
         IDH_TABXls = 120
+    End Enum
+
+    ''' <summary>
+    ''' 代価表・内訳書の読込で使う行データ配列（SaveDBLineData に渡す sFields(41)）の位置。値は gsColName の列番号。
+    ''' </summary>
+    Friend Enum genumDaikaInputColumn
+        DataCol1 = genumCol.eLevel1 '工種
+        DataCol4 = genumCol.eName '名称
+        DataCol5 = genumCol.eStand '規格
+        DataCol6 = genumCol.eUnit '単位
+        DataCol7 = genumCol.eQuant1 '数量
+        ValCol5 = genumCol.eUserCode '参照する内訳書・代価表の番号
+        CodeNo5 = genumCol.eUserCodeType '参照する帳表の種別
+        Biko = genumCol.eOutline1 '備考
+    End Enum
+
+    ''' <summary>
+    ''' 経費・内訳書・代価表の読込で使う行データ配列（SaveDBLineData に渡す alValues(41)）の位置。値は gsColName の列番号。
+    ''' </summary>
+    Friend Enum Detail
+        DCount = genumCol.eMusi
+        DCount2 = genumCol.eBodyDelimiter
+        DClass1 = genumCol.eLevel1 '工種
+        DName = genumCol.eName '名称
+        DClass4 = genumCol.eStand '規格
+        DUnit = genumCol.eUnit '単位
+        DNumValue = genumCol.eQuant1 '数量
+        DCount3 = genumCol.eQuant2
+        DCount4 = genumCol.ePrice1
+        DCount5 = genumCol.ePrice2
+        DCount6 = genumCol.eTotal1
+        DCount7 = genumCol.eTotal2
+        DNum = genumCol.eUserCode '参照する内訳書・代価表の番号
+        DType = genumCol.eUserCodeType '参照する帳表の種別
+        DBikou = genumCol.eOutline1 '備考
+    End Enum
+
+    ''' <summary>
+    ''' 明細書・単価表の表題行と参照行の種別（UserCodeType）。値は GetDocumentNames の帳表番号。
+    ''' </summary>
+    Friend Enum eKosyuType
+        Meisai = genumReport.eMeisai '明細書
+        DaikaTanka = genumReport.eDaika1 '単価表（施工）
     End Enum
 
 

@@ -1,0 +1,96 @@
+Imports System.IO
+Imports Mono.Data.Sqlite
+Imports NPOI.HSSF.UserModel
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Work databases built from the shipped File/LpWork.sql, small .xls workbooks made with NPOI, and a run of
+''' ClassXls as the host does it, in a temporary folder.
+''' </summary>
+Friend Module Setup
+    Private ReadOnly Root As String = FindRoot()
+    Private ReadOnly Swept As Boolean = Sweep()
+
+    Private Function Sweep() As Boolean
+        For Each d As String In Directory.GetDirectories(Path.GetTempPath(), "006test-*")
+            Directory.Delete(d, True)
+        Next
+        Return True
+    End Function
+
+    ''' <summary>The shipped settings file copied into dir.</summary>
+    Friend Function Settings(dir As String) As String
+        File.Copy(Path.Combine(Root, "LandSetting.xml"), dir & "LandSetting.xml")
+        Return dir & "LandSetting.xml"
+    End Function
+
+    Private Function FindRoot() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d) : Loop
+        Return d
+    End Function
+
+    ''' <summary>An empty temporary folder; ends with /.</summary>
+    Friend Function TempDir() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "006test-" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>A work database LpWork.mdb in dir, from the shipped script.</summary>
+    Friend Function WorkDb(dir As String) As String
+        Dim mdb As String = dir & "LpWork.mdb"
+        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = File.ReadAllText(Path.Combine(Root, "File", "LpWork.sql"))
+            cmd.ExecuteNonQuery()
+        End Using
+        Return mdb
+    End Function
+
+    ''' <summary>A .xls workbook; each cell is "Sheet!row,col=text" (0-based; sheets in order of first use).</summary>
+    Friend Function Book(file As String, ParamArray cells() As String) As String
+        Dim wb As New HSSFWorkbook
+        For Each c As String In cells
+            Dim sheetName As String = c.Substring(0, c.IndexOf("!"))
+            Dim rc() As String = c.Substring(sheetName.Length + 1, c.IndexOf("=") - sheetName.Length - 1).Split(","c)
+            Dim sh = If(wb.GetSheet(sheetName), wb.CreateSheet(sheetName))
+            Dim r = If(sh.GetRow(CInt(rc(0))), sh.CreateRow(CInt(rc(0))))
+            r.CreateCell(CInt(rc(1))).SetCellValue(c.Substring(c.IndexOf("=") + 1).Replace("|", vbLf))
+        Next
+        Using fs As New FileStream(file, FileMode.Create)
+            wb.Write(fs)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' Converts file as the host does (the example program LpXlsExample.exe: New ClassXls, XlsToMdb/CsvToMdb with the
+    ''' definition ID and flags) into a fresh work database, and returns the rows written.
+    ''' </summary>
+    Friend Function Convert(file As String, defId As String, Optional flags As Integer = 0, Optional result As Integer = 0) As DataTable
+        Dim mdb As String = WorkDb(Path.GetDirectoryName(file) & "/")
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LpXlsExample.exe")
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" ""{2}"" {3} {4}", exe, file, mdb, defId, flags)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.StandardOutput.ReadToEnd()
+            If Not p.WaitForExit(60000) Then p.Kill()
+            Assert.Equal(result And &HFF, p.ExitCode)
+        End Using
+        Return Rows(mdb)
+    End Function
+
+    Friend Function Rows(mdb As String) As DataTable
+        Dim dt As New DataTable
+        Using con As New SqliteConnection("Data Source=" & mdb), da As New SqliteDataAdapter("SELECT * FROM PdfStreamHead ORDER BY rowid", con)
+            da.Fill(dt)
+        End Using
+        Return dt
+    End Function
+
+    ''' <summary>The rows as "ReportId ReportNo LineNo PageNo|name|stand|unit|qty|code|type" lines.</summary>
+    Friend Function Lines(dt As DataTable) As String()
+        Return dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", {r("ReportId") & " " & r("ReportNo") & " " & r("LineNo") & " " & r("PageNo"),
+            r("HNAME").ToString, r("HSTAND").ToString, r("HUNIT").ToString, r("QUANTITY1").ToString, r("USERCODE").ToString, r("USERCODETYPE").ToString})).ToArray()
+    End Function
+End Module
