@@ -1,9 +1,5 @@
 ' The maker's DAO library (absent from the project), written over the OleDb stand-in (stubs/OleDb): a .mdb is a SQLite
 ' file. Only the members the parts call: linked tables, table cloning, compaction and re-pointing a copied database's links.
-Imports System.IO
-Imports System.Data.OleDb
-Imports Mono.Data.Sqlite
-Imports System.Runtime.InteropServices
 
 Public Class ClassHandleDao
 

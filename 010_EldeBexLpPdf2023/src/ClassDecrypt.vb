@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Security.Cryptography
 
 ''' <summary>
 ''' PDF standard security handler (/Filter /Standard, revisions 2 to 4): finds the file key from

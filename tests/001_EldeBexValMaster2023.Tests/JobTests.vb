@@ -1,6 +1,3 @@
-Imports System.IO
-Imports C1.Win.C1FlexGrid
-
 ''' <summary>One test per job of 代価管理, each from the program's start (frmMain, its Load running mdlMain.Main).</summary>
 Public Class JobTests
     Private ReadOnly mVal As String = Path.Combine(SetDir, "LpVal.mdb")

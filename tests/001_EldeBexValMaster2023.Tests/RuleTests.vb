@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>Rules and error paths the jobs rest on.</summary>
 Public Class RuleTests
     <Fact>

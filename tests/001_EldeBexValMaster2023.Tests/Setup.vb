@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports C1.Win.C1FlexGrid
-Imports Mono.Data.Sqlite
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

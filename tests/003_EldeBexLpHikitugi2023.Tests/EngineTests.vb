@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>The carry-over engine (steps S1-S8) and the restore, run as the wizard's last page runs them.</summary>
 Public Class EngineTests
 

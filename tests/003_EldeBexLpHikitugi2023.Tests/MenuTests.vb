@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>The program started as My.Application starts it: FormMenu, whose Load runs mdlMain.Main.</summary>
 Public Class MenuTests
 

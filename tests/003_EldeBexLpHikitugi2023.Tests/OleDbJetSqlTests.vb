@@ -1,6 +1,3 @@
-Imports System.IO
-Imports Mono.Data.Sqlite
-
 ''' <summary>
 ''' The Jet SQL 003 sends, run through its own ClassHandleDatabase and mdlProc on LpCri/LpEstIndex databases built from
 ''' the shipped scripts (the OleDb stand-in turns it into SQLite's); transactions; a link made by MakeLinkTable.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>Rules the jobs rest on.</summary>
 Public Class RuleTests
 

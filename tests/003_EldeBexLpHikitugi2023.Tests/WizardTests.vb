@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>The carry-over wizard's pages, driven as a user drives them.</summary>
 Public Class WizardTests
 

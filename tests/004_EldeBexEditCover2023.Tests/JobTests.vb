@@ -1,6 +1,3 @@
-Imports System.IO
-Imports C1.Win.C1FlexGrid
-
 ''' <summary>One test per job of 表紙編集, each from the program's start (DialogSplash, its Load running mdlMain.Main).</summary>
 Public Class JobTests
 

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Mono.Data.Sqlite
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

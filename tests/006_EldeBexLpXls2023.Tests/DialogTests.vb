@@ -1,5 +1,3 @@
-Imports C1.Win.C1FlexGrid
-
 ''' <summary>The definition dialog (書式ファイルの選択) and the choice of books (解析する設計書の選択).</summary>
 Public Class DialogTests
 

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports Mono.Data.Sqlite
-Imports NPOI.HSSF.UserModel
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>The jobs from the program's start: name, choose the sources, combine, cancel.</summary>
 Public Class WizardTests
 

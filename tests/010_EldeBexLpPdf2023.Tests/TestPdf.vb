@@ -1,6 +1,3 @@
-Imports System.Security.Cryptography
-Imports System.Text
-
 ''' <summary>
 ''' Writes the design-document PDFs the tests read: pages of text placed in a table, Shift_JIS
 ''' text in a Type0 font (/90ms-RKSJ-H), optionally a compressed content stream and standard

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 <Assembly: AssemblyTitle("表紙管理2023")>
 <Assembly: AssemblyVersion("1.0.0.0")>
 <Assembly: AssemblyFileVersion("1.0.0.0")>

@@ -1,0 +1,32 @@
+Public Class PlantTests
+
+    <Fact>
+    Public Sub Planting_CheckedCondition_ReplacesBreakdownRow()
+        Dim sDir As String = MakeDatabases()
+        OnForm(Of FormPlantCalc)(Sub(f)
+                                     Ctl(Of CheckBox)(f, "CheckCondition0").Checked = True   ' 夜間作業
+                                     Click(f, "ButtonOK")
+                                 End Sub)
+        Dim sCode As String
+        Using parent As New Form
+            sCode = NewSpe(sDir).ShowForm("000000090100", "15010000030000001", parent, "", "", 0, "", "")
+        End Using
+        Assert.Equal("15010000030000001000000000000000002", sCode)   ' 2 ^ option bit 1
+        Assert.Equal({"8101000001 0.6", "9700000001 0.1"}, Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code > '1' ORDER BY ID"))
+    End Sub
+
+End Class
+
+Public Class ErrorPathTests
+
+    <Fact>
+    Public Sub CodesWithoutDefinitions_ReturnTheirErrorResults()
+        Dim spe As ClassSpecialB = NewSpe(MakeDatabases())
+        Using parent As New Form
+            Assert.Equal("PackageErrorDataNothing", spe.ShowForm("P99999", "15010000002000301", parent, "", "", 0, "", ""))
+            Assert.Equal("-1", spe.ShowForm("000000090100", "15010000001000001", parent, "", "", 0, "", ""))   ' no size 0.10 and no Val row
+            Assert.Equal("", spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "土質硬土"))   ' a text input cannot be set from a book condition
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,49 @@
+Public Class SpecialTests
+
+    Private Const SPE_CODE As String = "150100000001"
+    Private Const VAL_CODE As String = "15010000002000301"
+
+    <Fact>
+    Public Sub Generic_DialogOk_WritesSheetHistoryAndUsedPrices()
+        Dim sDir As String = MakeDatabases()
+        Dim spe As ClassSpecialB = NewSpe(sDir)
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        OnForm(Of FormSpe)(Sub(f)
+                               f.Controls.Find("cboList_2", True).OfType(Of ComboBox).Single().SelectedIndex = 1   ' 硬土
+                               f.Controls.Find("txt_3", True).Single().Text = "3"
+                               Click(f, "ButtonOK")
+                           End Sub)
+        Dim sCode As String
+        Using parent As New Form
+            sCode = spe.ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", "")
+        End Using
+        Assert.Equal(120, sCode.Length)
+        Assert.StartsWith(VAL_CODE & SPE_CODE & "01", sCode)
+        Assert.Equal({"硬土"}, Query(sVal, "SELECT vStand FROM Val150 WHERE Code='" & sCode & "'"))
+        Assert.Equal({"8101000001 6"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code='8101000001'"))
+        Assert.Equal({SPE_CODE}, Query(sVal, "SELECT Special FROM SpeHistory WHERE Code='" & sCode & "'"))
+        Assert.Contains(spe.DataTableUsedCri.Rows.Cast(Of DataRow), Function(r) r("Code").ToString.StartsWith("9700000001"))
+    End Sub
+
+    <Fact>
+    Public Sub Generic_Cancel_ReturnsEmptyAndWritesNothing()
+        Dim sDir As String = MakeDatabases()
+        OnForm(Of FormSpe)(Sub(f) Click(f, "ButtonCancel"))
+        Using parent As New Form
+            Assert.Equal("", NewSpe(sDir).ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", ""))
+        End Using
+        Assert.Empty(Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT Code FROM SpeHistory"))
+    End Sub
+
+    <Fact>
+    Public Sub AutoCalc_WithoutDialog_WritesSheet()
+        Dim sDir As String = MakeDatabases()
+        Dim sCode As String
+        Using parent As New Form
+            sCode = NewSpe(sDir).ShowForm(SPE_CODE, VAL_CODE, parent, "AUTO", "", 0, "", "")
+        End Using
+        Assert.Equal(120, sCode.Length)
+        Assert.Equal({"8100000001"}, Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT Code FROM Val150s WHERE ValCode='" & sCode & "' AND Code LIKE '81%'"))
+    End Sub
+
+End Class

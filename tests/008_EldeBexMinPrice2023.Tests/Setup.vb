@@ -1,0 +1,132 @@
+Imports System.IO
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program reads File\ beside its exe; the tests build it there, fresh for each test, from the shipped scripts,
+''' start the main form as the program does, and answer its dialogs the way a user would.
+''' </summary>
+Friend Module Setup
+    Friend ReadOnly AppDir As String = Path.GetDirectoryName(New Uri(GetType(FormHead).Assembly.CodeBase).LocalPath) & "/"
+    Private ReadOnly Root As String = FindRoot()
+
+    Private Function FindRoot() As String
+        Dim d As String = AppDir
+        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d.TrimEnd("/"c)) : Loop
+        Return d & "/"
+    End Function
+
+    ''' <summary>File\ with the settings, the empty work database and one year folder 2023年度 (LpExp, LpCri).</summary>
+    Friend Sub MakeFiles()
+        If Directory.Exists(AppDir & "File") Then Directory.Delete(AppDir & "File", True)
+        Directory.CreateDirectory(AppDir & "File/2023年度")
+        For Each n As String In {"LpSetMinPrice", "LpEmptyMinPrice", "2023年度/LpExp", "2023年度/LpCri"}
+            Exec(AppDir & "File/" & n & ".mdb", File.ReadAllText(Root & "File/" & n & ".sql"))
+        Next
+    End Sub
+
+    ''' <summary>Starts the main form (the default instance the rest of the code reads) on fresh data.</summary>
+    Friend Function Start() As FormHead
+        MakeFiles()
+        Dim f As FormHead = Global.EldeBex.MinPrice2023.My.MyProject.Forms.FormHead
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>Closes the main form without asking, so the next test starts anew.</summary>
+    Friend Sub Finish(f As FormHead)
+        Field(f, "mbEdited", False)
+        f.Close()
+        f.Dispose()
+        Global.EldeBex.MinPrice2023.My.MyProject.Forms.FormHead = Nothing
+        Application.DoEvents()
+    End Sub
+
+    Friend Sub Exec(mdb As String, sql As String)
+        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = sql
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Friend Function Scalar(mdb As String, sql As String) As Object
+        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = sql
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Friend Function Ctl(Of T As Control)(f As Control, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Friend Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(o)
+    End Function
+
+    Friend Sub Field(o As Object, name As String, v As Object)
+        o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).SetValue(o, v)
+    End Sub
+
+    ''' <summary>Clicks the button (by name) of form f, as the user would.</summary>
+    Friend Sub Click(f As Control, name As String)
+        Ctl(Of Button)(f, name).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs act on the form of type T (a modal dialog) as soon as it shows.</summary>
+    Friend Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If TypeOf f Is T AndAlso f.Visible Then
+                                        tm.Stop()
+                                        act(DirectCast(f, T))
+                                        Exit For
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>Answers the next message box with r and keeps its text.</summary>
+    Friend Function Answer(r As DialogResult) As List(Of String)
+        Dim said As New List(Of String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                        tm.Stop()
+                                        said.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                        f.DialogResult = r
+                                        Exit For
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Return said
+    End Function
+
+    ''' <summary>①工事情報: enters order, name and planned price (tax excluded) and presses OK.</summary>
+    Friend Sub ConstInfo(f As FormHead, price As String)
+        WhenShown(Of DialogInfo)(Sub(d)
+                                     Ctl(Of TextBox)(d, "txtName").Text = "試験工事"
+                                     Ctl(Of TextBox)(d, "txtPrice").Text = price
+                                     Ctl(Of RadioButton)(d, "_optMethod_1").Checked = True
+                                     Click(d, "cmdOK")
+                                 End Sub)
+        Click(f, "ButtonConstInfo")
+    End Sub
+
+    ''' <summary>The amount column of the breakdown line whose row code is sRecode (GridHead1, row*2-1).</summary>
+    Friend Function LineTotal(f As FormHead, sRecode As String) As Decimal
+        Dim r As Integer = f.GridHead0.FindRow(sRecode, 0, 2, True, True, False)
+        If r < 0 Then Return -1
+        Return CDec(Val(Replace(CStr(f.GridHead1(r * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, 0))), ",", "")))
+    End Function
+End Module
