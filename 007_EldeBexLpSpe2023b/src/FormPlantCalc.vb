@@ -419,10 +419,10 @@ Friend Class FormPlantCalc
         End Using
 
 
-        ' The form is moved two working-area heights down and shown and hidden once, so the flash
-        ' stays off screen before the sizes below are read.
+        ' The form is moved two working-area heights down and its window created (shown and hidden under Mono would
+        ' leave it disabled in ShowDialog), so the sizes below can be read without a flash.
         Me.Top = Me.Top + Screen.GetWorkingArea(Me).Bottom * 2
-        Me.Show()
+        Me.CreateControl()
         Me.Hide()
 
         dMoveLeft = 0

@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 ''' <summary>
 ''' 特殊代価の共通処理（Null 変換・書式・丸め・設定の読み書きなど）
 ''' </summary>

@@ -11,7 +11,8 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 
 -- 008 MinPrice (制限価格逆算): expense standards (Exp_Ind), rounding rows (Exp_Marume) and the rows of one standard, Big=1
 -- (国土交通省), enough for one calculation end to end. Rate rows (Expenses Mdl 1/2/3, Sml = class): the rate is Field1 up to
--- the amount Field5, Field2 × P ^ Field3 (rounded to 2 places) up to Field6, and Field4 above it. Mdl 99: the lines of
+-- the amount Field5, then up to Field6 Field2 × P ^ Field3 (Mdl 1, 2) or Field2 × log10(P) + Field3 (Mdl 3), rounded to 2
+-- places, and Field4 above it. Mdl 99: the lines of
 -- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
@@ -19,11 +20,11 @@ CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGE
   [LclStr1] TEXT(255), [LclStr2] TEXT(255), [LclStr3] TEXT(255), [LclStr4] TEXT(255));
 INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Name1], [Field1], [Field2], [Field3], [Field4], [Field5], [Field6]) VALUES
  (1, 1, 2, -1, '工種区分', '工事の種類を選びます', '', '', '', '', '', '', ''),
- (2, 1, 2, 1, '一般土木工事', '', '', '20.93', '100', '-0.1', '12.59', '6000000', '1000000000'),
- (3, 1, 2, 2, '舗装工事', '', '', '18.84', '90', '-0.1', '11.33', '6000000', '1000000000'),
- (4, 1, 1, 1, '一般土木工事', '', '', '41.86', '200', '-0.1', '25.18', '6000000', '1000000000'),
- (5, 1, 1, 2, '舗装工事', '', '', '37.67', '180', '-0.1', '22.66', '6000000', '1000000000'),
- (6, 1, 3, 1, '一般管理費', '', '', '23.00', '60', '-0.06', '10.00', '5000000', '3000000000'),
+ (2, 1, 2, 1, '一般土木工事', '', '', '21.00', '100', '-0.1', '12.59', '6000000', '1000000000'),
+ (3, 1, 2, 2, '舗装工事', '', '', '18.90', '90', '-0.1', '11.33', '6000000', '1000000000'),
+ (4, 1, 1, 1, '一般土木工事', '', '', '42.00', '200', '-0.1', '25.18', '6000000', '1000000000'),
+ (5, 1, 1, 2, '舗装工事', '', '', '37.80', '180', '-0.1', '22.66', '6000000', '1000000000'),
+ (6, 1, 3, 1, '一般管理費', '', '', '23.00', '-5', '56.49', '9.10', '5000000', '3000000000'),
  (7, 1, 5, -1, '工事場所', '施工地域を選びます', '', '', '', '', '', '', ''),
  (8, 1, 5, 1, '一般', '', '', '0', '', '', '', '', ''),
  (9, 1, 7, -1, '前払金', '前払金の支出割合', '', '', '', '', '', '', ''),
@@ -48,7 +49,7 @@ INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip]
 INSERT INTO [ExpOption] ([ID], [Big], [Mdl], [Kind], [Result], [LclStr1]) VALUES
  (1, 1, 2, -1, 1, ''), (2, 1, 5, -1, 1, ''), (3, 1, 7, -1, 1, ''), (4, 1, 10, -1, 1, '');
 INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [MakedLand]) VALUES
- (-1, 0, 0, '2', 0, 0, 0),
+ (-1, 0, 0, '1', 0, 0, 0),
  (1, 0, 0, '基準（例）', 1, 0, 0),
  (1, 1, 0, '制限価格', 0, 0, 0),
  (1, 1, 100, '答え=直接工事費計*0.97+共通仮設費*0.9+現場管理費計*0.9+一般管理費等計*0.68', 0, 0, 0),

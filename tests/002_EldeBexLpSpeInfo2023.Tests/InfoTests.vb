@@ -1,5 +1,3 @@
-Imports EldeBex.LpSpeInfo2023
-
 Public Class InfoTests
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class CatalogueTests
 
     Private Shared Sub Invoke(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports EldeBex.LpSpeInfo2023
-
 ''' <summary>特殊代価の画面の中の仕事（上書き前の代価表・Info2・既定の履歴・グリッドのクリップボード）</summary>
 Public Class DialogTests
 
