@@ -215,7 +215,7 @@ Friend Class classHandleDatabase
         End If
     End Sub
 
-    Friend Sub Execute(ByVal sQuery As String)
+    Friend Sub Execute(ByVal sQuery As String, ByVal ParamArray vValues() As Object)
         Dim sd As Boolean = False
 
         If con.State <> ConnectionState.Open Then
@@ -224,6 +224,9 @@ Friend Class classHandleDatabase
         End If
         Using command As New OleDbCommand(sQuery, con)
             command.UpdatedRowSource = System.Data.UpdateRowSource.OutputParameters
+            For Each vValue As Object In vValues
+                command.Parameters.AddWithValue("?", vValue)
+            Next
             If Not mOleDbTransaction Is Nothing Then
                 command.Transaction = mOleDbTransaction
             End If

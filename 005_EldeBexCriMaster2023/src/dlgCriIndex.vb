@@ -28,7 +28,7 @@ Friend Class dlgCriIndex
     ''' Must be set before the form loads. An Index outside 0 to 3 is silently ignored by On Error
     ''' Resume Next.
     ''' </summary>
-    Friend WriteOnly Property GridGroupRow(ByVal Index As Integer) As Integer
+    Default Friend WriteOnly Property GridGroupRow(ByVal Index As Integer) As Integer
         Set(ByVal Value As Integer)
             On Error Resume Next
             mlGridGroupRow(Index) = Value
@@ -615,7 +615,7 @@ Friend Class dlgCriIndex
             '=====2023施工単価追加処理 20230214=====ここまで
 
             Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-            Try
+            'Try
                 If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                     ' Grows the grid once, then fills rows from Rows.Fixed in query order.
                     .Rows.Count = .Rows.Count + tDT.Rows.Count
@@ -626,11 +626,11 @@ Friend Class dlgCriIndex
                         lGrid += 1
                     Next
                 End If
-            Finally
+            'Finally
                 If tDT IsNot Nothing Then
                     tDT.Dispose()
                 End If
-            End Try
+            'End Try
             If .Rows.Count > .Rows.Fixed Then
                 mbNoneRowColChange = True
                 .Row = .Rows.Fixed
@@ -687,7 +687,7 @@ Friend Class dlgCriIndex
 
 
                 Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-                Try
+                'Try
                     If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                         .Rows.Count = .Rows.Count + tDT.Rows.Count
                         lGrid = .Rows.Fixed
@@ -697,11 +697,11 @@ Friend Class dlgCriIndex
                             lGrid += 1
                         Next
                     End If
-                Finally
+                'Finally
                     If tDT IsNot Nothing Then
                         tDT.Dispose()
                     End If
-                End Try
+                'End Try
                 If .Rows.Count > .Rows.Fixed Then
                     mbNoneRowColChange = True
                     .Row = .Rows.Fixed
@@ -747,7 +747,7 @@ Friend Class dlgCriIndex
                 sSQL = sSQL & "WHERE [ID]>=" & lMiddleID & " AND [ID]<" & lMiddleID + 100 & " ORDER BY [ID];"
 
                 Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-                Try
+                'Try
                     If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                         .Rows.Count = .Rows.Count + tDT.Rows.Count
                         lGrid = .Rows.Fixed
@@ -759,11 +759,11 @@ Friend Class dlgCriIndex
                             lGrid += 1
                         Next
                     End If
-                Finally
+                'Finally
                     If tDT IsNot Nothing Then
                         tDT.Dispose()
                     End If
-                End Try
+                'End Try
                 If .Rows.Count > .Rows.Fixed Then
                     mbNoneRowColChange = True
                     .Row = .Rows.Fixed
@@ -808,7 +808,7 @@ Friend Class dlgCriIndex
             sSQL = "SELECT * FROM Woody_Index ORDER BY [ID];"
             '-------------------------------------------------------------------------------
             Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-            Try
+            'Try
                 If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                     .Rows.Count = .Rows.Count + tDT.Rows.Count
                     lGrid = .Rows.Fixed
@@ -818,11 +818,11 @@ Friend Class dlgCriIndex
                         lGrid += 1
                     Next
                 End If
-            Finally
+            'Finally
                 If tDT IsNot Nothing Then
                     tDT.Dispose()
                 End If
-            End Try
+            'End Try
             If .Rows.Count > .Rows.Fixed Then
                 mbNoneRowColChange = True
                 .Row = .Rows.Fixed
@@ -863,7 +863,7 @@ Friend Class dlgCriIndex
                 sSQL = sSQL & "ORDER BY [cName];"
                 '-------------------------------------------------------------------------------
                 Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-                Try
+                'Try
                     If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                         .Rows.Count = .Rows.Count + tDT.Rows.Count
                         lGrid = .Rows.Fixed
@@ -874,11 +874,11 @@ Friend Class dlgCriIndex
                             lGrid = lGrid + 1
                         Next
                     End If
-                Finally
+                'Finally
                     If tDT IsNot Nothing Then
                         tDT.Dispose()
                     End If
-                End Try
+                'End Try
                 .EndUpdate()
                 If .Rows.Count > .Rows.Fixed Then
                     mbNoneRowColChange = True
@@ -919,21 +919,21 @@ Friend Class dlgCriIndex
             sSQL = "SELECT * FROM WoodySub WHERE RIGHT([CODE],4)='0000' ORDER BY [Code];"
             '-------------------------------------------------------------------------------
             Dim tDT As DataTable = gclsDbCri.DataTable(sSQL)
-            Try
+            'Try
                 If tDT IsNot Nothing AndAlso tDT.Rows.Count > 0 Then
                     .Rows.Count = .Rows.Count + tDT.Rows.Count
                     lGrid = .Rows.Fixed
                     For ltIndex As Integer = 0 To tDT.Rows.Count - 1
-                        .Item(lGrid, 0) = Left(ThatsNull(tDT.Rows(ltIndex).Item("Code")), 7)
+                        .Item(lGrid, 0) = Strings.Left(ThatsNull(tDT.Rows(ltIndex).Item("Code")), 7)
                         .Item(lGrid, 1) = ThatsNull(tDT.Rows(ltIndex).Item("cName"))
                         lGrid += 1
                     Next
                 End If
-            Finally
+            'Finally
                 If tDT IsNot Nothing Then
                     tDT.Dispose()
                 End If
-            End Try
+            'End Try
             If .Rows.Count > .Rows.Fixed Then
                 mbNoneRowColChange = True
                 .Row = .Rows.Fixed

@@ -102,6 +102,15 @@ Friend Class dlgEditCri
         End Set
     End Property
 
+    Friend Property Item(ByVal Index As Integer) As String
+        Get
+            Return Price(Index)
+        End Get
+        Set(ByVal Value As String)
+            Price(Index) = Value
+        End Set
+    End Property
+
     Default Friend Property Price(ByVal Index As Integer) As String
         Get
             On Error Resume Next

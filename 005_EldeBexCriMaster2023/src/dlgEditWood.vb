@@ -14,6 +14,10 @@ Friend Class dlgEditWood
 		eNormal = 1
 		eKensetu = 4
 	End Enum
+	Friend Enum genumCriKind
+		eWoodBig = menumCriKind.eNormal
+		eSizaiKensetu = menumCriKind.eKensetu
+	End Enum
 
 	Private meCriKind As menumCriKind
 
@@ -492,7 +496,7 @@ L1:
 
 		strSQL = "SELECT * FROM Environ WHERE [ID] BETWEEN 100100 AND 101109 ORDER BY [ID];"
 		tbl = gclsDbSet.DataTable(strSQL)
-		Try
+		'Try
 			If tbl IsNot Nothing Then
 				If tbl.Rows.Count > 0 Then
 					For i = 0 To tbl.Rows.Count - 1
@@ -513,9 +517,9 @@ L1:
 					Next i
 				End If
 			End If
-		Finally
+		'Finally
 			If tbl IsNot Nothing Then CType(tbl, IDisposable).Dispose()
-		End Try
+		'End Try
 
 		If Err.Number <> 0 Then
 			If gbStaffMode Then
@@ -574,7 +578,7 @@ L1:
 		'基本設定のイニシャライズ
 		strSQL = "SELECT * FROM Environ WHERE [ID] BETWEEN 1101 AND 2901 ORDER BY [ID];"
 		tbl = gclsDbSet.DataTable(strSQL)
-		Try
+		'Try
 			If tbl IsNot Nothing Then
 				If tbl.Rows.Count > 0 Then
 					For i = 0 To tbl.Rows.Count - 1
@@ -609,9 +613,9 @@ L1:
 					Next i
 				End If
 			End If
-		Finally
+		'Finally
 			If tbl IsNot Nothing Then CType(tbl, IDisposable).Dispose()
-		End Try
+		'End Try
 
 		If Err.Number <> 0 Then
 			If gbStaffMode Then
@@ -810,6 +814,55 @@ L1:
 			Err.Clear()
 		End If
 	End Function
+
+	Private Sub LoadUser(ByVal sCode As String)
+		' GetUserCode の逆：チェック状態５桁＋コンボ位置５桁
+		On Error Resume Next
+		Dim chkUser() As CheckBox = {_chkUser_0, _chkUser_1, _chkUser_2, _chkUser_3, _chkUser_4}
+		Dim cboUser() As ComboBox = {_cboUser_0, _cboUser_1, _cboUser_2, _cboUser_3, _cboUser_4}
+		Dim i As Integer
+
+		For i = 0 To 4
+			chkUser(i).CheckState = CType(Val(Mid(sCode, i + 1, 1)), CheckState)
+			cboUser(i).SelectedIndex = CInt(Val(Mid(sCode, i + 6, 1)))
+		Next
+		If Err.Number <> 0 Then Err.Clear()
+	End Sub
+
+	Private Sub LoadBasic(ByVal sCode As String)
+		' GetBasicCode の逆：数値3×5桁、コンボ(0..4)16進、花時期8、花色10、コンボ(5..7)、チェック9
+		On Error Resume Next
+		Dim cboBasic() As ComboBox = {_cboBasic_0, _cboBasic_1, _cboBasic_2, _cboBasic_3, _cboBasic_4, _cboBasic_5, _cboBasic_6, _cboBasic_7}
+		Dim chkBasic() As CheckBox = {_chkBasic_0, _chkBasic_1, _chkBasic_2, _chkBasic_3, _chkBasic_4, _chkBasic_5, _chkBasic_6, _chkBasic_7, _chkBasic_8}
+		Dim txtBasic() As TextBox = {_txtBasic_0, _txtBasic_1, _txtBasic_2}
+		Dim lblBasic() As Label = {_lblBasic_0, _lblBasic_1}
+		Dim sNames()() As String = {msFlowerSeason, msFlowerColor}
+		Dim sFlag As String
+		Dim i, j As Integer
+
+		If Len(sCode) < 50 Then Exit Sub
+		For i = 0 To 2
+			txtBasic(i).Text = CStr(Val(Mid(sCode, i * 5 + 1, 5)) / 100)
+		Next
+		For i = 0 To 4
+			cboBasic(i).SelectedIndex = CInt(Val("&H" & Mid(sCode, i + 16, 1)))
+		Next
+		For i = 0 To 1
+			sFlag = If(i = 0, Mid(sCode, 21, 8), Mid(sCode, 29, 10))
+			lblBasic(i).Tag = sFlag
+			lblBasic(i).Text = ""
+			For j = 1 To Len(sFlag)
+				If Mid(sFlag, j, 1) = "1" Then lblBasic(i).Text = lblBasic(i).Text & sNames(i)(j - 1) & " "
+			Next
+		Next
+		For i = 5 To 7
+			cboBasic(i).SelectedIndex = CInt(Val(Mid(sCode, i + 34, 1)))
+		Next
+		For i = 0 To 8
+			chkBasic(i).CheckState = CType(Val(Mid(sCode, i + 42, 1)), CheckState)
+		Next
+		If Err.Number <> 0 Then Err.Clear()
+	End Sub
 
 	Private Sub lblBasic_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles _lblBasic_1.Click, _lblBasic_0.Click
 		On Error Resume Next

@@ -144,7 +144,7 @@ Friend Class dlgRowNumber
                 dtbl.Rows(ix1)("Index") = IdxCnt
                 ' Each row is saved as it changes, so ranges finished before a cancel or error
                 ' stay numbered.
-                gclsDbCri.EditTableUpdate()
+                gclsDbCri.EditTableUpdateNotClose()
               Else
                 ' Only the first unbroken run of matching rows in table order is numbered. Matches
                 ' after a gap keep their old value.

@@ -656,7 +656,7 @@ Friend Class dlgUniformly
                     ' the code range [StrtCode, EndCode).
                     sCommand &= "WHERE ID>=" & lLevel & " AND ID<" & m
                     crs = gclsDbCri.DataTable(sCommand)
-                    Try
+                    'Try
                         If crs IsNot Nothing AndAlso crs.Rows.Count > 0 Then
                             For i = 0 To crs.Rows.Count - 1
                                 n += 1 : ReDim Preserve sSql(n), sTargetTable(n)
@@ -673,9 +673,9 @@ Friend Class dlgUniformly
                                 sSql(n) &= sCodeFilter
                             Next i
                         End If
-                    Finally
+                    'Finally
                         If crs IsNot Nothing Then crs.Dispose()
-                    End Try
+                    'End Try
             End Select
         End If
         '
@@ -907,7 +907,7 @@ Friend Class dlgUniformly
 			k = 1
 			cr = gclsDbCri.DataTable(sSql(n))
 			'
-			Try
+			'Try
 				If cr IsNot Nothing AndAlso cr.Rows.Count > 0 Then
 					i = 0
 					k = cr.Rows.Count
@@ -1021,9 +1021,9 @@ Friend Class dlgUniformly
 						'
 					Next j
 				End If
-			Finally
+			'Finally
 				If cr IsNot Nothing Then cr.Dispose()
-			End Try
+			'End Try
 			'
 			lblHelp.Text = "しばらくお待ちください... " & Int(n / UBound(sSql) * 100) & "%"
 			lblHelp.Refresh()

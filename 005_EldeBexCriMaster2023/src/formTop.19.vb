@@ -23,7 +23,7 @@ Partial Friend Class formTop
         Dim lRow As Int32
         Dim sSQL As String
         Dim oRs As DataTable
-        Dim oDbf As clsDataBase
+        Dim oDbf As classHandleDatabase
 
         With Me.gridGroup1
             .BeginUpdate()
@@ -89,7 +89,7 @@ Partial Friend Class formTop
                         & " AND [種別ID]>0 " _
                         & "ORDER BY [種別ID];"
 
-                Dim oDbf As clsDataBase = gclsDbCri
+                Dim oDbf As classHandleDatabase = gclsDbCri
                 Dim oRs As DataTable = oDbf.DataTable(sSQL)
                 If Not oRs Is Nothing Then
                     If oRs.Rows.Count > 0 Then
@@ -157,7 +157,7 @@ Partial Friend Class formTop
                         & " AND [BigName]='" & Replace(sBigName, "'", "''") & "' " _
                         & "ORDER BY [種別ID];"
 
-                Dim oDbf As clsDataBase = gclsDbCri
+                Dim oDbf As classHandleDatabase = gclsDbCri
                 Dim oRs As DataTable = oDbf.DataTable(sSQL)
                 If Not oRs Is Nothing Then
                     If oRs.Rows.Count > 0 Then

@@ -227,7 +227,7 @@ NextLine:
 
             Dim dt As DataTable = gclsDbCri.DataTable("SELECT * FROM Woody_Index ORDER BY [ID];")
 
-            Try
+            'Try
                 If Not dt Is Nothing Then
                     If 0 < dt.Rows.Count Then
                         ' Rows are added in one step and then filled in ID order.
@@ -240,9 +240,9 @@ NextLine:
                         Next
                     End If
                 End If
-            Finally
+            'Finally
                 If dt IsNot Nothing Then dt.Dispose()
-            End Try
+            'End Try
 
             ' The first row is selected silently only when data rows exist.
             If .Rows.Fixed < .Rows.Count Then

@@ -91,7 +91,13 @@ Friend Module mdlMain
         eGomi = &H40         'ゴミ箱
         ePref = &H80         'ランド積算県単価
         ePack = &H100         '住宅パッケージ単価
+        eMemo = &H2000
         eNon = 0              '--
+    End Enum
+    Friend Enum geCriObjectConst
+        ePrefSelect = genumCriKind.ePref
+        eKensetu = genumCriKind.eSizaiKensetu
+        eKensetu4P = genumCriKind.eWoodKensetu
     End Enum
 
     ''' <summary>

@@ -8,6 +8,7 @@ Module mdlProc
     Friend Enum genumSettingType
         eSave = 1
         eTemp = 2
+        eSystem = 3
     End Enum
 
     ''' <summary>

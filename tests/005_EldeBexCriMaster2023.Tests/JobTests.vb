@@ -1,6 +1,3 @@
-Imports System.IO
-Imports C1.Win.C1FlexGrid
-
 ''' <summary>One short test per job, each through the running program's own menus and forms.</summary>
 Public Class JobTests
     Private ReadOnly main As frmMain = Program()
@@ -111,5 +108,201 @@ Public Class JobTests
                                     End Sub)
         main.mnuHelpVersion.PerformClick()
         Assert.StartsWith("単価管理2023 Version", text)
+    End Sub
+
+    <Fact>
+    Public Sub BulkPriceCopyByRate()
+        Pick(frmTop.gridGroup0, "労務単価")
+        WhenShown(Of dlgUniformly)(Sub(d)
+                                       Ctl(Of ComboBox)(d, "_cboTarget_0").SelectedIndex = 3
+                                       Ctl(Of ComboBox)(d, "cboRate").Text = "110"
+                                       Ctl(Of CheckBox)(d, "chkTargetRoumu").Checked = True
+                                       Answer(DialogResult.OK)
+                                       Click(d, "cmdOK")
+                                       If d.Visible Then Click(d, "cmdCancel")
+                                   End Sub)
+        main.mnuEditUniform.PerformClick()
+        Assert.Equal(CDbl(Live("SELECT Price1 FROM Cri WHERE Code='8101000001'")) * 1.1, CDbl(Live("SELECT Price4 FROM Cri WHERE Code='8101000001'")), 0)
+    End Sub
+
+    <Fact>
+    Public Sub PriceColumnNamesSavedOnSave()
+        WhenShown(Of dlgPriceName)(Sub(d)
+                                       Assert.True(Type(Ctl(Of C1FlexGrid)(d, "gridCriName"), 4, 1, "札幌"))
+                                       Click(d, "cmdOK")
+                                   End Sub)
+        main.mnuEditPriceName.PerformClick()
+        Assert.Equal("札幌", gsPriceName(3))
+        Answer(DialogResult.OK)
+        main.mnuFileSave.PerformClick()
+        Assert.Equal("札幌", Saved("2023年度/LpCri.mdb", "SELECT 地区名 FROM 地区名 WHERE ID=4"))
+    End Sub
+
+    <Fact>
+    Public Sub TrashRestoresRow()
+        WhenShown(Of dlgGomi)(Sub(d)
+                                  Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                                  For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                                      For c As Integer = 0 To g.Cols.Count - 1
+                                          If CStr(g(r, c)) = "栗石" Then g.Rows(r).Selected = True
+                                      Next
+                                  Next
+                                  Answer(DialogResult.OK)
+                                  Click(d, "cmdUndo")
+                                  Click(d, "cmdClose")
+                              End Sub)
+        main.mnuFileTrash.PerformClick()
+        Assert.Equal("栗石", Live("SELECT cName FROM Cri WHERE Code LIKE '9890%' AND cName='栗石'"))
+        Assert.Equal("", gclsDbBox.ExecuteScalarStr("SELECT bName FROM Cri WHERE bName='栗石'"))
+    End Sub
+
+    <Fact>
+    Public Sub UserIndexAdd()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim n As Integer = frmTop.gridGroup3.Rows.Count
+        Dim m As Integer = CInt(Live("SELECT COUNT(*) FROM Cri_Ind WHERE [ID]>=60001 AND [ID]<60100"))
+        frmTop._cmdIndexAdd_3.PerformClick()
+        Assert.Equal(n + 1, frmTop.gridGroup3.Rows.Count)
+        Assert.Equal(CStr(m + 1), Live("SELECT COUNT(*) FROM Cri_Ind WHERE [ID]>=60001 AND [ID]<60100"))
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewBuildsPages()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        WhenShown(Of formPrint)(Sub(p) p.Close())
+        WhenShown(Of dlgPrintSet)(Sub(d)
+                                      Click(d, "cmdPrint1")
+                                      If d.Visible Then Click(d, "cmdCancel")
+                                  End Sub)
+        main.mnuFilePrint.PerformClick()
+        Assert.True(frmPrint.doc.Pages.Count > 0)
+    End Sub
+
+    <Fact>
+    Public Sub EditWoodAndWoodSubRows()
+        Pick(frmTop.gridGroup0, "樹木単価 - 積算資料")
+        frmTop.gridList.Row = Column("Code").IndexOf("12010000001") + 1
+        WhenShown(Of dlgEditWood)(Sub(d)
+                                      Assert.True(Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 C0.15 W0.9"))
+                                      Click(d, "cmdOK")
+                                  End Sub)
+        main.mnuEditLineEdit.PerformClick()
+        Assert.Equal("H3.0 C0.15 W0.9", Live("SELECT cStand FROM Woody WHERE Code='12010000001'"))
+        Pick(frmTop.gridGroup0, "規格樹木")
+        frmTop.gridList.Row = Column("Code").IndexOf("30000010001") + 1
+        WhenShown(Of dlgEditWoodSub)(Sub(d)
+                                         Assert.True(Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 株立"))
+                                         Click(d, "cmdOK")
+                                     End Sub)
+        main.mnuEditLineEdit.PerformClick()
+        Assert.Equal("H3.0 株立", Live("SELECT cStand FROM WoodySub WHERE Code='30000010001'"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndPasteRow()
+        Pick(frmTop.gridGroup0, "その他の単価")
+        frmTop.gridList.Row = 1
+        main.mnuEditLineCopy.PerformClick()
+        main.mnuEditLinePut.PerformClick()
+        Assert.Equal("2", Live("SELECT COUNT(*) FROM Cri WHERE cName='トラック運搬'"))
+    End Sub
+
+    <Fact>
+    Public Sub OpenOtherYearSet()
+        For Each f As String In {"LpCri", "LpVal", "LpBox"}
+            Directory.CreateDirectory(Path.Combine(DataDir, "2024年度"))
+            File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(DataDir, "2024年度", f & ".mdb"), True)
+        Next
+        For Each year As String In {"2024年度", "2023年度"}
+            If gbNeedSave Then Answer(DialogResult.No)
+            WhenShown(Of dlgFileOpen)(Sub(d)
+                                          Ctl(Of ListBox)(d, "lst").SelectedItem = year
+                                          Click(d, "cmdOK")
+                                      End Sub)
+            main.mnuFileOpen.PerformClick()
+            Assert.Equal(year, gsMdbDir)
+            Assert.EndsWith(year & "\LpCri.mdb", gclsDbCri.ConnectionPath)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub RenumberIndexInStaffMode()
+        gbStaffMode = True
+        WhenShown(Of dlgRowNumber)(Sub(d) Click(d, "cmdOK"))
+        main.mnuEditRowNumber.PerformClick()
+        gbStaffMode = False
+        Assert.Equal("1", Live("SELECT [Index] FROM Cri WHERE Code='0101010001'"))
+        Assert.Equal("3", Live("SELECT [Index] FROM Cri WHERE Code='010100000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub IndexKindLabel()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        main.MenuPopEditUserIndex.Tag = 3
+        Dim kikai As ToolStripItem = DirectCast(main.MenuPopEditUserIndex.DropDownItems(0), ToolStripMenuItem).DropDownItems("MenuPopEditUserIndexKindKikai")
+        kikai.PerformClick()
+        Assert.Equal("KIND" & kikai.Tag.ToString(), Live("SELECT MemoLand FROM Cri_Memo WHERE Code='" & CStr(frmTop.gridGroup3(1, 1)) & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub WoodSettingNames()
+        WhenShown(Of dlgEditWoodUser)(Sub(d)
+                                          Ctl(Of TextBox)(d, "txtBunrui35").Text = "実の色"
+                                          Click(d, "cmdOK")
+                                      End Sub)
+        Pick(frmTop.gridGroup0, "樹木単価 - 積算資料")
+        frmTop.gridList.Row = 1
+        WhenShown(Of dlgEditWood)(Sub(d)
+                                      d.Controls.OfType(Of TabControl)().Single().SelectedIndex = 1
+                                      Click(d, "cmdUserSetting")
+                                      Click(d, "cmdCancel")
+                                  End Sub)
+        main.mnuEditLineEdit.PerformClick()
+        Assert.Equal("実の色", gclsDbSet.ExecuteScalarStr("SELECT SetName FROM Environ WHERE [ID]=101009"))
+    End Sub
+
+    <Fact>
+    Public Sub UserIndexDelete()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Pick(frmTop.gridGroup3, "ユーザー小分類2", 3)
+        Answer(DialogResult.OK)
+        frmTop._cmdIndexDelete_3.PerformClick()
+        Assert.Equal("", Live("SELECT SmlIndex FROM Cri_Ind WHERE SmlIndex='ユーザー小分類2'"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportPricesFromOtherLpCri()
+        Dim src As String = Path.Combine(DataDir, "old", "LpCri.mdb")
+        Directory.CreateDirectory(Path.GetDirectoryName(src))
+        File.Copy(Path.Combine(DataDir, "2023年度", "LpCri.mdb"), src, True)
+        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & src), cmd As Mono.Data.Sqlite.SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = "UPDATE Cri SET Price1=12345 WHERE Code='8101000001'"
+            cmd.ExecuteNonQuery()
+        End Using
+        If gbNeedSave Then Answer(DialogResult.Yes) : Answer(DialogResult.OK)
+        WhenShown(Of dlgImport)(Sub(d)
+                                    Dim t As Type = GetType(dlgImport), f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                                    t.GetField("msPathSource", f).SetValue(d, src)
+                                    t.GetMethod("GetTikuName", f).Invoke(d, {src})
+                                    t.GetMethod("SetComboListCriKind", f).Invoke(d, Nothing)
+                                    Ctl(Of ComboBox)(d, "cboSource4").SelectedIndex = 1
+                                    Answer(DialogResult.Yes)
+                                    Click(d, "cmdOK")
+                                    If d.Visible Then d.Close()
+                                End Sub)
+        main.mnuEditImport.PerformClick()
+        Assert.Equal("12345", Live("SELECT Price5 FROM Cri WHERE Code='8101000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub PrinterSetupChoosesPrinter()
+        WhenShown(Of dlgPrinterSetting)(Sub(d)
+                                            Ctl(Of ComboBox)(d, "cboPrinter").Text = "PDF"
+                                            Click(d, "cmdOK")
+                                        End Sub)
+        main.mnuFilePrinter.PerformClick()
+        Assert.Equal("PDF", frmPrint.prev.PreviewPane.PrinterSettings.PrinterName)
     End Sub
 End Class

@@ -1,11 +1,7 @@
-Imports System.IO
-Imports C1.Win.C1FlexGrid
-Imports Mono.Data.Sqlite
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' A fresh install for each test: the shipped SQL scripts built into a temporary folder that the
+''' One install for the test run: the shipped SQL scripts built into a temporary folder that the
 ''' program finds as File\ beside it (mdlMain.Main looks there), then the main form shown the way
 ''' My.Application shows it (its Load runs mdlMain.Main).
 ''' </summary>
@@ -35,6 +31,7 @@ Friend Module Setup
     End Function
 
     Private mMain As frmMain
+    Private ReadOnly mTimers As New List(Of Timer)
 
     ''' <summary>
     ''' The program, started once for all tests. Its module mdlMain shows the windows when first
@@ -51,6 +48,9 @@ Friend Module Setup
             mMain = Global.EldeBex.CriMaster2023.My.MyProject.Forms.frmMain
             mMain.Show()
         End If
+        ' Answers a test set up for windows that never came end with it.
+        For Each tm As Timer In mTimers : tm.Stop() : Next
+        mTimers.Clear()
         Application.DoEvents()
         Return mMain
     End Function
@@ -58,6 +58,7 @@ Friend Module Setup
     ''' <summary>Runs act on the form of type T (a modal dialog) as soon as it shows.</summary>
     Friend Sub WhenShown(Of T As Form)(act As Action(Of T))
         Dim tm As New Timer With {.Interval = 50}
+        mTimers.Add(tm)
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
                                     If TypeOf f Is T AndAlso f.Visible Then
@@ -74,6 +75,7 @@ Friend Module Setup
     Friend Function Answer(r As DialogResult) As List(Of String)
         Dim said As New List(Of String)
         Dim tm As New Timer With {.Interval = 50}
+        mTimers.Add(tm)
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
                                     If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
