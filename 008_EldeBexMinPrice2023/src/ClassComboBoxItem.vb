@@ -1,4 +1,4 @@
-Friend Class ClassComboBoxItem
+Public Class ClassComboBoxItem
 
     Private msName As String
     Private mnItemData As Integer

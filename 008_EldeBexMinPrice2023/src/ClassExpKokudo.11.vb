@@ -279,8 +279,8 @@ Partial Friend Class ClassExpKokudo
             ' Discount and amount-correction rows are written only for variants that use them.
             If mDisp.消費税前値引き(i).IsUsed = True Then
                 gclsDataExp.Add(geExp, 71, 0, i)
-                gclsDataExp.Result = mDisp.消費税前値引き(i).Per()
-                gclsDataExp.Total = mDisp.消費税前値引き(i).Total()
+                gclsDataExp.Result = mDisp.消費税前値引き(i).Per
+                gclsDataExp.Total = mDisp.消費税前値引き(i).Total
                 Select Case mDisp.消費税前値引き(i).sStr
                     ' Only whether sStr is empty is stored, as "0" or "1", not the text itself.
                     Case "" : gclsDataExp.LclStr1 = "0"

@@ -8,6 +8,8 @@ Imports EldeBex.DB
 
 Partial Friend Class ClassExpKokudo
 
+    Private Const C0 As Decimal = 0D, C1 As Decimal = 1D
+
     Private Sub Sum_Exp_ImageUp(nMit As Integer)
         ' 異常時は次に行く
         On Error Resume Next

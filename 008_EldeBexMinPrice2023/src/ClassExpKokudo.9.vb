@@ -747,15 +747,15 @@ Partial Friend Class ClassExpKokudo
                     ' The first row is written without the zero test used for later rows, so the
                     ' sum never opens with "＋", even when both of its values are zero. The row is
                     ' read straight after MoveFirst without checking EOF.
-                    .計算式 = .計算式 & TenChaun(mclsGijyutusya.Quant(i2)) & " × " & TenChaun(mclsGijyutusya.Data(i2))
+                    .計算式 = .計算式 & TenChaun(mclsGijyutusya.Quant(i2)) & " × " & TenChaun(mclsGijyutusya.Price(i2))
 
                     mclsGijyutusya.MoveNext()
 
                     Do Until mclsGijyutusya.EOF
                         ' Later rows are left out only when both Data and Quant are zero. A row
                         ' with just one of them nonzero is still printed.
-                        If mclsGijyutusya.Data(i2) <> 0 OrElse mclsGijyutusya.Quant(i2) <> 0 Then
-                            .計算式 = .計算式 & " ＋ " & TenChaun(mclsGijyutusya.Quant(i2)) & " × " & TenChaun(mclsGijyutusya.Data(i2))
+                        If mclsGijyutusya.Price(i2) <> 0 OrElse mclsGijyutusya.Quant(i2) <> 0 Then
+                            .計算式 = .計算式 & " ＋ " & TenChaun(mclsGijyutusya.Quant(i2)) & " × " & TenChaun(mclsGijyutusya.Price(i2))
                         End If
                         mclsGijyutusya.MoveNext()
                     Loop
@@ -770,13 +770,13 @@ Partial Friend Class ClassExpKokudo
                     ' two bracketed parts are added to give the one amount after "＝".
                     mclsGijyutusyaSI.MoveFirst()
 
-                    .計算式 = .計算式 & TenChaun(mclsGijyutusyaSI.Quant(i2)) & " × " & TenChaun(mclsGijyutusyaSI.Data(i2))
+                    .計算式 = .計算式 & TenChaun(mclsGijyutusyaSI.Quant(i2)) & " × " & TenChaun(mclsGijyutusyaSI.Price(i2))
 
                     mclsGijyutusyaSI.MoveNext()
 
                     Do Until mclsGijyutusyaSI.EOF
-                        If mclsGijyutusyaSI.Data(i2) <> 0 OrElse mclsGijyutusyaSI.Quant(i2) <> 0 Then
-                            .計算式 = .計算式 & " ＋ " & TenChaun(mclsGijyutusyaSI.Quant(i2)) & " × " & TenChaun(mclsGijyutusyaSI.Data(i2))
+                        If mclsGijyutusyaSI.Price(i2) <> 0 OrElse mclsGijyutusyaSI.Quant(i2) <> 0 Then
+                            .計算式 = .計算式 & " ＋ " & TenChaun(mclsGijyutusyaSI.Quant(i2)) & " × " & TenChaun(mclsGijyutusyaSI.Price(i2))
                         End If
                         mclsGijyutusyaSI.MoveNext()
                     Loop

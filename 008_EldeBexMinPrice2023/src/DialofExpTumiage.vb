@@ -118,7 +118,7 @@ Friend Class DialofExpTumiage
     ''' cancel in that case.
     ''' </summary>
     Private Sub DialogTumiage_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Select Case e.CloseReason
+        Select Case If(Me.DialogResult = DialogResult.None, e.CloseReason, CloseReason.None)
             Case System.Windows.Forms.CloseReason.UserClosing
                 mbCancel = True
         End Select

@@ -488,7 +488,7 @@ Friend Class DialogExpMinPrice
                 ' failing.
                 ReDim Preserve sTagArray(1)
 
-                mclsMinPrice.Item(CInt(ThatsNullNum(sTagArray(0), 0)), CInt(ThatsNullNum(sTagArray(1), 0))) = .Item(e.Row, 1)
+                mclsMinPrice(CInt(ThatsNullNum(sTagArray(0), 0)), CInt(ThatsNullNum(sTagArray(1), 0))) = .Item(e.Row, 1)
 
                 mclsMinPrice.Calc()
                 ' SetResult rebuilds every explanation row. The scroll position and the edited row

@@ -410,7 +410,7 @@ Friend Class DialogExpMinPriceEdit
 
         ' Only a user close with unsaved edits asks for confirmation; answering No keeps the
         ' dialog open.
-        If mbEdited And e.CloseReason = CloseReason.UserClosing Then
+        If mbEdited And e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = DialogResult.None Then
             iMsg = MsgBox("内容が変更されています。" & vbCrLf & "編集内容を破棄してもよろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "確認メッセージ")
             If iMsg = MsgBoxResult.No Then
                 e.Cancel = True

@@ -345,7 +345,7 @@ L0:
 
 
         ' A close reported as UserClosing discards the result, so the caller sees eNone.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = DialogResult.None Then
             mExpSelect = GEnumExpCalcMode.eNone
         End If
 

@@ -179,7 +179,7 @@ Friend Class DialogFileOpen
 		On Error Resume Next
 		
 		' Closing the window by the user counts as a cancellation.
-		If eventArgs.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+		If eventArgs.CloseReason = System.Windows.Forms.CloseReason.UserClosing AndAlso Me.DialogResult = DialogResult.None Then
 			mbCancel = True
 		End If
 		

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports Interop = System.Runtime.InteropServices
+Imports InteropS = System.Runtime.InteropServices
 
 Partial Friend Class FormExpCalc
     Inherits System.Windows.Forms.Form
@@ -87,7 +87,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
 
         ' Only a close by the user resets the mode to eNone; a close from code keeps meExpTemp.
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.DialogResult = DialogResult.None Then
             meExpTemp = GEnumExpCalcMode.eNone
         End If
         If Err.Number Then

@@ -412,7 +412,7 @@ Partial Friend Class FormHead
                 ' folder is used without asking.
                 If System.IO.File.Exists(AddYenMark(asDirWork(lIndex)) + "LpExp.mdb") Then
                     sPathWork = AddYenMark(asDirWork(lIndex))
-                    Dim sListWork As String() = asDirWork(lIndex).Split("\"c)
+                    Dim sListWork As String() = asDirWork(lIndex).Split("\"c, "/"c)
                     ' The last path segment is the folder name.
                     sMdbNameWork = sListWork(sListWork.Length - 1)
                     lCount += 1

@@ -33,7 +33,7 @@ Friend Class FormPrint
 
     Public Sub ReadOption()
 
-        On Error Resume Next
+        'On Error Resume Next
 
 
         Dim wID As Integer

@@ -50,6 +50,7 @@ Module MdlExpCalc
         eCalc = 0               '通常計算モード
         eFixedPer = 1           '数値指定モード（率で指定）
         eFixedPrice = 2         '数値指定モード（額で指定）
+        eRefer = 0               '範囲表（Expenses）を参照して計算（通常計算と同じ）
     End Enum
 
     '************************************************************
@@ -60,7 +61,51 @@ Module MdlExpCalc
         eMit = 0                '通常内訳書モード
         eMultiple = 1           'その他参照内訳書(複数内訳書印刷)
         eTemp = 2               '経費印刷の工種内訳書印刷時に使用
+        eCalc = 3
+        eAvg = 4
+        eSum = 5
+        eNone = -1
     End Enum
+
+    ''' <summary>
+    ''' Row codes (ReCode, Expenses.Field5 of the Mdl=99 rows) of the expense lines.
+    ''' </summary>
+    Friend Enum GEnum見積経費記号
+        Ｈ_直接工事費 = 1000
+        Ｈ_共通仮設費 = 1001
+        Ｈ_イメージアップ = 1002
+        Ｈ_共通仮設費_積上_rpt = 1003
+        Ｈ_共通仮設費計_rpt = 1999
+        Ｈ_純工事費 = 2000
+        Ｈ_現場管理費_rpt = 2001
+        Ｈ_現場管理費_積上_rpt = 2003
+        Ｈ_機器間接費 = 2010
+        Ｈ_技術者間接費 = 2011
+        Ｈ_機器管理費_rpt = 2012
+        Ｈ_法定福利費 = 2020
+        Ｈ_現場管理費計_rpt = 2999
+        Ｈ_工事原価 = 3000
+        Ｈ_一般管理費 = 3001
+        Ｈ_一般管理費_rpt = 3003
+        Ｈ_契約保証費率 = 3010
+        Ｈ_消費税前値引き = 3900
+        Ｈ_一般管理費計_rpt = 3999
+        Ｈ_工事価格 = 4000
+    End Enum
+
+    Friend Enum GEnumExpFixed_AdjustMode
+        eCorrect_AddKeihiProd = 0
+        eCorrect_HosyouProd = 1
+        eCorrect_ALL = 2
+    End Enum
+
+    Friend Enum GEnumHosei
+        gh2017 = 2017
+        gh2020 = 2020
+    End Enum
+
+    Friend Const GNO_2017Hosei As Integer = GEnumHosei.gh2017
+    Friend Const GNO_2020Hosei As Integer = GEnumHosei.gh2020
 
     Friend Enum GEnumExpAutoCorrectAdjustMode
         eNone = 0               '指定なし

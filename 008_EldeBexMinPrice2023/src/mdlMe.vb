@@ -44,7 +44,86 @@ Module mdlMe
         eVer98 = 30
         eDenryoku = 31
         eKokudoUnit = 41
+        eHousuidou = 21
+        eHassuidou = 22
+        eVigorousWater = 23
+        eGesui = 24
+        eUser0 = 25
+        eKouji = 26
+        eNoExp = 27
+        ePipe = 28
+        eUser2020 = 29
+        eCompositType_A = 35
+        eCompositType_B = 36
+        eCompositType_C = 37
+        eCompositType_D = 38
+        eCompositType_E = 39
     End Enum
+
+    ''' <summary>
+    ''' Mdl codes of the option records (work LpExp / LpExp.mdb ExpOption); the values are the
+    ''' literal codes the save code of FormExpCalc writes.
+    ''' </summary>
+    Friend Enum GEnumOptMdl2023
+        eMdl_Ritu = 1
+        eMdl_Kousyu = 2
+        eMdl_Basyo = 5
+        eMdl_Maebarai = 7
+        eMdl_DtTiiki = 9
+        eMdl_Keiyaku = 10
+        eMdl_Yusou = 11
+        eMdl_Saiyou = 12
+        eMdl_HoseiSabou = 13
+        eMdl_DouroIji = 14
+        eMdl_WageTyoku = 15
+        eMdl_WageTotal = 16
+        eMdl_Image = 17
+        eMdl_Tax = 18
+        eMdl_ExpDisp = 19
+        eMdl_Rituu = 20
+        eMdl_DtHoseiPer = 21
+        eMdl_DtHoseiKind = 22
+        eMdl_DtKisou = 23
+        eMdl_DateFrom = 24
+        eMdl_DateTo = 25
+        eMdl_DtHosei = 26
+        eMdl_Daitoshi = 27
+        eMdl_KikiKansetu = 29
+        eMdl_DtSpareIndex = 30
+        eMdl_DtIct = 31
+        eMdl_DtHisaiRoumu = 33
+        eMdl_DtSetubi = 35
+        eMdl_NUM_TatemonoKuiki = 36
+        eMdl_DtKiki = 37
+        eMdl_DtHosyo = 40
+        eMdl_DtPs = 41
+        eMdl_MemoText = 42
+        eMdl_DtMashin = 43
+        eMdl_Any = 45
+        eMdl_DtHosei2019 = 46
+        eMdl_DtHoseiEtc = 48
+        eMdl_Chiryo = 51
+        eMdl_BunruiGesui = 56
+        eMdl_BunruiSyokai = 57
+        eMdl_Ave44 = 58
+        eMdl_Ave55 = 59
+        eMdl_Machine = 150
+        eMdl_Hinnou = 152
+        eMdl_Zyunbitaiki = 160
+        eMdl_HinnouC = 162
+        eMdl_KoukiHosei = 164
+        eMdl_KyoutsuKasan = 201
+        eMdl_GenbaKanri = 202
+        eMdl_ThisIppan = 203
+        eMdl_TotalRoundAdd = 204
+        eMdl_DtHoseiHoliday = 1101
+        eMdl_Anything1 = 1103
+        eMdl_Anything2 = 1104
+        eMdl_DtDaitoshiInner = 10001
+    End Enum
+
+    Friend Const NO_ERR As Integer = 0
+    Friend Const HL_TAIKEI_TUMIAGE As Integer = genumHelpContextID.IDH_3
 
     '経費種別判別変数
     Friend geExp As GEnumExpCalcMode
@@ -138,6 +217,7 @@ Module mdlMe
         e雑費丸め有4 = 33
         e代価自動計算 = 34
         e機械被災地 = 35
+        制限価格複数行 = 12
         ''' <summary>
         ''' eEnd = 36 equals the element count of gMoveWay(35). A new setting goes before eEnd, and
         ''' gMoveWay must grow with it.
@@ -302,6 +382,7 @@ Module mdlMe
         e直接工事費 = 0
         e予定価格税抜 = 1
         e予定価格税込 = 2
+        eNothing = 0
     End Enum
 
     '*************************************************************************

@@ -496,6 +496,14 @@ L0:
     Friend Enum GEnumSettingType
         eCurrent = 1
         eTemp = 2
+        eGlobal = 1
+        eUser = 1
+        eDBSetting = 1
+        eDoboku = 2
+        eControl = 3
+        PrivateProfile = 4
+        eDBSetting_Gassan = 5
+        FormSet = 6
     End Enum
 
     Friend Sub SaveDBSetting(ByVal eSettingType As GEnumSettingType, ByVal sName As String, Optional ByVal sStrValue As String = vbTab & "NotSave" & vbTab, Optional ByVal cNumValue As Decimal = -999999999, Optional ByRef bWorkFile As Boolean = True)
@@ -653,7 +661,7 @@ L0:
     End Sub
 
     Friend Function GetFolderNameInPath(ByVal sFilePath As String) As String
-        GetFolderNameInPath = ""
+        GetFolderNameInPath = "" : sFilePath = Replace(sFilePath, "/", "\")
         If Len(sFilePath) > 0 Then
             ' The folder part keeps its trailing "\": "C:\a\b.txt" gives "C:\a\". A path with no
             ' "\" gives "".
@@ -664,7 +672,7 @@ L0:
     End Function
 
     Friend Function GetFileNameInPath(ByVal sFilePath As String) As String
-        GetFileNameInPath = ""
+        GetFileNameInPath = "" : sFilePath = Replace(sFilePath, "/", "\")
         If Len(sFilePath) > 0 Then
             ' A bare name with no "\" gives "", not the name.
             If InStrRev(sFilePath, "\") > 0 Then

@@ -64,3 +64,6 @@ ALTER TABLE [Cri_Base] ADD COLUMN [Price10] DOUBLE;
 ALTER TABLE [Cri_PackageStand] ADD COLUMN [LandCode] TEXT(20);
 UPDATE [Cri_PackageStand] SET [LandCode] = '8100000001' WHERE [PStandCode] = '10001';
 UPDATE [Cri_PackageStand] SET [LandCode] = '8101000001' WHERE [PStandCode] = '10002';
+-- 007 package favourites: the prices the P00002 price grid lists.
+INSERT INTO [Cri] VALUES ('0303000001', 'アスファルト混合物', '再生密粒度 13', 't', 9800, 9900, 9700, 0, 0, 0, 0, 0, 0, 0, 1, '', '2023/04/01');
+INSERT INTO [Cri] VALUES ('0303000002', 'アスファルト混合物', '再生粗粒度 20', 't', 9300, 9400, 9200, 0, 0, 0, 0, 0, 0, 0, 2, '', '2023/04/01');

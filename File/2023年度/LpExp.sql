@@ -16,11 +16,11 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 -- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
-CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Name1] TEXT(255),
+CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Value] TEXT(255),
   [LclStr1] TEXT(255), [LclStr2] TEXT(255), [LclStr3] TEXT(255), [LclStr4] TEXT(255));
-INSERT INTO [Exp_Marume] ([ID], [Mdl], [Sml], [Name1], [LclStr1], [LclStr2], [LclStr3], [LclStr4]) VALUES
- (1, 80, -1, '経費の金額補正', '', '', '', ''),
- (2, 80, 1, '共通仮設費', '1', '', '', '');
+INSERT INTO [Exp_Marume] ([ID], [Mdl], [Sml], [Value], [LclStr1], [LclStr2], [LclStr3], [LclStr4]) VALUES
+ (1, 80, -1, '経費の金額補正', '', '0', '', ''),
+ (2, 80, 4, '共通仮設費の補正額', '', '1', '', '');
 INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Name1], [Field1], [Field2], [Field3], [Field4], [Field5], [Field6]) VALUES
  (1, 1, 2, -1, '工種区分', '工事の種類を選びます', '', '', '', '', '', '', ''),
  (2, 1, 2, 1, '一般土木工事', '', '', '21.00', '100', '-0.1', '12.59', '6000000', '1000000000'),
@@ -58,5 +58,7 @@ INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [M
  (-1, 0, 0, '1', 0, 0, 0),
  (1, 0, 0, '基準（例）', 1, 0, 0),
  (1, 1, 0, '制限価格', 0, 0, 0),
- (1, 1, 100, '答え=直接工事費計*0.97+共通仮設費*0.9+現場管理費計*0.9+一般管理費等計*0.68', 0, 0, 0),
+ (1, 1, 100, '答え=直接工事費計*0.97+共通仮設費*0.9+現場管理費計*0.9+一般管理費等計*0.68+入力1', 0, 0, 0),
+ (1, 1, 201, '調整額', 0, 0, 0),
+ (1, 1, 202, '0', 0, 0, 0),
  (1, 1, 300, '工事価格（税抜）', 0, 0, 0);

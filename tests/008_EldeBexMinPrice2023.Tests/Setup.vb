@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Mono.Data.Sqlite
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -75,7 +71,14 @@ Friend Module Setup
 
     ''' <summary>Clicks the button (by name) of form f, as the user would.</summary>
     Friend Sub Click(f As Control, name As String)
-        Ctl(Of Button)(f, name).PerformClick()
+        Dim b As Button = Ctl(Of Button)(f, name)
+        ' A button on a tab page is reached by showing its page first.
+        Dim p As Control = b.Parent
+        Do Until p Is Nothing
+            If TypeOf p Is TabPage Then DirectCast(p.Parent, TabControl).SelectedTab = DirectCast(p, TabPage)
+            p = p.Parent
+        Loop
+        b.PerformClick()
         Application.DoEvents()
     End Sub
 
@@ -129,4 +132,73 @@ Friend Module Setup
         If r < 0 Then Return -1
         Return CDec(Val(Replace(CStr(f.GridHead1(r * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, 0))), ",", "")))
     End Function
+End Module
+
+Friend Module Jobs
+    ''' <summary>②経費条件: picks the first listed standard (国土交通省) and presses OK in the conditions form.</summary>
+    Friend Sub ExpMain(f As FormHead, Optional inForm As Action(Of FormExpCalc) = Nothing)
+        WhenShown(Of DialogExpRateSelect)(Sub(d)
+                                              Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "gridExpSelect")
+                                              g.Row = g.Rows.Fixed
+                                              WhenShown(Of FormExpCalc)(Sub(x)
+                                                                            If inForm IsNot Nothing Then inForm(x)
+                                                                            Click(x, "ButtonOK")
+                                                                        End Sub)
+                                              Click(d, "cmdOK")
+                                          End Sub)
+        Click(f, "ButtonExpMain")
+    End Sub
+
+    ''' <summary>⑤制限価格: chooses the standard on row r of the list and presses OK (act runs first, in the list).</summary>
+    Friend Sub MinPrice(f As FormHead, r As Integer, Optional act As Action(Of DialogExpMinPriceList) = Nothing)
+        WhenShown(Of DialogExpMinPriceList)(Sub(d)
+                                                If act IsNot Nothing Then act(d)
+                                                Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "grid").Row = r
+                                                Click(d, "cmdOK")
+                                            End Sub)
+        Click(f, "ButtonMinPrice")
+    End Sub
+
+    ''' <summary>A job with a planned price of 10,000,000 (tax excluded) and its expenses worked out.</summary>
+    Friend Function StartWithJob() As FormHead
+        Dim f As FormHead = Start()
+        ConstInfo(f, "10000000")
+        ExpMain(f)
+        Return f
+    End Function
+
+    Friend Function ExplainText(f As FormHead) As String
+        Dim sb As New Text.StringBuilder
+        For r As Integer = 0 To f.GridExplain.Rows.Count - 1
+            For c As Integer = 0 To f.GridExplain.Cols.Count - 1
+                sb.Append(CStr(f.GridExplain(r, c))).Append(vbTab)
+            Next
+            sb.Append(vbLf)
+        Next
+        Return sb.ToString()
+    End Function
+End Module
+
+Friend Module Files
+    ''' <summary>Answers the program's next file dialog dlg with the full path p (typed as the file name, then the button).</summary>
+    Friend Sub FileAnswer(dlg As FileDialog, p As String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim frm As Form = TryCast(GetType(FileDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Form)
+                                If frm Is Nothing OrElse Not frm.Visible Then Exit Sub
+                                tm.Stop()
+                                DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ComboBox).Text = p
+                                DirectCast(GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
+                            End Sub
+        tm.Start()
+    End Sub
+End Module
+
+Friend Module Mouse
+    ''' <summary>A click on the current cell of grid g, as the user makes it.</summary>
+    Friend Sub ClickCell(g As C1.Win.C1FlexGrid.C1FlexGrid, r As Integer)
+        g.Row = r
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
 End Module

@@ -1,0 +1,313 @@
+''' <summary>One test per job of the main window, from the program's start.</summary>
+Public Class JobTests
+    <Fact>
+    Public Sub ConstInfoRefusesZeroPriceAndKeepsGivenOne()
+        Dim f As FormHead = Start()
+        Try
+            Dim said = Answer(DialogResult.OK)
+            WhenShown(Of DialogInfo)(Sub(d)
+                                         Ctl(Of TextBox)(d, "txtPrice").Text = "0"
+                                         Click(d, "cmdOK")
+                                         Ctl(Of TextBox)(d, "txtPrice").Text = "12345678"
+                                         Click(d, "cmdOK")
+                                     End Sub)
+            Click(f, "ButtonConstInfo")
+            Assert.Equal({"予定価格を入力してください"}, said.ToArray())
+            Assert.Contains("12,345,678", f.LabelConstInfo.Text)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExpensesAreWorkedBackToThePlannedPrice()
+        Dim f As FormHead = StartWithJob()
+        Try
+            Assert.Contains("一般土木工事", f.LabelExpMain.Text)
+            ' The largest direct cost whose 工事価格 stays within 10,000,000. By hand: 4,774,554 × 21% = 1,002,656 →
+            ' 1,002,000 (thousands cut); 純工事費 5,776,554 × 42% → 2,426,000; 工事原価 8,202,554, rate
+            ' -5 × log10(8,202,554) + 56.49 = 21.92% → 1,797,000; 工事価格 9,999,554; tax 10% 999,955.
+            Assert.Equal(4774554D, LineTotal(f, "1000"))
+            Assert.Equal(1002000D, LineTotal(f, "1001"))
+            Assert.Equal(2426000D, LineTotal(f, "2001"))
+            Assert.Equal(1797000D, LineTotal(f, "3001"))
+            Assert.Equal(9999554D, LineTotal(f, "4000"))
+            Assert.Equal(999955D, LineTotal(f, "4001"))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MinPriceFormulaGivesTheMinimumPrice()
+        Dim f As FormHead = StartWithJob()
+        Try
+            MinPrice(f, 1)
+            ' 4,774,554 × 0.97 + 1,002,000 × 0.9 + 2,426,000 × 0.9 + 1,797,000 × 0.68 = 8,938,477.38; with tax Int(× 1.1).
+            Assert.Contains("基準（例）", f.LabelMinPrice.Text)
+            Assert.Contains("工事価格（税抜） = 8,938,477.38", ExplainText(f))
+            Assert.Contains("工事費計（税込） = 9,832,325", ExplainText(f))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MinPriceListAddsCopiesMovesAndDeletesStandards()
+        Dim f As FormHead = StartWithJob()
+        Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
+        Try
+            Dim said = Answer(DialogResult.Yes)
+            MinPrice(f, 1, Sub(d)
+                               Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                               Click(d, "CmdAdd")                 ' new standard, Big 2
+                               g.Row = 1 : Click(d, "cmdCopy")    ' copy of 基準（例）, Big 3 (asks first)
+                               Answer(DialogResult.Yes)
+                               g.Row = 2 : Click(d, "cmdDel")     ' the new one goes
+                               g.Row = 1 : Click(d, "cmdLower")   ' 基準（例） below its copy
+                           End Sub)
+            Assert.Equal(Nothing, Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=2"))
+            Assert.Equal("基準（例）のコピー", Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=3 AND Mdl=0 AND Sml=0"))
+            Assert.Equal(Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=1 AND Sml=100"), Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=3 AND Sml=100"))
+            Assert.True(CLng(Scalar(exp, "SELECT SortOrder FROM MinPrice WHERE Big=3 AND Mdl=0 AND Sml=0")) < CLng(Scalar(exp, "SELECT SortOrder FROM MinPrice WHERE Big=1 AND Mdl=0 AND Sml=0")))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditedFormulaIsSavedAndRecalculated()
+        Dim f As FormHead = StartWithJob()
+        Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
+        Try
+            MinPrice(f, 1, Sub(d)
+                               Ctl(Of C1FlexGrid)(d, "grid").Row = 1
+                               WhenShown(Of DialogExpMinPriceEdit)(Sub(x)
+                                                                       Ctl(Of TextBox)(x, "txtMainName").Text = "基準（改）"
+                                                                       Click(x, "ButtonOK")
+                                                                   End Sub)
+                               Click(d, "cmdEdit")
+                           End Sub)
+            Assert.Equal("基準（改）", Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=1 AND Mdl=0 AND Sml=0"))
+            Assert.Equal("答え=直接工事費計*0.97+共通仮設費*0.9+現場管理費計*0.9+一般管理費等計*0.68+入力1", Scalar(exp, "SELECT Text1 FROM MinPrice WHERE Big=1 AND Sml=100"))
+            Assert.Contains("基準（改）", f.LabelMinPrice.Text)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedJobIsLoadedBackAfterNew()
+        Dim f As FormHead = StartWithJob()
+        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008test.MLMP")
+        IO.File.Delete(p)
+        Try
+            MinPrice(f, 1)
+            FileAnswer(f.DialogSave, p)
+            Click(f, "ButtonSave")
+            Assert.True(IO.File.Exists(p))
+            Answer(DialogResult.Yes)
+            Click(f, "ButtonInit")
+            Assert.Equal(-1D, LineTotal(f, "4000"))
+            Assert.DoesNotContain("10,000,000", f.LabelConstInfo.Text)
+            If CBool(Field(f, "mbEdited")) Then Answer(DialogResult.Yes)   ' asked only when something was edited
+            FileAnswer(f.DialogOpen, p)
+            Click(f, "ButtonLoad")
+            Assert.Contains("10,000,000", f.LabelConstInfo.Text)
+            Assert.Equal(9999554D, LineTotal(f, "4000"))
+            Assert.Contains("基準（例）", f.LabelMinPrice.Text)
+        Finally
+            Finish(f)
+            IO.File.Delete(p)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StackedCostsEnterTheBreakdownAndTheTargetStillHolds()
+        Dim f As FormHead = StartWithJob()
+        Try
+            WhenShown(Of DialofExpTumiage)(Sub(d)
+                                               Ctl(Of TextBox)(d, "txtKPrice").Text = "100000"
+                                               Click(d, "cmdOK")
+                                           End Sub)
+            Click(f, "ButtonExpTumiage")
+            Assert.Equal(100000D, LineTotal(f, "1003"))
+            Assert.Equal(LineTotal(f, "1001") + 100000D, LineTotal(f, "1999"))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+            Assert.True(LineTotal(f, "1000") < 4774554D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExpenseFormulasListShowsTheStandardAndRates()
+        Dim f As FormHead = StartWithJob()
+        Try
+            Dim seen As String = ""
+            WhenShown(Of DialogExpItiran)(Sub(d)
+                                              seen = Ctl(Of Label)(d, "LabelBig").Text
+                                              Click(d, "ButtonOK")
+                                          End Sub)
+            Click(f, "ButtonExpItiran")
+            Assert.Equal("省庁: 国土交通省", seen)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewLaysOutTheResult()
+        Dim f As FormHead = StartWithJob()
+        Try
+            Dim pages As Integer = -1
+            WhenShown(Of FormPrint)(Sub(d)
+                                        pages = d.doc.Pages.Count
+                                        d.Hide()
+                                    End Sub)
+            Click(f, "ButtonPrint")
+            Assert.True(pages > 0)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CloseAsksBeforeDiscardingAJob()
+        Dim f As FormHead = StartWithJob()
+        Try
+            Dim said = Answer(DialogResult.No)
+            f.Close()
+            Application.DoEvents()
+            Assert.Equal({"入力した情報を破棄してもよろしいですか？"}, said.ToArray())
+            Assert.True(f.Visible)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingSwitchesToAnotherYearFolder()
+        Dim f As FormHead = StartWithJob()
+        Try
+            IO.Directory.CreateDirectory(AppDir & "File/2024年度")
+            IO.File.Copy(AppDir & "File/2023年度/LpExp.mdb", AppDir & "File/2024年度/LpExp.mdb")
+            IO.File.Copy(AppDir & "File/2023年度/LpCri.mdb", AppDir & "File/2024年度/LpCri.mdb")
+            WhenShown(Of DialogFileOpen)(Sub(d)
+                                             Ctl(Of ListBox)(d, "lst").SelectedItem = "2024年度"
+                                             Click(d, "cmdOK")
+                                         End Sub)
+            Click(f, "ButtonSetting")
+            Assert.Equal("2024年度", Scalar(AppDir & "File/LpSetMinPrice.mdb", "SELECT StrValue FROM Setting WHERE Name='制限価格DbPath2'"))
+            Assert.Equal(-1D, LineTotal(f, "4000"))
+            Assert.Contains("10,000,000", f.LabelConstInfo.Text)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub CommandLineOpensAnMlmpFile()
+        MakeFiles()
+        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008cmd.MLMP")
+        IO.File.Copy(AppDir & "File/LpEmptyMinPrice.mdb", p, True)
+        Exec(p, "INSERT INTO Setting VALUES (2, '制限価格MakeYear', '', 2023), (2, '制限価格MakeKeihi', '2023年度', 0), (2, '制限価格msConstName', 'コマンド工事', 0);")
+        Dim work As String = AppDir & "File/LpWorkMinPrice.mdb"
+        Dim args As String = Chr(34) & AppDir & "EldeBexMinPrice2023.exe" & Chr(34) & " " & Chr(34) & p & Chr(34)
+        Using pr As Process = Process.Start(New ProcessStartInfo("mono", args) With {.UseShellExecute = False})
+            Dim name As Object = Nothing
+            For i As Integer = 1 To 100
+                Threading.Thread.Sleep(200)
+                Try
+                    name = Scalar(work, "SELECT StrValue FROM Setting WHERE Name='制限価格msConstName'")
+                Catch
+                End Try
+                If name IsNot Nothing Then Exit For
+            Next
+            pr.Kill()
+            Assert.Equal("コマンド工事", name)
+        End Using
+        IO.File.Delete(p)
+    End Sub
+    <Fact>
+    Public Sub ChangedExpenseConditionGivesItsOwnRates()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            ExpMain(f, Sub(x)
+                           Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKousyu")
+                           ClickCell(g, g.FindRow("2", 0, g.Cols("Sml").Index, True, True, False))
+                       End Sub)
+            Assert.Contains("舗装工事", f.LabelExpMain.Text)
+            ' 舗装工事 has lower rates (18.90% / 37.80% up to 6,000,000), so more of the price is direct cost.
+            Assert.True(LineTotal(f, "1000") > 4774554D)
+            Assert.Equal(Math.Floor(LineTotal(f, "1000") * 0.189D / 1000D) * 1000D, LineTotal(f, "1001"))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ExpenseConditionSubDialogsOpenAndKeepTheirSettings()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            Dim shown As New List(Of String)
+            ExpMain(f, Sub(x)
+                           WhenShown(Of DialogExpOther)(Sub(d)
+                                                            shown.Add("補正") : Click(d, "cmdOK")
+                                                        End Sub)
+                           Click(x, "ButtonHosei")
+                           WhenShown(Of DialogExpSettingKeiyaku)(Sub(d)
+                                                                     shown.Add("契約保証")
+                                                                     Ctl(Of RadioButton)(d, "opt2").Checked = True
+                                                                     Click(d, "cmdOK")
+                                                                 End Sub)
+                           Click(x, "ButtonKeiyaku")
+                       End Sub)
+            Assert.Equal({"補正", "契約保証"}, shown.ToArray())
+            ' 契約保証 as a separate line is kept in the job (Mdl 40, Result 1).
+            Assert.True(gclsDataExp.FindFirst(1, 40, -1, -1, 0))
+            Assert.Equal(1D, CDec(gclsDataExp.Result))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ExpenseCorrectionIsTakenIntoTheRateBase()
+        Dim f As FormHead = StartWithJob()
+        Try
+            WhenShown(Of DialogExpOther)(Sub(d)
+                                             Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridExp")
+                                             g(g.FindRow("80,4", 0, g.Cols("Key").Index, True, True, False), "Mit1") = 100000
+                                             Click(d, "cmdOK")
+                                         End Sub)
+            Click(f, "ButtonExpHosei")
+            Assert.Contains("共通仮設費：補正あり", f.LabelExpHosei.Text)
+            ' The 100,000 correction is added to the amount the 共通仮設費 rate (21%) is taken of.
+            Assert.Equal(Math.Floor((LineTotal(f, "1000") + 100000D) * 0.21D / 1000D) * 1000D, LineTotal(f, "1001"))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ResultInputIsEditedAndRecalculated()
+        Dim f As FormHead = StartWithJob()
+        Try
+            MinPrice(f, 1)
+            Dim g As C1FlexGrid = f.GridExplain
+            Dim r As Integer = -1
+            For i As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                If CStr(g.Rows(i).UserData) <> "" Then r = i
+            Next
+            Assert.True(r > 0)
+            g(r, 1) = "1000"
+            GetType(C1FlexGrid).GetMethod("OnAfterEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).Invoke(g, {New RowColEventArgs(r, 1)})
+            ' 8,938,477.38 + 1,000
+            Assert.Contains("工事価格（税抜） = 8,939,477.38", ExplainText(f))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+End Class
