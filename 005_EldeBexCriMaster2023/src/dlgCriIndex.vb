@@ -275,6 +275,8 @@ Friend Class dlgCriIndex
             For lGrp = .Rows.Count - 1 To .Rows.Fixed Step -1
                 If .Rows(lGrp).Visible = False Then
                     .Rows.Remove(lGrp)
+                    If mlGridGroupRow(0) = lGrp Then mlGridGroupRow(0) = -1
+                    If mlGridGroupRow(0) > lGrp Then mlGridGroupRow(0) -= 1
                 End If
             Next
             '=====2023施工単価追加処理 20230214=====ここまで

@@ -309,7 +309,7 @@ Friend Class dlgPrintSet
 
     End Sub
 
-    Private Sub dlgPrintSet_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub dlgPrintSet_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
 
         On Error Resume Next
 

@@ -305,4 +305,65 @@ Public Class JobTests
         main.mnuFilePrinter.PerformClick()
         Assert.Equal("PDF", frmPrint.prev.PreviewPane.PrinterSettings.PrinterName)
     End Sub
+
+    <Fact>
+    Public Sub CopyToOtherIndexStartsAtCurrentKind()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridList.Row = Column("Code").IndexOf("989000000001") + 1
+        Dim kind As Object = Nothing
+        WhenShown(Of dlgCriIndex)(Sub(d)
+                                      Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridGroup0")
+                                      kind = g.Rows(g.Row).UserData
+                                      Pick(g, "その他の単価")
+                                      Click(d, "cmdOK")
+                                  End Sub)
+        main.mnuEditCopyOtherIndex.PerformClick()
+        Assert.Equal(CObj(genumCriKind.eUser), kind)
+        Assert.Equal("砂利", Live("SELECT cName FROM Cri WHERE Code LIKE '970000%' AND cName='砂利'"))
+    End Sub
+    <Fact>
+    Public Sub CsvExportWritesUserPricesAndCloses()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        Dim csv As String = Path.Combine(DataDir, "user.csv")
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                                        tm.Stop()
+                                        f.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = csv
+                                        Answer(DialogResult.No)
+                                        DirectCast(f.AcceptButton, Button).PerformClick()
+                                        Exit For
+                                    End If
+                                Next
+                            End Sub
+        WhenShown(Of dlgPrintSet)(Sub(d)
+                                      tm.Start()
+                                      Click(d, "cmdSaveCSV")
+                                  End Sub)
+        main.mnuFilePrint.PerformClick()
+        Assert.True(main.Enabled)
+        Assert.Contains("""砂利"",""再生 RC-40""", File.ReadAllText(csv))
+    End Sub
+    <Fact>
+    Public Sub UserIndexRename()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        frmTop._cmdIndexEdit_3.PerformClick()
+        frmTop.gridGroup3.Editor.Text = "舗装材"
+        Assert.True(frmTop.gridGroup3.FinishEditing())
+        Assert.Equal("舗装材", Live("SELECT SmlIndex FROM Cri_Ind WHERE [ID]=60001"))
+    End Sub
+    <Fact>
+    Public Sub UserIndexDragReorder()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        If frmTop.gridGroup3.Rows.Count < 3 Then frmTop._cmdIndexAdd_3.PerformClick()
+        Dim second As String = CStr(frmTop.gridGroup3(2, 3))
+        ' What a drop of row 2 onto row 1 of the small index grid runs (gridGroup_DragDrop).
+        Dim drop As Reflection.MethodInfo = GetType(formTop).GetMethod("ChangeCriIndexOrder", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        drop.Invoke(frmTop, {3, 2, 3, 1})
+        Assert.Equal(second, Live("SELECT SmlIndex FROM Cri_Ind WHERE [ID]=60001"))
+        drop.Invoke(frmTop, {3, 2, 3, 1})
+    End Sub
 End Class

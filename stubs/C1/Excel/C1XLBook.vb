@@ -1,13 +1,12 @@
 ' Stand-in for ComponentOne C1.C1Excel: C1XLBook and its sheets and cells, reading and writing .xls/.xlsx
 ' workbooks through NPOI. A cell past the last row or column reads as an empty cell.
-Imports NPOI.SS.UserModel
 
 Namespace C1.C1Excel
 
     Public Class C1XLBook
         Implements IDisposable
 
-        Private _workbook As IWorkbook
+        Private _workbook As NpoiSS.IWorkbook
         Private ReadOnly _sheets As New XLSheetCollection(Me)
 
         Public Sub New()
@@ -19,7 +18,7 @@ Namespace C1.C1Excel
             End Get
         End Property
 
-        Friend ReadOnly Property Workbook As IWorkbook
+        Friend ReadOnly Property Workbook As NpoiSS.IWorkbook
             Get
                 Return _workbook
             End Get
@@ -33,7 +32,7 @@ Namespace C1.C1Excel
         End Sub
 
         Public Sub Load(stream As IO.Stream)
-            _workbook = WorkbookFactory.Create(stream)
+            _workbook = NpoiSS.WorkbookFactory.Create(stream)
             _sheets.Reload()
         End Sub
 
@@ -106,18 +105,18 @@ Namespace C1.C1Excel
     End Class
 
     Public Class XLSheet
-        Private ReadOnly _sheet As ISheet
+        Private ReadOnly _sheet As NpoiSS.ISheet
         Private ReadOnly _rows As XLRowCollection
         Private ReadOnly _cols As XLColumnCollection
         Private _merged As List(Of XLCellRange)
 
-        Friend Sub New(sheet As ISheet)
+        Friend Sub New(sheet As NpoiSS.ISheet)
             _sheet = sheet
             _rows = New XLRowCollection(Me)
             _cols = New XLColumnCollection(Me)
         End Sub
 
-        Friend ReadOnly Property NpoiSheet As ISheet
+        Friend ReadOnly Property NpoiSheet As NpoiSS.ISheet
             Get
                 Return _sheet
             End Get
@@ -181,7 +180,7 @@ Namespace C1.C1Excel
             Dim n As Integer = 0
             Dim e As IEnumerator = _sheet.GetRowEnumerator()
             While e.MoveNext()
-                Dim r As IRow = CType(e.Current, IRow)
+                Dim r As NpoiSS.IRow = CType(e.Current, NpoiSS.IRow)
                 If r.LastCellNum > n Then n = r.LastCellNum
             End While
             _colCount = n
@@ -234,7 +233,7 @@ Namespace C1.C1Excel
         ''' <summary>Row height in twips (-1 for the default).</summary>
         Public ReadOnly Property Height As Integer
             Get
-                Dim r As IRow = _sheet.NpoiSheet.GetRow(_index)
+                Dim r As NpoiSS.IRow = _sheet.NpoiSheet.GetRow(_index)
                 If r Is Nothing Then Return -1
                 Return r.Height
             End Get
@@ -242,7 +241,7 @@ Namespace C1.C1Excel
 
         Public ReadOnly Property Visible As Boolean
             Get
-                Dim r As IRow = _sheet.NpoiSheet.GetRow(_index)
+                Dim r As NpoiSS.IRow = _sheet.NpoiSheet.GetRow(_index)
                 Return r Is Nothing OrElse Not r.ZeroHeight
             End Get
         End Property
@@ -274,55 +273,55 @@ Namespace C1.C1Excel
         Private ReadOnly _sheet As XLSheet
         Private ReadOnly _row As Integer
         Private ReadOnly _col As Integer
-        Private Shared ReadOnly _formatter As New DataFormatter(Globalization.CultureInfo.CurrentCulture)
+        Private Shared ReadOnly _formatter As New NpoiSS.DataFormatter(Globalization.CultureInfo.CurrentCulture)
 
         Friend Sub New(sheet As XLSheet, row As Integer, col As Integer)
             _sheet = sheet : _row = row : _col = col
         End Sub
 
-        Private Function NpoiCell(create As Boolean) As ICell
+        Private Function NpoiCell(create As Boolean) As NpoiSS.ICell
             If _row < 0 OrElse _col < 0 Then
                 If create Then Throw New ArgumentOutOfRangeException("row")
                 Return Nothing
             End If
-            Dim r As IRow = _sheet.NpoiSheet.GetRow(_row)
+            Dim r As NpoiSS.IRow = _sheet.NpoiSheet.GetRow(_row)
             If r Is Nothing Then
                 If Not create Then Return Nothing
                 r = _sheet.NpoiSheet.CreateRow(_row)
             End If
-            Dim c As ICell = r.GetCell(_col)
+            Dim c As NpoiSS.ICell = r.GetCell(_col)
             If c Is Nothing AndAlso create Then c = r.CreateCell(_col) : _sheet.CellsChanged()
             Return c
         End Function
 
         Public Property Value As Object
             Get
-                Dim c As ICell = NpoiCell(False)
+                Dim c As NpoiSS.ICell = NpoiCell(False)
                 If c Is Nothing Then Return Nothing
-                Dim t As CellType = c.CellType
-                If t = CellType.Formula Then t = c.CachedFormulaResultType
+                Dim t As NpoiSS.CellType = c.CellType
+                If t = NpoiSS.CellType.Formula Then t = c.CachedFormulaResultType
                 Select Case t
-                    Case CellType.Numeric
-                        If DateUtil.IsCellDateFormatted(c) OrElse JapaneseEra.IsEraFormat(c.CellStyle.GetDataFormatString()) Then
+                    Case NpoiSS.CellType.Numeric
+                        If NpoiSS.DateUtil.IsCellDateFormatted(c) OrElse JapaneseEra.IsEraFormat(c.CellStyle.GetDataFormatString()) Then
                             Try
                                 Return c.DateCellValue
                             Catch
                             End Try
                         End If
                         Return c.NumericCellValue
-                    Case CellType.String
+                    Case NpoiSS.CellType.String
                         Dim s As String = c.StringCellValue
                         If s Is Nothing OrElse s = "" Then Return Nothing
                         Return s
-                    Case CellType.Boolean
+                    Case NpoiSS.CellType.Boolean
                         Return c.BooleanCellValue
-                    Case CellType.Error
-                        Return FormulaError.ForInt(c.ErrorCellValue).String
+                    Case NpoiSS.CellType.Error
+                        Return NpoiSS.FormulaError.ForInt(c.ErrorCellValue).String
                 End Select
                 Return Nothing
             End Get
             Set(value As Object)
-                Dim c As ICell = NpoiCell(True)
+                Dim c As NpoiSS.ICell = NpoiCell(True)
                 If value Is Nothing OrElse value Is DBNull.Value Then
                     c.SetBlank()
                 ElseIf TypeOf value Is String Then
@@ -342,22 +341,22 @@ Namespace C1.C1Excel
         ''' <summary>The value as the workbook shows it (number format applied).</summary>
         Public ReadOnly Property Text As String
             Get
-                Dim c As ICell = NpoiCell(False)
+                Dim c As NpoiSS.ICell = NpoiCell(False)
                 If c Is Nothing Then Return ""
-                Dim t As CellType = c.CellType
-                If t = CellType.Formula Then t = c.CachedFormulaResultType
+                Dim t As NpoiSS.CellType = c.CellType
+                If t = NpoiSS.CellType.Formula Then t = c.CachedFormulaResultType
                 Try
                     Select Case t
-                        Case CellType.Numeric
+                        Case NpoiSS.CellType.Numeric
                             Dim fmt As String = c.CellStyle.GetDataFormatString()
                             If JapaneseEra.IsEraFormat(fmt) Then Return JapaneseEra.Format(c.DateCellValue, fmt)
                             Return _formatter.FormatRawCellContents(c.NumericCellValue, c.CellStyle.DataFormat, fmt)
-                        Case CellType.String
+                        Case NpoiSS.CellType.String
                             Return If(c.StringCellValue, "")
-                        Case CellType.Boolean
+                        Case NpoiSS.CellType.Boolean
                             Return If(c.BooleanCellValue, "TRUE", "FALSE")
-                        Case CellType.Error
-                            Return FormulaError.ForInt(c.ErrorCellValue).String
+                        Case NpoiSS.CellType.Error
+                            Return NpoiSS.FormulaError.ForInt(c.ErrorCellValue).String
                     End Select
                 Catch
                     Dim v As Object = Value

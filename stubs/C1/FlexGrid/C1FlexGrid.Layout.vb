@@ -1,5 +1,4 @@
 ' Stand-in for ComponentOne C1.Win.C1FlexGrid.C1FlexGrid: layout, scrolling, merging and painting.
-Imports System.Drawing.Drawing2D
 
 Namespace C1.Win.C1FlexGrid
 

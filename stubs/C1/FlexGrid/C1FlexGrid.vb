@@ -1,7 +1,6 @@
 ' Stand-in for ComponentOne C1.Win.C1FlexGrid.C1FlexGrid: a grid control holding its own cells.
 ' This file: the cell data, styles, selection and the methods the parts call.
 ' C1FlexGrid.Layout.vb: layout, scrolling and painting. C1FlexGrid.Edit.vb: editing, keyboard and mouse.
-Imports System.ComponentModel
 
 Namespace C1.Win.C1FlexGrid
 

@@ -158,14 +158,32 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
+        ''' <summary>The text of the first fixed row (of a column) or first fixed column (of a row), as in the real grid.</summary>
         Public Property Caption As String
             Get
+                Dim v As Object = CaptionCell(False)
+                If v IsNot Nothing Then Return Convert.ToString(v)
                 Return If(_caption, "")
             End Get
             Set(value As String)
-                _caption = value : Changed()
+                _caption = value
+                CaptionCell(True, value)
+                Changed()
             End Set
         End Property
+
+        Private Function CaptionCell(write As Boolean, Optional value As String = Nothing) As Object
+            If Grid Is Nothing OrElse Index < 0 Then Return Nothing
+            If TypeOf Me Is Column Then
+                If Grid.Rows.Count = 0 OrElse Grid.Rows.Fixed = 0 Then Return Nothing
+                If write Then Grid.SetData(0, Index, value) : Return Nothing
+                Return Grid.GetData(0, Index)
+            Else
+                If Grid.Cols.Count = 0 OrElse Grid.Cols.Fixed = 0 Then Return Nothing
+                If write Then Grid.SetData(Index, 0, value) : Return Nothing
+                Return Grid.GetData(Index, 0)
+            End If
+        End Function
 
         Public Property Name As String
             Get

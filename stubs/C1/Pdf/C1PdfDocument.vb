@@ -1,6 +1,5 @@
 ' Stand-in for ComponentOne C1.C1Pdf.C1PdfDocument: the members the parts use (text measuring in points and the
 ' designer's settings).
-Imports System.ComponentModel
 
 Namespace C1.C1Pdf
 

@@ -1,6 +1,5 @@
 ' Stand-in for ComponentOne C1.C1Preview: the laid-out pages (what each page draws, in points from the paper's corner)
 ' and their drawing onto a System.Drawing.Graphics (screen, printer) or any other canvas.
-Imports System.Drawing.Drawing2D
 
 Namespace C1.C1Preview
 

@@ -1,7 +1,4 @@
 ' Stand-in for ComponentOne C1.C1Preview: units, styles, line definitions, page settings and the enumerations.
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
-Imports System.Globalization
 
 Namespace C1.C1Preview
 

@@ -1,9 +1,5 @@
 ' Stand-in for ComponentOne C1.Win.C1Preview: C1PrintPreviewControl (tool bars, preview pane, status bar),
 ' C1PreviewPane (shows the pages of a C1PrintDocument, zooms, prints, exports to PDF) and the settings types.
-Imports System.ComponentModel
-Imports System.Drawing.Printing
-Imports C1Doc = C1.C1Preview.C1PrintDocument
-Imports C1Page = C1.C1Preview.Page
 
 Namespace C1.Win.C1Preview
 

@@ -1,10 +1,5 @@
 ' Stand-in for ComponentOne's PDF export of C1PrintDocument pages (the preview's Save action): the laid-out pages
 ' are drawn onto PDFsharp pages, with fonts found through fontconfig (a Japanese-capable TrueType font).
-Imports System.Drawing.Drawing2D
-Imports PdfSharp.Drawing
-Imports PdfSharp.Fonts
-Imports PdfSharp.Pdf
-Imports C1.C1Preview
 
 Namespace C1.Win.C1Preview
 
