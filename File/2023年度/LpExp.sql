@@ -62,3 +62,9 @@ INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [M
  (1, 1, 201, '調整額', 0, 0, 0),
  (1, 1, 202, '0', 0, 0, 0),
  (1, 1, 300, '工事価格（税抜）', 0, 0, 0);
+-- 施工時期補正 (DialogExpCalcTouki): winter class (Mdl 9, Field1 factor), winter region (Mdl 26, Field1 name, Field2-3 the
+-- first and the day after the last winter day) and the summer (熱中症対策) factor (Mdl 48 Sml 1). Sample values.
+INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [Field1], [Field2], [Field3]) VALUES
+ (40, 1, 9, 1, '積雪寒冷地域', '0.5', '', ''),
+ (41, 1, 26, 1, '', '北海道', '2023/11/01', '2024/04/01'),
+ (42, 1, 48, 1, '熱中症対策', '1.2', '', '');

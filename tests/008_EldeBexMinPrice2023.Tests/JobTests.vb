@@ -310,4 +310,45 @@ Public Class JobTests
             Finish(f)
         End Try
     End Sub
+    <Fact>
+    Public Sub SeasonCorrectionIsWorkedOutAndKept()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            ExpMain(f, Sub(x)
+                           WhenShown(Of DialogExpCalcTouki)(Sub(d)
+                                                                d.RadioWinter.Checked = True
+                                                                d.DataPickWinterKikanA.Value = #12/1/2023#
+                                                                d.DataPickWinterKikanB.Value = #1/30/2024#
+                                                                Click(d, "ButtonOK")
+                                                            End Sub)
+                           Click(x, "ButtonTouki")
+                       End Sub)
+            ' 北海道's winter runs 11/01 to 03/31: all 61 days are winter days, rate 1.00 × factor 0.5 = 0.50.
+            Assert.True(gclsDataExp.FindFirst(1, 21, -999999, -999999, 0))
+            Assert.Equal(0.5D, CDec(gclsDataExp.Result))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub MachineIndirectCostIsSetOnceItsBoxIsChecked()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            Dim shown As Boolean = False
+            ExpMain(f, Sub(x)
+                           Assert.False(Ctl(Of Button)(x, "ButtonKikiKansetu").Enabled)
+                           GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of CheckBox)(x, "CheckKikiKansetu"), {EventArgs.Empty})
+                           WhenShown(Of DialogExpCalcKiki)(Sub(d)
+                                                               shown = True : Click(d, "cmdOK")
+                                                           End Sub)
+                           Click(x, "ButtonKikiKansetu")
+                       End Sub)
+            Assert.True(shown)
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
 End Class
