@@ -284,7 +284,7 @@ Partial Friend Class FormIntoCri
 				If gridCriGroup0.Row >= gridCriGroup0.Rows.Fixed Then eCriKind = ThatsNullInt(gridCriGroup0.Item(gridCriGroup0.Row, 0), 0)
 
 				Select Case eCriKind
-					Case genumTabCriKindIndex.eSizaiKensetu, genumTabCriKindIndex.eSizaiSekisan
+					Case genumTabCriKindIndex.eWoodKensetu, genumTabCriKindIndex.eWoodSekisan
 						If iGridIndex = 0 Then ' 各種項目別単価
 							LoadWoodBig()
 

@@ -145,20 +145,3 @@ INSERT INTO [Special_Package] ([SpecialCode], [DataOrder], [J1], [J2]) VALUES (2
  (2, 10, 'CRILIST:0303000001', ''), (2, 11, 'CRILIST:0303000002', ''), (2, 12, 'TARGETCODE:10001', '');
 INSERT INTO [Special_Package] ([SpecialCode], [DataOrder], [J1], [K1CODE], [KPer], [K1Per], [SPer], [StandardPrice]) VALUES (2, 101, '', '10001', 0.3, 1, 0, 700);
 INSERT INTO [Val150] ([Code], [vName], [vStand], [vUnit], [vQuite], [SortOrder]) VALUES ('15010000005000001', '舗装', '施工パッケージ', 'm2', 1, 9);
--- 007 child special: a command button (Type 11; 31 Argv = the child special, 32-41 = the child's answers) on the
--- generic special opens 150100000002 modal; its answer Ans2 (33) is the quantity of a sheet row shown only when > 0.
-INSERT INTO [Val150] ([Code], [vName], [vStand], [vUnit], [ValPrice1], [SortOrder], [Special], [vQuite]) VALUES ('15010000002000401', '割増', '条件による', '式', 0, 10, '150100000002', 1);
-INSERT INTO [SpeExe] VALUES
- ('150100000001', 700000, 1, '11', ''),
- ('150100000001', 700001, 6, '"割増"', 'TRUE'),
- ('150100000001', 700002, 31, '"150100000002"', 'TRUE'),
- ('150100000001', 700003, 33, '0', 'TRUE'),
- ('150100000001', 700004, 11, 'TRUE', 'TRUE'),
- ('150100000001', 600004, 42, char(1) || char(1) || char(1) || '"0101000001"' || char(1) || char(1) || char(1) || char(1) || '$7.33' || char(1) || char(1), '$7.33' || char(9) || '0' || char(9) || '>'),
- ('150100000002', 0, 1, '1', ''),
- ('150100000002', 1, 6, '"割増"', 'TRUE'),
- ('150100000002', 2, 33, '$1.9', 'TRUE'),
- ('150100000002', 100000, 1, '6', ''),
- ('150100000002', 100001, 15, '"袋数"', 'TRUE'),
- ('150100000002', 100002, 9, '0', 'TRUE'),
- ('150100000002', 100003, 11, 'TRUE', 'TRUE');

@@ -87,6 +87,7 @@ Namespace Global.System.Data.OleDb
         ''' <summary>Schema name of a database file ATTACHed to the connection (attached on first use).</summary>
         Friend Shared Function Attach(con As OleDbConnection, sourcePath As String) As String
             Dim full As String = JetPath.Resolve(sourcePath)
+            con.Attached = True
             Using cmd As SqliteCommand = con.Sqlite.CreateCommand()
                 cmd.CommandText = "PRAGMA database_list"
                 Dim used As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
@@ -132,6 +133,8 @@ Namespace Global.System.Data.OleDb
             If con.LinkStamp = st OrElse con.Sqlite Is Nothing Then Return
             con.LinkStamp = st
             Dim links As List(Of String()) = LinksOf(con.FilePath)
+            ' Nothing attached yet and no link to show: nothing to do.
+            If links.Count = 0 AndAlso Not con.Attached Then Return
             Dim temps As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             Using cmd As SqliteCommand = con.Sqlite.CreateCommand()
                 cmd.CommandText = "SELECT name, sql FROM sqlite_temp_master WHERE type='view'"

@@ -163,8 +163,7 @@ Namespace Global.System.Data.OleDb
             Dim t As List(Of Tok) = Tokenize(sql)
             Literals(t)
             External(t, con)
-            Operators(t)
-            t = Tokenize(Join(t))
+            t = Operators(t)
             t = Statements(t)
             LinkForms(t, con)
             Return Join(t)
@@ -261,7 +260,7 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         ''' <summary>&amp;, MOD, ^ between operands; Jet's BETWEEN takes its bounds in either order.</summary>
-        Private Shared Sub Operators(t As List(Of Tok))
+        Private Shared Function Operators(t As List(Of Tok)) As List(Of Tok)
             Dim i As Integer = 0
             While i < t.Count
                 If t(i).IsWord("BETWEEN") Then
@@ -285,32 +284,50 @@ Namespace Global.System.Data.OleDb
                 End If
                 i += 1
             End While
-            i = 0
-            While i < t.Count
-                Dim x As Tok = t(i)
-                If x.IsOp("&") OrElse x.IsOp("^") OrElse x.IsWord("MOD") Then
-                    Dim a As Integer = OperandStart(t, i)
-                    Dim b As Integer = OperandEnd(t, i)
-                    If a >= 0 AndAlso b >= 0 Then
-                        Dim left As String = Join(t.GetRange(a, PrevSolid(t, i) - a + 1))
-                        Dim ns As Integer = NextSolid(t, i)
-                        Dim right As String = Join(t.GetRange(ns, b - ns + 1))
-                        Dim repl As String
-                        If x.IsOp("&") Then
-                            repl = "JETCAT(" & left & "," & right & ")"
-                        ElseIf x.IsOp("^") Then
-                            repl = "POWER(" & left & "," & right & ")"
-                        Else
-                            repl = "JETMOD(" & left & "," & right & ")"
+            ' By Jet's precedence: ^, then MOD, then & (whose operands take in the arithmetic around them).
+            For Each op As String In New String() {"^", "MOD", "&"}
+                t = Tokenize(Join(t))
+                i = 0
+                While i < t.Count
+                    Dim x As Tok = t(i)
+                    If (op = "MOD" AndAlso x.IsWord("MOD")) OrElse x.IsOp(op) Then
+                        Dim a As Integer = OperandStart(t, i)
+                        Dim b As Integer = OperandEnd(t, i)
+                        If op = "&" Then
+                            While a >= 0
+                                Dim p As Integer = PrevSolid(t, a)
+                                If p < 0 OrElse Not IsArith(t(p)) Then Exit While
+                                Dim a2 As Integer = OperandStart(t, p)
+                                If a2 < 0 Then Exit While
+                                a = a2
+                            End While
+                            While b >= 0
+                                Dim n As Integer = NextSolid(t, b)
+                                If n < 0 OrElse Not IsArith(t(n)) Then Exit While
+                                Dim b2 As Integer = OperandEnd(t, n)
+                                If b2 < 0 Then Exit While
+                                b = b2
+                            End While
                         End If
-                        t.RemoveRange(a, b - a + 1)
-                        t.Insert(a, New Tok(TK.Word, repl))
-                        i = a
+                        If a >= 0 AndAlso b >= 0 Then
+                            Dim left As String = Join(t.GetRange(a, PrevSolid(t, i) - a + 1))
+                            Dim ns As Integer = NextSolid(t, i)
+                            Dim right As String = Join(t.GetRange(ns, b - ns + 1))
+                            Dim fn As String = If(op = "&", "JETCAT(", If(op = "^", "POWER(", "JETMOD("))
+                            t.RemoveRange(a, b - a + 1)
+                            t.Insert(a, New Tok(TK.Word, fn & left & "," & right & ")"))
+                            i = a
+                        End If
                     End If
-                End If
-                i += 1
-            End While
-        End Sub
+                    i += 1
+                End While
+            Next
+            Return Tokenize(Join(t))
+        End Function
+
+        Private Shared Function IsArith(x As Tok) As Boolean
+            Return x.IsOp("+") OrElse x.IsOp("-") OrElse x.IsOp("*") OrElse x.IsOp("/") OrElse x.IsOp("\")
+        End Function
 
         Private Shared Function PrevSolid(t As List(Of Tok), i As Integer) As Integer
             Dim j As Integer = i - 1
@@ -474,8 +491,6 @@ Namespace Global.System.Data.OleDb
             ' Tables: name [AS alias], separated by JOIN; conditions after ON up to the next JOIN keyword group.
             Dim tables As New List(Of String())   ' {name, alias}
             Dim conds As New List(Of String)
-            Dim k2 As Integer = 0
-            Dim cur As New StringBuilder()
             Dim mode As Integer = 0 ' 0 table, 1 condition
             depth = 0
             Dim tblToks As New List(Of Tok)

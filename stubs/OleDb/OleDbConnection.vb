@@ -23,6 +23,7 @@ Namespace Global.System.Data.OleDb
         Friend Transaction As OleDbTransaction
         Friend FilePath As String = ""
         Friend LinkStamp As Integer = -1
+        Friend Attached As Boolean
 
         Public Sub New()
         End Sub
@@ -124,6 +125,7 @@ Namespace Global.System.Data.OleDb
             Sqlite = c
             FilePath = sPath
             LinkStamp = -1
+            Attached = False
             meState = ConnectionState.Open
             OnStateChange(New StateChangeEventArgs(ConnectionState.Closed, ConnectionState.Open))
         End Sub

@@ -44,4 +44,59 @@ Public Class CatalogueTests
         Assert.Equal({"作業員", "特殊"}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT LclStr1 FROM _Public WHERE ID IN (851,901) ORDER BY ID"))
     End Sub
 
+    ''' <summary>単価の組込画面を特殊代価の単価表から開き、act の後は両方キャンセルで閉じる</summary>
+    Private Shared Sub InCatalogue(ByVal spe As ClassSpecialB, ByVal act As Action(Of FormIntoCri))
+        OnForm(Of FormSpe)(Sub(f)
+                               Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
+                               OnForm(Of FormIntoCri)(Sub(c)
+                                                          act(c)
+                                                          Click(c, "ButtonCancel")
+                                                      End Sub)
+                               Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
+                               Invoke(g, "OnDoubleClick", EventArgs.Empty)
+                               Click(f, "ButtonCancel")
+                           End Sub)
+        Using parent As New Form
+            spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
+        End Using
+    End Sub
+
+    Private Shared Function Codes(ByVal g As C1.Win.C1FlexGrid.C1FlexGrid) As String
+        Dim l As New List(Of String)
+        For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+            If g.Rows(r).Visible Then l.Add(CStr(g(r, "CODE")))
+        Next
+        Return String.Join(",", l)
+    End Function
+
+    <Fact>
+    Public Sub RelatedIndex_JumpsFromSekisanToKensetuIndex()
+        Dim sKind As String = "", sList As String = ""
+        InCatalogue(NewSpe(MakeDatabases()), Sub(c)
+                                                 Dim g0 = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup0")
+                                                 g0.Row = 2                                           ' 材料単価 - 積算資料
+                                                 Click(c, "cmdCriChangeViewKB")
+                                                 sKind = CStr(g0(g0.Row, 1))
+                                                 sList = Codes(Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriList"))
+                                             End Sub)
+        Assert.Equal("材料単価 - 建設物価", sKind)
+        Assert.Equal("010100000000001", sList)
+    End Sub
+
+    <Fact>
+    Public Sub MadeTab_StaffMode_ShowsUsedPricesOfChosenKind()
+        Dim spe As ClassSpecialB = NewSpe(MakeDatabases())
+        spe.StaffMode = True
+        spe.DataTableUsedCri.Rows.Add("8100000001", "普通作業員", "", "人", 19800)
+        spe.DataTableUsedCri.Rows.Add("0101000001", "ポルトランドセメント", "普通 袋物 25kg", "袋", 780)
+        Dim sMade As String = ""
+        InCatalogue(spe, Sub(c)
+                             Dim t = Ctl(Of TabControl)(c, "tabPage")
+                             t.SelectedTab = t.TabPages.Cast(Of TabPage).Single(Function(p) CStr(p.Tag) = "MADE")
+                             Ctl(Of RadioButton)(c, "optMade2").Checked = True               ' 材料
+                             sMade = Codes(Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridMade"))
+                         End Sub)
+        Assert.Equal("0101000001", sMade)
+    End Sub
+
 End Class

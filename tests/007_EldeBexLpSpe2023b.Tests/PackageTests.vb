@@ -20,4 +20,28 @@ Public Class PackageTests
         Assert.Equal({"PACKAGE"}, Query(sVal, "SELECT History FROM SpeHistory WHERE Code='" & sCode & "'"))
     End Sub
 
+    <Fact>
+    Public Sub Favourites_OkCountsPickedPrice_StarPutsItFirst()
+        Dim sDir As String = MakeDatabases()
+        Dim sFirst As String = ""
+        For Each bStar As Boolean In {False, True}
+            OnForm(Of FormPackageSpe)(Sub(f)
+                                          Dim g = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(f).First()
+                                          If bStar Then
+                                              FindAll(Of CheckBox)(f).Single(Function(c) c.Text = "☆").CheckState = CheckState.Checked   ' as a click sets it
+                                              sFirst = g(g.Rows.Fixed, "CODE")
+                                              Click(f, "ButtonCancel")
+                                          Else
+                                              g.Row = g.FindRow("0303000002", g.Rows.Fixed, g.Cols("CODE").Index, False)
+                                              Click(f, "ButtonOK")
+                                          End If
+                                      End Sub)
+            Using parent As New Form
+                NewSpe(sDir).ShowForm("P00002", "15010000005000001", parent, "", "", 0, "", "")
+            End Using
+        Next
+        Assert.Equal({"2 0303000002 1"}, Query(IO.Path.Combine(sDir, "LpSet.mdb"), "SELECT SpecialCode & ' ' & CriCode & ' ' & UsedCount FROM FavoriteSpecial"))
+        Assert.Equal("0303000002", sFirst)
+    End Sub
+
 End Class
