@@ -203,11 +203,7 @@ Namespace Global.System.Data.OleDb
 
         <SqliteFunction(Name:="CINT", Arguments:=1, FuncType:=FunctionType.Scalar)>
         Friend Class FCInt
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return CLng(Math.Round(Num(args(0)), MidpointRounding.ToEven))
-            End Function
+            Inherits FCLng
         End Class
 
         <SqliteFunction(Name:="CSTR", Arguments:=1, FuncType:=FunctionType.Scalar)>
