@@ -49,7 +49,7 @@ Public Class FormBeforeVal
                 GridMakeVal.Item(r + 1, c) = sContents(r, c)
                 ' Each data row is twice the header row height, which leaves room for two text
                 ' lines.
-                GridMakeVal.Rows(r + 1).Height = GridMakeVal.Rows(0).Height * 2
+                GridMakeVal.Rows(r + 1).Height = GridMakeVal.Rows(0).HeightDisplay * 2
             Next
         Next
 

@@ -146,7 +146,7 @@ Partial Public Class FormPackageSpe
                     ' The state-change handler is already attached, so a False value here raises
                     ' CheckCri_CheckStateChanged during layout, because the box is created
                     ' checked.
-                    chkTemp.Checked = mudObjects(lCol).bCriShowCheckAddValue
+                    chkTemp.CheckState = If(mudObjects(lCol).bCriShowCheckAddValue, CheckState.Checked, CheckState.Unchecked)
 
                     '画廊最小幅の最大長がはみだす場合は
                     If lMaxWidth < (lLeftLbl + 500) Then

@@ -131,6 +131,8 @@ Partial Friend Class FormSpe
             ' gnResult 0 with the form hidden tells the caller the input was confirmed.
             Visible = False
             gnResult = 0
+            ' Mono re-enables the forms its ShowDialog disabled only when DialogResult is set.
+            DialogResult = DialogResult.OK
         End If
 
     End Sub

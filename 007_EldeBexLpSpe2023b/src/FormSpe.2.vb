@@ -155,6 +155,7 @@ L0:
         ' keeps the form alive for the caller to read its state.
         gnResult = -2
         Me.Hide()
+        DialogResult = DialogResult.Cancel
     End Sub
 
     Public Function GetChildSpeCode(ByRef sSpeCode As String) As String

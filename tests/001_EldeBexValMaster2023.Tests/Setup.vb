@@ -9,20 +9,9 @@ Friend Module Setup
     Friend ReadOnly SetDir As String = Path.Combine(AppDir, "File", "2023年度")
 
     Friend Sub MakeData(Optional staff As Boolean = False)
-        Dim src As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(src, "EldeBex.sln")) : src = Path.GetDirectoryName(src) : Loop
-        src = Path.Combine(src, "File")
         Dim dst As String = Path.Combine(AppDir, "File")
         If Directory.Exists(dst) Then Directory.Delete(dst, True)
-        For Each sql As String In Directory.GetFiles(src, "*.sql", SearchOption.AllDirectories)
-            Dim mdb As String = Path.Combine(dst, Path.ChangeExtension(sql.Substring(src.Length + 1), ".mdb"))
-            Directory.CreateDirectory(Path.GetDirectoryName(mdb))
-            Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-                con.Open()
-                cmd.CommandText = File.ReadAllText(sql)
-                cmd.ExecuteNonQuery()
-            End Using
-        Next
+        Install(Path.Combine(RepoRoot, "File"), dst)
         If staff Then File.WriteAllText(Path.Combine(AppDir, "LpStaff"), "") Else File.Delete(Path.Combine(AppDir, "LpStaff"))
     End Sub
 
@@ -43,10 +32,6 @@ Friend Module Setup
         f.Show()
         Application.DoEvents()
         Return f
-    End Function
-
-    Friend Function Ctl(Of T As Control)(parent As Control, name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True)(0), T)
     End Function
 
     Friend Function Grid(parent As Control, name As String) As C1FlexGrid
@@ -86,47 +71,16 @@ Friend Module Setup
     End Function
 End Module
 
-''' <summary>
-''' Answers message boxes (in order, OK when none is queued) and runs an action on a dialog of a
-''' given type once it shows. Both happen from the message loop the dialog itself runs.
-''' </summary>
+''' <summary>The harness's answers; at the end it closes what the test left open, without the save question.</summary>
 Friend NotInheritable Class Ui
-    Implements IDisposable
-    Friend ReadOnly Messages As New List(Of String)
-    Friend ReadOnly Answers As New Queue(Of DialogResult)
-    Private ReadOnly mActs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
-    Private ReadOnly mSeen As New HashSet(Of Form)
-    Private WithEvents mTimer As New Timer With {.Interval = 50, .Enabled = True}
+    Inherits EldeBex.Harness.Ui
 
-    Friend Sub OnDialog(Of T As Form)(act As Action(Of T))
-        mActs.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(DirectCast(f, T))))
-    End Sub
-
-    Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
-            If f.GetType().Name = "MessageBoxForm" Then
-                mSeen.Add(f)
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-            Else
-                Dim i As Integer = mActs.FindIndex(Function(a) a.Key Is f.GetType())
-                If i < 0 Then Continue For
-                mSeen.Add(f)
-                Dim act As Action(Of Form) = mActs(i).Value
-                mActs.RemoveAt(i)
-                f.BeginInvoke(Sub() act(f))
-            End If
-        Next
-    End Sub
-
-    ''' <summary>Closes what the test left open, without the save question.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         gbNeedSave = False
         For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
             f.Close()
         Next
         Global.EldeBex.ValMaster2023.My.MyProject.Forms.frmMain = Nothing
-        mTimer.Dispose()
+        MyBase.Dispose()
     End Sub
 End Class

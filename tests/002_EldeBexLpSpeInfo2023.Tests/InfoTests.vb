@@ -13,6 +13,7 @@ Public Class InfoTests
             Assert.Equal("1m3当り", frm.LabelMakeValUnit.Text)
             Assert.Equal("トラック運搬", frm.GridMakeVal(2, 0))
             Assert.Equal("0.5", frm.GridMakeVal(1, 3))
+            Assert.Equal(frm.GridMakeVal.Rows(0).HeightDisplay * 2, frm.GridMakeVal.Rows(2).HeightDisplay)
             frm.Close()                      ' the user's close only hides it
             Assert.False(frm.IsDisposed)
             Assert.False(frm.Visible)
@@ -40,19 +41,23 @@ Public Class InfoTests
     End Sub
 
     <Fact>
-    Public Sub PutLocalSetting_WritesMissingKeyReadBackByGet()
+    Public Sub FormBeforeVal_KeepsItsSizeInLocalSettings()
         Dim sPath As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ClassInfo).Assembly.Location), "LandSetting.xml")
         IO.File.WriteAllText(sPath, "<?xml version=""1.0"" encoding=""utf-8""?><Root><Other /></Root>")
+        Dim info As New ClassInfo
         Try
-            Assert.Equal("", GetLocalSettingStr("Other", "SpeInfoBeforeValWidth", False))
-            PutLocalSetting("Other", "SpeInfoBeforeValWidth", "420", False)
-            PutLocalSetting("New", "Key", "1", False)
-            Assert.Equal("420", GetLocalSettingStr("Other", "SpeInfoBeforeValWidth", False))
-            Assert.Equal("1", GetLocalSettingStr("New", "Key", False))
+            Using parent As New Form
+                info.ShowFormBeforeVal("", "", "", New String(0, 3) {}, parent)
+                Application.OpenForms.OfType(Of FormBeforeVal)().Single().Size = New Drawing.Size(420, 380)
+                Assert.Equal("420", GetLocalSettingStr("Other", "SpeInfoBeforeValWidth", False))
+                info.UnloadForm()
+                info.ShowFormBeforeVal("", "", "", New String(0, 3) {}, parent)
+                Assert.Equal(380, Application.OpenForms.OfType(Of FormBeforeVal)().Single().Height)
+            End Using
         Finally
+            info.UnloadForm()
             IO.File.Delete(sPath)
         End Try
-        Assert.Equal("", GetLocalSettingFilePath(False))
     End Sub
 
 End Class

@@ -367,11 +367,7 @@ Public Class JobTests
             Start(ui)
             Dim mit As String = Path.Combine(AppDir, "File", "empty.ML8")
             File.Copy(Path.Combine(AppDir, "File", "LpWork.mdb"), mit, True)
-            Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & mit), cmd = con.CreateCommand()
-                con.Open()
-                cmd.CommandText = "DELETE FROM SaveData WHERE ID=4"
-                cmd.ExecuteNonQuery()
-            End Using
+            Exec(mit, "DELETE FROM SaveData WHERE ID=4")
             ui.OnDialog(Of DialogOption)(Sub(d)
                                               ui.OnFileDialog(mit)
                                               Ctl(Of Button)(d, "cmdLoadMituFile").PerformClick()

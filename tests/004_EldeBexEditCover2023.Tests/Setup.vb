@@ -9,21 +9,15 @@ Friend Module Setup
     Friend ReadOnly CoverMdb As String = Path.Combine(AppDir, "Cover", "LpCover.mdb")
 
     Friend Sub MakeData()
-        Dim root As String = AppDir
-        Do Until File.Exists(Path.Combine(root, "EldeBex.sln")) : root = Path.GetDirectoryName(root) : Loop
         For Each d In {"Cover", "File", "Backup"}
             If Directory.Exists(Path.Combine(AppDir, d)) Then Directory.Delete(Path.Combine(AppDir, d), True)
         Next
         For Each script In {"Cover/LpCover.sql", "Cover/LpCoverUser.sql", "File/LpSet.sql", "File/LpWork.sql"}
             Dim mdb As String = Path.Combine(AppDir, Path.ChangeExtension(script, ".mdb"))
             Directory.CreateDirectory(Path.GetDirectoryName(mdb))
-            Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-                con.Open()
-                cmd.CommandText = File.ReadAllText(Path.Combine(root, script))
-                cmd.ExecuteNonQuery()
-            End Using
+            Exec(mdb, File.ReadAllText(Path.Combine(RepoRoot, script)))
         Next
-        File.Copy(Path.Combine(root, "LandSetting.xml"), Path.Combine(AppDir, "LandSetting.xml"), True)
+        File.Copy(Path.Combine(RepoRoot, "LandSetting.xml"), Path.Combine(AppDir, "LandSetting.xml"), True)
     End Sub
 
     ''' <summary>Builds the data and shows the splash; its Load runs Main and the style dialog (OK on row).</summary>
@@ -45,10 +39,6 @@ Friend Module Setup
         Ctl(Of RadioButton)(d, If(tate, "optMukiTate", "optMukiYoko")).Checked = True
         Ctl(Of Button)(d, "cmdOK").PerformClick()
     End Sub
-
-    Friend Function Ctl(Of T As Control)(parent As Control, name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True)(0), T)
-    End Function
 
     Friend Sub Quit()
         glNeedSave0 = 0 : glNeedSave1 = 0
@@ -80,14 +70,6 @@ Friend Module Setup
         Mouse(u, "Up", 2, 2)
     End Sub
 
-    Friend Function Scalar(mdb As String, sql As String) As Object
-        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = sql
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
     ''' <summary>Types into a cell the way a user does: select, edit, Enter.</summary>
     Friend Function EditCell(g As C1.Win.C1FlexGrid.C1FlexGrid, row As Integer, col As Integer, text As String) As Boolean
         g.Select(row, col)
@@ -103,76 +85,7 @@ Friend Module Setup
         Mouse(c, "Up", x2, y2)
     End Sub
 
-    Friend Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     Friend Sub ClickButton(d As Form, caption As String)
         AllControls(d).OfType(Of Button)().First(Function(b) b.Text.StartsWith(caption)).PerformClick()
     End Sub
 End Module
-
-''' <summary>
-''' Answers message boxes (in order, OK when none is queued) and runs an action on a dialog of a
-''' given type once it shows. Both happen from the message loop the dialog itself runs.
-''' </summary>
-Friend NotInheritable Class Ui
-    Implements IDisposable
-    Friend ReadOnly Messages As New List(Of String)
-    Friend ReadOnly Answers As New Queue(Of DialogResult)
-    Private ReadOnly mActs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
-    Private ReadOnly mSeen As New HashSet(Of Form)
-    Private WithEvents mTimer As New Timer With {.Interval = 50, .Enabled = True}
-
-    Private mFile As String
-    Private mInput As String
-
-    ''' <summary>The next file dialog is answered with this file.</summary>
-    Friend Sub OnFileDialog(file As String)
-        mFile = file
-    End Sub
-
-    ''' <summary>The next input box is answered with this text.</summary>
-    Friend Sub OnInputBox(text As String)
-        mInput = text
-    End Sub
-
-    Friend Sub OnDialog(Of T As Form)(act As Action(Of T))
-        mActs.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(DirectCast(f, T))))
-    End Sub
-
-    Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
-            If f.GetType().Name = "DialogForm" AndAlso mFile IsNot Nothing Then
-                mSeen.Add(f)
-                Dim name As String = mFile
-                mFile = Nothing
-                f.BeginInvoke(Sub()
-                                  AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                                  DirectCast(f.AcceptButton, Button).PerformClick()
-                              End Sub)
-            ElseIf f.GetType() Is GetType(Form) AndAlso mInput IsNot Nothing Then
-                mSeen.Add(f)
-                f.Controls.OfType(Of TextBox)().First().Text = mInput
-                mInput = Nothing
-                DirectCast(f.AcceptButton, Button).PerformClick()
-            ElseIf f.GetType().Name = "MessageBoxForm" Then
-                mSeen.Add(f)
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-            Else
-                Dim i As Integer = mActs.FindIndex(Function(a) a.Key Is f.GetType())
-                If i < 0 Then Continue For
-                mSeen.Add(f)
-                Dim act As Action(Of Form) = mActs(i).Value
-                mActs.RemoveAt(i)
-                f.BeginInvoke(Sub() act(f))
-            End If
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mTimer.Dispose()
-    End Sub
-End Class

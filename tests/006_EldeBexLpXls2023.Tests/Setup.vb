@@ -5,7 +5,6 @@
 ''' ClassXls as the host does it, in a temporary folder.
 ''' </summary>
 Friend Module Setup
-    Private ReadOnly Root As String = FindRoot()
     Private ReadOnly Swept As Boolean = Sweep()
 
     Private Function Sweep() As Boolean
@@ -17,14 +16,8 @@ Friend Module Setup
 
     ''' <summary>The shipped settings file copied into dir.</summary>
     Friend Function Settings(dir As String) As String
-        File.Copy(Path.Combine(Root, "LandSetting.xml"), dir & "LandSetting.xml")
+        File.Copy(Path.Combine(RepoRoot, "LandSetting.xml"), dir & "LandSetting.xml")
         Return dir & "LandSetting.xml"
-    End Function
-
-    Private Function FindRoot() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d) : Loop
-        Return d
     End Function
 
     ''' <summary>An empty temporary folder; ends with /.</summary>
@@ -37,11 +30,7 @@ Friend Module Setup
     ''' <summary>A work database LpWork.mdb in dir, from the shipped script.</summary>
     Friend Function WorkDb(dir As String) As String
         Dim mdb As String = dir & "LpWork.mdb"
-        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = File.ReadAllText(Path.Combine(Root, "File", "LpWork.sql"))
-            cmd.ExecuteNonQuery()
-        End Using
+        Exec(mdb, File.ReadAllText(Path.Combine(RepoRoot, "File", "LpWork.sql")))
         Return mdb
     End Function
 

@@ -44,4 +44,21 @@ Public Class PackageTests
         Assert.Equal("0303000002", sFirst)
     End Sub
 
+    <Fact>
+    Public Sub PriceGridUncountedAtStart_IsDisabled()
+        Dim sDir As String = MakeDatabases()
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")}
+        db.Execute("INSERT INTO Special_Package (SpecialCode, DataOrder, J1) VALUES (2, 13, 'CRISHOWCHECKADD:FALSE')")
+        db.ConnectionDispose()
+        Dim bEnabled As Boolean = True
+        OnForm(Of FormPackageSpe)(Sub(f)
+                                      bEnabled = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(f).First().Enabled
+                                      Click(f, "ButtonCancel")
+                                  End Sub)
+        Using parent As New Form
+            NewSpe(sDir).ShowForm("P00002", "15010000005000001", parent, "", "", 0, "", "")
+        End Using
+        Assert.False(bEnabled)   ' 計上する starts unchecked
+    End Sub
+
 End Class

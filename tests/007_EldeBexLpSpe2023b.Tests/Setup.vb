@@ -63,10 +63,10 @@ Friend Module Setup
     End Function
 
     ''' <summary>次に開くモーダル画面 T を見つけたら act を行う（モーダルループの中で動くタイマー）</summary>
-    Friend Sub OnForm(Of T As Form)(ByVal act As Action(Of T))
+    Friend Sub OnForm(Of T As Form)(ByVal act As Action(Of T), Optional ByVal notThis As Form = Nothing)
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x IsNot notThis)
                                 If f IsNot Nothing Then
                                     tm.Stop()
                                     tm.Dispose()

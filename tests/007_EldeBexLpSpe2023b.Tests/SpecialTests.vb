@@ -46,4 +46,30 @@ Public Class SpecialTests
         Assert.Equal({"8100000001"}, Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT Code FROM Val150s WHERE ValCode='" & sCode & "' AND Code LIKE '81%'"))
     End Sub
 
+    <Fact>
+    Public Sub ChildButton_ChildOkFillsParentRow_FormsEnabledAgain()
+        Dim sDir As String = MakeDatabases()
+        Dim bParentEnabled As Boolean
+        OnForm(Of FormSpe)(Sub(p)
+                               OnForm(Of FormSpe)(Sub(c)   ' the child opens over the parent
+                                                      Ctl(Of TextBox)(c, "txt_2").Text = "4"
+                                                      Click(c, "ButtonOK")
+                                                  End Sub, p)
+                               Click(p, "btn_2")
+                               bParentEnabled = p.Enabled
+                               p.ButtonOK_Click(p, EventArgs.Empty)
+                           End Sub)
+        Dim sCode As String, sChild As String
+        Using host As New Form
+            host.Show()
+            sCode = NewSpe(sDir).ShowForm("150100000003", "15010000002000303", host, "", "", 0, "", "")
+            Assert.True(host.Enabled)
+        End Using
+        Assert.True(bParentEnabled)
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        sChild = Query(sVal, "SELECT Code FROM Val150s WHERE ValCode='" & sCode & "'").Single()
+        Assert.StartsWith("15010000002000302150100000002", sChild)
+        Assert.Equal({"8100000001 4"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sChild & "'"))
+    End Sub
+
 End Class

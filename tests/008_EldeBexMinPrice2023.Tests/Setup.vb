@@ -6,20 +6,13 @@
 ''' </summary>
 Friend Module Setup
     Friend ReadOnly AppDir As String = Path.GetDirectoryName(New Uri(GetType(FormHead).Assembly.CodeBase).LocalPath) & "/"
-    Private ReadOnly Root As String = FindRoot()
-
-    Private Function FindRoot() As String
-        Dim d As String = AppDir
-        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d.TrimEnd("/"c)) : Loop
-        Return d & "/"
-    End Function
 
     ''' <summary>File\ with the settings, the empty work database and one year folder 2023年度 (LpExp, LpCri).</summary>
     Friend Sub MakeFiles()
         If Directory.Exists(AppDir & "File") Then Directory.Delete(AppDir & "File", True)
         Directory.CreateDirectory(AppDir & "File/2023年度")
         For Each n As String In {"LpSetMinPrice", "LpEmptyMinPrice", "2023年度/LpExp", "2023年度/LpCri"}
-            Exec(AppDir & "File/" & n & ".mdb", File.ReadAllText(Root & "File/" & n & ".sql"))
+            Exec(AppDir & "File/" & n & ".mdb", File.ReadAllText(Path.Combine(RepoRoot, "File", n & ".sql")))
         Next
     End Sub
 
@@ -41,26 +34,6 @@ Friend Module Setup
         Application.DoEvents()
     End Sub
 
-    Friend Sub Exec(mdb As String, sql As String)
-        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    Friend Function Scalar(mdb As String, sql As String) As Object
-        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = sql
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
-    Friend Function Ctl(Of T As Control)(f As Control, name As String) As T
-        Return DirectCast(f.Controls.Find(name, True)(0), T)
-    End Function
-
     Friend Function Field(o As Object, name As String) As Object
         Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(o)
     End Function
@@ -81,39 +54,6 @@ Friend Module Setup
         b.PerformClick()
         Application.DoEvents()
     End Sub
-
-    ''' <summary>Runs act on the form of type T (a modal dialog) as soon as it shows.</summary>
-    Friend Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If TypeOf f Is T AndAlso f.Visible Then
-                                        tm.Stop()
-                                        act(DirectCast(f, T))
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-    End Sub
-
-    ''' <summary>Answers the next message box with r and keeps its text.</summary>
-    Friend Function Answer(r As DialogResult) As List(Of String)
-        Dim said As New List(Of String)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                                        tm.Stop()
-                                        said.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                        f.DialogResult = r
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return said
-    End Function
 
     ''' <summary>①工事情報: enters order, name and planned price (tax excluded) and presses OK.</summary>
     Friend Sub ConstInfo(f As FormHead, price As String)

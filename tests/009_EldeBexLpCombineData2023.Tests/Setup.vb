@@ -5,21 +5,14 @@
 ''' scripts in a temporary folder), the program's start wiring, and answers to its message boxes.
 ''' </summary>
 Friend Module Setup
-    Private ReadOnly ExeDir As String = UseProgramInfo()
-    Private ReadOnly Root As String = FindRoot()
+    Private ReadOnly Swept As Boolean = Sweep()
 
-    Private Function UseProgramInfo() As String
-        Dim asm As Reflection.Assembly = GetType(FormCombine1).Assembly
+    ''' <summary>Removes the folders an earlier run left behind.</summary>
+    Private Function Sweep() As Boolean
         For Each d As String In Directory.GetDirectories(Path.GetTempPath(), "009test-*")
             Directory.Delete(d, True)
         Next
-        Return Path.GetDirectoryName(New Uri(asm.CodeBase).LocalPath)
-    End Function
-
-    Private Function FindRoot() As String
-        Dim d As String = ExeDir
-        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d) : Loop
-        Return d
+        Return True
     End Function
 
     ''' <summary>Makes the install's File\ folder, links it beside the program and starts it as My.Application does
@@ -27,12 +20,8 @@ Friend Module Setup
     Friend Function Start() As String
         Dim dst As String = Path.Combine(Path.GetTempPath(), "009test-" & Guid.NewGuid().ToString("N")) & "/File/"
         For Each sSet As String In {"2023年度", "2023年度旧版"}
-            Dim src As String = If(sSet = "2023年度", Path.Combine(Root, "File", sSet), Path.Combine(Root, "tests", "009_EldeBexLpCombineData2023.Tests", "data", sSet))
-            For Each f As String In Directory.GetFiles(src, "*", SearchOption.AllDirectories)
-                Dim rel As String = dst & sSet & f.Substring(src.Length)
-                Directory.CreateDirectory(Path.GetDirectoryName(rel))
-                If f.EndsWith(".sql") Then Exec(Path.ChangeExtension(rel, ".mdb"), File.ReadAllText(f)) Else File.Copy(f, rel)
-            Next
+            Dim src As String = If(sSet = "2023年度", Path.Combine(RepoRoot, "File", sSet), Path.Combine(RepoRoot, "tests", "009_EldeBexLpCombineData2023.Tests", "data", sSet))
+            Install(src, dst & sSet)
         Next
         ' My.Application (one per thread) describes the program, not the test host
         GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
@@ -59,14 +48,6 @@ Friend Module Setup
         Next
     End Sub
 
-    Friend Sub Exec(mdb As String, sql As String)
-        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
     Friend Function Rows(mdb As String, sql As String) As String
         Dim l As New List(Of String)
         Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
@@ -79,25 +60,5 @@ Friend Module Setup
             End Using
         End Using
         Return String.Join(";", l)
-    End Function
-
-    ''' <summary>Answers the next message boxes in turn with the given results; returns their texts.</summary>
-    Friend Function Answer(ParamArray r As DialogResult()) As List(Of String)
-        Dim said As New List(Of String)
-        Dim seen As New List(Of Form)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso Not seen.Contains(f) Then
-                                        seen.Add(f)
-                                        said.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                                        f.DialogResult = r(said.Count - 1)
-                                        If said.Count = r.Length Then tm.Stop()
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        Return said
     End Function
 End Module

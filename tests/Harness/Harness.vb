@@ -1,0 +1,165 @@
+''' <summary>
+''' Installs built from the shipped SQL scripts, and timers that answer a program's message boxes and
+''' dialogs from the message loop the dialog itself runs, the way a user would.
+''' </summary>
+Public Module Harness
+    ''' <summary>The repository's top folder (where EldeBex.sln stands).</summary>
+    Public ReadOnly RepoRoot As String = FindRoot()
+    Private ReadOnly mTimers As New List(Of Timer)
+
+    Private Function FindRoot() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d.TrimEnd("/"c)) : Loop
+        Return d
+    End Function
+
+    ''' <summary>Copies the folder src to dst, each .sql script built into its .mdb; rename changes each relative path.</summary>
+    Public Sub Install(src As String, dst As String, Optional rename As Func(Of String, String) = Nothing)
+        For Each f As String In Directory.GetFiles(src, "*", SearchOption.AllDirectories)
+            Dim rel As String = f.Substring(src.TrimEnd("/"c).Length + 1)
+            Dim target As String = Path.Combine(dst, If(rename Is Nothing, rel, rename(rel)))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            If f.EndsWith(".sql") Then Exec(Path.ChangeExtension(target, ".mdb"), File.ReadAllText(f)) Else File.Copy(f, target, True)
+        Next
+    End Sub
+
+    ''' <summary>Runs sql on the database mdb (made when missing).</summary>
+    Public Sub Exec(mdb As String, sql As String)
+        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = sql
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>One value read with a connection of its own (what is really in the file).</summary>
+    Public Function Scalar(mdb As String, sql As String) As Object
+        Using con As New SqliteConnection("Data Source=" & mdb), cmd As SqliteCommand = con.CreateCommand()
+            con.Open()
+            cmd.CommandText = sql
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Function Ctl(Of T As Control)(parent As Control, name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>Runs act on the form of type T (a modal dialog) as soon as it shows.</summary>
+    Public Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Watch(Function()
+                  Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                  If f IsNot Nothing Then act(f)
+                  Return f IsNot Nothing
+              End Function)
+    End Sub
+
+    ''' <summary>Answers the next message boxes in turn with the given results; returns their texts.</summary>
+    Public Function Answer(ParamArray r As DialogResult()) As List(Of String)
+        Dim said As New List(Of String)
+        Dim seen As New List(Of Form)
+        Watch(Function()
+                  Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible AndAlso Not seen.Contains(x))
+                  If f Is Nothing Then Return False
+                  seen.Add(f)
+                  said.Add(MessageText(f))
+                  f.DialogResult = r(said.Count - 1)
+                  Return said.Count = r.Length
+              End Function)
+        Return said
+    End Function
+
+    ''' <summary>The text of a message box form.</summary>
+    Public Function MessageText(f As Form) As String
+        Return CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+    End Function
+
+    Public Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>Stops the answers set up for windows that never came.</summary>
+    Public Sub StopWaiting()
+        For Each tm As Timer In mTimers : tm.Dispose() : Next
+        mTimers.Clear()
+    End Sub
+
+    ''' <summary>Calls done every 50 ms from the message loop until it returns True.</summary>
+    Private Sub Watch(done As Func(Of Boolean))
+        Dim tm As New Timer With {.Interval = 50}
+        mTimers.Add(tm)
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                If Not done() Then
+                                    If mTimers.Contains(tm) Then tm.Start()
+                                ElseIf mTimers.Remove(tm) Then
+                                    tm.Dispose()
+                                End If
+                            End Sub
+        tm.Start()
+    End Sub
+End Module
+
+''' <summary>
+''' Answers message boxes (in order, OK when none is queued), the next file dialog and input box, and runs an
+''' action on a dialog of a given type once it shows, all from the message loop the dialog itself runs.
+''' </summary>
+Public Class Ui
+    Implements IDisposable
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+    Private ReadOnly mActs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly mSeen As New HashSet(Of Form)
+    Private WithEvents mTimer As New Timer With {.Interval = 50, .Enabled = True}
+    Private mFile As String
+    Private mInput As String
+
+    ''' <summary>The next file dialog is answered with this file.</summary>
+    Public Sub OnFileDialog(file As String)
+        mFile = file
+    End Sub
+
+    ''' <summary>The next input box is answered with this text.</summary>
+    Public Sub OnInputBox(text As String)
+        mInput = text
+    End Sub
+
+    Public Sub OnDialog(Of T As Form)(act As Action(Of T))
+        mActs.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(DirectCast(f, T))))
+    End Sub
+
+    Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
+            If f.GetType().Name = "DialogForm" AndAlso mFile IsNot Nothing Then
+                mSeen.Add(f)
+                Dim name As String = mFile
+                mFile = Nothing
+                f.BeginInvoke(Sub()
+                                  AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+                                  DirectCast(f.AcceptButton, Button).PerformClick()
+                              End Sub)
+            ElseIf f.GetType() Is GetType(Form) AndAlso mInput IsNot Nothing Then
+                mSeen.Add(f)
+                f.Controls.OfType(Of TextBox)().First().Text = mInput
+                mInput = Nothing
+                DirectCast(f.AcceptButton, Button).PerformClick()
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
+                mSeen.Add(f)
+                Messages.Add(MessageText(f))
+                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+            Else
+                Dim i As Integer = mActs.FindIndex(Function(a) a.Key Is f.GetType())
+                If i < 0 Then Continue For
+                mSeen.Add(f)
+                Dim act As Action(Of Form) = mActs(i).Value
+                mActs.RemoveAt(i)
+                f.BeginInvoke(Sub() act(f))
+            End If
+        Next
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        mTimer.Dispose()
+    End Sub
+End Class
