@@ -10,6 +10,8 @@ Namespace C1.Win.C1FlexGrid
         Private _editRow As Integer = -1
         Private _editCol As Integer = -1
         Private _finishing As Boolean
+        Private _keepFocus As Boolean
+        Private _leaving As Boolean
         Private _mouseRow As Integer = -1
         Private _mouseCol As Integer = -1
         Private _selecting As Boolean
@@ -68,6 +70,8 @@ Namespace C1.Win.C1FlexGrid
             AddHandler _comboEditor.SelectedIndexChanged, Sub(s, e) If IsEditing Then OnChangeEdit(EventArgs.Empty)
             AddHandler _comboEditor.DropDown, Sub(s, e) If IsEditing Then OnComboDropDown(New RowColEventArgs(_editRow, _editCol))
             AddHandler _comboEditor.DropDownClosed, Sub(s, e) If IsEditing Then OnComboCloseUp(New RowColEventArgs(_editRow, _editCol))
+            AddHandler _textEditor.Validating, AddressOf Editor_Validating
+            AddHandler _comboEditor.Validating, AddressOf Editor_Validating
             AddHandler _textEditor.LostFocus, AddressOf Editor_LostFocus
             AddHandler _comboEditor.LostFocus, AddressOf Editor_LostFocus
             Controls.Add(_textEditor)
@@ -246,7 +250,7 @@ Namespace C1.Win.C1FlexGrid
                 _editor = Nothing : _editRow = -1 : _editCol = -1
                 Dim hadFocus As Boolean = ctl IsNot Nothing AndAlso ctl.Focused
                 If ctl IsNot Nothing Then ctl.Visible = False
-                If hadFocus Then Focus()
+                If hadFocus AndAlso Not _leaving Then Focus()
                 If Not cancel AndAlso row < _rows.Count AndAlso col < _cols.Count Then
                     If Not String.Equals(newText, GetDataDisplay(row, col)) OrElse GetData(row, col) Is Nothing Then
                         If newText = "" AndAlso GetData(row, col) Is Nothing Then
@@ -264,13 +268,39 @@ Namespace C1.Win.C1FlexGrid
             End Try
         End Function
 
+        ''' <summary>Commits the edit as the focus leaves the grid, before the control taking it handles its
+        ''' click. False when ValidateEdit cancels: the editor keeps the focus for the rest of that click.</summary>
+        Private Function CommitOnLeave() As Boolean
+            ' Mono's TextBox takes the focus twice on one click: the second time keeps the first answer.
+            If _keepFocus Then Return False
+            _leaving = True
+            Dim done As Boolean = FinishEditing(False)
+            _leaving = False
+            If Not done Then
+                _keepFocus = True
+                BeginInvoke(New MethodInvoker(Sub() _keepFocus = False))
+            End If
+            Return done
+        End Function
+
+        ' Focus moving to another control of the form: a cancelled ValidateEdit keeps it (the click is dropped).
+        Private Sub Editor_Validating(sender As Object, e As ComponentModel.CancelEventArgs)
+            If IsEditing AndAlso Not _finishing AndAlso Not CommitOnLeave() Then e.Cancel = True
+        End Sub
+
         Private Sub Editor_LostFocus(sender As Object, e As EventArgs)
             If Not IsEditing OrElse _finishing Then Return
             If _editor Is _comboEditor AndAlso _comboEditor.DroppedDown Then Return
-            If IsDisposed OrElse Disposing OrElse Not IsHandleCreated Then Return
-            BeginInvoke(New MethodInvoker(Sub()
-                                              If IsEditing AndAlso _editor IsNot Nothing AndAlso Not _editor.ContainsFocus Then FinishEditing(False)
-                                          End Sub))
+            If IsDisposed OrElse Disposing OrElse Not IsHandleCreated OrElse _editor.ContainsFocus Then Return
+            If ContainsFocus Then
+                ' Focus went to the grid itself: its own click/key handling finishes the edit first.
+                BeginInvoke(New MethodInvoker(Sub()
+                                                  If IsEditing AndAlso _editor IsNot Nothing AndAlso Not _editor.ContainsFocus Then FinishEditing(False)
+                                              End Sub))
+            ElseIf Not CommitOnLeave() AndAlso _editor IsNot Nothing Then
+                ' Focus left without validation (a control with CausesValidation off, another window).
+                _editor.Focus()
+            End If
         End Sub
 
         Private Sub Editor_KeyPress(sender As Object, e As KeyPressEventArgs)
