@@ -259,8 +259,9 @@ ERR_:
                     '追加
                     MenuRightClick = New ContextMenuStrip()
                     ' These items belong to the edit menu of frmMain. A ToolStripItem can sit in
-                    ' only one strip, so adding it here takes it out of mnuEdit until it is added
-                    ' back below.
+                    ' only one strip, so they leave mnuEdit here (Mono's Add doesn't take them out)
+                    ' until they are added back below.
+                    frmMain.mnuEdit.DropDownItems.Clear()
                     MenuRightClick.Items.Add(frmMain.mnuEditLineAdd)
                     MenuRightClick.Items.Add(frmMain.mnuEditLineEdit)
                     MenuRightClick.Items.Add(frmMain.mnuEditLineDel)

@@ -349,6 +349,7 @@ Partial Friend Class formTop
                             MenuGroupCri = New ContextMenuStrip
                             MenuGroupCri.TopLevel = True
                             MenuGroupCri.Items.Clear()
+                            frmMain.MenuPopEditUserIndex.DropDownItems.Clear()
                             MenuGroupCri.Items.Add(frmMain.MenuPopEditUserIndexKind)
                         End If
                         If MenuGroupCri.Items.Count > 0 Then

@@ -5,14 +5,14 @@ Option Explicit On
 Partial Friend Class formTop
     Inherits System.Windows.Forms.Form
 
-    '分類グリッド：Enter で右隣の（使える）グリッドへ移る
+    '分類グリッド：Enter で右隣の（使える）グリッドへ移る（行を全て隠した小分類は飛ばす）
     Private Sub gridGroup_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridGroup0.KeyDown, gridGroup1.KeyDown, gridGroup2.KeyDown, gridGroup3.KeyDown
         On Error Resume Next
         Dim CriGrid() As C1FlexGrid = {gridGroup0, gridGroup1, gridGroup2, gridGroup3, gridList}
 
         If e.KeyCode = Keys.Enter Then
             For i As Integer = GetGridGroupIndex(sender) + 1 To 4
-                If CriGrid(i).Enabled AndAlso CriGrid(i).Visible Then
+                If CriGrid(i).Enabled AndAlso CriGrid(i).Visible AndAlso CriGrid(i).Rows(0).Visible Then
                     CriGrid(i).Focus()
                     Exit For
                 End If

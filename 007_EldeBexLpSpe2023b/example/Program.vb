@@ -1,18 +1,19 @@
 ''' <summary>
 ''' 特殊代価ライブラリ(007)の使用例：親アプリの役をして ClassSpecialB.ShowForm を呼び、作成された積算コードを表示する。
-''' 使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件]
+''' 使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード]
 ''' データベースは実行ファイルの横の File\2023年度\LpVal.mdb・LpCri.mdb、File\LpSet.mdb・LpWork.mdb。
 ''' </summary>
 Module Program
 
     Function Main(ByVal args() As String) As Integer
         If args.Length < 1 Then
-            Console.Error.WriteLine("使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件]")
+            Console.Error.WriteLine("使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード]")
             Return 1
         End If
         Dim sSpeCode As String = args(0)
         Dim sValCode As String = If(args.Length > 1, args(1), "")
         Dim sAutoCalc As String = If(args.Length > 2, args(2), "")
+        Dim sBeforeVal As String = If(args.Length > 3, args(3), "")
 
         Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "File")
         Dim sYear As String = IO.Path.Combine(sFile, "2023年度")
@@ -27,10 +28,17 @@ Module Program
             "ZandoChk,ZUsedPrice1,ZUsedPrice2,ZUsedPrice3,ZUsedPrice4")
         spe.DataTableValCode = NewTable("Code,vName,vStand,vStand2,vQuite,vUnit")
         spe.DataTableValSave = NewTable("ValCode,Code,ID,Quantity1")
+        If sBeforeVal <> "" Then   ' 上書き前の代価表：LpVal の Val###・Val###s の行
+            Dim db As Object = CreateObject("EldeBex.LpSpe2023b.ClassHandleDatabase")
+            db.ConnectionPath = IO.Path.Combine(sYear, "LpVal.mdb")
+            SelectRows(db, spe.DataTableValCode, "SELECT Code,vName,vStand,vStand2,vQuite,vUnit FROM Val" & Left(sBeforeVal, 3) & " WHERE Code=?", sBeforeVal)
+            SelectRows(db, spe.DataTableValSave, "SELECT ValCode,Code,ID,Quantity AS Quantity1 FROM Val" & Left(sBeforeVal, 3) & "s WHERE ValCode=?", sBeforeVal)
+            db.ConnectionDispose()
+        End If
 
         Application.EnableVisualStyles()
         Using frmParent As New Form
-            Dim sNewCode As String = spe.ShowForm(sSpeCode, sValCode, frmParent, sAutoCalc, "", 0, "", "")
+            Dim sNewCode As String = spe.ShowForm(sSpeCode, sValCode, frmParent, sAutoCalc, "", 0, sBeforeVal, "")
             Console.WriteLine(sNewCode)
             Dim dtUsed As DataTable = spe.DataTableUsedCri
             For Each dr As DataRow In dtUsed.Rows
@@ -66,5 +74,13 @@ Module Program
         Next
         Return dt
     End Function
+
+    ''' <summary>SQL（値はパラメータ）の行を表 dt に足す</summary>
+    Private Sub SelectRows(ByVal db As Object, ByVal dt As DataTable, ByVal sSql As String, ByVal sValue As String)
+        Dim con As Object = Nothing
+        Dim da As Object = db.DataAdapter(sSql, con)
+        da.SelectCommand.Parameters.AddWithValue("Code", sValue)
+        da.Fill(dt)
+    End Sub
 
 End Module

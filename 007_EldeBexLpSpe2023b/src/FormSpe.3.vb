@@ -511,6 +511,8 @@ Partial Friend Class FormSpe
         For nCtrNo = 0 To mcCtr.GetUpperBound(0)
             For nPropertyIndex = 0 To 45
                 mcCtr(nCtrNo, nPropertyIndex) = New ClassCtr
+                ' Visible, Enabled and History start at their default, on: the history leaves default values out.
+                If GetPropDefault(nPropertyIndex, "-1") Then mcCtr(nCtrNo, nPropertyIndex).RealValue(0) = True
             Next
         Next
 

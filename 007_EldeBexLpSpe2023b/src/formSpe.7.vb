@@ -75,7 +75,7 @@ Partial Friend Class FormSpe
                     End If
 
                 Case genmProperty.eListIndex
-                    obj.ListIndex = vValue
+                    If TypeOf obj Is ListControl Then obj.SelectedIndex = vValue Else obj.ListIndex = vValue
 
                 Case genmProperty.eCaption
                     '** キャプション設定 **'

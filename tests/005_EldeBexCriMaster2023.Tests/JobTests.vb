@@ -96,6 +96,13 @@ Public Class JobTests
         Next
         Assert.Contains("0101000002", codes)
         Assert.DoesNotContain("0101000001", codes)
+        ' A double-click on the result jumps the list to it, from another kind.
+        Pick(frmTop.gridGroup0, "労務単価")
+        Dim p As Drawing.Rectangle = g.GetCellRect(g.Rows.Count - 1, 1) ' the result; the rows above are its headings
+        Dim f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(C1FlexGrid).GetMethod("OnMouseMove", f).Invoke(g, {New MouseEventArgs(MouseButtons.None, 0, p.X + 3, p.Y + 3, 0)})
+        GetType(Control).GetMethod("OnDoubleClick", f).Invoke(g, {EventArgs.Empty})
+        Assert.Equal("0101000002", CStr(frmTop.gridList(frmTop.gridList.Row, "Code")))
         dlgFindTemp.Hide()
     End Sub
 
@@ -276,11 +283,7 @@ Public Class JobTests
         Dim src As String = Path.Combine(DataDir, "old", "LpCri.mdb")
         Directory.CreateDirectory(Path.GetDirectoryName(src))
         File.Copy(Path.Combine(DataDir, "2023年度", "LpCri.mdb"), src, True)
-        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & src), cmd As Mono.Data.Sqlite.SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = "UPDATE Cri SET Price1=12345 WHERE Code='8101000001'"
-            cmd.ExecuteNonQuery()
-        End Using
+        Exec(src, "UPDATE Cri SET Price1=12345 WHERE Code='8101000001'")
         If gbNeedSave Then Answer(DialogResult.Yes) : Answer(DialogResult.OK)
         WhenShown(Of dlgImport)(Sub(d)
                                     Dim t As Type = GetType(dlgImport), f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
@@ -365,5 +368,48 @@ Public Class JobTests
         drop.Invoke(frmTop, {3, 2, 3, 1})
         Assert.Equal(second, Live("SELECT SmlIndex FROM Cri_Ind WHERE [ID]=60001"))
         drop.Invoke(frmTop, {3, 2, 3, 1})
+    End Sub
+
+    <Fact>
+    Public Sub ListPopupShowsEditItemsAndRunsThem()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim g As C1FlexGrid = frmTop.gridList
+        Dim p As Drawing.Rectangle = g.GetCellRect(1, g.Cols("cName").Index)
+        Dim shown As Boolean
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                tm.Stop()
+                                shown = main.mnuEditLineCopy.Visible
+                                main.mnuEditLineCopy.PerformClick()
+                                DirectCast(main.mnuEditLineCopy.Owner, ToolStripDropDown).Close()
+                            End Sub
+        tm.Start()
+        For Each m As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(C1FlexGrid).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(MouseButtons.Right, 1, p.X + 3, p.Y + 3, 0)})
+        Next
+        Assert.True(shown)
+        Assert.Contains("砂利", main.mnuEditLinePut.Text)
+        Assert.Equal(17, main.mnuEdit.DropDownItems.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EnterOnIndexGridSkipsHiddenSmallToList()
+        Pick(frmTop.gridGroup0, "労務単価")
+        GetType(formTop).GetMethod("gridGroup_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTop, {frmTop.gridGroup2, New KeyEventArgs(Keys.Enter)})
+        Assert.Same(frmTop.gridList, frmTop.ActiveControl)
+    End Sub
+
+    <Fact>
+    Public Sub ListEditCommitsBeforeKindChange()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim g As C1FlexGrid = frmTop.gridList
+        g.Select(Column("Code").IndexOf("989000000001") + 1, g.Cols("cUnit").Index)
+        g.StartEditing()
+        g.Editor.Text = "kg"
+        ' The user's click on the kind grid: it takes the focus, then changes the row.
+        frmTop.gridGroup0.Focus()
+        Pick(frmTop.gridGroup0, "労務単価")
+        Assert.Equal("kg", Live("SELECT cUnit FROM Cri WHERE Code='989000000001'"))
+        Assert.DoesNotContain("kg", Column("cUnit"))
     End Sub
 End Class

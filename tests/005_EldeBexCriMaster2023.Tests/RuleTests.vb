@@ -9,11 +9,7 @@ Public Class RuleTests
         For Each f As String In {"LpCri", "LpVal", "LpBox"}
             File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(dir, f & ".mdb"), True)
         Next
-        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(dir, "LpCri.mdb")), cmd As Mono.Data.Sqlite.SqliteCommand = con.CreateCommand()
-            con.Open()
-            cmd.CommandText = "UPDATE Version SET Ver='2019,1,0'"
-            cmd.ExecuteNonQuery()
-        End Using
+        Exec(Path.Combine(dir, "LpCri.mdb"), "UPDATE Version SET Ver='2019,1,0'")
         Dim said As List(Of String) = Answer(DialogResult.OK)
         Assert.Equal(1, CheckMdbVersion(dir & "\"))
         Assert.Contains("LpCri.mdb (単価)", said.Single())

@@ -72,4 +72,25 @@ Public Class SpecialTests
         Assert.Equal({"8100000001 4"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sChild & "'"))
     End Sub
 
+    <Fact>
+    Public Sub Generic_ReopenSavedCode_ShowsSavedInputs()
+        Dim sDir As String = MakeDatabases()
+        OnForm(Of FormSpe)(Sub(f)
+                               Ctl(Of ComboBox)(f, "cboList_2").SelectedIndex = 1   ' 硬土
+                               Ctl(Of TextBox)(f, "txt_3").Text = "3"
+                               Click(f, "ButtonOK")
+                           End Sub)
+        Dim sCode As String, sShown As String = ""
+        Using parent As New Form
+            sCode = NewSpe(sDir).ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", "")
+            OnForm(Of FormSpe)(Sub(f)
+                                   Dim c As ComboBox = Ctl(Of ComboBox)(f, "cboList_2"), t As TextBox = Ctl(Of TextBox)(f, "txt_3")
+                                   sShown = c.Visible & " " & c.Text & " " & t.Visible & " " & t.Text
+                                   Click(f, "ButtonOK")
+                               End Sub)
+            NewSpe(sDir).ShowForm(SPE_CODE, sCode, parent, "", "", 0, "", "")
+        End Using
+        Assert.Equal("True 硬土 True 3", sShown)
+    End Sub
+
 End Class

@@ -262,9 +262,15 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
+        ''' <summary>The row's node; for a row that is not a node, the node that holds it (the nearest node above).</summary>
         Public ReadOnly Property Node As Node
             Get
-                If Not _isNode Then Return Nothing
+                If Not _isNode Then
+                    For i As Integer = Index - 1 To 0 Step -1
+                        If Grid.Rows(i).IsNode Then Return Grid.Rows(i).Node
+                    Next
+                    Return Nothing
+                End If
                 If _node Is Nothing Then _node = New Node(Me)
                 Return _node
             End Get
