@@ -6,15 +6,6 @@
 ''' </summary>
 Friend Module Setup
     Friend ReadOnly AppDir As String = Path.GetDirectoryName(New Uri(GetType(FormMenu).Assembly.CodeBase).LocalPath)
-    Private ReadOnly Swept As Boolean = Sweep()
-
-    ''' <summary>Removes the folders an earlier run left behind.</summary>
-    Private Function Sweep() As Boolean
-        For Each d As String In Directory.GetDirectories(Path.GetTempPath(), "003test-*")
-            Directory.Delete(d, True)
-        Next
-        Return True
-    End Function
 
     ''' <summary>An install whose year data folder is File\yearFolder\ (the scripts' 2023年度 renamed); ends with /.</summary>
     Friend Function MakeInstall(yearFolder As String) As String
@@ -26,13 +17,6 @@ Friend Module Setup
         File.Copy(Path.Combine(RepoRoot, "CSVConv.xml"), dst & "CSVConv.xml")
         File.WriteAllText(dst & "ProgLand.exe", "")
         Return dst
-    End Function
-
-    ''' <summary>An empty temporary folder (the next run removes it); ends with /.</summary>
-    Friend Function TempDir() As String
-        Dim d As String = Path.Combine(Path.GetTempPath(), "003test-" & Guid.NewGuid().ToString("N")) & "/"
-        Directory.CreateDirectory(d)
-        Return d
     End Function
 
     ''' <summary>A source install of the 2022 version, one data folder File\2022年度\.</summary>

@@ -195,6 +195,14 @@ Public Class JobTests
                                   End Sub)
         main.mnuEditLineEdit.PerformClick()
         Assert.Equal("H3.0 C0.15 W0.9", Live("SELECT cStand FROM Woody WHERE Code='12010000001'"))
+        ' The empty boxes were saved as 00000; they open empty again (0 is refused).
+        Dim c As String = Nothing
+        WhenShown(Of dlgEditWood)(Sub(d)
+                                      c = Ctl(Of TextBox)(d, "_txtBasic_1").Text
+                                      Click(d, "cmdCancel")
+                                  End Sub)
+        main.mnuEditLineEdit.PerformClick()
+        Assert.Equal("", c)
         Pick(frmTop.gridGroup0, "規格樹木")
         frmTop.gridList.Row = Column("Code").IndexOf("30000010001") + 1
         WhenShown(Of dlgEditWoodSub)(Sub(d)
@@ -254,7 +262,9 @@ Public Class JobTests
 
     <Fact>
     Public Sub WoodSettingNames()
+        Dim shown As String = Nothing
         WhenShown(Of dlgEditWoodUser)(Sub(d)
+                                          shown = Ctl(Of TextBox)(d, "txtBunrui9").Text
                                           Ctl(Of TextBox)(d, "txtBunrui35").Text = "実の色"
                                           Click(d, "cmdOK")
                                       End Sub)
@@ -267,6 +277,8 @@ Public Class JobTests
                                   End Sub)
         main.mnuEditLineEdit.PerformClick()
         Assert.Equal("実の色", gclsDbSet.ExecuteScalarStr("SELECT SetName FROM Environ WHERE [ID]=101009"))
+        ' Group 2's first name, read by position: each group needs its nine rows.
+        Assert.Equal("選択2-1", shown)
     End Sub
 
     <Fact>
@@ -388,7 +400,7 @@ Public Class JobTests
             GetType(C1FlexGrid).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(MouseButtons.Right, 1, p.X + 3, p.Y + 3, 0)})
         Next
         Assert.True(shown)
-        Assert.Contains("砂利", main.mnuEditLinePut.Text)
+        Assert.Contains(CStr(g(1, "cName")), main.mnuEditLinePut.Text)
         Assert.Equal(17, main.mnuEdit.DropDownItems.Count)
     End Sub
 
@@ -411,5 +423,19 @@ Public Class JobTests
         Pick(frmTop.gridGroup0, "労務単価")
         Assert.Equal("kg", Live("SELECT cUnit FROM Cri WHERE Code='989000000001'"))
         Assert.DoesNotContain("kg", Column("cUnit"))
+    End Sub
+
+    <Fact>
+    Public Sub EditDialogSpecTypedOverMergedCell()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        WhenShown(Of dlgEditCri)(Sub(d)
+                                     Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                                     g(0, 1) = "川砂"
+                                     Type(g, 1, 3, "粗目")   ' the right third of the merged 規格 cell
+                                     g(3, 1) = "4000"
+                                     Click(d, "cmdOK")
+                                 End Sub)
+        main.mnuEditLineAdd.PerformClick()
+        Assert.Equal("粗目", Live("SELECT cStand FROM Cri WHERE cName='川砂'"))
     End Sub
 End Class

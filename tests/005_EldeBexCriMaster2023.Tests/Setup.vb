@@ -10,7 +10,7 @@ Friend Module Setup
     Friend DataDir As String
 
     Friend Function MakeData() As String
-        Dim dst As String = Path.Combine(Path.GetTempPath(), "005test-" & Guid.NewGuid().ToString("N"))
+        Dim dst As String = TempDir()
         Install(Path.Combine(RepoRoot, "File"), dst)
         Return dst
     End Function

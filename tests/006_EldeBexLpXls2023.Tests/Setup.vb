@@ -5,26 +5,11 @@
 ''' ClassXls as the host does it, in a temporary folder.
 ''' </summary>
 Friend Module Setup
-    Private ReadOnly Swept As Boolean = Sweep()
-
-    Private Function Sweep() As Boolean
-        For Each d As String In Directory.GetDirectories(Path.GetTempPath(), "006test-*")
-            Directory.Delete(d, True)
-        Next
-        Return True
-    End Function
 
     ''' <summary>The shipped settings file copied into dir.</summary>
     Friend Function Settings(dir As String) As String
         File.Copy(Path.Combine(RepoRoot, "LandSetting.xml"), dir & "LandSetting.xml")
         Return dir & "LandSetting.xml"
-    End Function
-
-    ''' <summary>An empty temporary folder; ends with /.</summary>
-    Friend Function TempDir() As String
-        Dim d As String = Path.Combine(Path.GetTempPath(), "006test-" & Guid.NewGuid().ToString("N")) & "/"
-        Directory.CreateDirectory(d)
-        Return d
     End Function
 
     ''' <summary>A work database LpWork.mdb in dir, from the shipped script.</summary>

@@ -56,15 +56,34 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub PriceGrid_CtrlC_CopiesCell()
-        Dim sText As String = ""
+    Public Sub PriceGrid_CtrlC_CopiesCell_CtrlV_PastesIntoEditor()
+        Dim sText As String = "", sPasted As String = ""
         Run(NewSpe(MakeDatabases()), "", Sub(f)
                                              Dim g = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "gridCri_1")
                                              g.Select(1, g.Cols("NAME").Index)
                                              Invoke(g, "OnKeyDown", New KeyEventArgs(Keys.C Or Keys.Control))
                                              sText = Clipboard.GetText()
+                                             g.Select(1, g.Cols("PRICE").Index)
+                                             Clipboard.SetText("15000")
+                                             Invoke(g, "OnKeyDown", New KeyEventArgs(Keys.V Or Keys.Control))
+                                             sPasted = g.Editor.Text
+                                             g.FinishEditing(True)
                                          End Sub)
         Assert.Equal(String.Join(vbTab, "1", "9700000001", "トラック運搬", "2t", "回", "12,000"), sText)   ' the grid selects whole rows
+        Assert.Equal("15000", sPasted)
+    End Sub
+
+    <Fact>
+    Public Sub PriceGrid_EscapeWhileEditing_KeepsFormOpen()
+        Dim sResult As String = ""
+        Run(NewSpe(MakeDatabases()), "", Sub(f)
+                                             Dim g = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "gridCri_1")
+                                             g.StartEditing(1, g.Cols("PRICE").Index)
+                                             Dim m As Message = Message.Create(g.Editor.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)
+                                             g.Editor.PreProcessMessage(m)
+                                             sResult = f.DialogResult.ToString
+                                         End Sub)
+        Assert.Equal("None", sResult)
     End Sub
 
 End Class

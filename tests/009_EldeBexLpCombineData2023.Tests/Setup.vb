@@ -5,20 +5,11 @@
 ''' scripts in a temporary folder), the program's start wiring, and answers to its message boxes.
 ''' </summary>
 Friend Module Setup
-    Private ReadOnly Swept As Boolean = Sweep()
-
-    ''' <summary>Removes the folders an earlier run left behind.</summary>
-    Private Function Sweep() As Boolean
-        For Each d As String In Directory.GetDirectories(Path.GetTempPath(), "009test-*")
-            Directory.Delete(d, True)
-        Next
-        Return True
-    End Function
 
     ''' <summary>Makes the install's File\ folder, links it beside the program and starts it as My.Application does
     ''' (the Startup wiring, then the main form shown); returns the File folder, ending with /.</summary>
     Friend Function Start() As String
-        Dim dst As String = Path.Combine(Path.GetTempPath(), "009test-" & Guid.NewGuid().ToString("N")) & "/File/"
+        Dim dst As String = TempDir() & "File/"
         For Each sSet As String In {"2023年度", "2023年度旧版"}
             Dim src As String = If(sSet = "2023年度", Path.Combine(RepoRoot, "File", sSet), Path.Combine(RepoRoot, "tests", "009_EldeBexLpCombineData2023.Tests", "data", sSet))
             Install(src, dst & sSet)

@@ -6,10 +6,26 @@ Public Module Harness
     ''' <summary>The repository's top folder (where EldeBex.sln stands).</summary>
     Public ReadOnly RepoRoot As String = FindRoot()
     Private ReadOnly mTimers As New List(Of Timer)
+    Private ReadOnly mSwept As New HashSet(Of String)
 
     Private Function FindRoot() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(d, "EldeBex.sln")) : d = Path.GetDirectoryName(d.TrimEnd("/"c)) : Loop
+        Return d
+    End Function
+
+    ''' <summary>An empty temporary folder named after the calling test project; ends with /. The project's first
+    ''' call removes those an earlier run left behind.</summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Public Function TempDir() As String
+        Dim prefix As String = Assembly.GetCallingAssembly().GetName().Name & "-"
+        If mSwept.Add(prefix) Then
+            For Each old As String In Directory.GetDirectories(Path.GetTempPath(), prefix & "*")
+                Directory.Delete(old, True)
+            Next
+        End If
+        Dim d As String = Path.Combine(Path.GetTempPath(), prefix & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(d)
         Return d
     End Function
 

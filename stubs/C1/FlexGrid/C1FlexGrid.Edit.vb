@@ -12,6 +12,7 @@ Namespace C1.Win.C1FlexGrid
         Private _finishing As Boolean
         Private _keepFocus As Boolean
         Private _leaving As Boolean
+        Private _openedText As String
         Private _mouseRow As Integer = -1
         Private _mouseCol As Integer = -1
         Private _selecting As Boolean
@@ -59,8 +60,8 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub EnsureEditors()
             If _textEditor IsNot Nothing Then Return
-            _textEditor = New TextBox() With {.Visible = False, .BorderStyle = System.Windows.Forms.BorderStyle.None, .Multiline = False}
-            _comboEditor = New ComboBox() With {.Visible = False}
+            _textEditor = New EditorTextBox() With {.Visible = False, .BorderStyle = System.Windows.Forms.BorderStyle.None, .Multiline = False}
+            _comboEditor = New EditorComboBox() With {.Visible = False}
             AddHandler _textEditor.KeyDown, AddressOf Editor_KeyDown
             AddHandler _comboEditor.KeyDown, AddressOf Editor_KeyDown
             AddHandler _textEditor.KeyPress, AddressOf Editor_KeyPress
@@ -99,19 +100,20 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         Public Function StartEditing() As Boolean
-            Return StartEditing(_row, _col, Nothing)
+            Return OpenEditor(_row, _col, Nothing)
         End Function
 
         Public Function StartEditing(row As Integer, col As Integer) As Boolean
-            Return StartEditing(row, col, Nothing)
+            Return OpenEditor(row, col, Nothing)
         End Function
 
         Public Function StartEditing(row As Integer, col As Integer, key As Char) As Boolean
-            Return StartEditing(row, col, CType(key, Char?))
+            Return OpenEditor(row, col, key)
         End Function
 
-        ''' <summary>Opens the editor: BeforeEdit, StartEdit (both cancelable), then SetupEditor with the text in place.</summary>
-        Private Function StartEditing(row As Integer, col As Integer, key As Char?) As Boolean
+        ''' <summary>Opens the editor: BeforeEdit, StartEdit (both cancelable), then SetupEditor with the cell's text in place (the typed key instead when given).</summary>
+        Private Function OpenEditor(row As Integer, col As Integer, key As Char?) As Boolean
+            ToMergedOrigin(row, col)
             If IsEditing Then
                 If row = _editRow AndAlso col = _editCol Then Return True
                 If Not FinishEditing(False) Then Return False
@@ -189,9 +191,17 @@ Namespace C1.Win.C1FlexGrid
             ctl.BringToFront()
             ctl.Focus()
             If key.HasValue AndAlso ctl Is _textEditor Then _textEditor.SelectionStart = _textEditor.Text.Length
+            _openedText = ctl.Text
             Invalidate()
             Return True
         End Function
+
+        ''' <summary>A cell of a custom merged range stands for the range's top-left cell (the range is one cell).</summary>
+        Private Sub ToMergedOrigin(ByRef row As Integer, ByRef col As Integer)
+            If _allowMerging <> AllowMergingEnum.Custom OrElse row < _rows.Fixed OrElse col < _cols.Fixed OrElse _merged.IndexOf(row, col) < 0 Then Return
+            Dim rg As CellRange = GetMergedRange(row, col)
+            If rg.TopRow >= _rows.Fixed AndAlso rg.LeftCol >= _cols.Fixed Then row = rg.TopRow : col = rg.LeftCol
+        End Sub
 
         ''' <summary>The editor for a combo list: a ComboBox for a list ("|a|b" editable), else the TextBox.</summary>
         Private Function PrepareEditor(list As String) As Control
@@ -370,7 +380,15 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+            Dim wasEditing As Boolean = IsEditing
             MyBase.OnKeyDown(e)
+            ' A KeyDown handler that opened the editor: the key goes on to it (a paste lands in the editor),
+            ' unless the handler put text there itself.
+            If Not wasEditing AndAlso _editor Is _textEditor AndAlso IsEditing AndAlso _textEditor.Text = _openedText AndAlso
+                (e.KeyData = (Keys.Control Or Keys.V) OrElse e.KeyData = (Keys.Shift Or Keys.Insert)) Then
+                _textEditor.Paste()
+                e.Handled = True : e.SuppressKeyPress = True
+            End If
             If e.Handled OrElse IsEditing Then Return
             Dim ext As Boolean = e.Shift AndAlso _selectionMode <> SelectionModeEnum.Cell AndAlso _selectionMode <> SelectionModeEnum.Row AndAlso _selectionMode <> SelectionModeEnum.Column
             Select Case e.KeyCode
@@ -391,7 +409,7 @@ Namespace C1.Win.C1FlexGrid
                 Case Keys.Tab
                     MoveByKeyAction(_keyActionTab, e.Shift) : e.Handled = True
                 Case Keys.F2
-                    StartEditing(_row, _col, Nothing) : e.Handled = True
+                    OpenEditor(_row, _col, Nothing) : e.Handled = True
                 Case Keys.Space
                     If _row >= 0 AndAlso _col >= 0 AndAlso GetCellCheck(_row, _col) <> CheckEnum.None Then ToggleCheck(_row, _col) : e.Handled = True : e.SuppressKeyPress = True
                 Case Keys.Add, Keys.Subtract
@@ -407,9 +425,9 @@ Namespace C1.Win.C1FlexGrid
             If Char.IsControl(e.KeyChar) OrElse e.KeyChar = " "c AndAlso _row >= 0 AndAlso _col >= 0 AndAlso GetCellCheck(_row, _col) <> CheckEnum.None Then Return
             If _row >= 0 AndAlso _col >= 0 AndAlso CanEdit(_row, _col) Then
                 If ComboListOf(_row, _col) <> "" Then
-                    StartEditing(_row, _col, Nothing)
+                    OpenEditor(_row, _col, Nothing)
                 Else
-                    StartEditing(_row, _col, e.KeyChar)
+                    OpenEditor(_row, _col, e.KeyChar)
                 End If
                 e.Handled = True
             End If
@@ -563,6 +581,7 @@ Namespace C1.Win.C1FlexGrid
                 SetCollapsed(r, Not _rows(r)._collapsed)
                 Return
             End If
+            ToMergedOrigin(r, c)
             If _selectionMode = SelectionModeEnum.ListBox Then
                 If (ModifierKeys And Keys.Control) <> 0 Then
                     _rows(r).Selected = Not _rows(r).Selected
@@ -592,7 +611,7 @@ Namespace C1.Win.C1FlexGrid
                 If e.X >= rect.Right - 18 OrElse _showButtons = ShowButtonsEnum.Always Then
                     If ComboListOf(r, c).EndsWith("...") Then
                         OnCellButtonClick(New RowColEventArgs(r, c))
-                    ElseIf StartEditing(r, c, Nothing) AndAlso _editor Is _comboEditor Then
+                    ElseIf OpenEditor(r, c, Nothing) AndAlso _editor Is _comboEditor Then
                         _comboEditor.DroppedDown = True
                     End If
                 End If
@@ -649,11 +668,12 @@ Namespace C1.Win.C1FlexGrid
                 AutoSizeCol(ResizeColAt(p.X, p.Y))
                 Return
             End If
+            ToMergedOrigin(r, c)
             If r >= _rows.Fixed AndAlso c >= _cols.Fixed AndAlso r = _row AndAlso c = _col AndAlso Not IsEditing Then
                 If _rows(r)._isNode AndAlso c = TreeColumn() AndAlso Not CanEdit(r, c) Then
                     SetCollapsed(r, Not _rows(r)._collapsed)
                 ElseIf GetCellCheck(r, c) = CheckEnum.None Then
-                    StartEditing(r, c, Nothing)
+                    OpenEditor(r, c, Nothing)
                 End If
             End If
         End Sub
@@ -685,6 +705,25 @@ Namespace C1.Win.C1FlexGrid
             OnAfterCollapse(New RowColEventArgs(row, -1))
         End Sub
 #End Region
+
+        ' The editors take Escape and Enter for themselves, so the form's CancelButton/AcceptButton don't fire while editing.
+        Private Class EditorTextBox
+            Inherits TextBox
+            Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+                Return IsEditKey(keyData) OrElse MyBase.IsInputKey(keyData)
+            End Function
+        End Class
+
+        Private Class EditorComboBox
+            Inherits ComboBox
+            Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+                Return IsEditKey(keyData) OrElse MyBase.IsInputKey(keyData)
+            End Function
+        End Class
+
+        Private Shared Function IsEditKey(keyData As Keys) As Boolean
+            Return (keyData And Keys.KeyCode) = Keys.Escape OrElse (keyData And Keys.KeyCode) = Keys.Enter
+        End Function
 
     End Class
 
