@@ -842,7 +842,7 @@ L1:
 
 		If Len(sCode) < 50 Then Exit Sub
 		For i = 0 To 2
-			txtBasic(i).Text = CStr(Val(Mid(sCode, i * 5 + 1, 5)) / 100)
+			txtBasic(i).Text = Format(Val(Mid(sCode, i * 5 + 1, 5)) / 100, "#.##")
 		Next
 		For i = 0 To 4
 			cboBasic(i).SelectedIndex = CInt(Val("&H" & Mid(sCode, i + 16, 1)))
