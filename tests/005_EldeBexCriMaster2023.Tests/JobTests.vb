@@ -205,12 +205,20 @@ Public Class JobTests
         Assert.Equal("", c)
         Pick(frmTop.gridGroup0, "規格樹木")
         frmTop.gridList.Row = Column("Code").IndexOf("30000010001") + 1
+        Dim typed As String = Nothing
         WhenShown(Of dlgEditWoodSub)(Sub(d)
-                                         Assert.True(Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 株立"))
+                                         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                                         ' A key typed on the H.C. cell (an editable list) starts its editor.
+                                         g.Select(0, 1)
+                                         GetType(C1FlexGrid).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyPressEventArgs("4"c)})
+                                         typed = g.Editor.Text
+                                         g.FinishEditing(True)
+                                         Assert.True(Type(g, 2, 1, "H3.0 株立"))
                                          Click(d, "cmdOK")
                                      End Sub)
         main.mnuEditLineEdit.PerformClick()
         Assert.Equal("H3.0 株立", Live("SELECT cStand FROM WoodySub WHERE Code='30000010001'"))
+        Assert.Equal("4", typed)
     End Sub
 
     <Fact>

@@ -167,7 +167,8 @@ Namespace C1.Win.C1FlexGrid
                 If _comboEditor.DropDownStyle = ComboBoxStyle.DropDownList Then
                     _comboEditor.SelectedIndex = idx
                 Else
-                    _comboEditor.Text = text
+                    ' An editable list starts, like a text cell, with the key typed.
+                    _comboEditor.Text = If(key.HasValue, key.Value.ToString(), text)
                 End If
             Else
                 If key.HasValue Then text = key.Value.ToString()
@@ -191,6 +192,7 @@ Namespace C1.Win.C1FlexGrid
             ctl.BringToFront()
             ctl.Focus()
             If key.HasValue AndAlso ctl Is _textEditor Then _textEditor.SelectionStart = _textEditor.Text.Length
+            If key.HasValue AndAlso ctl Is _comboEditor AndAlso _comboEditor.DropDownStyle <> ComboBoxStyle.DropDownList Then _comboEditor.SelectionStart = _comboEditor.Text.Length
             _openedText = ctl.Text
             Invalidate()
             Return True
@@ -424,11 +426,7 @@ Namespace C1.Win.C1FlexGrid
             If e.Handled OrElse IsEditing Then Return
             If Char.IsControl(e.KeyChar) OrElse e.KeyChar = " "c AndAlso _row >= 0 AndAlso _col >= 0 AndAlso GetCellCheck(_row, _col) <> CheckEnum.None Then Return
             If _row >= 0 AndAlso _col >= 0 AndAlso CanEdit(_row, _col) Then
-                If ComboListOf(_row, _col) <> "" Then
-                    OpenEditor(_row, _col, Nothing)
-                Else
-                    OpenEditor(_row, _col, e.KeyChar)
-                End If
+                OpenEditor(_row, _col, e.KeyChar)
                 e.Handled = True
             End If
         End Sub
