@@ -107,16 +107,6 @@ Namespace C1.Win.C1FlexGrid
             Return row >= 0 AndAlso row < _rows.Count AndAlso _rowShown(row)
         End Function
 
-        Private ReadOnly Property BorderWidth As Integer
-            Get
-                Select Case _borderStyle
-                    Case Util.BaseControls.BorderStyleEnum.None : Return 0
-                    Case Util.BaseControls.BorderStyleEnum.Fixed3D : Return 2
-                    Case Else : Return 1
-                End Select
-            End Get
-        End Property
-
         ''' <summary>Height of the fixed and frozen rows at the top.</summary>
         Private ReadOnly Property FixedHeight As Integer
             Get
@@ -132,14 +122,13 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        ''' <summary>The client area the cells are drawn in (inside the border, without the scroll bars).</summary>
+        ''' <summary>The client area the cells are drawn in (without the scroll bars).</summary>
         Private Function CellArea() As Rectangle
-            Dim b As Integer = BorderWidth
-            Dim w As Integer = ClientSize.Width - 2 * b
-            Dim h As Integer = ClientSize.Height - 2 * b
+            Dim w As Integer = ClientSize.Width
+            Dim h As Integer = ClientSize.Height
             If _vScroll IsNot Nothing AndAlso _vScroll.Visible Then w -= _vScroll.Width
             If _hScroll IsNot Nothing AndAlso _hScroll.Visible Then h -= _hScroll.Height
-            Return New Rectangle(b, b, Math.Max(0, w), Math.Max(0, h))
+            Return New Rectangle(0, 0, Math.Max(0, w), Math.Max(0, h))
         End Function
 
         Private Sub UpdateScrollBars()
@@ -148,9 +137,8 @@ Namespace C1.Win.C1FlexGrid
             _scrollBarsDirty = False
             Try
                 EnsureLayout()
-                Dim b As Integer = BorderWidth
-                Dim availW As Integer = ClientSize.Width - 2 * b
-                Dim availH As Integer = ClientSize.Height - 2 * b
+                Dim availW As Integer = ClientSize.Width
+                Dim availH As Integer = ClientSize.Height
                 Dim needV As Boolean = False, needH As Boolean = False
                 For pass As Integer = 0 To 1
                     Dim w As Integer = availW - If(needV, SystemInformation.VerticalScrollBarWidth, 0)
@@ -167,14 +155,14 @@ Namespace C1.Win.C1FlexGrid
                 _vScroll.Visible = needV
                 _hScroll.Visible = needH
                 If needV Then
-                    _vScroll.SetBounds(b + cw, b, SystemInformation.VerticalScrollBarWidth, ch)
+                    _vScroll.SetBounds(cw, 0, SystemInformation.VerticalScrollBarWidth, ch)
                     _vScroll.Minimum = 0
                     _vScroll.Maximum = Math.Max(0, scrollH - 1)
                     _vScroll.LargeChange = Math.Max(1, viewH)
                     _vScroll.SmallChange = Math.Max(1, _rows.DefaultSize)
                 End If
                 If needH Then
-                    _hScroll.SetBounds(b, b + ch, cw, SystemInformation.HorizontalScrollBarHeight)
+                    _hScroll.SetBounds(0, ch, cw, SystemInformation.HorizontalScrollBarHeight)
                     _hScroll.Minimum = 0
                     _hScroll.Maximum = Math.Max(0, scrollW - 1)
                     _hScroll.LargeChange = Math.Max(1, viewW)
@@ -496,7 +484,6 @@ Namespace C1.Win.C1FlexGrid
             PaintArea(g, New Rectangle(a.X + fw, a.Y, a.Width - fw, Math.Min(fh, a.Height)), Enumerable.Range(0, fixedRowsN), VisibleCols(fixedColsN, _cols.Count - 1, a))
             PaintArea(g, New Rectangle(a.X, a.Y + fh, Math.Min(fw, a.Width), a.Height - fh), VisibleRows(fixedRowsN, _rows.Count - 1, a), Enumerable.Range(0, fixedColsN))
             PaintArea(g, New Rectangle(a.X, a.Y, Math.Min(fw, a.Width), Math.Min(fh, a.Height)), Enumerable.Range(0, fixedRowsN), Enumerable.Range(0, fixedColsN))
-            DrawControlBorder(g)
             MyBase.OnPaint(e)
         End Sub
 
@@ -847,17 +834,18 @@ Namespace C1.Win.C1FlexGrid
             Return New Rectangle(rect.X + 2 + level * _tree.Indent + (_tree.Indent - s) \ 2, rect.Y + (rect.Height - s) \ 2, s, s)
         End Function
 
-        Private Sub DrawControlBorder(g As Graphics)
-            Dim r As Rectangle = ClientRectangle
-            Select Case _borderStyle
-                Case Util.BaseControls.BorderStyleEnum.Fixed3D
-                    ControlPaint.DrawBorder3D(g, r, Border3DStyle.Sunken)
-                Case Util.BaseControls.BorderStyleEnum.Light3D, Util.BaseControls.BorderStyleEnum.XpThemes
-                    ControlPaint.DrawBorder(g, r, SystemColors.ControlDark, ButtonBorderStyle.Solid)
-                Case Util.BaseControls.BorderStyleEnum.FixedSingle
-                    ControlPaint.DrawBorder(g, r, Color.Black, ButtonBorderStyle.Solid)
-            End Select
-        End Sub
+        ''' <summary>The border is the window's own, outside the client area, as the real grid's is.</summary>
+        Protected Overrides ReadOnly Property CreateParams As CreateParams
+            Get
+                Dim cp As CreateParams = MyBase.CreateParams
+                Select Case _borderStyle
+                    Case Util.BaseControls.BorderStyleEnum.None
+                    Case Util.BaseControls.BorderStyleEnum.Fixed3D : cp.ExStyle = cp.ExStyle Or &H200 ' WS_EX_CLIENTEDGE
+                    Case Else : cp.Style = cp.Style Or &H800000 ' WS_BORDER
+                End Select
+                Return cp
+            End Get
+        End Property
 #End Region
 
 #Region "auto size"

@@ -185,7 +185,7 @@ Namespace C1.Win.C1FlexGrid
                 Return _borderStyle
             End Get
             Set(value As Util.BaseControls.BorderStyleEnum)
-                _borderStyle = value : LayoutChanged()
+                _borderStyle = value : UpdateStyles() : LayoutChanged()
             End Set
         End Property
 
