@@ -27,11 +27,13 @@ Public Class JobTests
         WhenShown(Of dlgEditCri)(Sub(d)
                                      Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
                                      g(0, 1) = "玉砂利"
+                                     Type(g, 1, 3, "粗目")   ' the right third of the merged 規格 cell
                                      g(3, 1) = "5500"
                                      Click(d, "cmdOK")
                                  End Sub)
         main.mnuEditLineAdd.PerformClick()
         Assert.Equal("5500", Live("SELECT Price1 FROM Cri WHERE cName='玉砂利'"))
+        Assert.Equal("粗目", Live("SELECT cStand FROM Cri WHERE cName='玉砂利'"))
     End Sub
 
     <Fact>
@@ -431,19 +433,5 @@ Public Class JobTests
         Pick(frmTop.gridGroup0, "労務単価")
         Assert.Equal("kg", Live("SELECT cUnit FROM Cri WHERE Code='989000000001'"))
         Assert.DoesNotContain("kg", Column("cUnit"))
-    End Sub
-
-    <Fact>
-    Public Sub EditDialogSpecTypedOverMergedCell()
-        Pick(frmTop.gridGroup0, "ユーザー設定")
-        WhenShown(Of dlgEditCri)(Sub(d)
-                                     Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
-                                     g(0, 1) = "川砂"
-                                     Type(g, 1, 3, "粗目")   ' the right third of the merged 規格 cell
-                                     g(3, 1) = "4000"
-                                     Click(d, "cmdOK")
-                                 End Sub)
-        main.mnuEditLineAdd.PerformClick()
-        Assert.Equal("粗目", Live("SELECT cStand FROM Cri WHERE cName='川砂'"))
     End Sub
 End Class
