@@ -204,7 +204,7 @@ Module mdlHikitugi
                     ' normal focus, and False means this tool does not wait for the program.
                     Shell("""" & gsTargetAppPath & "ProgLand.exe""", 1, False)
                 Case 1
-                    Shell("""" & gsTargetAppPath & "単価管理.exe""", 1, False)
+                    Shell("""" & Path.GetFullPath(gsTargetAppPath & "単価管理.exe") & """", 1, False)
             End Select
         End Using
 

@@ -133,4 +133,37 @@ Public Class WizardTests
         Next
         Assert.True(File.Exists(tgt & "started"))
     End Sub
+
+    <Fact>
+    Public Sub EndDialog_StartsThePriceMasterOfTheInstall()
+        Dim tgt As String = MakeInstall("2023年度")
+        ' The built 005 beside the install's data, with the libraries it loads from its own folder.
+        For Each f As String In Directory.GetFiles(Path.Combine(RepoRoot, "bin"), "*.dll").Append(Path.Combine(RepoRoot, "bin", "単価管理.exe"))
+            File.Copy(f, tgt & Path.GetFileName(f))
+        Next
+        SaveAll(False)
+        gbSaveCri = True
+        Dim offered As Boolean
+        WhenShown(Of FormEndMsg)(Sub(m)
+                                     offered = Ctl(Of RadioButton)(m, "opt1").Enabled
+                                     Ctl(Of RadioButton)(m, "opt1").Checked = True
+                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
+                                 End Sub)
+        Carry(MakeSource(), tgt.TrimEnd("/"c) & "\", endDialog:=True) ' the install folder as Main names it
+        Assert.True(offered)
+        ' The started program's command line, as the program itself sees its own path.
+        Dim args() As String = Nothing
+        For i As Integer = 1 To 100
+            For Each d As String In Directory.GetDirectories("/proc")
+                Try
+                    Dim a() As String = File.ReadAllText(d & "/cmdline").Split(ChrW(0))
+                    If a.Any(Function(s) s.StartsWith(tgt.TrimEnd("/"c)) AndAlso s.EndsWith("単価管理.exe")) Then args = a : Process.GetProcessById(CInt(Path.GetFileName(d))).Kill()
+                Catch
+                End Try
+            Next
+            If args IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Contains(Path.Combine(tgt, "単価管理.exe"), args)
+    End Sub
 End Class
