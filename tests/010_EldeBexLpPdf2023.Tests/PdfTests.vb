@@ -2,7 +2,7 @@
 
 ''' <summary>
 ''' Runs ClassPdf.PdfToMdb as the host does, on PDFs the tests write, with the shipped definition
-''' file (File\Pdf\Utiwake.def) or a variant of it. Dialogs are answered by a timer that looks at
+''' file (Pdf\Utiwake.def) or a variant of it. Dialogs are answered by a timer that looks at
 ''' the open forms while the library's modal loop runs.
 ''' </summary>
 Public Class PdfTests
@@ -15,7 +15,7 @@ Public Class PdfTests
         Directory.CreateDirectory(mDir)
         Dim sPdf As String = Path.Combine(mDir, "doc.pdf"), sDef As String = Path.Combine(mDir, "doc.def")
         File.WriteAllBytes(sPdf, pdf)
-        Dim sRule As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "File", "Pdf", "Utiwake.def"))
+        Dim sRule As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "Pdf", "Utiwake.def"))
         File.WriteAllText(sDef, If(defEdit Is Nothing, sRule, defEdit(sRule)))
         Dim cls As New ClassPdf
         cls.ProcInitialize()
