@@ -34,18 +34,18 @@ Module ModuleSpe
         eValContent
 
         eControlEnd
+        ELABELHIKISU
+        eDateText
+        eFilebox
 
         ' 別名（同じ種類の呼び方違い）
         eComboUserText = eCboList
         elabelCombo = eCboList
         eUserCombo = eCboText
-        eDateText = eCboText
         eUserOptionGroup = eOptionBox
         eTextInformation = eTextBox
-        ELABELHIKISU = eTextBox
         eCheck = eCheckBox
         eList = eListBox
-        eFilebox = eListBox
         eUserCris = eGrid
         eButton = eCommandButton
         eTextPassword = eValInfo

@@ -47,6 +47,16 @@ Public Class SpecialTests
     End Sub
 
     <Fact>
+    Public Sub BookAutoCalc_SheetWithTextBox_WritesSheetOfTheBookText()
+        Dim sDir As String = MakeDatabases()
+        Dim sCode As String
+        Using parent As New Form
+            sCode = NewSpe(sDir).ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", "土質硬土 運搬2t")
+        End Using
+        Assert.Equal({"硬土"}, Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT vStand FROM Val150 WHERE Code='" & sCode & "'"))
+    End Sub
+
+    <Fact>
     Public Sub ChildButton_ChildOkFillsParentRow_FormsEnabledAgain()
         Dim sDir As String = MakeDatabases()
         Dim bParentEnabled As Boolean
