@@ -1,19 +1,20 @@
 ''' <summary>
 ''' 特殊代価ライブラリ(007)の使用例：親アプリの役をして ClassSpecialB.ShowForm を呼び、作成された積算コードを表示する。
-''' 使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード]
+''' 使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード] [帳票用自動計算条件] [STAFF] [DEFAULT]
 ''' データベースは実行ファイルの横の File\2023年度\LpVal.mdb・LpCri.mdb、File\LpSet.mdb・LpWork.mdb。
 ''' </summary>
 Module Program
 
     Function Main(ByVal args() As String) As Integer
         If args.Length < 1 Then
-            Console.Error.WriteLine("使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード]")
+            Console.Error.WriteLine("使い方: LpSpeExample.exe 特殊コード [積算コード] [自動計算条件] [上書き前の積算コード] [帳票用自動計算条件] [STAFF] [DEFAULT]")
             Return 1
         End If
         Dim sSpeCode As String = args(0)
         Dim sValCode As String = If(args.Length > 1, args(1), "")
         Dim sAutoCalc As String = If(args.Length > 2, args(2), "")
         Dim sBeforeVal As String = If(args.Length > 3, args(3), "")
+        Dim sBookAutoCalc As String = If(args.Length > 4, args(4), "")
 
         Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "File")
         Dim sYear As String = IO.Path.Combine(sFile, "2023年度")
@@ -23,22 +24,37 @@ Module Program
         spe.LpCriPath = IO.Path.Combine(sYear, "LpCri.mdb")
         spe.LpSetPath = IO.Path.Combine(sFile, "LpSet.mdb")
         spe.LpWorkPath = IO.Path.Combine(sFile, "LpWork.mdb")
+        spe.StaffMode = (args.Length > 5 AndAlso args(5) = "STAFF")
+        If args.Length > 6 AndAlso args(6) = "DEFAULT" Then   ' 閉じる前、開いている画面の既定の履歴を作る
+            AddHandler CType(spe, EldeBex.LpSpe2023b.ClassSpecialB).Progress, Sub(sender, e) If e.Progress = "終了しています..." Then spe.MakeDefaultHistory(sSpeCode, sValCode)
+        End If
         spe.DataTableUsedCri = NewTable("Code,cName,cStand,cUnit,UsedPrice1,UsedPrice2,UsedPrice3,UsedPrice4,EntPrice1,EntPrice2,CriKind," &
             "FactChk,FUsedPrice1,FUsedPrice2,FUsedPrice3,FUsedPrice4,ProvideChk,SUsedPrice1,SUsedPrice2,SUsedPrice3,SUsedPrice4," &
             "ZandoChk,ZUsedPrice1,ZUsedPrice2,ZUsedPrice3,ZUsedPrice4")
         spe.DataTableValCode = NewTable("Code,vName,vStand,vStand2,vQuite,vUnit")
         spe.DataTableValSave = NewTable("ValCode,Code,ID,Quantity1")
-        If sBeforeVal <> "" Then   ' 上書き前の代価表：LpVal の Val###・Val###s の行
+        If sBeforeVal <> "" Then   ' 上書き前の代価表：LpVal の Val###・Val###s の行と、その行が使う単価（LpCri の Cri）・代価（Val###）
             Dim db As Object = CreateObject("EldeBex.LpSpe2023b.ClassHandleDatabase")
+            Dim dbCri As Object = CreateObject("EldeBex.LpSpe2023b.ClassHandleDatabase")
             db.ConnectionPath = IO.Path.Combine(sYear, "LpVal.mdb")
+            dbCri.ConnectionPath = IO.Path.Combine(sYear, "LpCri.mdb")
             SelectRows(db, spe.DataTableValCode, "SELECT Code,vName,vStand,vStand2,vQuite,vUnit FROM Val" & Left(sBeforeVal, 3) & " WHERE Code=?", sBeforeVal)
             SelectRows(db, spe.DataTableValSave, "SELECT ValCode,Code,ID,Quantity AS Quantity1 FROM Val" & Left(sBeforeVal, 3) & "s WHERE ValCode=?", sBeforeVal)
+            For Each dr As DataRow In spe.DataTableValSave.Rows
+                Dim sCode As String = dr("Code").ToString
+                If sCode.Length < 16 Then
+                    SelectRows(dbCri, spe.DataTableUsedCri, "SELECT Code,cName,cStand,cUnit,Price1 AS UsedPrice1 FROM Cri WHERE Code=?", sCode)
+                Else
+                    SelectRows(db, spe.DataTableValCode, "SELECT Code,vName,vStand,vStand2,vQuite,vUnit FROM Val" & Left(sCode, 3) & " WHERE Code=?", sCode)
+                End If
+            Next
+            dbCri.ConnectionDispose()
             db.ConnectionDispose()
         End If
 
         Application.EnableVisualStyles()
         Using frmParent As New Form
-            Dim sNewCode As String = spe.ShowForm(sSpeCode, sValCode, frmParent, sAutoCalc, "", 0, sBeforeVal, "")
+            Dim sNewCode As String = spe.ShowForm(sSpeCode, sValCode, frmParent, sAutoCalc, "", 0, sBeforeVal, sBookAutoCalc)
             Console.WriteLine(sNewCode)
             Dim dtUsed As DataTable = spe.DataTableUsedCri
             For Each dr As DataRow In dtUsed.Rows

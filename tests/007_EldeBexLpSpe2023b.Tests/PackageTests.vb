@@ -21,6 +21,22 @@ Public Class PackageTests
     End Sub
 
     <Fact>
+    Public Sub Example_BeforeVal_ShowsRowsNamedFromItsTables()
+        Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "File")   ' the example's databases
+        If IO.Directory.Exists(sFile) Then IO.Directory.Delete(sFile, True)
+        MakeDatabases(sFile)
+        Dim sShown As String = ""
+        OnForm(Of FormPackageSpe)(Sub(f)
+                                      Click(f, "ButtonShowBeforeVal")
+                                      Dim g = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(Application.OpenForms.OfType(Of FormBeforeVal)().Single(), "GridMakeVal")
+                                      sShown = String.Join("/", {1, 2}.Select(Function(r) String.Join("|", {0, 1, 2, 3}.Select(Function(c) g(r, c)))))
+                                      Click(f, "ButtonCancel")
+                                  End Sub)
+        AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LpSpeExample.exe"), {"P00001", "15010000004000001", "", "1501000000300010"})
+        Assert.Equal("特殊作業員||人|0.2/機械掘削|バックホウ 0.8m3" & vbCrLf & "普通土|100m3|0.5", sShown)
+    End Sub
+
+    <Fact>
     Public Sub Favourites_OkCountsPickedPrice_StarPutsItFirst()
         Dim sDir As String = MakeDatabases()
         Dim sFirst As String = ""

@@ -14,8 +14,8 @@ Friend Module Setup
     End Property
 
     ''' <summary>File\… の SQL から作ったデータベースのフォルダ（File と同じ並び）</summary>
-    Friend Function MakeDatabases() As String
-        Dim sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lpspe-" & Guid.NewGuid.ToString("N"))
+    Friend Function MakeDatabases(Optional ByVal sDir As String = Nothing) As String
+        If sDir Is Nothing Then sDir = IO.Path.Combine(IO.Path.GetTempPath(), "lpspe-" & Guid.NewGuid.ToString("N"))
         For Each sName As String In {"LpSet", "LpWork", "2023年度/LpVal", "2023年度/LpCri"}
             Dim sMdb As String = IO.Path.Combine(sDir, sName & ".mdb")
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sMdb))
