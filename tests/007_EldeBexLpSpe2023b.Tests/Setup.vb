@@ -35,6 +35,7 @@ Friend Module Setup
         spe.LpCriPath = IO.Path.Combine(sDir, "2023年度", "LpCri.mdb")
         spe.LpSetPath = IO.Path.Combine(sDir, "LpSet.mdb")
         spe.LpWorkPath = IO.Path.Combine(sDir, "LpWork.mdb")
+        spe.StaffMode = False   ' a module setting: each test starts outside staff mode
         spe.DataTableUsedCri = NewTable("Code,cName,cStand,cUnit,UsedPrice1,UsedPrice2,UsedPrice3,UsedPrice4,EntPrice1,EntPrice2,CriKind,FactChk,FUsedPrice1,FUsedPrice2,FUsedPrice3,FUsedPrice4,ProvideChk,SUsedPrice1,SUsedPrice2,SUsedPrice3,SUsedPrice4,ZandoChk,ZUsedPrice1,ZUsedPrice2,ZUsedPrice3,ZUsedPrice4")
         spe.DataTableValCode = NewTable("Code,vName,vStand,vStand2,vQuite,vUnit")
         spe.DataTableValSave = NewTable("ValCode,Code,ID,Quantity1")

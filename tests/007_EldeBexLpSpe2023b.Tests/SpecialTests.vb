@@ -83,8 +83,10 @@ Public Class SpecialTests
     End Sub
 
     <Fact>
-    Public Sub Generic_ReopenSavedCode_ShowsSavedInputs()
+    Public Sub Generic_ReopenSavedCodeInStaffMode_ShowsSavedInputs()
         Dim sDir As String = MakeDatabases()
+        Dim spe As ClassSpecialB = NewSpe(sDir)
+        spe.StaffMode = True   ' the history also goes to LpWork's _SpeHistory, which a saved code reopens from (year 2023)
         OnForm(Of FormSpe)(Sub(f)
                                Ctl(Of ComboBox)(f, "cboList_2").SelectedIndex = 1   ' 硬土
                                Ctl(Of TextBox)(f, "txt_3").Text = "3"
@@ -92,14 +94,15 @@ Public Class SpecialTests
                            End Sub)
         Dim sCode As String, sShown As String = ""
         Using parent As New Form
-            sCode = NewSpe(sDir).ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", "")
+            sCode = spe.ShowForm(SPE_CODE, VAL_CODE, parent, "", "", 0, "", "")
             OnForm(Of FormSpe)(Sub(f)
                                    Dim c As ComboBox = Ctl(Of ComboBox)(f, "cboList_2"), t As TextBox = Ctl(Of TextBox)(f, "txt_3")
                                    sShown = c.Visible & " " & c.Text & " " & t.Visible & " " & t.Text
                                    Click(f, "ButtonOK")
                                End Sub)
-            NewSpe(sDir).ShowForm(SPE_CODE, sCode, parent, "", "", 0, "", "")
+            spe.ShowForm(SPE_CODE, sCode, parent, "", "", 0, "", "")
         End Using
+        Assert.Equal({SPE_CODE}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT Special FROM _SpeHistory WHERE Code='" & sCode & "'"))
         Assert.Equal("True 硬土 True 3", sShown)
     End Sub
 
