@@ -171,8 +171,8 @@ Friend Class FormPrint
 
         On Error Resume Next
 
-        ' The button only hides the form; it is neither closed nor disposed here.
-        Me.Hide()
+        ' The button ends the preview's ShowDialog, which hides the form; it is not disposed here.
+        Me.DialogResult = DialogResult.Cancel
 
     End Sub
 

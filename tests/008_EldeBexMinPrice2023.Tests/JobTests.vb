@@ -163,10 +163,14 @@ Public Class JobTests
             Dim pages As Integer = -1
             WhenShown(Of FormPrint)(Sub(d)
                                         pages = d.doc.Pages.Count
-                                        d.Hide()
+                                        d.tlbClose.PerformClick()
                                     End Sub)
             Click(f, "ButtonPrint")
             Assert.True(pages > 0)
+            ' 戻る gives the main window back: ① opens and recalculates.
+            ConstInfo(f, "12000000")
+            Assert.Contains("12,000,000", f.LabelConstInfo.Text)
+            Assert.InRange(LineTotal(f, "4000"), 11990000D, 12000000D)
         Finally
             Finish(f)
         End Try
