@@ -355,4 +355,54 @@ Public Class JobTests
             Finish(f)
         End Try
     End Sub
+    <Fact>
+    Public Sub MachineIndirectCostIsWorkedOutFromTheEngineersAndTheEquipment()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            ExpMain(f, Sub(x)
+                           GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of CheckBox)(x, "CheckKikiKansetu"), {EventArgs.Empty})
+                           WhenShown(Of DialogExpCalcKiki)(Sub(d)
+                                                               Ctl(Of TextBox)(d, "txtSetubiMan0").Text = "2"
+                                                               Ctl(Of TextBox)(d, "txtRoumu1").Text = "50000"
+                                                               Ctl(Of TextBox)(d, "txtKikiTantai").Text = "1000000"
+                                                               Click(d, "cmdOK")
+                                                           End Sub)
+                           Click(x, "ButtonKikiKansetu")
+                       End Sub)
+            ' 機械設備 (the first 設備等分類) 40% of 2 × 50,000; 3% of the 1,000,000 equipment, which the rates leave out.
+            Assert.Equal(40000D, LineTotal(f, "2011"))
+            Assert.Equal(30000D, LineTotal(f, "2012"))
+            Assert.Equal(70000D, LineTotal(f, "2010"))
+            Assert.Equal(Math.Floor((LineTotal(f, "1000") - 1000000D) * 0.21D / 1000D) * 1000D, LineTotal(f, "1001"))
+            Assert.Equal(LineTotal(f, "2000") + LineTotal(f, "2999") + 70000D, LineTotal(f, "3000"))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ContractGuaranteeOnItsOwnLineTakesItsRateAndRounding()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            ExpMain(f, Sub(x)
+                           Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKeiyaku")
+                           ClickCell(g, g.FindRow("2", 0, g.Cols("Sml").Index, True, True, False))
+                           WhenShown(Of DialogExpSettingKeiyaku)(Sub(d)
+                                                                     Ctl(Of RadioButton)(d, "opt2").Checked = True
+                                                                     Ctl(Of ComboBox)(d, "cboPos").SelectedIndex = 4   ' 1の位: cut to tens
+                                                                     Click(d, "cmdOK")
+                                                                 End Sub)
+                           Click(x, "ButtonKeiyaku")
+                       End Sub)
+            ' 金銭的保証: 0.04% of 工事原価, its ones cut, on its own line within 一般管理費等計.
+            Assert.Contains("金銭的保証", f.LabelExpMain.Text)
+            Assert.Equal(Math.Floor(LineTotal(f, "3000") * 0.0004D / 10D) * 10D, LineTotal(f, "3010"))
+            Assert.Equal(LineTotal(f, "3001") + LineTotal(f, "3010"), LineTotal(f, "3999"))
+            Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
 End Class
