@@ -405,4 +405,23 @@ Public Class JobTests
             Finish(f)
         End Try
     End Sub
+    <Fact>
+    Public Sub ReopenedJobKeepsItsBreakdownLevels()
+        Dim f As FormHead = StartWithJob()
+        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008levels.MLMP")
+        IO.File.Delete(p)
+        Try
+            Dim levels = Function() String.Join("|", Enumerable.Range(1, 12).Select(Function(r) f.GridHead0.GetCellRange(r, 4, r, 8).Clip)) & "|" & f.GridHead0.MergedRanges.Count
+            Dim saved As String = levels()
+            Assert.Contains("直接工事費" & vbTab & "直接工事費", saved)
+            FileAnswer(f.DialogSave, p)
+            Click(f, "ButtonSave")
+            FileAnswer(f.DialogOpen, p)
+            Click(f, "ButtonLoad")
+            Assert.Equal(saved, levels())
+        Finally
+            Finish(f)
+            IO.File.Delete(p)
+        End Try
+    End Sub
 End Class
