@@ -13,7 +13,10 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 -- (国土交通省), enough for one calculation end to end. Rate rows (Expenses Mdl 1/2/3, Sml = class): the rate is Field1 up to
 -- the amount Field5, then up to Field6 Field2 × P ^ Field3 (Mdl 1, 2) or Field2 × log10(P) + Field3 (Mdl 3), rounded to 2
 -- places, and Field4 above it. Mdl 99: the lines of
--- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). Figures are sample values.
+-- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). 機器間接費 (DialogExpCalcKiki): Mdl 35
+-- 設備等分類 (Field1 the engineers' rate %; Sml 18 the SI rate), Mdl 36 the 機器管理費 rate on the equipment cost (bands as
+-- above), Mdl 37 its corrections (Field1; Sml 4 takes the user's); Exp_Marume 80/7, 81/4, 82/3 (LclStr1 1: subtracted) keep
+-- the equipment cost out of the rate bases. Mdl 10 Sml 2: a 契約保証 rate. Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
 CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Value] TEXT(255),
