@@ -28,6 +28,9 @@ Friend Class FormDefOpen
 		hlp.SetHelpNavigator(Me, HelpNavigator.TopicId)
 		hlp.SetShowHelp(Me, True)
 		hlp.SetHelpKeyword(Me, "120")
+		' Esc still clicks cmdHelp (CancelButton), but the click must not end the dialog: Mono closes it as
+		' soon as the button sets the form's DialogResult, before cmdHelp_Click clears it.
+		cmdHelp.DialogResult = System.Windows.Forms.DialogResult.None
 
 		' Defaults to cancelled, so any close other than OK reports Cancel with an empty ID.
 		mbCancel = True
@@ -43,8 +46,8 @@ Friend Class FormDefOpen
 		Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
 		On Error Resume Next
 
-		' The title-bar close button counts as cancel.
-		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing Then
+		' The title-bar close button counts as cancel (Mono closes with UserClosing on OK too).
+		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing And Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
 			mbCancel = True
 			Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		End If
@@ -331,8 +334,7 @@ Friend Class FormDefOpen
 			Next
 			Help.ShowHelp(Me, gsMLAppPath & "Help\BookDef.chm", HelpNavigator.TopicId, sCode)
 		End If
-		' cmdHelp carries DialogResult.Cancel from the designer, so clearing it here keeps the
-		' dialog open after help is shown.
+		' Clearing the form's DialogResult keeps the dialog open after help (Load clears cmdHelp's own).
 		Me.DialogResult = System.Windows.Forms.DialogResult.None
 		If Err.Number <> 0 Then Err.Clear()
 	End Sub

@@ -1,33 +1,56 @@
 ''' <summary>The definition dialog (書式ファイルの選択) and the choice of books (解析する設計書の選択).</summary>
 Public Class DialogTests
 
-    ''' <summary>OK returns folder + file ID and saves them in LandSetting.xml; the next dialog opens on them; Cancel cancels.</summary>
+    ''' <summary>From the host without a definition ID: OK converts the definition chosen in the dialog; Cancel cancels.</summary>
     <Fact>
-    Sub ChoosesADefinitionAndRemembersIt()
-        Dim d As String = TempDir()
-        Dim xml As String = Settings(d)
-        PutXmlSetting(xml, "XlsDefOption", "XlsEtcLoad", "9990001")
-        gsAppPath = d
+    Sub ChoosesADefinition()
+        Dim f As String = Book(TempDir() & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!5,0=   直接工事費計")
+        WhenShown(Of FormDefOpen)(Sub(frm) Choose(frm, "917", "0001"))
+        Assert.False(ConvertHere(f, "").Cancel)
+        Assert.Contains(Rows(Path.GetDirectoryName(f) & "/LpWork.mdb").Rows.Cast(Of DataRow), Function(r) r("HNAME").ToString = "道路改良工事")
+        WhenShown(Of FormDefOpen)(Sub(frm) Ctl(Of Button)(frm, "cmdCancel").PerformClick())
+        Assert.True(ConvertHere(TempDir() & "b.xls", "").Cancel)
+    End Sub
+
+    ''' <summary>
+    ''' With LandSetting.xml beside the program, the dialog (shown modally as ClassXls shows it) lists 9990001 when
+    ''' XlsEtcLoad names it, OK saves the choice and the next dialog opens on it.
+    ''' </summary>
+    <Fact>
+    Sub RemembersTheChosenDefinition()
+        gsAppPath = TempDir()
+        Dim reopened As String = Nothing
+        PutXmlSetting(Settings(gsAppPath), "XlsDefOption", "XlsEtcLoad", "9990001")
         InitDefList()
+        WhenShown(Of FormDefOpen)(Sub(frm) Choose(frm, "999", "0001"))
         Using frm As New FormDefOpen
-            frm.Show()
-            Dim folder = CType(frm.Controls("gridFolder"), C1FlexGrid), file = CType(frm.Controls("gridFile"), C1FlexGrid)
-            Assert.True(folder.FindRow("999", 1, 0, True, True, False) > 0)
-            folder.Row = folder.FindRow("927", 1, 0, True, True, False)
-            file.Row = file.FindRow("1402", 1, 0, True, True, False)
-            CType(frm.Controls("cmdOK"), Button).PerformClick()
-            Assert.Equal("9271402", frm.DefId)
-            Assert.False(frm.Cancel)
+            frm.ShowDialog()
         End Using
-        Assert.Equal("1402", GetXmlSettingStr(xml, "XlsDefOption", "XlsDefFile"))
+        WhenShown(Of FormDefOpen)(Sub(frm)
+                                      Dim folder = Ctl(Of C1FlexGrid)(frm, "gridFolder"), file = Ctl(Of C1FlexGrid)(frm, "gridFile")
+                                      reopened = CStr(folder.Item(folder.Row, "FolderId")) & CStr(file.Item(file.Row, "FileId"))
+                                      Ctl(Of Button)(frm, "cmdCancel").PerformClick()
+                                  End Sub)
         Using frm As New FormDefOpen
-            frm.Show()
-            Dim file = CType(frm.Controls("gridFile"), C1FlexGrid)
-            Assert.Equal("堺市 土木関連", file.Item(file.Row, "FileName"))
-            CType(frm.Controls("cmdCancel"), Button).PerformClick()
-            Assert.True(frm.Cancel)
-            Assert.Equal("", frm.DefId)
+            frm.ShowDialog()
         End Using
+        Assert.Equal("9990001", reopened)
+    End Sub
+
+    ''' <summary>Its help button (also its Esc button) tells that the help file is missing and leaves the dialog open.</summary>
+    <Fact>
+    Sub StaysOpenAfterItsHelp()
+        Dim said As New List(Of String), stayed As Boolean
+        WhenShown(Of FormDefOpen)(Sub(frm)
+                                      Ctl(Of Button)(frm, "cmdHelp").PerformClick()
+                                      WhenShown(Of FormDefOpen)(Sub(again)
+                                                                    stayed = True
+                                                                    Ctl(Of Button)(again, "cmdCancel").PerformClick()
+                                                                End Sub)
+                                  End Sub)
+        ConvertHere(TempDir() & "a.xls", "", said)
+        Assert.Contains("ヘルプファイル(BookDef.chm)が見つかりません。", said)
+        Assert.True(stayed)
     End Sub
 
     ''' <summary>
@@ -49,5 +72,13 @@ Public Class DialogTests
     <Fact>
     Sub RejectsAnUnknownDefinition()
         Assert.Equal(0, Convert(Book(TempDir() & "a.xls", "内訳表!3,0= 道路改良工事"), "9999999", 0, 999).Rows.Count)
+    End Sub
+
+    ''' <summary>Picks folder and file in the definition dialog and presses OK.</summary>
+    Private Sub Choose(frm As FormDefOpen, folderId As String, fileId As String)
+        Dim folder = Ctl(Of C1FlexGrid)(frm, "gridFolder"), file = Ctl(Of C1FlexGrid)(frm, "gridFile")
+        folder.Row = folder.FindRow(folderId, 1, 0, True, True, False)
+        file.Row = file.FindRow(fileId, 1, 0, True, True, False)
+        Ctl(Of Button)(frm, "cmdOK").PerformClick()
     End Sub
 End Class

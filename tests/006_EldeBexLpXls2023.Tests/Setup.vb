@@ -50,6 +50,21 @@ Friend Module Setup
         Return Rows(mdb)
     End Function
 
+    ''' <summary>
+    ''' Converts file in this process as the example does (New ClassXls, XlsToMdb over a parent form, so its dialogs
+    ''' run modally for the harness to answer) into a fresh work database LpWork.mdb beside it. Message boxes are
+    ''' answered OK and added to said: here LandSetting.xml is not beside the program (the test host), as they tell.
+    ''' </summary>
+    Friend Function ConvertHere(file As String, defPath As String, Optional said As List(Of String) = Nothing) As ClassXls
+        Dim xls As New ClassXls With {.MLAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"}
+        Using ui As New Ui, frmParent As New Form
+            xls.XlsToMdb(file, WorkDb(Path.GetDirectoryName(file) & "/"), defPath, 0, frmParent)
+            said?.AddRange(ui.Messages)
+        End Using
+        StopWaiting()
+        Return xls
+    End Function
+
     Friend Function Rows(mdb As String) As DataTable
         Dim dt As New DataTable
         Using con As New SqliteConnection("Data Source=" & mdb), da As New SqliteDataAdapter("SELECT * FROM PdfStreamHead ORDER BY rowid", con)
