@@ -285,7 +285,7 @@ Friend Class FormCheckMultipleBook
 
                 With gridHead
                     For i = .Rows.Fixed To .Rows.Count - 1
-                        If .GetCellCheck(i, 0) = CheckEnum.Checked Then
+                        If .GetCellCheck(i, 0) = CheckEnum.Unchecked Then
                             iPageNoOld = ThatsNullInt(.Item(i, 8))
                             iLineNoOld = ThatsNullInt(.Item(i, 9))
                             If i + 1 <= .Rows.Count - 1 Then
@@ -310,10 +310,10 @@ Friend Class FormCheckMultipleBook
 
                 With gridLower
                     For i = .Rows.Fixed To .Rows.Count - 1
-                        ' Checked sub-documents follow the books as ReportId;UserCode;PageNo. Book
+                        ' Unchecked sub-documents follow the books as ReportId;UserCode;PageNo. Book
                         ' rows hold an empty UserCode, so this test skips them.
                         If ThatsNullNum(.Item(i, 7)) > 0 Then
-                            If .GetCellCheck(i, 0) = CheckEnum.Checked Then
+                            If .GetCellCheck(i, 0) = CheckEnum.Unchecked Then
                                 sTemp = sTemp & "," & ThatsNull(.Item(i, 6)) & ";" & ThatsNull(.Item(i, 7)) & ";" & ThatsNull(.Item(i, 8))
                             End If
                         End If

@@ -54,8 +54,27 @@ Public Class DialogTests
     End Sub
 
     ''' <summary>
+    ''' Two books of 内訳表 in one workbook (a 直接工事費計 … 工事費計 gap between them), the first using 明細 第1号: the
+    ''' book ticked in the dialog is taken in with the 明細 it uses, the other book is left out.
+    ''' </summary>
+    <Fact>
+    Sub TakesTheTickedBook()
+        Dim f As String = Book(TempDir() & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!3,5=|明細　第1号表", "内訳表!4,0=   直接工事費計",
+            "内訳表!5,0=   工事費計", "内訳表!6,0= 舗装工事", "内訳表!6,1=1", "内訳表!6,2=式",
+            "明細書!0,0=明細　第1号", "明細書!0,2=擁壁工 10 m当り", "明細書!3,0=         型枠", "明細書!3,1=5", "明細書!3,2=m2")
+        WhenShown(Of FormCheckMultipleBook)(Sub(frm)
+                                                Dim head = Ctl(Of C1FlexGrid)(frm, "gridHead")
+                                                head.SetCellCheck(head.FindRow("内訳表 - 1つ目", 1, 2, True, True, False), 0, CheckEnum.Checked)
+                                                Ctl(Of Button)(frm, "cmdOK").PerformClick()
+                                            End Sub)
+        ConvertHere(f, "9170001")
+        Dim names = Rows(Path.GetDirectoryName(f) & "/LpWork.mdb").Rows.Cast(Of DataRow).Where(Function(r) CInt(r("LineNo")) > -1).Select(Function(r) r("HNAME").ToString)
+        Assert.Equal({"道路改良工事", "擁壁工", "型枠"}, names)
+    End Sub
+
+    ''' <summary>
     ''' Two books in one file with automatic selection (flag 1): the .ini beside the file becomes the .xml, AutoStart skips
-    ''' the dialog and the ticked book is handled as the code does (its rows are deleted); the other stays.
+    ''' the dialog and the ticked book is taken in; the other's rows are deleted.
     ''' </summary>
     <Fact>
     Sub HandlesTheTickedBook()
@@ -64,7 +83,7 @@ Public Class DialogTests
         Dim f As String = Book(d & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!4,0=   直接工事費計",
             "内訳表!5,0=   工事費計", "内訳表!6,0= 舗装工事", "内訳表!6,1=1", "内訳表!6,2=式")
         Dim names = Convert(f, "9170001", 1).Rows.Cast(Of DataRow).Where(Function(r) CInt(r("ReportId")) = 4).Select(Function(r) r("HNAME").ToString)
-        Assert.Equal({"舗装工事"}, names)
+        Assert.Equal({"道路改良工事"}, names)
         Assert.Equal("内訳表 - 1つ目", GetXmlSettingStr(d & "a.xml", "MultiBook", "Checked"))
     End Sub
 
