@@ -5,10 +5,10 @@ Public Class DialogTests
     <Fact>
     Sub ChoosesADefinition()
         Dim f As String = Book(TempDir() & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!5,0=   直接工事費計")
-        WhenShown(Of FormDefOpen)(Sub(frm) Choose(frm, "917", "0001"))
+        WhenDefOpenReady(Sub(frm) Choose(frm, "917", "0001"))
         Assert.False(ConvertHere(f, "").Cancel)
         Assert.Contains(Rows(Path.GetDirectoryName(f) & "/LpWork.mdb").Rows.Cast(Of DataRow), Function(r) r("HNAME").ToString = "道路改良工事")
-        WhenShown(Of FormDefOpen)(Sub(frm) Ctl(Of Button)(frm, "cmdCancel").PerformClick())
+        WhenDefOpenReady(Sub(frm) Ctl(Of Button)(frm, "cmdCancel").PerformClick())
         Assert.True(ConvertHere(TempDir() & "b.xls", "").Cancel)
     End Sub
 
@@ -41,13 +41,13 @@ Public Class DialogTests
     <Fact>
     Sub StaysOpenAfterItsHelp()
         Dim said As New List(Of String), stayed As Boolean
-        WhenShown(Of FormDefOpen)(Sub(frm)
-                                      Ctl(Of Button)(frm, "cmdHelp").PerformClick()
-                                      WhenShown(Of FormDefOpen)(Sub(again)
-                                                                    stayed = True
-                                                                    Ctl(Of Button)(again, "cmdCancel").PerformClick()
-                                                                End Sub)
-                                  End Sub)
+        WhenDefOpenReady(Sub(frm)
+                             Ctl(Of Button)(frm, "cmdHelp").PerformClick()
+                             WhenDefOpenReady(Sub(again)
+                                                  stayed = True
+                                                  Ctl(Of Button)(again, "cmdCancel").PerformClick()
+                                              End Sub)
+                         End Sub)
         ConvertHere(TempDir() & "a.xls", "", said)
         Assert.Contains("ヘルプファイル(BookDef.chm)が見つかりません。", said)
         Assert.True(stayed)

@@ -65,6 +65,16 @@ Friend Module Setup
         Return xls
     End Function
 
+    ''' <summary>
+    ''' Runs act on the definition dialog once its Load has ended. In this process its Load says LandSetting.xml is
+    ''' missing, and while that message is up the dialog already shows but its buttons do not click.
+    ''' </summary>
+    Friend Sub WhenDefOpenReady(act As Action(Of FormDefOpen))
+        WhenShown(Of FormDefOpen)(Sub(frm)
+                                      If Application.OpenForms.Cast(Of Form)().Any(Function(m) m.GetType().Name = "MessageBoxForm") Then WhenDefOpenReady(act) Else act(frm)
+                                  End Sub)
+    End Sub
+
     Friend Function Rows(mdb As String) As DataTable
         Dim dt As New DataTable
         Using con As New SqliteConnection("Data Source=" & mdb), da As New SqliteDataAdapter("SELECT * FROM PdfStreamHead ORDER BY rowid", con)
