@@ -7,6 +7,7 @@
 '   ORDER BY T.col after UNION -> col; [path;PWD=..].Table -> the ATTACHed database's table (JetLinks.vb).
 Imports System.Globalization
 Imports System.Text
+Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
@@ -164,7 +165,7 @@ Namespace Global.System.Data.OleDb
             Literals(t)
             External(t, con)
             t = Operators(t)
-            t = Statements(t)
+            t = Statements(t, con)
             LinkForms(t, con)
             Return Join(t)
         End Function
@@ -437,11 +438,11 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>Statement forms: DELETE, UPDATE .. JOIN, TOP, ORDER BY after UNION.</summary>
-        Private Shared Function Statements(t As List(Of Tok)) As List(Of Tok)
+        Private Shared Function Statements(t As List(Of Tok), con As OleDbConnection) As List(Of Tok)
             Dim f As Integer = NextSolid(t, -1)
             If f < 0 Then Return t
             If t(f).IsWord("DELETE") Then
-                t = DeleteForm(t, f)
+                t = DeleteForm(t, f, con)
             ElseIf t(f).IsWord("UPDATE") Then
                 t = UpdateForm(t, f)
             End If
@@ -451,7 +452,7 @@ Namespace Global.System.Data.OleDb
             Return t
         End Function
 
-        Private Shared Function DeleteForm(t As List(Of Tok), f As Integer) As List(Of Tok)
+        Private Shared Function DeleteForm(t As List(Of Tok), f As Integer, con As OleDbConnection) As List(Of Tok)
             Dim fromAt As Integer = -1
             For k As Integer = f + 1 To t.Count - 1
                 If t(k).IsWord("FROM") Then fromAt = k : Exit For
@@ -471,8 +472,54 @@ Namespace Global.System.Data.OleDb
                 Dim ft As Integer = NextSolid(rest, -1)
                 target = rest(ft).Text
             End If
-            Return Tokenize("DELETE FROM " & target & " WHERE rowid IN (SELECT " & target & ".rowid FROM " & Join(rest).TrimEnd().TrimEnd(";"c) & ")")
+            ' The rows by their key (a table WITHOUT ROWID has no rowid).
+            Dim keys As List(Of String) = KeyColumns(con.Sqlite, Unq(target))
+            If keys.Count = 0 Then keys.Add("rowid")
+            Return Tokenize("DELETE FROM " & target & " WHERE (" & String.Join(",", keys) & ") IN (SELECT " & target & "." & String.Join("," & target & ".", keys) & " FROM " & Join(rest).TrimEnd().TrimEnd(";"c) & ")")
         End Function
+
+        ''' <summary>The primary key's columns of a table of the main database, bracketed, in key order.</summary>
+        Friend Shared Function KeyColumns(con As SqliteConnection, table As String) As List(Of String)
+            Dim keys As New SortedList(Of Long, String)
+            Using cmd As SqliteCommand = con.CreateCommand()
+                cmd.CommandText = "PRAGMA main.table_info([" & table & "])"
+                Using r As SqliteDataReader = cmd.ExecuteReader()
+                    While r.Read()
+                        If r.GetInt64(5) > 0 Then keys.Add(r.GetInt64(5), "[" & r.GetString(1) & "]")
+                    End While
+                End Using
+            End Using
+            Return keys.Values.ToList()
+        End Function
+
+        ''' <summary>
+        ''' A SELECT from one table read with key info whose list leaves out that table's key: Jet hands the key columns on
+        ''' after the list's own, so the rows read can be written back through them.
+        ''' </summary>
+        Friend Shared Sub AddKeys(cmd As SqliteCommand)
+            Dim t As List(Of Tok) = Tokenize(cmd.CommandText)
+            If NextSolid(t, -1) < 0 OrElse Not t(NextSolid(t, -1)).IsWord("SELECT") Then Return
+            ' The FROM of this SELECT: one table, no join or union.
+            Dim depth As Integer = 0, f As Integer = -1
+            For k As Integer = 0 To t.Count - 1
+                If t(k).IsOp("(") Then depth += 1
+                If t(k).IsOp(")") Then depth -= 1
+                If depth <> 0 Then Continue For
+                If f < 0 AndAlso t(k).IsWord("FROM") Then f = k
+                If f >= 0 AndAlso (t(k).IsWord("JOIN", "UNION") OrElse t(k).IsOp(",")) Then Return
+            Next
+            If f < 0 OrElse NextSolid(t, f) < 0 Then Return
+            Dim have As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            Using r As SqliteDataReader = cmd.ExecuteReader(CommandBehavior.SchemaOnly)
+                For Each row As DataRow In r.GetSchemaTable().Rows
+                    have.Add("[" & row("BaseColumnName").ToString() & "]")
+                Next
+            End Using
+            Dim keys As List(Of String) = KeyColumns(cmd.Connection, Unq(t(NextSolid(t, f)).Text)).FindAll(Function(k) Not have.Contains(k))
+            If keys.Count = 0 Then Return
+            t.Insert(f, New Tok(TK.Word, ", " & String.Join(", ", keys) & " "))
+            cmd.CommandText = Join(t)
+        End Sub
 
         ''' <summary>UPDATE a [AS x] INNER JOIN b [AS y] ON c SET x.f=.., .. WHERE w  ->  UPDATE a AS x SET f=.. FROM b AS y WHERE (c) AND (w)</summary>
         Private Shared Function UpdateForm(t As List(Of Tok), f As Integer) As List(Of Tok)

@@ -206,6 +206,7 @@ Namespace Global.System.Data.OleDb
             Dim cmd As SqliteCommand = MakeSqlite(special)
             If special Then cmd = MakeEmpty()
             Try
+                If (behavior And CommandBehavior.KeyInfo) <> 0 Then JetSql.AddKeys(cmd)
                 Dim inner As SqliteDataReader = cmd.ExecuteReader(behavior And Not CommandBehavior.CloseConnection)
                 Return New OleDbDataReader(inner, cmd, If((behavior And CommandBehavior.CloseConnection) <> 0, mConnection, Nothing))
             Catch ex As Exception
