@@ -1,19 +1,20 @@
 -- LpCri.mdb: unit-price master (単価), edited by 005 CriMaster. Column order matters (005 reads Cri/Woody/Cri_Ind by position).
+-- A text-keyed table is WITHOUT ROWID: kept, and so read, in key order, as Jet reads a compacted database's table.
 CREATE TABLE [Version] ([Ver] TEXT(50), [Comment] TEXT(255));
 INSERT INTO [Version] ([Ver], [Comment]) VALUES ('2023,1,0', '2023');
-CREATE TABLE [Cri] ([Code] TEXT(20) PRIMARY KEY, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Index] INTEGER, [ChangeCode] TEXT(20), [PriceDay] TEXT(10));
-CREATE TABLE [Cri_KB] ([Code] TEXT(20) PRIMARY KEY, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Index] INTEGER, [ChangeCode] TEXT(20), [PriceDay] TEXT(10));
+CREATE TABLE [Cri] ([Code] TEXT(20) PRIMARY KEY, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Index] INTEGER, [ChangeCode] TEXT(20), [PriceDay] TEXT(10)) WITHOUT ROWID;
+CREATE TABLE [Cri_KB] ([Code] TEXT(20) PRIMARY KEY, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Index] INTEGER, [ChangeCode] TEXT(20), [PriceDay] TEXT(10)) WITHOUT ROWID;
 CREATE TABLE [Cri_Ind] ([ID] INTEGER PRIMARY KEY, [StrtCode] TEXT(20), [EndCode] TEXT(20), [BigIndex] TEXT(255), [MdlIndex] TEXT(255), [SmlIndex] TEXT(255));
 CREATE TABLE [Cri_IndKB] ([ID] INTEGER PRIMARY KEY, [StrtCode] TEXT(20), [EndCode] TEXT(20), [BigIndex] TEXT(255), [MdlIndex] TEXT(255), [SmlIndex] TEXT(255));
-CREATE TABLE [Cri_Memo] ([Code] TEXT(20) PRIMARY KEY, [MemoUser] TEXT(255), [MemoLand] TEXT(255));
+CREATE TABLE [Cri_Memo] ([Code] TEXT(20) PRIMARY KEY, [MemoUser] TEXT(255), [MemoLand] TEXT(255)) WITHOUT ROWID;
 CREATE TABLE [地区名] ([ID] INTEGER PRIMARY KEY, [地区名] TEXT(64), [地区名_建設物価] TEXT(64));
-CREATE TABLE [Woody] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Extra1] TEXT(20), [Extra2] TEXT(60), [PriceDay] TEXT(10));
-CREATE TABLE [Woody_KB] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Extra1] TEXT(20), [Extra2] TEXT(60), [PriceDay] TEXT(10));
+CREATE TABLE [Woody] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Extra1] TEXT(20), [Extra2] TEXT(60), [PriceDay] TEXT(10)) WITHOUT ROWID;
+CREATE TABLE [Woody_KB] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [Price1] DOUBLE, [Price2] DOUBLE, [Price3] DOUBLE, [Price4] DOUBLE, [Price5] DOUBLE, [Price6] DOUBLE, [Price7] DOUBLE, [Price8] DOUBLE, [Price9] DOUBLE, [Price10] DOUBLE, [Extra1] TEXT(20), [Extra2] TEXT(60), [PriceDay] TEXT(10)) WITHOUT ROWID;
 CREATE TABLE [Woody_Index] ([ID] INTEGER PRIMARY KEY, [BigIndex] TEXT(255));
-CREATE TABLE [WoodySub] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [PriceDay] TEXT(10));
-CREATE TABLE [Cri_Base] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [Index] INTEGER, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [県Code] TEXT(20), [県ID] INTEGER, [種別ID] INTEGER, [Price1] DOUBLE, [Price2] DOUBLE);
+CREATE TABLE [WoodySub] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [PriceDay] TEXT(10)) WITHOUT ROWID;
+CREATE TABLE [Cri_Base] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [Index] INTEGER, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [県Code] TEXT(20), [県ID] INTEGER, [種別ID] INTEGER, [Price1] DOUBLE, [Price2] DOUBLE) WITHOUT ROWID;
 CREATE TABLE [Cri_Base_Ind] ([県ID] INTEGER, [種別ID] INTEGER, [BigName] TEXT(255), [MdlName] TEXT(255), [info] TEXT(255), [Price1] TEXT(64), [Price2] TEXT(64));
-CREATE TABLE [Cri_PackageStand] ([PStandCode] TEXT(20) PRIMARY KEY, [pName] TEXT(255), [pStand] TEXT(255), [pUnit] TEXT(50), [Price] DOUBLE, [PriceKen] DOUBLE, [PriceKei] DOUBLE, [SortOrder] INTEGER);
+CREATE TABLE [Cri_PackageStand] ([PStandCode] TEXT(20) PRIMARY KEY, [pName] TEXT(255), [pStand] TEXT(255), [pUnit] TEXT(50), [Price] DOUBLE, [PriceKen] DOUBLE, [PriceKei] DOUBLE, [SortOrder] INTEGER) WITHOUT ROWID;
 INSERT INTO [地区名] ([ID], [地区名], [地区名_建設物価]) VALUES (1, '東京', '東京'), (2, '大阪', '大阪'), (3, '名古屋', '名古屋'), (4, '', ''), (5, '', ''), (6, '', ''), (7, '', ''), (8, '', ''), (9, '', ''), (10, '', '');
 -- index tree: ID MOD 10000 = 1 big, ID MOD 100 = 1 middle, every row small; codes in [StrtCode, EndCode)
 INSERT INTO [Cri_Ind] VALUES (10001, '8100000000', '8101000000', '労務', '土木一般', '普通作業員'), (10002, '8101000000', '8102000000', '労務', '土木一般', '特殊作業員');

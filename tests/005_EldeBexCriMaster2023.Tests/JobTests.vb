@@ -233,6 +233,34 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CutAndPasteRenamesPlantCode()
+        Pick(frmTop.gridGroup0, "材料単価 - 積算資料")
+        Pick(frmTop.gridGroup2, "生コンクリート")
+        frmTop.gridList.Row = 1
+        main.mnuEditLineCopy.PerformClick()
+        Pick(frmTop.gridGroup2, "セメント")
+        frmTop.gridList.Row = frmTop.gridList.Rows.Count - 1
+        Dim before As List(Of String) = Column("Code")
+        main.mnuEditLinePut.PerformClick()
+        ' A plant breakdown names the pasted copy, which is then cut and pasted among the ready-mixed concrete.
+        Dim code As String = Column("Code").Except(before).Single()
+        Exec(Path.Combine(DataDir, "2023年度", "LpVal.mdb"), "INSERT INTO PlantTable (ID, Code) VALUES (99, '" & code & ";1')")
+        frmTop.gridList.Row = Column("Code").IndexOf(code) + 1
+        gbStaffMode = True
+        main.mnuEditLineCut.PerformClick()
+        Pick(frmTop.gridGroup2, "生コンクリート")
+        frmTop.gridList.Row = frmTop.gridList.Rows.Count - 1
+        before = Column("Code")
+        main.mnuEditLinePut.PerformClick()
+        gbStaffMode = False
+        code = Column("Code").Except(before).Single()
+        Pick(frmTop.gridGroup2, "セメント")
+        Answer(DialogResult.OK)
+        main.mnuFileSave.PerformClick()
+        Assert.Equal(code & ";1", Saved("2023年度/LpVal.mdb", "SELECT Code FROM PlantTable WHERE ID=99"))
+    End Sub
+
+    <Fact>
     Public Sub OpenOtherYearSet()
         For Each f As String In {"LpCri", "LpVal", "LpBox"}
             Directory.CreateDirectory(Path.Combine(DataDir, "2024年度"))
@@ -257,7 +285,25 @@ Public Class JobTests
         main.mnuEditRowNumber.PerformClick()
         gbStaffMode = False
         Assert.Equal("1", Live("SELECT [Index] FROM Cri WHERE Code='0101010001'"))
-        Assert.Equal("3", Live("SELECT [Index] FROM Cri WHERE Code='010100000001'"))
+        ' Cri is read in key order: the user row 010100000001 comes first in its range.
+        Assert.Equal("1", Live("SELECT [Index] FROM Cri WHERE Code='010100000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub RenumberReachesRowsAddedLater()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        frmTop.gridList.Row = 1
+        Dim before As List(Of String) = Column("Code")
+        WhenShown(Of dlgEditCri)(Sub(d) Click(d, "cmdOK"))
+        main.mnuEditLineAdd.PerformClick()
+        Dim code As String = Column("Code").Except(before).Single()
+        gbStaffMode = True
+        WhenShown(Of dlgRowNumber)(Sub(d) Click(d, "cmdOK"))
+        main.mnuEditRowNumber.PerformClick()
+        gbStaffMode = False
+        ' Added at the top, numbered by its place among the range's codes.
+        Assert.Equal(CStr(before.Where(Function(c) c <> "" AndAlso String.CompareOrdinal(c, code) < 0).Count() + 1), Live("SELECT [Index] FROM Cri WHERE Code='" & code & "'"))
     End Sub
 
     <Fact>
