@@ -1,4 +1,4 @@
-' Stand-in for ComponentOne C1.C1Preview.C1PrintDocument: a document whose body (tables, texts) is laid out into
+﻿' Stand-in for ComponentOne C1.C1Preview.C1PrintDocument: a document whose body (tables, texts) is laid out into
 ' pages of the page settings given, or drawn page by page between StartDoc and EndDoc (RenderDirect...), and
 ' printed through System.Drawing.Printing.PrintDocument.
 
@@ -466,16 +466,19 @@ Namespace C1.C1Preview
                 pd.DocumentName = If(doc IsNot Nothing AndAlso doc.DocumentInfo.Title <> "", doc.DocumentInfo.Title, "C1PrintDocument")
                 pd.PrintController = New StandardPrintController()
                 Dim idx As Integer = 0
+                ' Mono takes the job's page size from the default page settings, the first page's.
+                Dim setPage As Action(Of PageSettings, Page) = Sub(pgs, pg)
+                                                                   pgs.Landscape = pg.Landscape
+                                                                   Try
+                                                                       For Each ps As PaperSize In pgs.PrinterSettings.PaperSizes
+                                                                           If ps.Kind = pg.PaperKind Then pgs.PaperSize = ps : Exit For
+                                                                       Next
+                                                                   Catch
+                                                                   End Try
+                                                               End Sub
+                setPage(pd.DefaultPageSettings, pagesToPrint(0))
                 AddHandler pd.QueryPageSettings, Sub(s, e)
-                                                     If idx < pagesToPrint.Count Then
-                                                         e.PageSettings.Landscape = pagesToPrint(idx).Landscape
-                                                         Try
-                                                             For Each ps As PaperSize In e.PageSettings.PrinterSettings.PaperSizes
-                                                                 If ps.Kind = pagesToPrint(idx).PaperKind Then e.PageSettings.PaperSize = ps : Exit For
-                                                             Next
-                                                         Catch
-                                                         End Try
-                                                     End If
+                                                     If idx < pagesToPrint.Count Then setPage(e.PageSettings, pagesToPrint(idx))
                                                  End Sub
                 AddHandler pd.PrintPage, Sub(s, e)
                                              Dim g As Graphics = e.Graphics
