@@ -225,12 +225,6 @@ Public Class JobTests
         End Using
     End Sub
 
-    Private Shared Function PdfText(pdf As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
-            Return p.StandardOutput.ReadToEnd()
-        End Using
-    End Function
-
     <Fact>
     Public Sub PrinterSetupListsInstalledPrinters()
         Using ui As New Ui

@@ -257,17 +257,18 @@ Public Class JobTests
             Assert.True(frmPrint.Visible)
             Assert.Equal(1, frmPrint.prev.PreviewPane.Pages.Count)
             Dim pdf = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-            Dim jobs = If(Directory.Exists(pdf), Directory.GetFiles(pdf).Length, 0)
+            Dim since = Now.AddSeconds(-1)
             frmMain.mnuFilePrint_Click(Nothing, EventArgs.Empty)
             If Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
                 Assert.Contains("プリンタが接続されていません。", ui.Messages)
             Else
-                ' The CUPS PDF printer writes the job to ~/PDF.
-                Dim t = Now.AddSeconds(20)
-                Do Until Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Length > jobs OrElse Now > t
+                ' The CUPS PDF printer writes the job to ~/PDF; only a landscape page keeps 担当 at its right.
+                Dim t = Now.AddSeconds(20), printed = False
+                Do Until printed OrElse Now > t
                     Threading.Thread.Sleep(200)
+                    printed = Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Any(Function(f) File.GetLastWriteTime(f) >= since AndAlso PdfText(f).Contains("担当"))
                 Loop
-                Assert.True(Directory.GetFiles(pdf).Length > jobs)
+                Assert.True(printed)
             End If
             frmMain.mnuFileReturn_Click(Nothing, EventArgs.Empty)
             Assert.Equal(genumWorkMode.eDesign, geWorkMode)

@@ -57,6 +57,13 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>The text of a printed PDF (pdftotext).</summary>
+    Public Function PdfText(pdf As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+            Return p.StandardOutput.ReadToEnd()
+        End Using
+    End Function
+
     Public Function Ctl(Of T As Control)(parent As Control, name As String) As T
         Return DirectCast(parent.Controls.Find(name, True)(0), T)
     End Function
