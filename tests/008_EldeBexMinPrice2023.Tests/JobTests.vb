@@ -424,4 +424,23 @@ Public Class JobTests
             IO.File.Delete(p)
         End Try
     End Sub
+    <Fact>
+    Public Sub ExpenseConditionListsShowTheirNames()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            Dim name As String = "", shown As Integer = -1, needed As Integer = 0
+            ExpMain(f, Sub(x)
+                           Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKousyu")
+                           name = CStr(g(g.Rows.Fixed, "Name"))
+                           shown = g.GetCellRect(g.Rows.Fixed, g.Cols("Name").Index).Width
+                           needed = TextRenderer.MeasureText(name, g.Font).Width
+                       End Sub)
+            ' The name column (width 1) is the one the grid extends, not the hidden ToolTip column after it.
+            Assert.Equal("一般土木工事", name)
+            Assert.True(shown >= needed)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
 End Class

@@ -229,7 +229,7 @@ Namespace C1.Win.C1FlexGrid
 
         Private Function LastVisibleCol() As Integer
             For c As Integer = _cols.Count - 1 To 0 Step -1
-                If _cols(c).Visible Then Return c
+                If _cols(c).Visible AndAlso _cols(c).WidthDisplay > 0 Then Return c
             Next
             Return -1
         End Function
