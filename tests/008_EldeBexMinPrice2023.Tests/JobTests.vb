@@ -443,4 +443,20 @@ Public Class JobTests
             Finish(f)
         End Try
     End Sub
+    <Fact>
+    Public Sub ExpenseStandardIsCalculatedWithoutPickingItsRow()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            WhenShown(Of DialogExpRateSelect)(Sub(d)
+                                                  WhenShown(Of FormExpCalc)(Sub(x) Click(x, "ButtonOK"))
+                                                  Click(d, "cmdOK")
+                                              End Sub)
+            Click(f, "ButtonExpMain")
+            ' 計算 at once takes the first standard, which the list shows selected.
+            Assert.Contains("一般土木工事", f.LabelExpMain.Text)
+        Finally
+            Finish(f)
+        End Try
+    End Sub
 End Class

@@ -844,6 +844,11 @@ Namespace C1.Win.C1FlexGrid
             If _rowSel >= _rows.Count Then _rowSel = If(_rows.Count > _rows.Fixed, _rows.Count - 1, -1)
         End Sub
 
+        ''' <summary>The first scrollable rows a grid gets put the cursor on the first of them.</summary>
+        Friend Sub OnRowAdded(countBefore As Integer)
+            If countBefore <= _rows.Fixed AndAlso _rows.Count > _rows.Fixed Then _row = _rows.Fixed : _rowSel = _row
+        End Sub
+
         Friend Sub OnColRemoved(c As Column)
             For Each r As Global.C1.Win.C1FlexGrid.Row In _rows.List
                 r.Cells.Remove(c)

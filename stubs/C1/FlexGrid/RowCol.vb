@@ -546,12 +546,16 @@ Namespace C1.Win.C1FlexGrid
         Protected Overridable Sub OnRemoved(item As T)
         End Sub
 
+        Protected Overridable Sub OnAdded(countBefore As Integer)
+        End Sub
+
         Public Property Count As Integer
             Get
                 Return List.Count
             End Get
             Set(value As Integer)
                 If value < 0 Then value = 0
+                Dim before As Integer = List.Count
                 While List.Count < value
                     List.Add(CreateItem())
                 End While
@@ -561,6 +565,7 @@ Namespace C1.Win.C1FlexGrid
                     OnRemoved(it)
                 End While
                 If _fixed > List.Count Then _fixed = List.Count
+                If List.Count > before Then OnAdded(before)
                 Grid.LayoutChanged()
             End Set
         End Property
@@ -626,6 +631,7 @@ Namespace C1.Win.C1FlexGrid
         Public Function Add() As T
             Dim it As T = CreateItem()
             List.Add(it)
+            OnAdded(List.Count - 1)
             Grid.LayoutChanged()
             Return it
         End Function
@@ -633,6 +639,7 @@ Namespace C1.Win.C1FlexGrid
         Public Function Insert(index As Integer) As T
             Dim it As T = CreateItem()
             List.Insert(Math.Max(0, Math.Min(index, List.Count)), it)
+            OnAdded(List.Count - 1)
             Grid.LayoutChanged()
             Return it
         End Function
@@ -676,6 +683,10 @@ Namespace C1.Win.C1FlexGrid
 
         Protected Overrides Sub OnRemoved(item As Row)
             Grid.OnRowRemoved(item)
+        End Sub
+
+        Protected Overrides Sub OnAdded(countBefore As Integer)
+            Grid.OnRowAdded(countBefore)
         End Sub
 
         ''' <summary>Inserts a node row at the given level.</summary>
