@@ -480,4 +480,27 @@ Public Class JobTests
         Assert.Equal("kg", Live("SELECT cUnit FROM Cri WHERE Code='989000000001'"))
         Assert.DoesNotContain("kg", Column("cUnit"))
     End Sub
+    <Fact>
+    Public Sub PrintDialogDrawsThePriceBoxes()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim shot As Drawing.Bitmap = Nothing, colW As Integer, rowH As Integer
+        WhenShown(Of dlgPrintSet)(Sub(d)
+                                      Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridPrice")
+                                      colW = g.Cols(0).Width : rowH = g.Rows(0).HeightDisplay
+                                      shot = New Drawing.Bitmap(g.ClientSize.Width, g.ClientSize.Height)
+                                      Using gr As Drawing.Graphics = Drawing.Graphics.FromImage(shot)
+                                          GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New PaintEventArgs(gr, g.ClientRectangle)})
+                                      End Using
+                                      Click(d, "cmdCancel")
+                                  End Sub)
+        main.mnuFilePrint.PerformClick()
+        ' The first price kind's box is drawn inside its 20-pixel column (no tree indent: no row is a node).
+        Dim colors As New HashSet(Of Integer)
+        For x As Integer = 1 To colW - 4
+            For y As Integer = 2 To rowH - 3
+                colors.Add(shot.GetPixel(x, y).ToArgb())
+            Next
+        Next
+        Assert.True(colors.Count > 1)
+    End Sub
 End Class

@@ -781,11 +781,12 @@ Namespace C1.Win.C1FlexGrid
             Return -2
         End Function
 
+        ''' <summary>A node's own level, one deeper under the node above, -1 above every node (no indent).</summary>
         Private Function NodeLevelOf(row As Integer) As Integer
             For r As Integer = row To 0 Step -1
                 If _rows.List(r)._isNode Then Return If(r = row, _rows.List(r)._level, _rows.List(r)._level + 1)
             Next
-            Return 0
+            Return -1
         End Function
 
         ''' <summary>Dotted outline lines: to the row's own button or text, and down past it where a sibling follows.</summary>
