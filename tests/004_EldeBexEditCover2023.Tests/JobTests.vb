@@ -319,11 +319,11 @@ Public Class JobTests
                 Assert.EndsWith("スタッフモード", gsTitle)
                 Dim rows As Integer
                 ui.OnDialog(Of DialogStaff)(Sub(d)
-                                                 rows = d.Controls.OfType(Of DataGridView)().First().Rows.Count
+                                                 rows = Ctl(Of C1FlexGrid)(d, "grid").Rows.Count
                                                  d.Close()
                                              End Sub)
                 frmMain.GetTlbButton("STAFF").PerformClick()
-                Assert.Equal(12, rows)
+                Assert.Equal(13, rows)
                 Quit()
             Finally
                 File.Delete(Path.Combine(AppDir, "LpStaff"))
