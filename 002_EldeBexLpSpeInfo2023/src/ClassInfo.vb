@@ -1,3 +1,5 @@
+Option Strict Off
+Option Explicit On
 ''' <summary>
 ''' 特殊代価(LpSpe)から呼ばれる参考表示の入口。Info2 の説明と上書き前の代価表を表示する。
 ''' </summary>
