@@ -65,7 +65,7 @@ Partial Friend Class ClassCmap
         End Get
     End Property
 
-#Region "Load"
+#Region "読込み"
     Friend Sub LoadBfStream(ByVal bStream() As Byte)
         ReadCmap(bStream, True, False)
     End Sub
@@ -256,7 +256,7 @@ Partial Friend Class ClassCmap
     End Function
 #End Region
 
-#Region "Lookup"
+#Region "検索"
     ''' <summary>Unicode (hex text) of a CID or code given as hex text, "" when unmapped.</summary>
     Friend Function CidToUnicode(ByVal sCidHex As String) As String
         Dim lCid As Integer

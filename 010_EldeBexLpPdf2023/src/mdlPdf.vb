@@ -8,7 +8,7 @@ Option Explicit On
 ''' </summary>
 Friend Module mdlPdf
 
-#Region "Globals"
+#Region "グローバル変数"
     Friend gclsPdf As ClassPdf
     Friend gclsDecrypt As ClassDecrypt
     Friend gfrmParent As System.Windows.Forms.Form
@@ -76,7 +76,7 @@ Friend Module mdlPdf
     Friend geCmapIDLoadedAdobeJapan1UCS2 As genmCmap
 #End Region
 
-#Region "Structures"
+#Region "構造体"
     ''' <summary>
     ''' One indirect object (indexed by its id), the trailer, or a dictionary written inline in
     ''' another object (added at the end of gtObj when a caller asks for it).
@@ -116,7 +116,7 @@ Friend Module mdlPdf
         End If
     End Sub
 
-#Region "Byte search"
+#Region "バイト検索"
     Friend Function InStrB(ByVal bTarget() As Byte, ByVal sFind As String) As Integer
         Return InStrB(1, bTarget, sFind)
     End Function
@@ -220,10 +220,10 @@ Friend Module mdlPdf
     End Function
 #End Region
 
-#Region "Tokens and values"
-    ''' <summary>PDF token scanner (PdfPig) over lLen bytes of b from lStart.</summary>
-    Private Function NewScanner(ByVal b() As Byte, ByVal lStart As Integer, ByVal lLen As Integer) As UglyToad.PdfPig.Tokenization.Scanner.CoreTokenScanner
-        Return New UglyToad.PdfPig.Tokenization.Scanner.CoreTokenScanner(New UglyToad.PdfPig.Core.MemoryInputBytes(New ReadOnlyMemory(Of Byte)(b, lStart, lLen)),
+#Region "トークンと値"
+    ''' <summary>PDF token scanner (PdfPig) over lLen bytes of bData from lStart.</summary>
+    Private Function NewScanner(ByVal bData() As Byte, ByVal lStart As Integer, ByVal lLen As Integer) As UglyToad.PdfPig.Tokenization.Scanner.CoreTokenScanner
+        Return New UglyToad.PdfPig.Tokenization.Scanner.CoreTokenScanner(New UglyToad.PdfPig.Core.MemoryInputBytes(New ReadOnlyMemory(Of Byte)(bData, lStart, lLen)),
                                                                       False, New UglyToad.PdfPig.Core.StackDepthGuard(256), UglyToad.PdfPig.Tokenization.Scanner.ScannerScope.None, Nothing, True)
     End Function
 
@@ -257,9 +257,9 @@ Friend Module mdlPdf
         Return DicToZokusei(TryCast(ReadBodyToken(mencLatin1.GetBytes(sDic & " "), 0, lStart, lEnd), PdfTokens.DictionaryToken))
     End Function
 
-    Private Function DicToZokusei(ByVal d As PdfTokens.DictionaryToken) As GTypeZokusei()
-        If d Is Nothing Then Return New GTypeZokusei() {}
-        Return d.Data.Select(Function(kv) New GTypeZokusei With {.Name = "/" & kv.Key, .Value = kv.Value}).ToArray()
+    Private Function DicToZokusei(ByVal dicToken As PdfTokens.DictionaryToken) As GTypeZokusei()
+        If dicToken Is Nothing Then Return New GTypeZokusei() {}
+        Return dicToken.Data.Select(Function(kv) New GTypeZokusei With {.Name = "/" & kv.Key, .Value = kv.Value}).ToArray()
     End Function
 
     ''' <summary>Text of the first dictionary at or after lStartPosB, skipping an object header or "trailer".</summary>
@@ -289,19 +289,19 @@ Friend Module mdlPdf
     End Function
 
     ''' <summary>A token as the text callers compare: "/Name", "12", "3 0 R", "(text)", "&lt;hex&gt;".</summary>
-    Private Function TokenToText(ByVal v As Object) As Object
-        If TypeOf v Is PdfTokens.NameToken Then Return "/" & DirectCast(v, PdfTokens.NameToken).Data
-        If TypeOf v Is PdfTokens.NumericToken Then Return DirectCast(v, PdfTokens.NumericToken).Data.ToString(Globalization.CultureInfo.InvariantCulture)
-        If TypeOf v Is PdfTokens.IndirectReferenceToken Then
-            Dim r = DirectCast(v, PdfTokens.IndirectReferenceToken).Data
+    Private Function TokenToText(ByVal vToken As Object) As Object
+        If TypeOf vToken Is PdfTokens.NameToken Then Return "/" & DirectCast(vToken, PdfTokens.NameToken).Data
+        If TypeOf vToken Is PdfTokens.NumericToken Then Return DirectCast(vToken, PdfTokens.NumericToken).Data.ToString(Globalization.CultureInfo.InvariantCulture)
+        If TypeOf vToken Is PdfTokens.IndirectReferenceToken Then
+            Dim r = DirectCast(vToken, PdfTokens.IndirectReferenceToken).Data
             Return r.ObjectNumber & " " & r.Generation & " R"
         End If
-        If TypeOf v Is PdfTokens.HexToken Then Return "<" & DirectCast(v, PdfTokens.HexToken).GetHexString() & ">"
-        If TypeOf v Is PdfTokens.StringToken Then Return "(" & DirectCast(v, PdfTokens.StringToken).Data & ")"
-        If TypeOf v Is PdfTokens.BooleanToken Then Return If(DirectCast(v, PdfTokens.BooleanToken).Data, "true", "false")
-        If TypeOf v Is PdfTokens.NullToken Then Return Nothing
-        If TypeOf v Is PdfTokens.OperatorToken Then Return DirectCast(v, PdfTokens.OperatorToken).Data
-        Return v
+        If TypeOf vToken Is PdfTokens.HexToken Then Return "<" & DirectCast(vToken, PdfTokens.HexToken).GetHexString() & ">"
+        If TypeOf vToken Is PdfTokens.StringToken Then Return "(" & DirectCast(vToken, PdfTokens.StringToken).Data & ")"
+        If TypeOf vToken Is PdfTokens.BooleanToken Then Return If(DirectCast(vToken, PdfTokens.BooleanToken).Data, "true", "false")
+        If TypeOf vToken Is PdfTokens.NullToken Then Return Nothing
+        If TypeOf vToken Is PdfTokens.OperatorToken Then Return DirectCast(vToken, PdfTokens.OperatorToken).Data
+        Return vToken
     End Function
 
     ''' <summary>Parses the dictionary of gtObj(lObjId) once.</summary>
@@ -335,10 +335,10 @@ Friend Module mdlPdf
     End Function
 
     ''' <summary>Turns a token into what callers get; an inline dictionary becomes an object of its own.</summary>
-    Private Function ToCallerValue(ByVal v As Object) As Object
-        If v Is Nothing Then Return Nothing
-        If TypeOf v Is PdfTokens.DictionaryToken Then
-            Dim d As PdfTokens.DictionaryToken = DirectCast(v, PdfTokens.DictionaryToken)
+    Private Function ToCallerValue(ByVal vToken As Object) As Object
+        If vToken Is Nothing Then Return Nothing
+        If TypeOf vToken Is PdfTokens.DictionaryToken Then
+            Dim d As PdfTokens.DictionaryToken = DirectCast(vToken, PdfTokens.DictionaryToken)
             Dim l As Integer = gtObj.Length
             ReDim Preserve gtObj(l)
             gtObj(l).Init()
@@ -349,8 +349,8 @@ Friend Module mdlPdf
             gtObj(l).Compile = True
             Return l & " 0 R"
         End If
-        If TypeOf v Is PdfTokens.ArrayToken Then
-            Dim a = DirectCast(v, PdfTokens.ArrayToken).Data
+        If TypeOf vToken Is PdfTokens.ArrayToken Then
+            Dim a = DirectCast(vToken, PdfTokens.ArrayToken).Data
             ' A one-element array is handed back as its element.
             If a.Count = 1 Then Return ToCallerValue(a(0))
             ' Arrays keep one spare slot after the last element.
@@ -360,7 +360,7 @@ Friend Module mdlPdf
             Next
             Return r
         End If
-        Return TokenToText(v)
+        Return TokenToText(vToken)
     End Function
 
     ''' <summary>Value at a key path such as "/Resources/Font"; references in the path are followed.</summary>
@@ -515,7 +515,7 @@ Friend Module mdlPdf
     End Sub
 #End Region
 
-#Region "Streams"
+#Region "ストリーム"
     ''' <summary>
     ''' Decoded data of stream object lObjId: decrypted when the file is encrypted, then run through
     ''' its /Filter list. Gives an empty array when the object has no stream.
@@ -591,9 +591,9 @@ Friend Module mdlPdf
     End Sub
 
     ''' <summary>Runs the data through the stream's /Filter list (PdfPig's filters); /Filter and /DecodeParms may be references.</summary>
-    Private Function DecodeFilters(ByVal lObjId As Integer, ByVal b() As Byte) As Byte()
+    Private Function DecodeFilters(ByVal lObjId As Integer, ByVal bData() As Byte) As Byte()
         Dim lIndex As Integer
-        If Not FindKey(lObjId, "/Filter", lIndex) Then Return b
+        If Not FindKey(lObjId, "/Filter", lIndex) Then Return bData
         Dim dic As New Dictionary(Of PdfTokens.NameToken, PdfTokens.IToken)
         For Each z As GTypeZokusei In gtObj(lObjId).Zokusei
             Dim v As Object = z.Value
@@ -605,7 +605,7 @@ Friend Module mdlPdf
         Dim d As New PdfTokens.DictionaryToken(dic)
         Dim provider = UglyToad.PdfPig.Filters.DefaultFilterProvider.Instance
         Dim filters = provider.GetFilters(d)
-        Dim m As New Memory(Of Byte)(b)
+        Dim m As New Memory(Of Byte)(bData)
         For i As Integer = 0 To filters.Count - 1
             m = filters(i).Decode(m, d, provider, i)
         Next
