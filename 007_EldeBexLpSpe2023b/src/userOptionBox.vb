@@ -7,28 +7,28 @@ Public Class userOptionBox
 
     Public Event ButtonClick(ByVal sender As Object, ByVal e As EventArgs)
 
-    Private ReadOnly mButtons As New List(Of RadioButton)
-    Private ReadOnly mItemData As New List(Of Integer)
+    Private ReadOnly mlstButtons As New List(Of RadioButton)
+    Private ReadOnly mlstItemData As New List(Of Integer)
     Private mbSetting As Boolean
-    Private Const ITEM_HEIGHT As Integer = 20
+    Private Const mnITEM_HEIGHT As Integer = 20
 
     Public ReadOnly Property ListCount As Integer
         Get
-            Return mButtons.Count
+            Return mlstButtons.Count
         End Get
     End Property
 
     Public Property ListIndex As Integer
         Get
-            For i As Integer = 0 To mButtons.Count - 1
-                If mButtons(i).Checked Then Return i
+            For i As Integer = 0 To mlstButtons.Count - 1
+                If mlstButtons(i).Checked Then Return i
             Next
             Return -1
         End Get
         Set(ByVal value As Integer)
             mbSetting = True
-            For i As Integer = 0 To mButtons.Count - 1
-                mButtons(i).Checked = (i = value)
+            For i As Integer = 0 To mlstButtons.Count - 1
+                mlstButtons(i).Checked = (i = value)
             Next
             mbSetting = False
         End Set
@@ -36,18 +36,18 @@ Public Class userOptionBox
 
     Public ReadOnly Property ItemText(ByVal nIndex As Integer) As String
         Get
-            If nIndex < 0 OrElse nIndex >= mButtons.Count Then Return ""
-            Return mButtons(nIndex).Text
+            If nIndex < 0 OrElse nIndex >= mlstButtons.Count Then Return ""
+            Return mlstButtons(nIndex).Text
         End Get
     End Property
 
     Public Property ItemData(ByVal nIndex As Integer) As Integer
         Get
-            If nIndex < 0 OrElse nIndex >= mItemData.Count Then Return 0
-            Return mItemData(nIndex)
+            If nIndex < 0 OrElse nIndex >= mlstItemData.Count Then Return 0
+            Return mlstItemData(nIndex)
         End Get
         Set(ByVal value As Integer)
-            mItemData(nIndex) = value
+            mlstItemData(nIndex) = value
         End Set
     End Property
 
@@ -60,10 +60,10 @@ Public Class userOptionBox
 
     Public Property ItemEnabled(ByVal nIndex As Integer) As Boolean
         Get
-            Return mButtons(nIndex).Enabled
+            Return mlstButtons(nIndex).Enabled
         End Get
         Set(ByVal value As Boolean)
-            mButtons(nIndex).Enabled = value
+            mlstButtons(nIndex).Enabled = value
         End Set
     End Property
 
@@ -71,28 +71,28 @@ Public Class userOptionBox
         Dim opt As New RadioButton
         opt.AutoCheck = False
         opt.Text = sText
-        opt.SetBounds(0, mButtons.Count * ITEM_HEIGHT, Width, ITEM_HEIGHT)
+        opt.SetBounds(0, mlstButtons.Count * mnITEM_HEIGHT, Width, mnITEM_HEIGHT)
         opt.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
         AddHandler opt.Click, AddressOf Option_Click
-        mButtons.Add(opt)
-        mItemData.Add(0)
+        mlstButtons.Add(opt)
+        mlstItemData.Add(0)
         Controls.Add(opt)
-        Height = mButtons.Count * ITEM_HEIGHT
+        Height = mlstButtons.Count * mnITEM_HEIGHT
     End Sub
 
     Public Sub Clear()
-        For Each opt As RadioButton In mButtons
+        For Each opt As RadioButton In mlstButtons
             Controls.Remove(opt)
             opt.Dispose()
         Next
-        mButtons.Clear()
-        mItemData.Clear()
-        Height = ITEM_HEIGHT
+        mlstButtons.Clear()
+        mlstItemData.Clear()
+        Height = mnITEM_HEIGHT
     End Sub
 
     Private Sub Option_Click(ByVal sender As Object, ByVal e As EventArgs)
         If mbSetting Then Exit Sub
-        ListIndex = mButtons.IndexOf(DirectCast(sender, RadioButton))
+        ListIndex = mlstButtons.IndexOf(DirectCast(sender, RadioButton))
         RaiseEvent ButtonClick(Me, EventArgs.Empty)
     End Sub
 
