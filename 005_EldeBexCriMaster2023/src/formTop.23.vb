@@ -5,7 +5,9 @@ Option Explicit On
 Partial Friend Class formTop
     Inherits System.Windows.Forms.Form
 
-    '分類グリッド：Enter で右隣の（使える）グリッドへ移る（行を全て隠した小分類は飛ばす）
+    '=========================================================================
+    ' 機能：分類グリッドで Enter を押すと右隣の（使える）グリッドへ移る（行を全て隠した小分類は飛ばす）
+    '=========================================================================
     Private Sub gridGroup_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridGroup0.KeyDown, gridGroup1.KeyDown, gridGroup2.KeyDown, gridGroup3.KeyDown
         On Error Resume Next
         Dim CriGrid() As C1FlexGrid = {gridGroup0, gridGroup1, gridGroup2, gridGroup3, gridList}
@@ -23,7 +25,9 @@ Partial Friend Class formTop
         If Err.Number <> 0 Then Err.Clear()
     End Sub
 
-    '一覧のセル編集をデータベースへ書き込む（最後の空行への入力は行の追加）
+    '=========================================================================
+    ' 機能：一覧のセル編集をデータベースへ書き込む（最後の空行への入力は行の追加）
+    '=========================================================================
     Private Sub gridList_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles gridList.AfterEdit
         On Error Resume Next
         Dim sValue As String = ThatsNull(gridList.Item(e.Row, e.Col))
