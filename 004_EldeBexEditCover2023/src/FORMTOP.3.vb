@@ -622,10 +622,10 @@ Partial Friend Class FormTop
                         timerMenuRightAfterProc_Tick(timerMenuRightAfterProc, New EventArgs())
                     End If
                     For nMenuIndex As Integer = 0 To frmMain.mnuEdit.DropDownItems.Count - 1
-                        ' Adding a ToolStripItem to another collection takes it away from its old
-                        ' owner. Index 0 is therefore always the next item still left in the edit
-                        ' menu, and the loop count is read once at the start.
-                        menuRightClick.Items.Add(frmMain.mnuEdit.DropDownItems(0))
+                        ' Inserting a ToolStripItem into another collection takes it away from its old
+                        ' owner (Mono's Add doesn't). Index 0 is therefore always the next item still left
+                        ' in the edit menu, and the loop count is read once at the start.
+                        menuRightClick.Items.Insert(nMenuIndex, frmMain.mnuEdit.DropDownItems(0))
                     Next
                     If menuRightClick.Items.Count > 0 Then
                         ' The menu opens at the click point: the item position plus the mouse

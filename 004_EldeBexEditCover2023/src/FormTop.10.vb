@@ -671,7 +671,7 @@ Partial Friend Class FormTop
                         'コントロールの移動が可能。
                         '名前があっていればEnabledも反映されているみたい
                         '
-                        frmMain.mnuEdit.DropDownItems.Add(Me.menuRightClick.Items(0))
+                        frmMain.mnuEdit.DropDownItems.Insert(frmMain.mnuEdit.DropDownItems.Count, Me.menuRightClick.Items(0))
                     Next
                 Else
                     'NOP

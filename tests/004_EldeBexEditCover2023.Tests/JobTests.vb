@@ -120,6 +120,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub RightClickMenuShowsTheEditItems()
+        Using ui As New Ui
+            Start(ui)
+            Dim u = Item(99)
+            Click(u)
+            Dim n = frmMain.mnuEdit.DropDownItems.Count
+            Raise(u, "MouseUp", New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
+            Dim menu = TryCast(frmMain.mnuEditItemCopy.Owner, ContextMenuStrip)
+            Assert.True(menu IsNot Nothing AndAlso menu.Visible)
+            Assert.Equal(n, menu.Items.Count)
+            frmMain.mnuEditItemCopy.PerformClick()
+            Assert.Equal(2, Items().Count(Function(x) x.Visible AndAlso x.Data = u.Data))
+            ' The items go back to the edit menu on the form's timer.
+            Dim t = Now.AddSeconds(5)
+            Do Until frmMain.mnuEdit.DropDownItems.Count = n OrElse Now > t
+                Application.DoEvents()
+            Loop
+            Assert.Same(frmMain.mnuEdit.DropDown, frmMain.mnuEditItemCopy.Owner)
+            Assert.Equal(n, frmMain.mnuEdit.DropDownItems.Count)
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EditMenuLaysOutTheSelection()
         Using ui As New Ui
             Start(ui)
