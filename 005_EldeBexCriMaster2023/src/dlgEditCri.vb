@@ -295,8 +295,8 @@ Friend Class dlgEditCri
             If Len(sErr) = 0 Then sErr = CheckNameError(ThatsNull(.Item(.Rows.Count - 1, 1)), True, 255)
             If Len(sErr) > 0 Then
                 MsgBox(sErr, MsgBoxStyle.Critical, "入力エラー")
-                ' cmdOK carries DialogResult OK. Resetting it to None here keeps the dialog open
-                ' so the input can be corrected.
+                ' cmdOK carries no DialogResult (Mono starts closing the moment one is set), so
+                ' the dialog stays open and the input can be corrected.
                 Me.DialogResult = System.Windows.Forms.DialogResult.None
             Else
                 mbCancel = False
@@ -348,7 +348,7 @@ Friend Class dlgEditCri
     Private Sub dlgEditCri_FormClosing(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
 
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso DialogResult = DialogResult.None Then
             ' The window close box counts as cancel, the same as the Cancel button.
             mbCancel = True
         End If

@@ -83,8 +83,8 @@ Friend Class dlgPriceName
                         .Row = iRow
                         .Focus()
                         VB.MsgBox(sErrMsg, VB.MsgBoxStyle.OkOnly + VB.MsgBoxStyle.Critical, "入力エラー")
-                        ' cmdOK has DialogResult OK. Resetting it to None keeps the dialog open so
-                        ' the too-long name can be corrected.
+                        ' cmdOK carries no DialogResult (Mono starts closing the moment one is set),
+                        ' so the dialog stays open and the too-long name can be corrected.
                         DialogResult = System.Windows.Forms.DialogResult.None
                         Exit Sub
                     End If
@@ -140,7 +140,7 @@ Friend Class dlgPriceName
     Private Sub dlgPriceName_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
         ' For this close reason, ShowForm returns False even if names were changed.
-        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing AndAlso DialogResult = DialogResult.None Then
             mbCancel = True
         End If
         If Err.Number <> 0 Then Err.Clear()

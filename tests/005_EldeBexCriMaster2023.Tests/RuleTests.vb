@@ -29,4 +29,43 @@ Public Class RuleTests
         Assert.True(refused)
         Assert.Equal("コード番号が重複禁止です。", said.Single())
     End Sub
+
+    <Fact>
+    Public Sub PriceNameDialogStaysOpenAfterItsLengthCheck()
+        Dim said As List(Of String) = Nothing
+        WhenShown(Of dlgPriceName)(Sub(d)
+                                       Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridCriName")
+                                       Type(g, 4, 1, "福岡")
+                                       Type(g, 6, 1, New String("長"c, 70))
+                                       said = Answer(DialogResult.OK)
+                                       Click(d, "cmdOK")
+                                       WhenShown(Of dlgPriceName)(Sub(d2)
+                                                                      Type(g, 6, 1, "仙台")
+                                                                      Click(d2, "cmdOK")
+                                                                  End Sub)
+                                   End Sub)
+        main.mnuEditPriceName.PerformClick()
+        Assert.Equal("単価6の名称が長すぎます。", said.Single())
+        Assert.Equal({"福岡", "仙台"}, {gsPriceName(3), gsPriceName(5)})
+    End Sub
+
+    <Fact>
+    Public Sub AddDialogStaysOpenAfterItsNameCheck()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim said As List(Of String) = Nothing
+        WhenShown(Of dlgEditCri)(Sub(d)
+                                     Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                                     Type(g, 0, 1, "")
+                                     Type(g, 3, 1, "4800")
+                                     said = Answer(DialogResult.OK)
+                                     Click(d, "cmdOK")
+                                     WhenShown(Of dlgEditCri)(Sub(d2)
+                                                                  Type(g, 0, 1, "割栗石")
+                                                                  Click(d2, "cmdOK")
+                                                              End Sub)
+                                 End Sub)
+        main.mnuEditLineAdd.PerformClick()
+        Assert.Equal("名称を入力してください。", said.Single())
+        Assert.Equal("4800", Live("SELECT Price1 FROM Cri WHERE cName='割栗石'"))
+    End Sub
 End Class
