@@ -454,7 +454,7 @@ L1:
 		On Error Resume Next
 
 		' Closing from the title bar also counts as a cancel.
-		If eventArgs.CloseReason = CloseReason.UserClosing Then
+		If eventArgs.CloseReason = CloseReason.UserClosing AndAlso DialogResult = DialogResult.None Then
 			'[閉じる]ボタンをクリックしたため
 			'フォームを閉じようとしている
 
@@ -640,8 +640,8 @@ L1:
 
 		If Ret <> "" Then
 			MsgBox(Ret)
-			' cmdOK carries DialogResult.OK from the designer. Resetting it to None keeps the
-			' dialog open so the entry can be corrected.
+			' cmdOK carries no DialogResult (Mono starts closing the moment one is set), so
+			' the dialog stays open and the entry can be corrected.
 			Me.DialogResult = System.Windows.Forms.DialogResult.None
 		Else
 			' The codes and texts are rebuilt from the controls only after every check has passed.

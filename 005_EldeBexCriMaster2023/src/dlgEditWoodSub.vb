@@ -249,7 +249,7 @@ Friend Class dlgEditWoodSub
 		
 		' Closing from the title bar or with Alt+F4 is recorded as a cancel, like the Cancel
 		' button.
-		If e.CloseReason = CloseReason.UserClosing Then
+		If e.CloseReason = CloseReason.UserClosing AndAlso DialogResult = DialogResult.None Then
 			mbCancel = True
 		End If
 		
@@ -264,8 +264,8 @@ Friend Class dlgEditWoodSub
 		
 		If strErr <> "" Then
 			MsgBox(strErr)
-			' The OK button's DialogResult is OK, so None is needed here to keep the dialog open
-			' after an error.
+			' The OK button carries no DialogResult (Mono starts closing the moment one is set),
+			' so the dialog stays open after an error.
 			Me.DialogResult = Windows.Forms.DialogResult.None
 		Else
 			

@@ -177,7 +177,7 @@ Friend Class dlgFileOpen
 
         On Error Resume Next
 
-        If e.CloseReason = CloseReason.UserClosing Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso DialogResult = DialogResult.None Then
             mbCancel = True
         End If
 
