@@ -128,10 +128,10 @@ Err_Renamed:
         fra1.Visible = (iType = 1)
         fra2.Visible = (iType = 2)
 
-        ' On the search tab the OK button gets no automatic DialogResult. Enter in the search
-        ' boxes can then run a search instead of closing.
+        ' The OK button gets no automatic DialogResult (Mono starts closing the moment one is set,
+        ' before ButtonOK_Click can keep the dialog open). Enter in the search boxes can then run
+        ' a search instead of closing.
         If iType = 0 Or iType = 1 Then
-            ButtonOK.DialogResult = Windows.Forms.DialogResult.OK
             mnFindStop = VbMsgBoxResult.Ok
         Else
             ButtonOK.DialogResult = System.Windows.Forms.DialogResult.None

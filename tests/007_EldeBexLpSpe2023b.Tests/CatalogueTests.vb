@@ -100,4 +100,37 @@ Public Class CatalogueTests
         Assert.Equal("0101000001", sMade)
     End Sub
 
+    <Fact>
+    Public Sub UnitCheckCancelledAfterATabChange_KeepsTheCatalogueOpen()
+        Dim sDir As String = MakeDatabases()
+        Dim spe As ClassSpecialB = NewSpe(sDir)
+        OnForm(Of FormSpe)(
+            Sub(f)
+                Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
+                OnForm(Of FormIntoCri)(
+                    Sub(c)
+                        Dim t = Ctl(Of TabControl)(c, "tabPage")
+                        For Each sTag As String In {"FIND", "CRI"}
+                            t.SelectedTab = t.TabPages.Cast(Of TabPage).Single(Function(p) CStr(p.Tag) = sTag)
+                        Next
+                        Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup0").Row = 1   ' 労務単価
+                        Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup3").Row = 2   ' 特殊作業員 (人 ≠ 回)
+                        OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonCancel"))
+                        Click(c, "ButtonOK")
+                        OnForm(Of FormIntoCri)(Sub(c2)
+                                                   OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))
+                                                   Click(c2, "ButtonOK")
+                                               End Sub)
+                    End Sub)
+                Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
+                Invoke(g, "OnDoubleClick", EventArgs.Empty)
+                Click(f, "ButtonOK")
+            End Sub)
+        Dim sCode As String
+        Using parent As New Form
+            sCode = spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
+        End Using
+        Assert.Contains("8101000001", Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT substr(Code,1,10) FROM Val150s WHERE ValCode='" & sCode & "'"))
+    End Sub
+
 End Class
