@@ -371,6 +371,8 @@ Friend Class FormCheckMultipleBook
 		' Hide rather than Close ends ShowDialog but keeps the form, so the caller can still read
 		' the checks.
 		Me.Hide()
+		' Mono re-enables the forms its ShowDialog disabled only when DialogResult is set.
+		DialogResult = DialogResult.OK
 
 		If Err.Number <> 0 Then Err.Clear()
 	End Sub

@@ -77,6 +77,8 @@ Friend Class FormAskAnalyzePage
         ' Hide instead of Close keeps the form alive so the caller can still read the page
         ' properties.
         Me.Hide()
+        ' Mono re-enables the forms its ShowDialog disabled only when DialogResult is set.
+        DialogResult = DialogResult.OK
 
         If (Err.Number <> 0) Then
             Err.Clear()

@@ -391,6 +391,8 @@ Friend Class FormCheckMultipleBook
         ' The form is hidden rather than closed, so ShowDialog returns while the grids stay
         ' readable for CheckMultipleBook.
         Me.Hide()
+        ' Mono re-enables the forms its ShowDialog disabled only when DialogResult is set.
+        DialogResult = DialogResult.OK
         If Err.Number Then Err.Clear()
     End Sub
 

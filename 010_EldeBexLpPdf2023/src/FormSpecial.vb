@@ -11,6 +11,8 @@ Friend Class FormSpecial
 		On Error Resume Next
 		
 		Me.Visible = False
+		' Mono re-enables the forms its ShowDialog disabled only when DialogResult is set.
+		DialogResult = DialogResult.OK
 	End Sub
 	
 	Friend Sub ShowMethod0(ByVal nTargetReport As Integer) 

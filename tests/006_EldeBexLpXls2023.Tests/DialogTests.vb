@@ -87,6 +87,31 @@ Public Class DialogTests
         Assert.Equal("内訳表 - 1つ目", GetXmlSettingStr(d & "a.xml", "MultiBook", "Checked"))
     End Sub
 
+    ''' <summary>Two books without automatic selection: the choice of books shows over the host's window, and its OK
+    ''' gives that window back.</summary>
+    <Fact>
+    Sub ChoiceOfBooksGivesTheHostItsWindowBack()
+        Dim d As String = TempDir()
+        Dim f As String = Book(d & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!4,0=   直接工事費計",
+            "内訳表!5,0=   工事費計", "内訳表!6,0= 舗装工事", "内訳表!6,1=1", "内訳表!6,2=式")
+        Dim shown As Boolean
+        WhenShown(Of FormCheckMultipleBook)(Sub(frm)
+                                                 shown = True
+                                                 Dim g = Ctl(Of C1FlexGrid)(frm, "gridHead")
+                                                 g.SetCellCheck(g.Rows.Fixed, 0, CheckEnum.Checked)
+                                                 Ctl(Of Button)(frm, "cmdOK").PerformClick()
+                                             End Sub)
+        ' My.Application describes the library's folder (where LandSetting.xml is), not the test host's.
+        GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Global.EldeBex.LpXls2023.My.MyProject.Application, New ApplicationServices.AssemblyInfo(GetType(ClassXls).Assembly))
+        Using host As New Form
+            host.Show()
+            Dim xls As New ClassXls With {.MLAppPath = AppDomain.CurrentDomain.BaseDirectory}
+            xls.XlsToMdb(f, WorkDb(d), "9170001", 0, host)
+            Assert.True(shown)
+            Assert.True(host.Enabled)
+        End Using
+    End Sub
+
     ''' <summary>An unknown definition ID returns 999 and leaves the work tables emptied.</summary>
     <Fact>
     Sub RejectsAnUnknownDefinition()

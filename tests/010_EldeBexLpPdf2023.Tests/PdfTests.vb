@@ -11,7 +11,8 @@ Public Class PdfTests
     Private Shared ReadOnly RowsA()() As String = {New String() {"コンクリート", "18-8-40", "12.5", "m3", "100"}, New String() {"型枠", "普通", "30", "m2", "80"}}
 
     Private Function Convert(pdf() As Byte, Optional defEdit As Func(Of String, String) = Nothing, Optional flag As Integer = 0,
-                             Optional answer As Action(Of Form) = Nothing, Optional setup As Action(Of ClassPdf) = Nothing) As ClassPdf
+                             Optional answer As Action(Of Form) = Nothing, Optional setup As Action(Of ClassPdf) = Nothing,
+                             Optional host As Form = Nothing) As ClassPdf
         Directory.CreateDirectory(mDir)
         Dim sPdf As String = Path.Combine(mDir, "doc.pdf"), sDef As String = Path.Combine(mDir, "doc.def")
         File.WriteAllBytes(sPdf, pdf)
@@ -24,7 +25,7 @@ Public Class PdfTests
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not f.Visible Then Continue For
+                                       If Not f.Visible OrElse f Is host Then Continue For
                                        If f.GetType().Name = "MessageBoxForm" Then
                                            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                            mMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
@@ -38,7 +39,7 @@ Public Class PdfTests
                                    Next
                                End Sub
             t.Start()
-            cls.PdfToMdb(sPdf, sDef, mDir, flag, Nothing)
+            cls.PdfToMdb(sPdf, sDef, mDir, flag, host)
         End Using
         Return cls
     End Function
@@ -50,6 +51,19 @@ Public Class PdfTests
     ''' <summary>Variant of the rules that asks the page range and reads a report only on the pages asked.</summary>
     Private Shared Function AskPage(s As String) As String
         Return s.Replace("ROUNDTJY=2", "ROUNDTJY=2" & vbTab & "ASKANALYZEPAGE").Replace("PROC_INSTR", "PROC_INSTR" & vbLf & vbTab & vbTab & vbTab & vbTab & "PROC_ISANALYZEPAGE" & vbLf & vbTab & vbTab & vbTab & vbTab & "PROC_AND")
+    End Function
+
+    ''' <summary>Variant of the rules that splits the pages into books at each heading with 工事.</summary>
+    Private Shared Function Books(s As String) As String
+        Return s & vbTab & vbTab & "BODYDELIMITER" & vbLf & vbTab & vbTab & vbTab & "JOKEN" & vbLf & vbTab & vbTab & vbTab & vbTab & "VALUE_TEXT" & vbLf &
+               vbTab & vbTab & vbTab & vbTab & "STR_'工事'" & vbLf & vbTab & vbTab & vbTab & vbTab & "PROC_INSTR" & vbLf & vbTab & vbTab & vbTab & "VALUE" & vbLf &
+               vbTab & vbTab & vbTab & vbTab & "CONST_BODYDELIMITER_HEADTOP" & vbLf
+    End Function
+
+    ''' <summary>Variant of the rules that asks special prices (FormSpecial), with the unit column read as TEMP1.</summary>
+    Private Shared Function Special(s As String) As String
+        Return s.Replace(vbTab & "BODYINFO", vbTab & vbTab & "SPECIAL" & vbLf & vbTab & vbTab & vbTab & "VALUE" & vbLf & vbTab & vbTab & vbTab & vbTab & "CONST_SPECIAL_KokudokoutuusyouT" & vbLf & vbTab & "BODYINFO") &
+               s.Substring(s.IndexOf(vbTab & vbTab & "HUNIT")).Replace("HUNIT", "TEMP1").Replace("410,500", "500,560")
     End Function
 
     Private Shared Function TwoPages() As Byte()
@@ -84,12 +98,32 @@ Public Class PdfTests
         Assert.Equal({"B工事", "型枠"}, Col(cls, "hName"))
     End Sub
 
+    <Theory>
+    <InlineData("FormAskAnalyzePage")>
+    <InlineData("FormCheckMultipleBook")>
+    <InlineData("FormSpecial")>
+    Public Sub Dialog_GivesTheHostItsWindowBack(dialog As String)
+        Using host As New Form
+            host.Show()
+            Dim pdf As Byte() = If(dialog = "FormSpecial", TestPdf.Build({TestPdf.UtiwakePage(RowsA)}), TwoPages())
+            Dim rules As New Dictionary(Of String, Func(Of String, String)) From {{"FormAskAnalyzePage", AddressOf AskPage}, {"FormCheckMultipleBook", AddressOf Books}, {"FormSpecial", AddressOf Special}}
+            Dim shown As New List(Of String)
+            Convert(pdf, rules(dialog), answer:=Sub(f)
+                                            shown.Add(f.GetType().Name)
+                                            Dim book = TryCast(f, FormCheckMultipleBook)
+                                            If book IsNot Nothing Then book.vsgHead.SetCellCheck(book.vsgHead.Rows.Count - 1, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
+                                            Dim ok As Button = CType(f.Controls.Find("cmdOK", True).Single(), Button)
+                                            f.BeginInvoke(Sub() ok.PerformClick())
+                                        End Sub, host:=host)
+            Assert.Equal({dialog}, shown.Distinct())
+            Assert.True(host.Enabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CheckMultipleBook_WantsOneBookCheckedAndDropsTheUncheckedOne()
         Dim n As Integer = 0
-        Dim cls = Convert(TwoPages(), Function(s) s & vbTab & vbTab & "BODYDELIMITER" & vbLf & vbTab & vbTab & vbTab & "JOKEN" & vbLf & vbTab & vbTab & vbTab & vbTab & "VALUE_TEXT" & vbLf &
-                                                  vbTab & vbTab & vbTab & vbTab & "STR_'工事'" & vbLf & vbTab & vbTab & vbTab & vbTab & "PROC_INSTR" & vbLf & vbTab & vbTab & vbTab & "VALUE" & vbLf &
-                                                  vbTab & vbTab & vbTab & vbTab & "CONST_BODYDELIMITER_HEADTOP" & vbLf,
+        Dim cls = Convert(TwoPages(), AddressOf Books,
                           answer:=Sub(f)
                                       Dim m = DirectCast(f, FormCheckMultipleBook)
                                       n += 1
@@ -104,8 +138,7 @@ Public Class PdfTests
     Public Sub FormSpecial_TakesNumbersOnlyAndSpreadsThePriceByRatio()
         Dim bRefused As Boolean
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}),
-                          Function(s) s.Replace(vbTab & "BODYINFO", vbTab & vbTab & "SPECIAL" & vbLf & vbTab & vbTab & vbTab & "VALUE" & vbLf & vbTab & vbTab & vbTab & vbTab & "CONST_SPECIAL_KokudokoutuusyouT" & vbLf & vbTab & "BODYINFO") &
-                                      s.Substring(s.IndexOf(vbTab & vbTab & "HUNIT")).Replace("HUNIT", "TEMP1").Replace("410,500", "500,560"),
+                          AddressOf Special,
                           answer:=Sub(f)
                                       Dim sp = DirectCast(f, FormSpecial)
                                       sp.cmdShowStand.PerformClick()
