@@ -123,6 +123,7 @@ Partial Class dlgCalcPrice
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.CancelButton = Me.cmdClose
 		Me.ClientSize = New System.Drawing.Size(561, 438)
+		Me.Text = "複合単価計算"
 		Me.ControlBox = False
 		Me.Controls.Add(Me.cmdClose)
 		Me.Controls.Add(Me.cmdDel)
@@ -139,7 +140,6 @@ Partial Class dlgCalcPrice
 		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.ShowInTaskbar = False
 		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-		Me.Text = "複合単価計算"
 		CType(Me.gridVal, System.ComponentModel.ISupportInitialize).EndInit()
 		Me.ResumeLayout(False)
 		Me.PerformLayout()

@@ -580,6 +580,7 @@ Partial Class DialogCoverEditItem
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.CancelButton = Me.ButtonCancel
 		Me.ClientSize = New System.Drawing.Size(756, 504)
+		Me.Text = "表紙項目編集"
 		Me.ControlBox = False
 		Me.Controls.Add(Me.ButtonOK)
 		Me.Controls.Add(Me.ButtonCancel)
@@ -595,7 +596,6 @@ Partial Class DialogCoverEditItem
 		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.ShowInTaskbar = False
 		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-		Me.Text = "表紙項目編集"
 		Me.GroupCoverItem.ResumeLayout(False)
 		Me.GroupCoverItem.PerformLayout()
 		CType(Me.GridTitle, System.ComponentModel.ISupportInitialize).EndInit()

@@ -160,6 +160,7 @@ Partial Class FormCheckMultipleBook
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.ClientSize = New System.Drawing.Size(654, 555)
+        Me.Text = "解析する設計書の選択"
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdOK)
         Me.Controls.Add(Me.cmdOpenXlsViewer)
@@ -178,7 +179,6 @@ Partial Class FormCheckMultipleBook
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "解析する設計書の選択"
         CType(Me.gridLower, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.gridHead, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

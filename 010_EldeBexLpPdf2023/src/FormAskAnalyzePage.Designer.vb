@@ -154,6 +154,7 @@ Partial Class FormAskAnalyzePage
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.ClientSize = New System.Drawing.Size(233, 166)
+        Me.Text = "解析範囲設定"
         Me.ControlBox = False
         Me.Controls.Add(Me.txtEnd)
         Me.Controls.Add(Me.txtBegin)
@@ -172,7 +173,6 @@ Partial Class FormAskAnalyzePage
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "解析範囲設定"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -162,6 +162,7 @@
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.ClientSize = New System.Drawing.Size(654, 555)
+		Me.Text = "解析する設計書の選択"
 		Me.ControlBox = False
 		Me.Controls.Add(Me.cmdOK)
 		Me.Controls.Add(Me.cmdOpenPDFViewer)
@@ -180,7 +181,6 @@
 		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.ShowInTaskbar = False
 		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-		Me.Text = "解析する設計書の選択"
 		CType(Me.vsg, System.ComponentModel.ISupportInitialize).EndInit()
 		CType(Me.vsgHead, System.ComponentModel.ISupportInitialize).EndInit()
 		Me.ResumeLayout(False)

@@ -154,11 +154,14 @@ Public Class JobTests
         Using ui As New Ui
             Dim f As frmMain = Start()
             Dim price = Function(t As String, c As String) Live("SELECT ValPrice1 FROM " & t & " WHERE Code='" & c & "'")
+            Dim closeShown As Boolean
             ui.OnDialog(Of dlgCalcPrice)(Sub(d)
+                closeShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "cmdClose").Bounds)
                 Ctl(Of Button)(d, "cmdCalc").PerformClick()
                 d.Close()
             End Sub)
             f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
+            Assert.True(closeShown)
             ' Labour/machine from LpCri Cri, a same-table composite, a Val190 composite and a Woody price.
             Assert.Equal(1100D, CDec(price("Val150", "1501000000100010")))
             Assert.Equal(5250D, CDec(price("Val150", "1501000000300010")))

@@ -251,8 +251,10 @@ Public Class JobTests
     Public Sub CoverItemEditorAddsItemsAndSavesWording()
         Using ui As New Ui
             Start(ui)
+            Dim okShown As Boolean
             ui.OnDialog(Of DialogCoverEditItem)(
                 Sub(d)
+                    okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "ButtonOK").Bounds)
                     Ctl(Of TabControl)(d, "vstTab").SelectedIndex = 2
                     ui.OnInputBox("現場代理人")
                     Ctl(Of Button)(d, "ButtonExAdd").PerformClick()
@@ -265,6 +267,7 @@ Public Class JobTests
                     Ctl(Of Button)(d, "ButtonOK").PerformClick()
                 End Sub)
             frmMain.mnuViewCoverItems_Click(Nothing, EventArgs.Empty)
+            Assert.True(okShown)
             Assert.Equal("現場代理人", Scalar(CoverMdb, "SELECT Name FROM CoverItem WHERE CoverID=100"))
             Assert.Equal("工事件名", Scalar(CoverMdb, "SELECT Name FROM CoverItem WHERE CoverID=9"))
             Assert.Contains("<消費税表示含まず>税別</消費税表示含まず>", File.ReadAllText(Path.Combine(AppDir, "LandSetting.xml")))

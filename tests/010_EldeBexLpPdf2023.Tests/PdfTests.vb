@@ -87,13 +87,16 @@ Public Class PdfTests
     <Fact>
     Public Sub AskAnalyzePage_RefusesABeginPageBelowOneThenReadsOnlyTheRangeAsked()
         Dim n As Integer = 0
+        Dim okShown As Boolean
         Dim cls = Convert(TwoPages(), AddressOf AskPage, answer:=Sub(f)
                                                                     Dim a = DirectCast(f, FormAskAnalyzePage)
                                                                     n += 1
+                                                                    okShown = a.ClientRectangle.Contains(a.cmdOK.Bounds)
                                                                     a.txtBegin.Text = If(n = 1, "0", "2")
                                                                     a.txtEnd.Text = "2"
                                                                     f.BeginInvoke(Sub() a.cmdOK.PerformClick())
                                                                 End Sub)
+        Assert.True(okShown)
         Assert.Equal({"開始ページにマイナスの値は設定できません"}, mMessages)
         Assert.Equal({"B工事", "型枠"}, Col(cls, "hName"))
     End Sub
@@ -123,13 +126,16 @@ Public Class PdfTests
     <Fact>
     Public Sub CheckMultipleBook_WantsOneBookCheckedAndDropsTheUncheckedOne()
         Dim n As Integer = 0
+        Dim okShown As Boolean
         Dim cls = Convert(TwoPages(), AddressOf Books,
                           answer:=Sub(f)
                                       Dim m = DirectCast(f, FormCheckMultipleBook)
                                       n += 1
+                                      okShown = m.ClientRectangle.Contains(m.cmdOK.Bounds)
                                       If n = 2 Then m.vsgHead.SetCellCheck(m.vsgHead.Rows.Count - 1, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
                                       f.BeginInvoke(Sub() m.cmdOK.PerformClick())
                                   End Sub)
+        Assert.True(okShown)
         Assert.Equal({"取り込む内訳書を上表から選択してください"}, mMessages)
         Assert.Equal({"B工事", "型枠"}, Col(cls, "hName"))
     End Sub
