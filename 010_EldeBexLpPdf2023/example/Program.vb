@@ -21,6 +21,8 @@ Module Program
         mclsPdf.ProcInitialize()
         mclsPdf.MLAppPath = sAppPath
         Using frmParent As New Form
+            ' 親アプリの主画面の代わり（ダイアログは親の中央に出る）。
+            frmParent.Bounds = Screen.PrimaryScreen.WorkingArea
             mclsPdf.PdfToMdb(IO.Path.GetFullPath(args(0)), IO.Path.GetFullPath(args(1)), IO.Path.GetTempPath(), If(args.Length > 2, CInt(Val(args(2))), 0), frmParent)
         End Using
         For Each dr As DataRow In mclsPdf.DataHead.Rows
