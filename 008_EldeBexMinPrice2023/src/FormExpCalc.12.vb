@@ -160,6 +160,9 @@ Partial Friend Class FormExpCalc
         DispInit() 'テンプフォームの初期表示設定
 
         'MainFormのＳａｖｅ
+        ' The layouts read TabMainPage0/1.Top as the height of the tab headers. Windows makes the tab's window when its
+        ' page area is asked for; Mono places the pages below the headers only once the window is made.
+        Dim hTabMain As IntPtr = TabMain.Handle
         ResizeMain()
 
         ' ReadData loads the saved choices after DispInit has built the controls, and the calls

@@ -341,7 +341,10 @@ Public Class JobTests
         Try
             ConstInfo(f, "10000000")
             Dim shown As Boolean = False
+            Dim inside As Boolean = False
             ExpMain(f, Sub(x)
+                           Dim b As Button = Ctl(Of Button)(x, "ButtonKikiKansetu")
+                           inside = b.Parent.ClientRectangle.Contains(b.Bounds)
                            Assert.False(Ctl(Of Button)(x, "ButtonKikiKansetu").Enabled)
                            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of CheckBox)(x, "CheckKikiKansetu"), {EventArgs.Empty})
                            WhenShown(Of DialogExpCalcKiki)(Sub(d)
@@ -350,6 +353,7 @@ Public Class JobTests
                            Click(x, "ButtonKikiKansetu")
                        End Sub)
             Assert.True(shown)
+            Assert.True(inside)
             Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
         Finally
             Finish(f)
