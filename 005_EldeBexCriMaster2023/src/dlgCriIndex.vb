@@ -336,8 +336,6 @@ Friend Class dlgCriIndex
                 End If
             End If
         Next
-        ' The grids are scaled after the form's own scaling has already laid them out.
-        dlgCriIndex_Resize(Me, eventArgs)
 
         ' Under On Error Resume Next, any error above leaves Err set. It is shown only in staff
         ' mode and then cleared.
