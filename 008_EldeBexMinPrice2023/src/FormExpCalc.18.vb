@@ -188,7 +188,7 @@ Partial Friend Class FormExpCalc
             oRect.Y = oRect.Y + oRect.Height + 2
             ' The button sits 2px under the check box, indented 16px to line up with the box's
             ' text.
-            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 21)
         End If
 
         'その他欄gridotherを非表示とする
@@ -397,7 +397,7 @@ Partial Friend Class FormExpCalc
             CheckKikiKansetu.SetBounds(oRect.X, oRect.Y, oRect.Width, oRect.Height)
             '---------------ボタン-----------------
             oRect.Y = oRect.Y + oRect.Height + 2
-            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 21)
         End If
 
         'その他欄gridotherを非表示とする
@@ -568,7 +568,7 @@ Partial Friend Class FormExpCalc
             CheckKikiKansetu.SetBounds(oRect.X, oRect.Y, oRect.Width, oRect.Height)
             '---------------ボタン-----------------
             oRect.Y = oRect.Y + oRect.Height + 2
-            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(oRect.X + 16, oRect.Y, 120, 21)
         End If
 
         'その他欄gridotherを非表示とする

@@ -388,7 +388,7 @@ Partial Friend Class FormExpCalc
             CheckKikiKansetu.SetBounds(MyRect.X, MyRect.Y, MyRect.Width, MyRect.Height)
             MyRect.Y = MyRect.Y + MyRect.Height + 2
             ' The button sits directly under the check box, indented 16 px.
-            ButtonKikiKansetu.SetBounds(MyRect.X + 16, MyRect.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(MyRect.X + 16, MyRect.Y, 120, 21)
         End If
 
         'その他グリッドを非表示

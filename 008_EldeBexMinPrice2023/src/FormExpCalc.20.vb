@@ -110,7 +110,7 @@ Partial Friend Class FormExpCalc
 			rctPos.Y += rctPos.Height + 2
 			' The button sits under its checkbox, indented 16 px so it lines up past the check
 			' glyph.
-			ButtonKikiKansetu.SetBounds(rctPos.X + 16, rctPos.Y, 120, 20)
+			ButtonKikiKansetu.SetBounds(rctPos.X + 16, rctPos.Y, 120, 21)
 		End If
 
 		' GridOther is not part of this layout and is always hidden here.
@@ -223,7 +223,7 @@ Partial Friend Class FormExpCalc
 		If ThatsNull(CheckKikiKansetu.Tag) = "1" Then
 			CheckKikiKansetu.SetBounds(rctPos.X, rctPos.Y, rctPos.Width, rctPos.Height)
 			rctPos.Y += rctPos.Height + 2
-			ButtonKikiKansetu.SetBounds(rctPos.X + 16, rctPos.Y, 120, 20)
+			ButtonKikiKansetu.SetBounds(rctPos.X + 16, rctPos.Y, 120, 21)
 		End If
 
 		GridOther.Visible = False

@@ -295,7 +295,7 @@ Partial Friend Class FormExpCalc
         If ThatsNull(CheckKikiKansetu.Tag) = "1" Then
             CheckKikiKansetu.SetBounds(pos.X, pos.Y, pos.Width, pos.Height)
             pos.Y = pos.Y + pos.Height + 2
-            ButtonKikiKansetu.SetBounds(pos.X + 16, pos.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(pos.X + 16, pos.Y, 120, 21)
         End If
         ' Only ResizeUser2016 shows GroupOther's grid. The other layouts hide it.
         GridOther.Visible = True
@@ -426,7 +426,7 @@ Partial Friend Class FormExpCalc
         If ThatsNull(CheckKikiKansetu.Tag) = "1" Then
             CheckKikiKansetu.SetBounds(pos.X, pos.Y, pos.Width, pos.Height)
             pos.Y = pos.Y + pos.Height + 2
-            ButtonKikiKansetu.SetBounds(pos.X + 16, pos.Y, 120, 20)
+            ButtonKikiKansetu.SetBounds(pos.X + 16, pos.Y, 120, 21)
         End If
         GridOther.Visible = False
         

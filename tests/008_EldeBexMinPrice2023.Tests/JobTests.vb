@@ -342,11 +342,15 @@ Public Class JobTests
             ConstInfo(f, "10000000")
             Dim shown As Boolean = False
             Dim inside As Boolean = False
+            Dim caption As Boolean = False
             ExpMain(f, Sub(x)
                            Dim b As Button = Ctl(Of Button)(x, "ButtonKikiKansetu")
                            inside = b.Parent.ClientRectangle.Contains(b.Bounds)
                            Assert.False(Ctl(Of Button)(x, "ButtonKikiKansetu").Enabled)
                            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl(Of CheckBox)(x, "CheckKikiKansetu"), {EventArgs.Empty})
+                           Dim bmp As New Drawing.Bitmap(b.Width, b.Height)
+                           b.DrawToBitmap(bmp, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
+                           caption = Enumerable.Range(4, b.Width - 8).Any(Function(px) Enumerable.Range(4, b.Height - 8).Any(Function(py) bmp.GetPixel(px, py).GetBrightness() < 0.3))
                            WhenShown(Of DialogExpCalcKiki)(Sub(d)
                                                                shown = True : Click(d, "cmdOK")
                                                            End Sub)
@@ -354,6 +358,8 @@ Public Class JobTests
                        End Sub)
             Assert.True(shown)
             Assert.True(inside)
+            ' The button draws its caption at the height its layout gives it (Mono draws no line of text that does not fit whole).
+            Assert.True(caption)
             Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
         Finally
             Finish(f)
