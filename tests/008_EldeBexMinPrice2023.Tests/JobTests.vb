@@ -440,15 +440,21 @@ Public Class JobTests
         Try
             ConstInfo(f, "10000000")
             Dim name As String = "", shown As Integer = -1, needed As Integer = 0
+            Dim marks As New List(Of Drawing.Color)
             ExpMain(f, Sub(x)
                            Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKousyu")
                            name = CStr(g(g.Rows.Fixed, "Name"))
+                           For r As Integer = g.Rows.Fixed To g.Rows.Fixed + 1
+                               marks.Add(DirectCast(g.GetCellImage(r, g.Cols("Opt").Index), Drawing.Bitmap).GetPixel(7, 7))
+                           Next
                            shown = g.GetCellRect(g.Rows.Fixed, g.Cols("Name").Index).Width
                            needed = TextRenderer.MeasureText(name, g.Font).Width
                        End Sub)
             ' The name column (width 1) is the one the grid extends, not the hidden ToolTip column after it.
             Assert.Equal("一般土木工事", name)
             Assert.True(shown >= needed)
+            ' The chosen work type's option mark is not the other's.
+            Assert.NotEqual(marks(0), marks(1))
         Finally
             Finish(f)
         End Try
