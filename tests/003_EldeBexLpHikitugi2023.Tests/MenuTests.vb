@@ -11,11 +11,13 @@ Public Class MenuTests
         Return Path.GetDirectoryName(asm.Location)
     End Function
 
-    ''' <summary>A fresh install whose File\ the program finds beside it.</summary>
+    ''' <summary>A fresh install whose File\ and Cover\ the program finds beside it.</summary>
     Private Shared Function StartMenu(Optional setup As Action(Of String) = Nothing) As FormMenu
         Dim tgt As String = MakeInstall("2023年度")
         If setup IsNot Nothing Then setup(tgt)
-        Process.Start("ln", "-sfn """ & tgt & "File"" """ & Path.Combine(ExeDir, "File") & """").WaitForExit()
+        For Each d As String In {"File", "Cover"}
+            Process.Start("ln", "-sfn """ & tgt & d & """ """ & Path.Combine(ExeDir, d) & """").WaitForExit()
+        Next
         Assert.True(File.Exists(Global.EldeBex.LpHikitugi2023.My.MyProject.Application.Info.DirectoryPath & "/File/LpSet.mdb"))
         gbShowedCancelMessage = False
         gbCommandNoMessage = False
@@ -44,12 +46,25 @@ Public Class MenuTests
         End Try
     End Sub
 
+    ''' <summary>Each data kind the restore puts back: database, table, column, the row's other columns and their values.</summary>
+    Private Shared ReadOnly Kinds()() As String = {
+        New String() {"Cover/LpCover", "CoverItem", "Name", "CoverID, ", "102, "},
+        New String() {"File/LpSet", "Setting", "StrValue", "[Type], [Name], ", "1, '設定', "},
+        New String() {"File/LpEstIndex", "EstIndex", "EstFileName", "EstCode, ", "7, "},
+        New String() {"File/2023年度/LpBox", "Val", "Code", "", ""},
+        New String() {"File/2023年度/LpExp", "Expenses", "Name1", "[ID], Big, Mdl, Sml, ", "900, 11, 1, 1, "},
+        New String() {"File/2023年度/LpCri", "Cri", "cName", "Code, ", "'U00000000001', "},
+        New String() {"File/2023年度/LpVal", "Val160", "vName", "Code, ", "'160000000000000000001', "},
+        New String() {"File/2023年度/LpFind", "FindDictionary", "Word", "[ID], DefaultValue, ", "5, 0, "}}
+
     <Fact>
-    Public Sub Restore_PutsBackTheStampedBackup()
+    Public Sub Restore_PutsBackTheStampedBackupOfEachDataKind()
         Dim f As FormMenu = StartMenu(Sub(t)
-                                          Exec(t & "File/LpSet.mdb", "INSERT INTO Setting ([Type], [Name], StrValue) VALUES (1, '設定', '前');")
-                                          File.Copy(t & "File/LpSet.mdb", t & "File/LpSet202301021530.old")
-                                          Exec(t & "File/LpSet.mdb", "UPDATE Setting SET StrValue='後' WHERE [Name]='設定';")
+                                          For Each k As String() In Kinds
+                                              Exec(t & k(0) & ".mdb", "INSERT INTO " & k(1) & " (" & k(3) & k(2) & ") VALUES (" & k(4) & "'前');")
+                                              File.Copy(t & k(0) & ".mdb", t & k(0) & "202301021530.old")
+                                              Exec(t & k(0) & ".mdb", "UPDATE " & k(1) & " SET " & k(2) & "='後' WHERE " & k(2) & "='前';")
+                                          Next
                                       End Sub)
         Try
             Dim menuRestore As Button = Ctl(Of Button)(f, "cmdMove1")
@@ -64,7 +79,7 @@ Public Class MenuTests
                                      End Sub)
             Ctl(Of Button)(frmTargetDir, "ButtonMove1").PerformClick()
             Assert.True(ended)
-            Assert.Equal("前", Scalar(Path.Combine(ExeDir, "File/LpSet.mdb"), "SELECT StrValue FROM Setting WHERE [Name]='設定'"))
+            Assert.All(Kinds, Sub(k) Assert.Equal("前", Scalar(Path.Combine(ExeDir, k(0) & ".mdb"), "SELECT group_concat(" & k(2) & ") FROM " & k(1) & " WHERE " & k(2) & " IN ('前', '後')")))
         Finally
             Quit()
         End Try

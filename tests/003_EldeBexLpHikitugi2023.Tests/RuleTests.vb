@@ -17,13 +17,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub SeatCount_AnyCodeThatFailsItsChecksIsOneSeat()
+    Public Sub SeatCount_IsReadFromTheCode_AnyCodeThatFailsItsChecksIsOneSeat()
         Dim dir As String = TempDir()
         Using f As New FormTargetDir
             Assert.Equal(1, f.GetNetCnt(dir))
-            File.WriteAllText(dir & "LpNecil.ini", "658919336873230154669311053579")
-            Assert.Equal(1, f.GetNetCnt(dir))
-            File.WriteAllText(dir & "LpNecil.ini", "12345")
+            File.WriteAllText(dir & "LpNecil.ini", "658959336873230154669311053578")
+            Assert.Equal(5, f.GetNetCnt(dir))
+            File.WriteAllText(dir & "LpNecil.ini", "658958336873230154669311053578")
             Assert.Equal(1, f.GetNetCnt(dir))
         End Using
     End Sub
