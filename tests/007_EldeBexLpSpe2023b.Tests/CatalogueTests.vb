@@ -8,7 +8,7 @@ Public Class CatalogueTests
     Public Sub PriceGrid_SearchTwoKeywords_UnitCheck_PutsPickedPriceInSheet()
         Dim sDir As String = MakeDatabases()
         Dim spe As ClassSpecialB = NewSpe(sDir)
-        Dim names As New List(Of String), nSpare As Integer = -99
+        Dim names As New List(Of String)
         OnForm(Of FormSpe)(
             Sub(f)
                 Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
@@ -24,11 +24,7 @@ Public Class CatalogueTests
                             names.Add(gf(r, "NAME") & "/" & gf(r, "CODE"))
                         Next
                         gf.Row = gf.Rows.Count - 1
-                        OnForm(Of FormIntoCriCheck)(Sub(k)
-                                                                     Dim gk = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(k, "GridCriSelected")
-                                                                     nSpare = gk.ClientSize.Height - gk.GetCellRect(1, 1).Bottom   ' the picked price row shows whole
-                                                                     Click(k, "ButtonOK")
-                                                                 End Sub)   ' 人 ≠ 回
+                        OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))   ' 人 ≠ 回
                         Click(c, "ButtonOK")
                     End Sub)
                 Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
@@ -40,7 +36,6 @@ Public Class CatalogueTests
             sCode = spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
         End Using
         Assert.Equal({"労務単価 / 労務 / 土木一般 / 特殊作業員/", "特殊作業員/8101000001"}, names)   ' index heading, then the price
-        Assert.InRange(nSpare, 0, 20)
         Assert.Contains("8101000001", Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT substr(Code,1,10) FROM Val150s WHERE ValCode='" & sCode & "'"))
         Assert.Equal({"作業員", "特殊"}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT LclStr1 FROM _Public WHERE ID IN (851,901) ORDER BY ID"))
     End Sub

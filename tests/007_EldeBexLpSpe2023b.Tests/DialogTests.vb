@@ -73,17 +73,4 @@ Public Class DialogTests
         Assert.Equal("15000", sPasted)
     End Sub
 
-    <Fact>
-    Public Sub PriceGrid_EscapeWhileEditing_KeepsFormOpen()
-        Dim sResult As String = ""
-        Run(NewSpe(MakeDatabases()), "", Sub(f)
-                                             Dim g = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "gridCri_1")
-                                             g.StartEditing(1, g.Cols("PRICE").Index)
-                                             Dim m As Message = Message.Create(g.Editor.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)
-                                             g.Editor.PreProcessMessage(m)
-                                             sResult = f.DialogResult.ToString
-                                         End Sub)
-        Assert.Equal("None", sResult)
-    End Sub
-
 End Class

@@ -4,9 +4,15 @@ Public Class SpecialTests
     Private Const VAL_CODE As String = "15010000002000301"
 
     <Fact>
-    Public Sub Generic_DialogOk_WritesSheetHistoryAndUsedPrices()
+    Public Sub Generic_DialogOk_WritesSheetHistoryAndUsedPricesThroughTheHostsConnections()
         Dim sDir As String = MakeDatabases()
-        Dim spe As ClassSpecialB = NewSpe(sDir)
+        Dim spe As ClassSpecialB = NewSpe(MakeDatabases())   ' its paths name other databases than the connections
+        spe.StaffMode = True   ' the history also goes to LpWork, for the year LpSet gives
+        Dim cons = {"2023年度/LpVal", "2023年度/LpCri", "LpSet", "LpWork"}.Select(Function(s) New ClassHandleDatabase With {.ConnectionPath = IO.Path.Combine(sDir, s & ".mdb")}.GetCon()).ToArray()   ' the library's own OleDb type
+        For Each c In cons : c.Open() : Next
+        spe.SetDbLpVal(cons(0)) : spe.SetDbLpCri(cons(1)) : spe.SetDbLpSet(cons(2)) : spe.SetDbLpWork(cons(3))
+        Dim said As New List(Of String)
+        AddHandler spe.Progress, Sub(sender, e) said.Add(e.Progress)
         Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
         OnForm(Of FormSpe)(Sub(f)
                                f.Controls.Find("cboList_2", True).OfType(Of ComboBox).Single().SelectedIndex = 1   ' 硬土
@@ -22,6 +28,8 @@ Public Class SpecialTests
         Assert.Equal({"硬土"}, Query(sVal, "SELECT vStand FROM Val150 WHERE Code='" & sCode & "'"))
         Assert.Equal({"8101000001 6"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code='8101000001'"))
         Assert.Equal({SPE_CODE}, Query(sVal, "SELECT Special FROM SpeHistory WHERE Code='" & sCode & "'"))
+        Assert.Equal({SPE_CODE}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT Special FROM _SpeHistory WHERE Code='" & sCode & "'"))
+        Assert.Contains("履歴を作成中...", said)
         Assert.Contains(spe.DataTableUsedCri.Rows.Cast(Of DataRow), Function(r) r("Code").ToString.StartsWith("9700000001"))
     End Sub
 
