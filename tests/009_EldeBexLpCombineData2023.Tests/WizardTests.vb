@@ -90,4 +90,16 @@ Public Class WizardTests
             Quit()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Back_OnStep2ShowsStep1Again()
+        Start()
+        Try
+            ToStep2("戻る").cmdBack.PerformClick()
+            Assert.True(frmCombine1.Visible)
+            Assert.False(frmCombine2.Visible)
+        Finally
+            Quit()
+        End Try
+    End Sub
 End Class
