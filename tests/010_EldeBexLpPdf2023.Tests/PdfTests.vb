@@ -75,8 +75,9 @@ Public Class PdfTests
     <InlineData("flate")>
     <InlineData("rc4")>
     <InlineData("aes")>
+    <InlineData("tounicode")>
     Public Sub PdfToMdb_ReadsTheTableRowsByTheRules(kind As String)
-        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "flate", "", kind)))
+        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "rc4" Or kind = "aes", kind, ""), toUnicode:=kind = "tounicode"))
         Assert.Equal({"コンクリート", "型枠"}, Col(cls, "hName"))
         Assert.Equal({"18-8-40", "普通"}, Col(cls, "hStand"))
         Assert.Equal({12.5D, 30D}, cls.DataHead.Select("LineNo>0", "LineNo").Select(Function(r) CDec(r("Quantity1"))).ToArray())
@@ -114,7 +115,7 @@ Public Class PdfTests
             Convert(pdf, rules(dialog), answer:=Sub(f)
                                             shown.Add(f.GetType().Name)
                                             Dim book = TryCast(f, FormCheckMultipleBook)
-                                            If book IsNot Nothing Then book.vsgHead.SetCellCheck(book.vsgHead.Rows.Count - 1, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
+                                            If book IsNot Nothing Then book.vsgHead.Select(book.vsgHead.Rows.Count - 1, 0) : book.vsgHead.StartEditing()
                                             Dim ok As Button = CType(f.Controls.Find("cmdOK", True).Single(), Button)
                                             f.BeginInvoke(Sub() ok.PerformClick())
                                         End Sub, host:=host)
@@ -125,15 +126,20 @@ Public Class PdfTests
 
     <Fact>
     Public Sub CheckMultipleBook_WantsOneBookCheckedAndDropsTheUncheckedOne()
-        Dim n As Integer = 0
+        Dim n As Integer = 0, busy As Boolean
         Dim okShown As Boolean
         Dim cls = Convert(TwoPages(), AddressOf Books,
                           answer:=Sub(f)
                                       Dim m = DirectCast(f, FormCheckMultipleBook)
+                                      If busy Then Return   ' the last click (and its message box) not yet done
+                                      busy = True
                                       n += 1
                                       okShown = m.ClientRectangle.Contains(m.cmdOK.Bounds)
-                                      If n = 2 Then m.vsgHead.SetCellCheck(m.vsgHead.Rows.Count - 1, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
-                                      f.BeginInvoke(Sub() m.cmdOK.PerformClick())
+                                      If n = 2 Then m.vsgHead.Select(m.vsgHead.Rows.Count - 1, 0) : m.vsgHead.StartEditing()   ' a check box cell toggles
+                                      f.BeginInvoke(Sub()
+                                                        If n > 2 Then m.Hide() Else m.cmdOK.PerformClick()
+                                                        busy = False
+                                                    End Sub)
                                   End Sub)
         Assert.True(okShown)
         Assert.Equal({"取り込む内訳書を上表から選択してください"}, mMessages)
@@ -194,15 +200,6 @@ Public Class PdfTests
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}), Function(s) s.Replace("'内訳書'", "'明細書'"))
         Assert.Equal({"書式ファイルで定義されている情報と一致しなかったため、" & vbNewLine & "変換できませんでした。"}, mMessages)
         Assert.Equal(0, cls.DataHead.Select("LineNo>0").Length)
-    End Sub
-
-    <Fact>
-    Public Sub Cmap_ToUnicodeCharsRangesAndArraysAndCidRanges()
-        Dim c As New ClassCmap
-        c.LoadBfStream(Text.Encoding.ASCII.GetBytes("2 beginbfchar <0001> <006D> <0002><00660069> endbfchar 2 beginbfrange <0010> <0012> <0041> <0020> <0021> [<3042> <3044>] endbfrange"))
-        Assert.Equal({"006D", "00660069", "0042", "3044", ""}, {"0001", "2", "0011", "0021", "0013"}.Select(Function(s) c.CidToUnicode(s)).ToArray())
-        c.LoadCmapStream(Text.Encoding.ASCII.GetBytes("1 begincidrange <8140> <817e> 633 endcidrange 1 begincidchar <20> 231 endcidchar"))
-        Assert.Equal({"634", "231", "0"}, {"8141", "20", "8180"}.Select(Function(s) c.CodeToCid(s)).ToArray())
     End Sub
 
     Protected Overrides Sub Finalize()

@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Writes the design-document PDFs the tests read: pages of text placed in a table, Shift_JIS
-''' text in a Type0 font (/90ms-RKSJ-H), optionally a compressed content stream and standard
-''' security encryption (RC4 R3 or AESV2 R4) with an empty or given user password.
+''' text in a Type0 font (/90ms-RKSJ-H) or two-byte codes read through a ToUnicode CMap (/Identity-H),
+''' optionally a compressed content stream and standard security encryption (RC4 R3 or AESV2 R4) with
+''' an empty or given user password.
 ''' </summary>
 Friend Class TestPdf
     Private Shared ReadOnly Pad() As Byte = {&H28, &HBF, &H4E, &H5E, &H4E, &H75, &H8A, &H41, &H64, &H0, &H4E, &H56, &HFF, &HFA, &H1, &H8,
@@ -27,10 +28,11 @@ Friend Class TestPdf
     End Function
 
     Friend Shared Function Build(pages As IList(Of List(Of Tuple(Of String, Integer, Integer))), Optional flate As Boolean = False,
-                                 Optional crypt As String = "", Optional userPass As String = "") As Byte()
-        Dim objs As New List(Of Byte()) From {Nothing, Nothing}
+                                 Optional crypt As String = "", Optional userPass As String = "", Optional toUnicode As Boolean = False) As Byte()
+        Dim objs As New List(Of Byte()) From {Nothing, Nothing, Nothing}
         Dim w As String = "[231 [" & String.Join(" ", Enumerable.Repeat("500", 95)) & "]]"
-        objs.Add(B("<< /Type /Font /Subtype /Type0 /BaseFont /MS-Gothic /Encoding /90ms-RKSJ-H /DescendantFonts [4 0 R] >>"))
+        ' ToUnicode codes: ASCII as itself, the other characters numbered from 0100
+        Dim other As List(Of Char) = pages.SelectMany(Function(p) p.SelectMany(Function(t) t.Item1)).Where(Function(ch) AscW(ch) > 126).Distinct().ToList()
         objs.Add(B("<< /Type /Font /Subtype /CIDFontType0 /BaseFont /MS-Gothic /DW 1000 /W " & w & " >>"))
         Dim id(15) As Byte
         Dim o() As Byte = Nothing, key() As Byte = Nothing
@@ -39,12 +41,18 @@ Friend Class TestPdf
         For Each pg In pages
             Dim c As New List(Of Byte)
             For Each t In pg
-                c.AddRange(B(String.Format("BT /F1 10 Tf 1 0 0 1 {0} {1} Tm (", t.Item2, 842 - t.Item3)))
-                For Each ch As Byte In Sjis.GetBytes(t.Item1)
-                    If ch = &H5C OrElse ch = &H28 OrElse ch = &H29 Then c.Add(&H5C)
-                    c.Add(ch)
-                Next
-                c.AddRange(B(") Tj ET" & vbLf))
+                c.AddRange(B(String.Format("BT /F1 10 Tf 1 0 0 1 {0} {1} Tm ", t.Item2, 842 - t.Item3)))
+                If toUnicode Then
+                    c.AddRange(B("<" & String.Concat(t.Item1.Select(Function(ch) If(AscW(ch) > 126, 256 + other.IndexOf(ch), AscW(ch)).ToString("X4"))) & ">"))
+                Else
+                    c.Add(&H28)
+                    For Each ch As Byte In Sjis.GetBytes(t.Item1)
+                        If ch = &H5C OrElse ch = &H28 OrElse ch = &H29 Then c.Add(&H5C)
+                        c.Add(ch)
+                    Next
+                    c.Add(&H29)
+                End If
+                c.AddRange(B(" Tj ET" & vbLf))
             Next
             c.AddRange(B("0.5 w 50 737 m 500 737 l S" & vbLf))
             Dim data() As Byte = c.ToArray()
@@ -55,6 +63,16 @@ Friend Class TestPdf
             objs.Add(B("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Resources << /Font << /F1 3 0 R >> >> /Contents " & lContent & " 0 R >>"))
             objs.Add(B("<< /Length " & data.Length & If(flate, " /Filter /FlateDecode", "") & " >>" & vbLf & "stream" & vbLf).Concat(data).Concat(B(vbLf & "endstream")).ToArray())
         Next
+        Dim sUni As String = ""
+        If toUnicode Then   ' a range, single characters, and a range with an array
+            Dim h As Integer = other.Count \ 2
+            Dim cm As String = "begincmap 1 begincodespacerange <0000> <FFFF> endcodespacerange 1 beginbfrange <0020> <007E> <0020> endbfrange " &
+                h & " beginbfchar " & String.Concat(other.Take(h).Select(Function(ch, i) "<" & (256 + i).ToString("X4") & "> <" & AscW(ch).ToString("X4") & "> ")) & "endbfchar " &
+                "1 beginbfrange <" & (256 + h).ToString("X4") & "> <" & (255 + other.Count).ToString("X4") & "> [" & String.Concat(other.Skip(h).Select(Function(ch) "<" & AscW(ch).ToString("X4") & "> ")) & "] endbfrange endcmap"
+            objs.Add(B("<< /Length " & cm.Length & " >>" & vbLf & "stream" & vbLf & cm & vbLf & "endstream"))
+            sUni = " /ToUnicode " & objs.Count & " 0 R"
+        End If
+        objs(2) = B("<< /Type /Font /Subtype /Type0 /BaseFont /MS-Gothic /Encoding /" & If(toUnicode, "Identity-H", "90ms-RKSJ-H") & " /DescendantFonts [4 0 R]" & sUni & " >>")
         objs(0) = B("<< /Type /Catalog /Pages 2 0 R >>")
         objs(1) = B("<< /Type /Pages /Kids [" & String.Join(" ", kids) & "] /Count " & kids.Count & " >>")
         Dim out As New List(Of Byte)(B("%PDF-1.4" & vbLf))
