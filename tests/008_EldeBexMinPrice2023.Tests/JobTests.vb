@@ -343,6 +343,7 @@ Public Class JobTests
             Dim shown As Boolean = False
             Dim inside As Boolean = False
             Dim caption As Boolean = False
+            Dim marks As New List(Of Drawing.Color)
             ExpMain(f, Sub(x)
                            Dim b As Button = Ctl(Of Button)(x, "ButtonKikiKansetu")
                            inside = b.Parent.ClientRectangle.Contains(b.Bounds)
@@ -352,6 +353,10 @@ Public Class JobTests
                            b.DrawToBitmap(bmp, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
                            caption = Enumerable.Range(4, b.Width - 8).Any(Function(px) Enumerable.Range(4, b.Height - 8).Any(Function(py) bmp.GetPixel(px, py).GetBrightness() < 0.3))
                            WhenShown(Of DialogExpCalcKiki)(Sub(d)
+                                                               Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridSetubiList")
+                                                               For r As Integer = g.Rows.Fixed To g.Rows.Fixed + 1
+                                                                   marks.Add(DirectCast(g.GetCellImage(r, g.Cols("Opt").Index), Drawing.Bitmap).GetPixel(7, 7))
+                                                               Next
                                                                shown = True : Click(d, "cmdOK")
                                                            End Sub)
                            Click(x, "ButtonKikiKansetu")
@@ -360,6 +365,8 @@ Public Class JobTests
             Assert.True(inside)
             ' The button draws its caption at the height its layout gives it (Mono draws no line of text that does not fit whole).
             Assert.True(caption)
+            ' The chosen equipment class's option mark is not the other's.
+            Assert.NotEqual(marks(0), marks(1))
             Assert.InRange(LineTotal(f, "4000"), 9990000D, 10000000D)
         Finally
             Finish(f)
