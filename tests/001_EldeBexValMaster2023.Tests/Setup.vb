@@ -51,7 +51,7 @@ Friend Module Setup
     ''' <summary>Types into a cell the way a user does: select, edit, Enter.</summary>
     Friend Function EditCell(g As C1FlexGrid, row As Integer, col As Integer, text As String) As Boolean
         g.Select(row, col)
-        If Not g.StartEditing(row, col) Then Return False
+        If g.Row <> row OrElse g.Col <> col OrElse Not g.StartEditing() Then Return False
         g.Editor.Text = text
         If g.FinishEditing() Then Return True
         g.FinishEditing(True)

@@ -70,7 +70,7 @@ Friend Module Ui
     ''' <summary>Types into a cell the way a user does; False when the grid refused it.</summary>
     Friend Function Type(g As C1FlexGrid, row As Integer, col As Integer, text As String) As Boolean
         g.Select(row, col)
-        If Not g.StartEditing(row, col) Then Return False
+        If g.Row <> row OrElse g.Col <> col OrElse Not g.StartEditing() Then Return False
         g.Editor.Text = text
         Return g.FinishEditing()
     End Function

@@ -428,7 +428,7 @@ Public Class JobTests
         Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008levels.MLMP")
         IO.File.Delete(p)
         Try
-            Dim levels = Function() String.Join("|", Enumerable.Range(1, 12).Select(Function(r) f.GridHead0.GetCellRange(r, 4, r, 8).Clip)) & "|" & f.GridHead0.MergedRanges.Count
+            Dim levels = Function() String.Join("|", Enumerable.Range(1, 12).Select(Function(r) f.GridHead0.GetCellRange(r, 4, r, 8).Clip)) & "|" & f.GridHead0.MergedRanges.Cast(Of Object)().Count()
             Dim saved As String = levels()
             Assert.Contains("直接工事費" & vbTab & "直接工事費", saved)
             FileAnswer(f.DialogSave, p)

@@ -103,15 +103,7 @@ Namespace C1.Win.C1FlexGrid
             Return OpenEditor(_row, _col, Nothing)
         End Function
 
-        Public Function StartEditing(row As Integer, col As Integer) As Boolean
-            Return OpenEditor(row, col, Nothing)
-        End Function
-
-        Public Function StartEditing(row As Integer, col As Integer, key As Char) As Boolean
-            Return OpenEditor(row, col, key)
-        End Function
-
-        ''' <summary>Opens the editor: BeforeEdit, StartEdit (both cancelable), then SetupEditor with the cell's text in place (the typed key instead when given).</summary>
+        ''' <summary>Opens the editor: StartEdit (cancelable), then SetupEditor with the cell's text in place (the typed key instead when given).</summary>
         Private Function OpenEditor(row As Integer, col As Integer, key As Char?) As Boolean
             ToMergedOrigin(row, col)
             If IsEditing Then
@@ -126,9 +118,6 @@ Namespace C1.Win.C1FlexGrid
                 ToggleCheck(row, col)
                 Return False
             End If
-            Dim e As New RowColEventArgs(row, col)
-            OnBeforeEdit(e)
-            If e.Cancel Then Return False
             list = ComboListOf(row, col)
             If list = "..." Then
                 OnCellButtonClick(New RowColEventArgs(row, col))
@@ -137,7 +126,7 @@ Namespace C1.Win.C1FlexGrid
             Dim ctl As Control = PrepareEditor(list)
             _editor = ctl
             _editRow = row : _editCol = col
-            e = New RowColEventArgs(row, col)
+            Dim e As New RowColEventArgs(row, col)
             OnStartEdit(e)
             If e.Cancel OrElse _editor Is Nothing Then
                 _editor = Nothing : _editRow = -1 : _editCol = -1
@@ -271,7 +260,6 @@ Namespace C1.Win.C1FlexGrid
                         End If
                     End If
                 End If
-                OnLeaveEdit(New RowColEventArgs(row, col))
                 If Not cancel Then OnAfterEdit(New RowColEventArgs(row, col))
                 Invalidate()
                 Return True
@@ -317,9 +305,6 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub Editor_KeyPress(sender As Object, e As KeyPressEventArgs)
             If Not IsEditing Then Return
-            Dim ke As New KeyPressEditEventArgs(_editRow, _editCol, e.KeyChar)
-            OnKeyPressEdit(ke)
-            e.Handled = ke.Handled
             If e.KeyChar = ControlChars.Cr OrElse e.KeyChar = ControlChars.Tab OrElse e.KeyChar = ChrW(27) Then e.Handled = True
         End Sub
 
@@ -338,7 +323,7 @@ Namespace C1.Win.C1FlexGrid
                     If FinishEditing(False) Then MoveByKeyAction(_keyActionEnter, e.Shift)
                 Case Keys.Tab
                     e.Handled = True : e.SuppressKeyPress = True
-                    If FinishEditing(False) Then MoveByKeyAction(If(_keyActionTab = KeyActionEnum.None, KeyActionEnum.MoveAcross, _keyActionTab), e.Shift)
+                    If FinishEditing(False) Then MoveByKeyAction(KeyActionEnum.MoveAcross, e.Shift)
                 Case Keys.Up, Keys.Down
                     If inCombo Then Return
                     e.Handled = True : e.SuppressKeyPress = True
@@ -348,9 +333,6 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub ToggleCheck(row As Integer, col As Integer)
             If Not CanEdit(row, col) Then Return
-            Dim e As New RowColEventArgs(row, col)
-            OnBeforeEdit(e)
-            If e.Cancel Then Return
             Dim cur As CheckEnum = GetCellCheck(row, col)
             Dim nxt As CheckEnum
             Select Case cur
@@ -366,7 +348,6 @@ Namespace C1.Win.C1FlexGrid
             OnValidateEdit(ve)
             If ve.Cancel Then Return
             SetCellCheck(row, col, nxt)
-            OnCellChecked(New RowColEventArgs(row, col))
             OnAfterEdit(New RowColEventArgs(row, col))
         End Sub
 
@@ -375,8 +356,6 @@ Namespace C1.Win.C1FlexGrid
             Select Case keyData And Keys.KeyCode
                 Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, Keys.PageUp, Keys.PageDown, Keys.Home, Keys.End, Keys.Enter
                     Return True
-                Case Keys.Tab
-                    Return _keyActionTab <> KeyActionEnum.None
             End Select
             Return MyBase.IsInputKey(keyData)
         End Function
@@ -408,8 +387,6 @@ Namespace C1.Win.C1FlexGrid
                     e.Handled = True
                 Case Keys.Enter
                     MoveByKeyAction(_keyActionEnter, e.Shift) : e.Handled = True
-                Case Keys.Tab
-                    MoveByKeyAction(_keyActionTab, e.Shift) : e.Handled = True
                 Case Keys.F2
                     OpenEditor(_row, _col, Nothing) : e.Handled = True
                 Case Keys.Space
@@ -538,13 +515,9 @@ Namespace C1.Win.C1FlexGrid
             If e.Button = MouseButtons.Left Then
                 Dim rc As Integer = ResizeColAt(e.X, e.Y)
                 If rc >= 0 Then
-                    Dim be As New RowColEventArgs(-1, rc)
-                    OnBeforeResizeColumn(be)
-                    If Not be.Cancel Then
-                        If IsEditing Then FinishEditing(False)
-                        _resizeCol = rc : _resizeStartX = e.X : _resizeStartW = _cols(rc).WidthDisplay
-                        Capture = True
-                    End If
+                    If IsEditing Then FinishEditing(False)
+                    _resizeCol = rc : _resizeStartX = e.X : _resizeStartW = _cols(rc).WidthDisplay
+                    Capture = True
                 Else
                     MouseSelect(e)
                 End If
@@ -696,11 +669,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Private Sub SetCollapsed(row As Integer, collapsed As Boolean)
-            Dim e As New RowColEventArgs(row, -1)
-            OnBeforeCollapse(e)
-            If e.Cancel Then Return
             _rows(row).Node.Collapsed = collapsed
-            OnAfterCollapse(New RowColEventArgs(row, -1))
         End Sub
 #End Region
 

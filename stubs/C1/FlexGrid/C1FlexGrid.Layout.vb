@@ -96,12 +96,6 @@ Namespace C1.Win.C1FlexGrid
             Return _colLefts(col)
         End Function
 
-        Friend Function IsCollapsedAway(row As Integer) As Boolean
-            EnsureLayout()
-            If row < 0 OrElse row >= _rowShown.Length OrElse row >= _rows.Count Then Return False
-            Return Not _rowShown(row) AndAlso _rows.List(row).Visible
-        End Function
-
         Private Function RowIsShown(row As Integer) As Boolean
             EnsureLayout()
             Return row >= 0 AndAlso row < _rows.Count AndAlso _rowShown(row)
@@ -184,9 +178,6 @@ Namespace C1.Win.C1FlexGrid
             x = Math.Max(0, x) : y = Math.Max(0, y)
             If x = _scrollX AndAlso y = _scrollY Then Return
             Dim oldRange As CellRange = GetCellRange(TopRow, LeftCol)
-            Dim e As New RangeEventArgs(oldRange, oldRange)
-            OnBeforeScroll(e)
-            If e.Cancel Then Return
             _scrollX = x : _scrollY = y
             If _vScroll.Visible AndAlso _vScroll.Value <> Math.Min(y, _vScroll.Maximum) Then _vScroll.Value = Math.Min(y, _vScroll.Maximum)
             If _hScroll.Visible AndAlso _hScroll.Value <> Math.Min(x, _hScroll.Maximum) Then _hScroll.Value = Math.Min(x, _hScroll.Maximum)
@@ -319,21 +310,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        <ComponentModel.Browsable(False)> Public ReadOnly Property RightCol As Integer
-            Get
-                EnsureLayout()
-                Dim a As Rectangle = CellArea()
-                Dim limit As Integer = FixedWidth + _scrollX + (a.Width - FixedWidth)
-                Dim last As Integer = LeftCol
-                For c As Integer = LeftCol To _cols.Count - 1
-                    If c < 0 Then Exit For
-                    If _colLefts(c) >= limit Then Exit For
-                    If _cols.List(c).Visible Then last = c
-                Next
-                Return last
-            End Get
-        End Property
-
         ''' <summary>Row under the point (client coordinates), or -1.</summary>
         Private Function RowAt(y As Integer) As Integer
             EnsureLayout()
@@ -363,31 +339,6 @@ Namespace C1.Win.C1FlexGrid
                 If cx >= _colLefts(c) AndAlso (cx < _colLefts(c) + _cols.List(c).WidthDisplay OrElse (_extendLastCol AndAlso c = lastC)) Then Return c
             Next
             Return -1
-        End Function
-
-        Public Function HitTest(x As Integer, y As Integer) As HitTestInfo
-            Dim r As Integer = RowAt(y), c As Integer = ColAt(x)
-            Dim t As HitTestTypeEnum = HitTestTypeEnum.None
-            If r >= 0 AndAlso c >= 0 Then
-                If r < _rows.Fixed Then
-                    t = HitTestTypeEnum.ColumnHeader
-                ElseIf c < _cols.Fixed Then
-                    t = HitTestTypeEnum.RowHeader
-                Else
-                    t = HitTestTypeEnum.Cell
-                    If CheckBoxRect(r, c).Contains(x, y) Then t = HitTestTypeEnum.Checkbox
-                    If NodeButtonRect(r, c).Contains(x, y) Then t = HitTestTypeEnum.TreeButton
-                End If
-            End If
-            Return New HitTestInfo(r, c, t, New Point(x, y))
-        End Function
-
-        Public Function HitTest(pt As Point) As HitTestInfo
-            Return HitTest(pt.X, pt.Y)
-        End Function
-
-        Public Function HitTest() As HitTestInfo
-            Return HitTest(PointToClient(Control.MousePosition))
         End Function
 
 #Region "merging"
@@ -856,10 +807,6 @@ Namespace C1.Win.C1FlexGrid
 
         Public Sub AutoSizeCol(col As Integer, extraSpace As Integer)
             AutoSizeCols(0, col, _rows.Count - 1, col, extraSpace, AutoSizeFlags.None)
-        End Sub
-
-        Public Sub AutoSizeCols()
-            AutoSizeCols(0, 0, _rows.Count - 1, _cols.Count - 1, 0, AutoSizeFlags.None)
         End Sub
 
         Public Sub AutoSizeCols(col1 As Integer, col2 As Integer, extraSpace As Integer)

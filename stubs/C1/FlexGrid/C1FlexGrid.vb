@@ -32,14 +32,12 @@ Namespace C1.Win.C1FlexGrid
         Private _focusRect As FocusRectEnum = FocusRectEnum.Light
         Private _highLight As HighLightEnum = HighLightEnum.Always
         Private _keyActionEnter As KeyActionEnum = KeyActionEnum.MoveDown
-        Private _keyActionTab As KeyActionEnum = KeyActionEnum.None
         Private _scrollBars As ScrollBars = ScrollBars.Both
         Private _selectionMode As SelectionModeEnum = SelectionModeEnum.Default
         Private _showButtons As ShowButtonsEnum = ShowButtonsEnum.WithFocus
         Private _dropMode As DropModeEnum = DropModeEnum.None
         Private _drawMode As DrawModeEnum = DrawModeEnum.Normal
         Private _comboList As String = ""
-        Private _editMask As String = ""
         Private _styleInfo As String = ""
 
         Public Sub New()
@@ -225,15 +223,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property KeyActionTab As KeyActionEnum
-            Get
-                Return _keyActionTab
-            End Get
-            Set(value As KeyActionEnum)
-                _keyActionTab = value
-            End Set
-        End Property
-
         Public Property ScrollBars As ScrollBars
             Get
                 Return _scrollBars
@@ -288,29 +277,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As String)
                 _comboList = If(value, "")
-            End Set
-        End Property
-
-        Public Property EditMask As String
-            Get
-                Return _editMask
-            End Get
-            Set(value As String)
-                _editMask = If(value, "")
-            End Set
-        End Property
-
-        ''' <summary>Whether painting is on (BeginUpdate/EndUpdate turn it off and on).</summary>
-        <Browsable(False)> Public Property Redraw As Boolean
-            Get
-                Return _updating = 0
-            End Get
-            Set(value As Boolean)
-                If value Then
-                    _updating = 0 : LayoutChanged()
-                Else
-                    _updating = Math.Max(_updating, 1)
-                End If
             End Set
         End Property
 
@@ -498,7 +464,6 @@ Namespace C1.Win.C1FlexGrid
             Dim d As CellData = rr.GetCell(cc, True)
             d.Data = value
             InvalidateCell(row, col)
-            RaiseEvent CellChanged(Me, New RowColEventArgs(row, col))
             Return True
         End Function
 
@@ -752,10 +717,6 @@ Namespace C1.Win.C1FlexGrid
             Return r
         End Function
 
-        Public Sub RemoveItem()
-            If _rows.Count > _rows.Fixed Then RemoveItem(_rows.Count - 1)
-        End Sub
-
         Public Sub RemoveItem(index As Integer)
             _rows.Remove(index)
         End Sub
@@ -915,19 +876,7 @@ Namespace C1.Win.C1FlexGrid
             [Select](row, col, row, col, show)
         End Sub
 
-        Public Overloads Sub [Select](row1 As Integer, col1 As Integer, row2 As Integer, col2 As Integer)
-            [Select](row1, col1, row2, col2, True)
-        End Sub
-
-        Public Overloads Sub [Select](rg As CellRange)
-            [Select](rg.r1, rg.c1, rg.r2, rg.c2, True)
-        End Sub
-
-        Public Overloads Sub [Select](rg As CellRange, show As Boolean)
-            [Select](rg.r1, rg.c1, rg.r2, rg.c2, show)
-        End Sub
-
-        ''' <summary>Moves the cursor and selection, raising BeforeRowColChange (cancelable), then AfterRowColChange and RowColChange, then SelChange.</summary>
+        ''' <summary>Moves the cursor and selection, raising BeforeRowColChange (cancelable), then AfterRowColChange and RowColChange.</summary>
         Public Overloads Sub [Select](row1 As Integer, col1 As Integer, row2 As Integer, col2 As Integer, show As Boolean)
             If row1 >= _rows.Count OrElse col1 >= _cols.Count Then Throw New ArgumentOutOfRangeException("row", "Row or column out of range.")
             row2 = Math.Min(row2, _rows.Count - 1) : col2 = Math.Min(col2, _cols.Count - 1)
@@ -947,12 +896,10 @@ Namespace C1.Win.C1FlexGrid
                 Invalidate()
                 RaiseEvent AfterRowColChange(Me, New RangeEventArgs(oldRange, newRange))
                 RaiseEvent RowColChange(Me, EventArgs.Empty)
-                RaiseEvent SelChange(Me, EventArgs.Empty)
             ElseIf selMoves Then
                 _rowSel = row2 : _colSel = col2
                 If show AndAlso _rowSel >= 0 AndAlso _colSel >= 0 Then ShowCell(_rowSel, _colSel)
                 Invalidate()
-                RaiseEvent SelChange(Me, EventArgs.Empty)
             ElseIf show AndAlso _row >= 0 AndAlso _col >= 0 Then
                 ShowCell(_row, _col)
             End If
@@ -968,49 +915,27 @@ Namespace C1.Win.C1FlexGrid
             If _updating > 0 Then _updating -= 1
             If _updating = 0 Then LayoutChanged()
         End Sub
-
-        Friend ReadOnly Property IsUpdating As Boolean
-            Get
-                Return _updating > 0
-            End Get
-        End Property
 #End Region
 
 #Region "events"
-        Public Event BeforeEdit As RowColEventHandler
         Public Event StartEdit As RowColEventHandler
         Public Event SetupEditor As RowColEventHandler
         Public Event ValidateEdit As ValidateEditEventHandler
         Public Event AfterEdit As RowColEventHandler
         Public Event ChangeEdit As EventHandler
         Public Event KeyDownEdit As KeyEditEventHandler
-        Public Event KeyPressEdit As KeyPressEditEventHandler
-        Public Event LeaveEdit As RowColEventHandler
         Public Event BeforeRowColChange As RangeEventHandler
         Public Event AfterRowColChange As RangeEventHandler
         Public Event RowColChange As EventHandler
-        Public Event SelChange As EventHandler
-        Public Event BeforeScroll As RangeEventHandler
         Public Event AfterScroll As RangeEventHandler
         Public Event BeforeSort As SortColEventHandler
         Public Event AfterSort As SortColEventHandler
-        Public Event BeforeResizeColumn As RowColEventHandler
         Public Event AfterResizeColumn As RowColEventHandler
-        Public Event BeforeResizeRow As RowColEventHandler
-        Public Event AfterResizeRow As RowColEventHandler
         Public Event CellButtonClick As RowColEventHandler
         Public Event ComboDropDown As RowColEventHandler
         Public Event ComboCloseUp As RowColEventHandler
         Public Event OwnerDrawCell As OwnerDrawCellEventHandler
-        Public Event CellChanged As RowColEventHandler
-        Public Event CellChecked As RowColEventHandler
-        Public Event BeforeCollapse As RowColEventHandler
-        Public Event AfterCollapse As RowColEventHandler
-        Public Event GridError As GridErrorEventHandler
 
-        Protected Overridable Sub OnBeforeEdit(e As RowColEventArgs)
-            RaiseEvent BeforeEdit(Me, e)
-        End Sub
         Protected Overridable Sub OnStartEdit(e As RowColEventArgs)
             RaiseEvent StartEdit(Me, e)
         End Sub
@@ -1029,15 +954,6 @@ Namespace C1.Win.C1FlexGrid
         Protected Overridable Sub OnKeyDownEdit(e As KeyEditEventArgs)
             RaiseEvent KeyDownEdit(Me, e)
         End Sub
-        Protected Overridable Sub OnKeyPressEdit(e As KeyPressEditEventArgs)
-            RaiseEvent KeyPressEdit(Me, e)
-        End Sub
-        Protected Overridable Sub OnLeaveEdit(e As RowColEventArgs)
-            RaiseEvent LeaveEdit(Me, e)
-        End Sub
-        Protected Overridable Sub OnBeforeScroll(e As RangeEventArgs)
-            RaiseEvent BeforeScroll(Me, e)
-        End Sub
         Protected Overridable Sub OnAfterScroll(e As RangeEventArgs)
             RaiseEvent AfterScroll(Me, e)
         End Sub
@@ -1047,17 +963,8 @@ Namespace C1.Win.C1FlexGrid
         Protected Overridable Sub OnAfterSort(e As SortColEventArgs)
             RaiseEvent AfterSort(Me, e)
         End Sub
-        Protected Overridable Sub OnBeforeResizeColumn(e As RowColEventArgs)
-            RaiseEvent BeforeResizeColumn(Me, e)
-        End Sub
         Protected Overridable Sub OnAfterResizeColumn(e As RowColEventArgs)
             RaiseEvent AfterResizeColumn(Me, e)
-        End Sub
-        Protected Overridable Sub OnBeforeResizeRow(e As RowColEventArgs)
-            RaiseEvent BeforeResizeRow(Me, e)
-        End Sub
-        Protected Overridable Sub OnAfterResizeRow(e As RowColEventArgs)
-            RaiseEvent AfterResizeRow(Me, e)
         End Sub
         Protected Overridable Sub OnCellButtonClick(e As RowColEventArgs)
             RaiseEvent CellButtonClick(Me, e)
@@ -1070,15 +977,6 @@ Namespace C1.Win.C1FlexGrid
         End Sub
         Protected Overridable Sub OnOwnerDrawCell(e As OwnerDrawCellEventArgs)
             RaiseEvent OwnerDrawCell(Me, e)
-        End Sub
-        Protected Overridable Sub OnCellChecked(e As RowColEventArgs)
-            RaiseEvent CellChecked(Me, e)
-        End Sub
-        Protected Overridable Sub OnBeforeCollapse(e As RowColEventArgs)
-            RaiseEvent BeforeCollapse(Me, e)
-        End Sub
-        Protected Overridable Sub OnAfterCollapse(e As RowColEventArgs)
-            RaiseEvent AfterCollapse(Me, e)
         End Sub
 #End Region
 

@@ -44,13 +44,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property IsValid As Boolean
-            Get
-                If Grid Is Nothing Then Return False
-                Return TopRow >= 0 AndAlso LeftCol >= 0 AndAlso BottomRow < Grid.Rows.Count AndAlso RightCol < Grid.Cols.Count
-            End Get
-        End Property
-
         Public Sub Normalize()
             Dim t As Integer
             If r1 > r2 Then t = r1 : r1 = r2 : r2 = t
@@ -59,14 +52,6 @@ Namespace C1.Win.C1FlexGrid
 
         Public Function Contains(row As Integer, col As Integer) As Boolean
             Return row >= TopRow AndAlso row <= BottomRow AndAlso col >= LeftCol AndAlso col <= RightCol
-        End Function
-
-        Public Function ContainsRow(row As Integer) As Boolean
-            Return row >= TopRow AndAlso row <= BottomRow
-        End Function
-
-        Public Function ContainsCol(col As Integer) As Boolean
-            Return col >= LeftCol AndAlso col <= RightCol
         End Function
 
         Private Iterator Function Cells() As IEnumerable(Of Point)
@@ -89,13 +74,6 @@ Namespace C1.Win.C1FlexGrid
                     Grid(p.Y, p.X) = value
                 Next
             End Set
-        End Property
-
-        Public ReadOnly Property DataDisplay As String
-            Get
-                If Grid Is Nothing Then Return ""
-                Return Grid.GetDataDisplay(r1, c1)
-            End Get
         End Property
 
         ''' <summary>Cells as text: columns by tabs, rows by carriage returns.</summary>
@@ -198,22 +176,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property Image As Image
-            Get
-                If Grid Is Nothing Then Return Nothing
-                Return Grid.GetCellImage(r1, c1)
-            End Get
-            Set(value As Image)
-                For Each p As Point In Cells()
-                    Grid.SetCellImage(p.Y, p.X, value)
-                Next
-            End Set
-        End Property
-
-        Public Sub Clear(flags As ClearFlags)
-            If Grid IsNot Nothing Then Grid.Clear(flags, TopRow, LeftCol, BottomRow, RightCol)
-        End Sub
-
         Public Overrides Function ToString() As String
             Return String.Format("({0},{1})-({2},{3})", r1, c1, r2, c2)
         End Function
@@ -229,12 +191,6 @@ Namespace C1.Win.C1FlexGrid
         Friend Sub New(grid As C1FlexGrid)
             _grid = grid
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
 
         Default Public ReadOnly Property Item(index As Integer) As CellRange
             Get
@@ -259,20 +215,11 @@ Namespace C1.Win.C1FlexGrid
             _grid.Invalidate()
         End Sub
 
-        Public Sub RemoveAt(index As Integer)
-            _list.RemoveAt(index)
-            _grid.Invalidate()
-        End Sub
-
         Public Function IndexOf(row As Integer, col As Integer) As Integer
             For i As Integer = 0 To _list.Count - 1
                 If _list(i).Contains(row, col) Then Return i
             Next
             Return -1
-        End Function
-
-        Public Function Contains(row As Integer, col As Integer) As Boolean
-            Return IndexOf(row, col) >= 0
         End Function
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

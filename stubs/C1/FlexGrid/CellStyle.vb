@@ -56,10 +56,6 @@ Namespace C1.Win.C1FlexGrid
                 _direction = value : _owner.Changed()
             End Set
         End Property
-
-        Friend Sub CopyFrom(b As CellBorder)
-            _style = b._style : _color = b._color : _width = b._width : _direction = b._direction
-        End Sub
     End Class
 
     Public Class CellStyle
@@ -76,7 +72,6 @@ Namespace C1.Win.C1FlexGrid
         Friend _dataType As Type
         Friend _format As String
         Friend _comboList As String
-        Friend _editMask As String
         Private ReadOnly _border As CellBorder
 
         Friend Sub New(grid As C1FlexGrid, name As String, parent As CellStyle)
@@ -207,17 +202,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property EditMask As String
-            Get
-                If _editMask IsNot Nothing Then Return _editMask
-                If Parent IsNot Nothing Then Return Parent.EditMask
-                Return ""
-            End Get
-            Set(value As String)
-                _editMask = value : Changed()
-            End Set
-        End Property
-
         Public ReadOnly Property Border As CellBorder
             Get
                 Return _border
@@ -241,7 +225,6 @@ Namespace C1.Win.C1FlexGrid
             If (flags And StyleElementFlags.Format) <> 0 Then _format = Nothing
             If (flags And StyleElementFlags.DataType) <> 0 Then _dataType = Nothing
             If (flags And StyleElementFlags.ComboList) <> 0 Then _comboList = Nothing
-            If (flags And StyleElementFlags.EditMask) <> 0 Then _editMask = Nothing
             Changed()
         End Sub
 
@@ -258,7 +241,6 @@ Namespace C1.Win.C1FlexGrid
             If source._dataType IsNot Nothing Then _dataType = source._dataType
             If source._format IsNot Nothing Then _format = source._format
             If source._comboList IsNot Nothing Then _comboList = source._comboList
-            If source._editMask IsNot Nothing Then _editMask = source._editMask
             If source.Border._style.HasValue Then Border._style = source.Border._style
             If source.Border._color.HasValue Then Border._color = source.Border._color
             If source.Border._width.HasValue Then Border._width = source.Border._width
@@ -384,16 +366,6 @@ Namespace C1.Win.C1FlexGrid
             _grid.Invalidate()
         End Sub
 
-        Public Sub Remove(name As String)
-            Dim s As CellStyle = Item(name)
-            If s IsNot Nothing Then _list.Remove(s)
-            _grid.Invalidate()
-        End Sub
-
-        Public Function Contains(name As String) As Boolean
-            Return Item(name) IsNot Nothing
-        End Function
-
         Public ReadOnly Property Normal As CellStyle
             Get
                 Return Item("Normal")
@@ -459,10 +431,6 @@ Namespace C1.Win.C1FlexGrid
                 pos = close + 1
             Loop
         End Sub
-
-        Friend Function ToInfoString() As String
-            Return String.Join(ControlChars.Tab, _list.Select(Function(s) s.Name & "{}"))
-        End Function
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.GetEnumerator()

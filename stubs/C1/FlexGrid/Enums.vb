@@ -29,7 +29,6 @@ Namespace C1.Win.C1FlexGrid
         Scale = 9
         Stretch = 10
         Tile = 11
-        Hide = 12
     End Enum
 
     Public Enum TextEffectEnum
@@ -63,22 +62,16 @@ Namespace C1.Win.C1FlexGrid
     Public Enum AllowDraggingEnum
         None = 0
         Columns = 1
-        Rows = 2
-        Both = 3
     End Enum
 
     Public Enum AllowSortingEnum
         None = 0
         SingleColumn = 1
-        MultiColumn = 2
-        Free = 3
     End Enum
 
     Public Enum AllowResizingEnum
         None = 0
         Columns = 1
-        Rows = 2
-        Both = 3
     End Enum
 
     Public Enum DropModeEnum
@@ -90,9 +83,6 @@ Namespace C1.Win.C1FlexGrid
         None = 0
         Light = 1
         Heavy = 2
-        Solid = 3
-        Raised = 4
-        Inset = 5
     End Enum
 
     Public Enum HighLightEnum
@@ -131,7 +121,6 @@ Namespace C1.Win.C1FlexGrid
         Lines = 1
         Symbols = 2
         Simple = 3
-        ButtonBar = 4
         Complete = 7
         Leaf = 8
         SimpleLeaf = 11
@@ -148,11 +137,9 @@ Namespace C1.Win.C1FlexGrid
     End Enum
 
     <Flags()> Public Enum StyleElementFlags
-        None = 0
         Font = 1
         BackColor = 2
         ForeColor = 4
-        Margins = 8
         Border = 16
         TextAlign = 32
         TextEffect = 64
@@ -161,7 +148,6 @@ Namespace C1.Win.C1FlexGrid
         Format = 512
         DataType = 1024
         ComboList = 2048
-        EditMask = 4096
         All = &HFFFF
     End Enum
 
@@ -175,8 +161,6 @@ Namespace C1.Win.C1FlexGrid
     <Flags()> Public Enum AutoSizeFlags
         None = 0
         IgnoreHidden = 1
-        SameSize = 2
-        IgnoreMerged = 4
     End Enum
 
     Public Enum DrawModeEnum
@@ -188,11 +172,6 @@ Namespace C1.Win.C1FlexGrid
     Public Enum BorderStyleEnum
         None = 0
         Flat = 1
-        [Double] = 2
-        Raised = 3
-        Inset = 4
-        Groove = 5
-        Fillet = 6
         Dotted = 7
     End Enum
 
@@ -200,16 +179,6 @@ Namespace C1.Win.C1FlexGrid
         Both = 0
         Horizontal = 1
         Vertical = 2
-    End Enum
-
-    Public Enum HitTestTypeEnum
-        None = 0
-        Cell = 1
-        ColumnHeader = 2
-        RowHeader = 3
-        Checkbox = 4
-        EditButton = 5
-        TreeButton = 6
     End Enum
 
 End Namespace

@@ -37,17 +37,6 @@ Namespace C1.Win.C1FlexGrid
         End Sub
     End Class
 
-    Public Class KeyPressEditEventArgs
-        Inherits KeyPressEventArgs
-        Public ReadOnly Row As Integer
-        Public ReadOnly Col As Integer
-
-        Public Sub New(row As Integer, col As Integer, keyChar As Char)
-            MyBase.New(keyChar)
-            Me.Row = row : Me.Col = col
-        End Sub
-    End Class
-
     Public Class RangeEventArgs
         Inherits EventArgs
         Public ReadOnly OldRange As CellRange
@@ -108,35 +97,11 @@ Namespace C1.Win.C1FlexGrid
         All = 7
     End Enum
 
-    Public Class GridErrorEventArgs
-        Inherits RowColEventArgs
-        Public ReadOnly Exception As Exception
-        Public Handled As Boolean
-
-        Public Sub New(row As Integer, col As Integer, ex As Exception)
-            MyBase.New(row, col)
-            Exception = ex
-        End Sub
-    End Class
-
-    Public Class HitTestInfo
-        Public ReadOnly Row As Integer
-        Public ReadOnly Column As Integer
-        Public ReadOnly Type As HitTestTypeEnum
-        Public ReadOnly Point As Point
-
-        Friend Sub New(row As Integer, col As Integer, type As HitTestTypeEnum, pt As Point)
-            Me.Row = row : Me.Column = col : Me.Type = type : Me.Point = pt
-        End Sub
-    End Class
-
     Public Delegate Sub RowColEventHandler(sender As Object, e As RowColEventArgs)
     Public Delegate Sub ValidateEditEventHandler(sender As Object, e As ValidateEditEventArgs)
     Public Delegate Sub KeyEditEventHandler(sender As Object, e As KeyEditEventArgs)
-    Public Delegate Sub KeyPressEditEventHandler(sender As Object, e As KeyPressEditEventArgs)
     Public Delegate Sub RangeEventHandler(sender As Object, e As RangeEventArgs)
     Public Delegate Sub SortColEventHandler(sender As Object, e As SortColEventArgs)
     Public Delegate Sub OwnerDrawCellEventHandler(sender As Object, e As OwnerDrawCellEventArgs)
-    Public Delegate Sub GridErrorEventHandler(sender As Object, e As GridErrorEventArgs)
 
 End Namespace

@@ -92,12 +92,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property StyleDisplay As CellStyle
-            Get
-                Return If(_style, Grid.Styles.Normal)
-            End Get
-        End Property
-
         Public Property Selected As Boolean
             Get
                 Return _selected
@@ -247,12 +241,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property Bottom As Integer
-            Get
-                Return Top + If(IsShown, HeightDisplay, 0)
-            End Get
-        End Property
-
         Public Property IsNode As Boolean
             Get
                 Return _isNode
@@ -273,13 +261,6 @@ Namespace C1.Win.C1FlexGrid
                 End If
                 If _node Is Nothing Then _node = New Node(Me)
                 Return _node
-            End Get
-        End Property
-
-        ''' <summary>True when the row is visible and no collapsed node above it hides it.</summary>
-        Friend ReadOnly Property IsShown As Boolean
-            Get
-                Return Visible AndAlso Not Grid.IsCollapsedAway(Index)
             End Get
         End Property
 
@@ -360,12 +341,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property Right As Integer
-            Get
-                Return Left + If(Visible, WidthDisplay, 0)
-            End Get
-        End Property
-
         Friend ReadOnly Property HasTextAlignFixed As Boolean
             Get
                 Return _textAlignFixed.HasValue
@@ -421,12 +396,6 @@ Namespace C1.Win.C1FlexGrid
             _row = row
         End Sub
 
-        Public ReadOnly Property Row As Row
-            Get
-                Return _row
-            End Get
-        End Property
-
         Public Property Level As Integer
             Get
                 Return _row._level
@@ -453,19 +422,6 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As Boolean)
                 Collapsed = Not value
-            End Set
-        End Property
-
-        Public Property Data As Object
-            Get
-                Dim c As Integer = _row.Grid.Tree.Column
-                If c < 0 Then c = _row.Grid.Cols.Fixed
-                Return _row.Grid(_row.Index, c)
-            End Get
-            Set(value As Object)
-                Dim c As Integer = _row.Grid.Tree.Column
-                If c < 0 Then c = _row.Grid.Cols.Fixed
-                _row.Grid(_row.Index, c) = value
             End Set
         End Property
     End Class
@@ -516,14 +472,6 @@ Namespace C1.Win.C1FlexGrid
                 _lineColor = value : _grid.Invalidate()
             End Set
         End Property
-
-        ''' <summary>Shows the nodes up to the given level and collapses the deeper ones.</summary>
-        Public Sub Show(level As Integer)
-            For Each r As Row In _grid.Rows
-                If r._isNode Then r._collapsed = r._level >= level
-            Next
-            _grid.LayoutChanged()
-        End Sub
     End Class
 
     Public MustInherit Class RowColCollection(Of T As RowCol)
@@ -688,18 +636,6 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnAdded(countBefore As Integer)
             Grid.OnRowAdded(countBefore)
         End Sub
-
-        ''' <summary>Inserts a node row at the given level.</summary>
-        Public Function InsertNode(index As Integer, level As Integer) As Node
-            Dim r As Row = Insert(index)
-            r._isNode = True
-            r._level = level
-            Return r.Node
-        End Function
-
-        Public Function AddNode(level As Integer) As Node
-            Return InsertNode(Count, level)
-        End Function
     End Class
 
     Public Class ColumnCollection
@@ -731,10 +667,6 @@ Namespace C1.Win.C1FlexGrid
                 If String.Equals(List(i).Name, name, StringComparison.OrdinalIgnoreCase) Then Return i
             Next
             Return -1
-        End Function
-
-        Public Function Contains(name As String) As Boolean
-            Return IndexOf(name) >= 0
         End Function
     End Class
 
