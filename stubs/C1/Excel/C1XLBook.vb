@@ -36,11 +36,6 @@ Namespace C1.C1Excel
             _sheets.Reload()
         End Sub
 
-        Public Sub Clear()
-            _workbook = Nothing
-            _sheets.Reload()
-        End Sub
-
         Public Sub Dispose() Implements IDisposable.Dispose
             If _workbook IsNot Nothing Then
                 Try
@@ -92,13 +87,6 @@ Namespace C1.C1Excel
             End Get
         End Property
 
-        Public Function IndexOf(name As String) As Integer
-            For i As Integer = 0 To _list.Count - 1
-                If String.Equals(_list(i).Name, name, StringComparison.OrdinalIgnoreCase) Then Return i
-            Next
-            Return -1
-        End Function
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _list.GetEnumerator()
         End Function
@@ -146,10 +134,6 @@ Namespace C1.C1Excel
                 Return New XLCell(Me, row, col)
             End Get
         End Property
-
-        Public Function GetCell(row As Integer, col As Integer) As XLCell
-            Return New XLCell(Me, row, col)
-        End Function
 
         Public ReadOnly Property MergedCells As IList(Of XLCellRange)
             Get
@@ -200,12 +184,6 @@ Namespace C1.C1Excel
                 Return _sheet.RowCount()
             End Get
         End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As XLRow
-            Get
-                Return New XLRow(_sheet, index)
-            End Get
-        End Property
     End Class
 
     Public Class XLColumnCollection
@@ -223,28 +201,6 @@ Namespace C1.C1Excel
     End Class
 
     Public Class XLRow
-        Private ReadOnly _sheet As XLSheet
-        Private ReadOnly _index As Integer
-
-        Friend Sub New(sheet As XLSheet, index As Integer)
-            _sheet = sheet : _index = index
-        End Sub
-
-        ''' <summary>Row height in twips (-1 for the default).</summary>
-        Public ReadOnly Property Height As Integer
-            Get
-                Dim r As NpoiSS.IRow = _sheet.NpoiSheet.GetRow(_index)
-                If r Is Nothing Then Return -1
-                Return r.Height
-            End Get
-        End Property
-
-        Public ReadOnly Property Visible As Boolean
-            Get
-                Dim r As NpoiSS.IRow = _sheet.NpoiSheet.GetRow(_index)
-                Return r Is Nothing OrElse Not r.ZeroHeight
-            End Get
-        End Property
     End Class
 
     ''' <summary>A block of cells: rows rowFrom..rowTo and columns colFrom..colTo.</summary>

@@ -15,9 +15,6 @@ Namespace C1.C1Pdf
 
     Public Enum RotateAngleEnum
         Zero = 0
-        Ninety = 90
-        OneEighty = 180
-        TwoSeventy = 270
     End Enum
 
     Public Class C1PdfDocument
@@ -28,10 +25,6 @@ Namespace C1.C1Pdf
         Private Shared ReadOnly _lock As New Object()
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(container As IContainer)
-            If container IsNot Nothing Then container.Add(Me)
         End Sub
 
         Public ReadOnly Property DocumentInfo As PdfDocumentInfo

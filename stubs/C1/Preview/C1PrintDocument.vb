@@ -82,11 +82,6 @@ Namespace C1.C1Preview
             _body.Style.Parent = _style
         End Sub
 
-        Public Sub New(container As IContainer)
-            Me.New()
-            If container IsNot Nothing Then container.Add(Me)
-        End Sub
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 
@@ -141,18 +136,6 @@ Namespace C1.C1Preview
             End Get
         End Property
 
-        Public ReadOnly Property IsGenerating As Boolean
-            Get
-                Return _startEnd
-            End Get
-        End Property
-
-        Public ReadOnly Property PageCount As Integer
-            Get
-                Return _pages.Count
-            End Get
-        End Property
-
 #Region "units"
         ''' <summary>A length in the document's unit converted to another unit.</summary>
         Public Function ConvertUnit(value As Double, units As UnitTypeEnum) As Double
@@ -167,11 +150,6 @@ Namespace C1.C1Preview
 
         Private Function ResolveUnit(u As UnitTypeEnum) As UnitTypeEnum
             Return If(u = UnitTypeEnum.Document, _defaultUnit, u)
-        End Function
-
-        ''' <summary>Points of a Double given in the document's unit.</summary>
-        Private Function DocPt(v As Double) As Single
-            Return CSng(v * Unit.PointsPer(_defaultUnit))
         End Function
 
         Private Shared _measureBitmap As Bitmap
@@ -411,20 +389,12 @@ Namespace C1.C1Preview
             End If
         End Sub
 
-        Public Sub RenderBlockText(text As String)
-            RenderBlock(New RenderText(Me, text))
-        End Sub
-
         ''' <summary>Text in the document's font with a font style, as a paragraph of its own.</summary>
         Public Sub RenderInlineText(text As String, fontStyle As FontStyle)
             Dim rt As New RenderText(Me, text)
             Dim f As Font = _style.Font
             rt.Style.Font = New Font(f.FontFamily, f.SizeInPoints, fontStyle, GraphicsUnit.Point, f.GdiCharSet)
             RenderBlock(rt)
-        End Sub
-
-        Public Sub RenderInlineText(text As String)
-            RenderInlineText(text, _style.Font.Style)
         End Sub
 #End Region
 

@@ -74,23 +74,9 @@ Namespace C1.C1Preview
             _index = index : Me.SizePt = sizePt : Me.Landscape = landscape : Me.PaperKind = paperKind
         End Sub
 
-        ''' <summary>0-based index of the page.</summary>
-        Public ReadOnly Property Index As Integer
-            Get
-                Return _index
-            End Get
-        End Property
-
         Public ReadOnly Property PageNo As Integer
             Get
                 Return _index + 1
-            End Get
-        End Property
-
-        ''' <summary>Paper size in inches.</summary>
-        Public ReadOnly Property Size As SizeF
-            Get
-                Return New SizeF(SizePt.Width / 72.0F, SizePt.Height / 72.0F)
             End Get
         End Property
 
@@ -116,11 +102,6 @@ Namespace C1.C1Preview
             For Each it As PageItem In Items
                 it.Draw(c, _index + 1, pageCount)
             Next
-        End Sub
-
-        ''' <summary>Draws the page onto a Graphics whose unit is set to points, at the given offset (points).</summary>
-        Friend Sub DrawTo(g As Graphics, pageCount As Integer)
-            Draw(New GdiCanvas(g), pageCount)
         End Sub
 
         ''' <summary>Draws onto a Graphics in points that draws text larger than asked by a factor.</summary>
@@ -170,10 +151,6 @@ Namespace C1.C1Preview
         Private ReadOnly _k As Single
         Private ReadOnly _scaled As Boolean
         Private ReadOnly _fonts As New Dictionary(Of Font, Font)
-
-        Public Sub New(g As Graphics)
-            _g = g : _k = 1.0F : _scaled = False
-        End Sub
 
         Public Sub New(g As Graphics, pixelsPerPoint As Single)
             _g = g : _k = pixelsPerPoint : _scaled = True

@@ -9,7 +9,6 @@ Namespace C1.C1Preview
         Public Property Height As Unit = Unit.Auto
         Public Property Width As Unit = Unit.Auto
         Public Property Name As String = ""
-        Public Property UserData As Object
         Public Property Visibility As Boolean = True
 
         Public ReadOnly Property Style As Style
@@ -60,30 +59,9 @@ Namespace C1.C1Preview
             Return _list.Count - 1
         End Function
 
-        Public Sub Insert(index As Integer, ro As RenderObject)
-            _list.Insert(index, ro)
-            If _owner IsNot Nothing Then ro.Style.Parent = _owner.Style
-        End Sub
-
-        Public Sub Remove(ro As RenderObject)
-            _list.Remove(ro)
-        End Sub
-
         Public Sub Clear()
             _list.Clear()
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As RenderObject
-            Get
-                Return _list(index)
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator(Of RenderObject) Implements IEnumerable(Of RenderObject).GetEnumerator
             Return _list.GetEnumerator()
@@ -262,12 +240,6 @@ Namespace C1.C1Preview
                 _table.ShiftRowCells(index, 1)
             Next
         End Sub
-
-        Public Sub RemoveAt(index As Integer)
-            List.RemoveAt(index)
-            _table.RemoveRowCells(index)
-            _table.ShiftRowCells(index + 1, -1)
-        End Sub
     End Class
 
     Public Class TableColCollection
@@ -307,7 +279,6 @@ Namespace C1.C1Preview
         Private _spanCols As Integer = 1
 
         Public Property Text As String = ""
-        Public Property RenderObject As RenderObject
 
         Public ReadOnly Property Style As Style
             Get
@@ -377,7 +348,6 @@ Namespace C1.C1Preview
         End Sub
 
         Public Property PageHeader As Boolean
-        Public Property PageFooter As Boolean
         Public Property CanSplit As Boolean = True
 
         Public ReadOnly Property Style As Style
@@ -404,12 +374,6 @@ Namespace C1.C1Preview
                 Return ng
             End Get
         End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
     End Class
 
     ''' <summary>A table: rows and columns of cells with spans, styles and grid lines; header rows repeat on each page.</summary>
@@ -420,26 +384,18 @@ Namespace C1.C1Preview
         Private ReadOnly _cols As TableColCollection
         Private ReadOnly _cells As TableCellCollection
         Private ReadOnly _rowGroups As New TableVectorGroupCollection()
-        Private ReadOnly _colGroups As New TableVectorGroupCollection()
         Private ReadOnly _cellStyle As New Style()
 
         Public Property SplitVertBehavior As SplitBehaviorEnum = SplitBehaviorEnum.SplitIfNeeded
         Public Property SplitHorzBehavior As SplitBehaviorEnum = SplitBehaviorEnum.Never
         Public Property RowsSplitBehavior As SplitBehaviorEnum = SplitBehaviorEnum.Never
         Public Property RepeatGridLinesHorz As Boolean
-        Public Property RepeatGridLinesVert As Boolean
         Public Property RowSizingMode As TableSizingModeEnum
-        Public Property ColSizingMode As TableSizingModeEnum
 
         Public Sub New()
             _rows = New TableRowCollection(Me)
             _cols = New TableColCollection(Me)
             _cells = New TableCellCollection(Me)
-        End Sub
-
-        Public Sub New(doc As C1PrintDocument)
-            Me.New()
-            Document = doc
         End Sub
 
         Public ReadOnly Property Rows As TableRowCollection
@@ -463,12 +419,6 @@ Namespace C1.C1Preview
         Public ReadOnly Property RowGroups As TableVectorGroupCollection
             Get
                 Return _rowGroups
-            End Get
-        End Property
-
-        Public ReadOnly Property ColGroups As TableVectorGroupCollection
-            Get
-                Return _colGroups
             End Get
         End Property
 
@@ -504,9 +454,6 @@ Namespace C1.C1Preview
             Dim s As New Style(Style)
             s.Overlay(_cellStyle)
             If col < _cols.Count Then s.Overlay(_cols.List(col).Style)
-            For Each g As TableVectorGroup In _colGroups.List
-                If g.Contains(col) Then s.Overlay(g.Style)
-            Next
             For Each g As TableVectorGroup In _rowGroups.List
                 If g.Contains(row) Then s.Overlay(g.Style)
             Next

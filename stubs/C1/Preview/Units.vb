@@ -19,14 +19,12 @@ Namespace C1.C1Preview
         Left = 0
         Center = 1
         Right = 2
-        Justify = 3
     End Enum
 
     Public Enum AlignVertEnum
         Top = 0
         Center = 1
         Bottom = 2
-        Justify = 3
     End Enum
 
     Public Enum SplitBehaviorEnum
@@ -100,12 +98,6 @@ Namespace C1.C1Preview
             End Get
         End Property
 
-        Public ReadOnly Property IsPercent As Boolean
-            Get
-                Return _kind = 2
-            End Get
-        End Property
-
         ''' <summary>Document units default to inches (C1PrintDocument.DefaultUnit).</summary>
         <ThreadStatic> Friend Shared DocumentUnit As UnitTypeEnum?
 
@@ -139,10 +131,6 @@ Namespace C1.C1Preview
 
         Public Function ConvertUnit(units As UnitTypeEnum) As Double
             Return Points / PointsPer(units)
-        End Function
-
-        Friend Shared Function FromPoints(points As Double, units As UnitTypeEnum) As Unit
-            Return New Unit(points / PointsPer(units), units)
         End Function
 
         Public Shared Function Parse(text As String) As Unit
@@ -249,12 +237,6 @@ Namespace C1.C1Preview
         Public Shared ReadOnly Property [Default] As LineDef
             Get
                 Return New LineDef()
-            End Get
-        End Property
-
-        Public Shared ReadOnly Property Empty As LineDef
-            Get
-                Return New LineDef(CType(0.0, Unit), Color.Transparent)
             End Get
         End Property
 
@@ -449,12 +431,9 @@ Namespace C1.C1Preview
         Private _shapeLine As LineDef
         Private ReadOnly _gridLines As GridLines
         Private ReadOnly _padding As New Spacing()
-        Private ReadOnly _spacing As New Spacing()
-        Private ReadOnly _borders As GridLines
 
         Public Sub New()
             _gridLines = New GridLines(Me)
-            _borders = New GridLines(Me)
         End Sub
 
         Friend Sub New(parent As Style)
@@ -521,15 +500,6 @@ Namespace C1.C1Preview
             End Get
             Set(value As Boolean)
                 SetFontStyle(FontStyle.Italic, value)
-            End Set
-        End Property
-
-        Public Property FontUnderline As Boolean
-            Get
-                Return Font.Underline
-            End Get
-            Set(value As Boolean)
-                SetFontStyle(FontStyle.Underline, value)
             End Set
         End Property
 
@@ -621,47 +591,9 @@ Namespace C1.C1Preview
             End Get
         End Property
 
-        Public ReadOnly Property Borders As GridLines
-            Get
-                Return _borders
-            End Get
-        End Property
-
         Public ReadOnly Property Padding As Spacing
             Get
                 Return _padding
-            End Get
-        End Property
-
-        Public ReadOnly Property Spacing As Spacing
-            Get
-                Return _spacing
-            End Get
-        End Property
-
-        Friend ReadOnly Property OwnFont As Font
-            Get
-                Return _font
-            End Get
-        End Property
-        Friend ReadOnly Property OwnTextColor As Color?
-            Get
-                Return _textColor
-            End Get
-        End Property
-        Friend ReadOnly Property OwnAlignHorz As AlignHorzEnum?
-            Get
-                Return _alignHorz
-            End Get
-        End Property
-        Friend ReadOnly Property OwnAlignVert As AlignVertEnum?
-            Get
-                Return _alignVert
-            End Get
-        End Property
-        Friend ReadOnly Property OwnWordWrap As Boolean?
-            Get
-                Return _wordWrap
             End Get
         End Property
 

@@ -5,50 +5,15 @@ Namespace C1.Win.C1Preview
 
     <Flags()> Public Enum C1PreviewActionFlags
         None = 0
-        FileOpen = &H1
-        FileSave = &H2
-        PageSetup = &H4
-        Print = &H8
-        Reflow = &H10
-        GoFirst = &H20
-        GoPrev = &H40
-        GoNext = &H80
-        GoLast = &H100
-        GoPage = &H200
-        HistoryPrev = &H400
-        HistoryNext = &H800
-        ZoomIn = &H1000
-        ZoomOut = &H2000
-        ZoomFactor = &H4000
-        ZoomInTool = &H8000
-        ZoomOutTool = &H10000
-        HandTool = &H20000
-        TextSelectTool = &H40000
-        Find = &H80000
-        PageSingle = &H100000
-        PageContinuous = &H200000
-        PageFacing = &H400000
-        PageFacingContinuous = &H800000
-        NavigationPane = &H1000000
-        PrintLayout = &H2000000
-        Search = &H4000000
         All = &H7FFFFFF
     End Enum
 
     <Flags()> Public Enum HideMarginsFlags
         None = 0
-        Top = 1
-        Bottom = 2
-        Left = 4
-        Right = 8
-        All = 15
     End Enum
 
     <Flags()> Public Enum ShowRulersFlags
         None = 0
-        Horizontal = 1
-        Vertical = 2
-        Both = 3
     End Enum
 
     Public Enum PreviewViewMode
@@ -65,9 +30,6 @@ Namespace C1.Win.C1Preview
         Public Property Enabled As Boolean
         Public Property ShowOptions As Boolean
         Public Property OpenDocument As Boolean
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(providerName As String, formTypeName As String, enabled As Boolean, showOptions As Boolean, openDocument As Boolean)
             Me.ProviderName = providerName : Me.FormTypeName = formTypeName
@@ -580,15 +542,6 @@ Namespace C1.Win.C1Preview
             End Get
             Set(value As Boolean)
                 _navPanel.Visible = value
-            End Set
-        End Property
-
-        Public Property Document As Object
-            Get
-                Return _pane.Document
-            End Get
-            Set(value As Object)
-                _pane.Document = value
             End Set
         End Property
 
