@@ -1,5 +1,5 @@
 ' Part of the stand-in for the Jet OLE DB provider (see OleDbConnection.vb): the Jet functions the code's SQL calls, as
-' SQLite functions (Mono.Data.Sqlite.SqliteFunction), with Jet's results: True = -1, Null-blind &, banker's Round/CLng,
+' SQLite functions (Mono.Data.Sqlite.SqliteFunction), with Jet's results: True = -1, Null-blind &, banker's Round,
 ' Val reading the leading number of a text. LEFT/RIGHT/ISNULL (SQLite keywords) and &, MOD are renamed by JetSql.vb.
 Imports System.Globalization
 Imports Mono.Data.Sqlite
@@ -125,15 +125,6 @@ Namespace Global.System.Data.OleDb
             End Function
         End Class
 
-        <SqliteFunction(Name:="NZ", Arguments:=-1, FuncType:=FunctionType.Scalar)>
-        Friend Class FNz
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If Not IsNull(args(0)) Then Return args(0)
-                Return If(args.Length > 1, args(1), CObj(""))
-            End Function
-        End Class
-
         <SqliteFunction(Name:="JETCAT", Arguments:=2, FuncType:=FunctionType.Scalar)>
         Friend Class FCat
             Inherits SqliteFunction
@@ -183,53 +174,12 @@ Namespace Global.System.Data.OleDb
             End Function
         End Class
 
-        <SqliteFunction(Name:="CDBL", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FCDbl
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return Num(args(0))
-            End Function
-        End Class
-
-        <SqliteFunction(Name:="CLNG", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FCLng
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return CLng(Math.Round(Num(args(0)), MidpointRounding.ToEven))
-            End Function
-        End Class
-
-        <SqliteFunction(Name:="CINT", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FCInt
-            Inherits FCLng
-        End Class
-
-        <SqliteFunction(Name:="CSTR", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FCStr
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return Txt(args(0))
-            End Function
-        End Class
-
         <SqliteFunction(Name:="INT", Arguments:=1, FuncType:=FunctionType.Scalar)>
         Friend Class FInt
             Inherits SqliteFunction
             Public Overrides Function Invoke(args As Object()) As Object
                 If IsNull(args(0)) Then Return DBNull.Value
                 Return Back(Math.Floor(Num(args(0))))
-            End Function
-        End Class
-
-        <SqliteFunction(Name:="FIX", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FFix
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return Back(Math.Truncate(Num(args(0))))
             End Function
         End Class
 
@@ -240,24 +190,6 @@ Namespace Global.System.Data.OleDb
                 If IsNull(args(0)) Then Return DBNull.Value
                 Dim n As Integer = If(args.Length > 1 AndAlso Not IsNull(args(1)), CInt(Num(args(1))), 0)
                 Return CDbl(Math.Round(CDec(Num(args(0))), n, MidpointRounding.ToEven))
-            End Function
-        End Class
-
-        <SqliteFunction(Name:="UCASE", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FUCase
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return Txt(args(0)).ToUpperInvariant()
-            End Function
-        End Class
-
-        <SqliteFunction(Name:="LCASE", Arguments:=1, FuncType:=FunctionType.Scalar)>
-        Friend Class FLCase
-            Inherits SqliteFunction
-            Public Overrides Function Invoke(args As Object()) As Object
-                If IsNull(args(0)) Then Return DBNull.Value
-                Return Txt(args(0)).ToLowerInvariant()
             End Function
         End Class
     End Class

@@ -129,10 +129,6 @@ Namespace Global.System.Data.OleDb
         Public Overrides Sub Prepare()
         End Sub
 
-        Public Shadows Function CreateParameter() As OleDbParameter
-            Return New OleDbParameter()
-        End Function
-
         Protected Overrides Function CreateDbParameter() As DbParameter
             Return New OleDbParameter()
         End Function
@@ -238,42 +234,19 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Enum OleDbType
-        Empty = 0
         SmallInt = 2
         [Integer] = 3
         [Single] = 4
         [Double] = 5
         Currency = 6
         [Date] = 7
-        BSTR = 8
-        IDispatch = 9
-        [Error] = 10
         [Boolean] = 11
-        [Variant] = 12
-        IUnknown = 13
-        [Decimal] = 14
-        TinyInt = 16
         UnsignedTinyInt = 17
-        UnsignedSmallInt = 18
-        UnsignedInt = 19
         BigInt = 20
-        UnsignedBigInt = 21
-        Filetime = 64
         Guid = 72
-        Binary = 128
         [Char] = 129
         WChar = 130
-        Numeric = 131
-        DBDate = 133
-        DBTime = 134
-        DBTimeStamp = 135
-        PropVariant = 138
-        VarNumeric = 139
-        VarChar = 200
-        LongVarChar = 201
         VarWChar = 202
-        LongVarWChar = 203
-        VarBinary = 204
         LongVarBinary = 205
     End Enum
 
@@ -488,15 +461,6 @@ Namespace Global.System.Data.OleDb
         Protected Overrides Sub SetParameter(parameterName As String, value As DbParameter)
             mList(IndexOf(parameterName)) = CType(value, OleDbParameter)
         End Sub
-
-        Default Public Shadows Property Item(index As Integer) As OleDbParameter
-            Get
-                Return mList(index)
-            End Get
-            Set(value As OleDbParameter)
-                mList(index) = value
-            End Set
-        End Property
 
         Default Public Shadows Property Item(parameterName As String) As OleDbParameter
             Get

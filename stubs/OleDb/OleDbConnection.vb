@@ -16,7 +16,6 @@ Namespace Global.System.Data.OleDb
 
         Private msConnectionString As String = ""
         Private msDataSource As String = ""
-        Private msProvider As String = ""
         Private mbReadOnly As Boolean
         Private meState As ConnectionState = ConnectionState.Closed
         Friend Sqlite As SqliteConnection
@@ -40,7 +39,6 @@ Namespace Global.System.Data.OleDb
                 If meState = ConnectionState.Open Then Throw New InvalidOperationException("The connection is open.")
                 msConnectionString = If(value, "")
                 msDataSource = ""
-                msProvider = ""
                 mbReadOnly = False
                 For Each part As String In msConnectionString.Split(";"c)
                     Dim n As Integer = part.IndexOf("="c)
@@ -52,7 +50,6 @@ Namespace Global.System.Data.OleDb
                     End If
                     Select Case key
                         Case "DATA SOURCE" : msDataSource = val
-                        Case "PROVIDER" : msProvider = val
                         Case "MODE" : mbReadOnly = (val = "1" OrElse val.ToUpperInvariant() = "READ")
                     End Select
                 Next
@@ -62,12 +59,6 @@ Namespace Global.System.Data.OleDb
         Public Overrides ReadOnly Property DataSource As String
             Get
                 Return msDataSource
-            End Get
-        End Property
-
-        Public ReadOnly Property Provider As String
-            Get
-                Return msProvider
             End Get
         End Property
 

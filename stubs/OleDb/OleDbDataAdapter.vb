@@ -18,14 +18,6 @@ Namespace Global.System.Data.OleDb
             Me.SelectCommand = selectCommand
         End Sub
 
-        Public Sub New(selectCommandText As String, selectConnection As OleDbConnection)
-            Me.SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
-        End Sub
-
-        Public Sub New(selectCommandText As String, selectConnectionString As String)
-            Me.SelectCommand = New OleDbCommand(selectCommandText, New OleDbConnection(selectConnectionString))
-        End Sub
-
         Public Shadows Property SelectCommand As OleDbCommand
             Get
                 Return CType(MyBase.SelectCommand, OleDbCommand)
@@ -35,42 +27,10 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public Shadows Property InsertCommand As OleDbCommand
-            Get
-                Return CType(MyBase.InsertCommand, OleDbCommand)
-            End Get
-            Set(value As OleDbCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property UpdateCommand As OleDbCommand
-            Get
-                Return CType(MyBase.UpdateCommand, OleDbCommand)
-            End Get
-            Set(value As OleDbCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand As OleDbCommand
-            Get
-                Return CType(MyBase.DeleteCommand, OleDbCommand)
-            End Get
-            Set(value As OleDbCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
-
         Public Event RowUpdating As EventHandler(Of RowUpdatingEventArgs)
-        Public Event RowUpdated As EventHandler(Of RowUpdatedEventArgs)
 
         Protected Overrides Sub OnRowUpdating(value As RowUpdatingEventArgs)
             RaiseEvent RowUpdating(Me, value)
-        End Sub
-
-        Protected Overrides Sub OnRowUpdated(value As RowUpdatedEventArgs)
-            RaiseEvent RowUpdated(Me, value)
         End Sub
 
         Friend Sub AddUpdatingHandler(h As EventHandler(Of RowUpdatingEventArgs))
@@ -107,18 +67,6 @@ Namespace Global.System.Data.OleDb
                 MyBase.DataAdapter = value
             End Set
         End Property
-
-        Public Shadows Function GetInsertCommand() As OleDbCommand
-            Return CType(MyBase.GetInsertCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetUpdateCommand() As OleDbCommand
-            Return CType(MyBase.GetUpdateCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetDeleteCommand() As OleDbCommand
-            Return CType(MyBase.GetDeleteCommand(), OleDbCommand)
-        End Function
 
         Protected Overrides Sub ApplyParameterInfo(parameter As DbParameter, row As DataRow, statementType As StatementType, whereClause As Boolean)
             Dim p As OleDbParameter = CType(parameter, OleDbParameter)
