@@ -109,6 +109,7 @@ Partial Class FormDir
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(376, 134)
+        Me.Text = "$"
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdDir)
         Me.Controls.Add(Me.cmdOk)
@@ -124,7 +125,6 @@ Partial Class FormDir
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "$"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -220,6 +220,7 @@ Partial Class FormEndMsg
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.cmdOk
         Me.ClientSize = New System.Drawing.Size(377, 337)
+        Me.Text = "データの引継・復元"
         Me.ControlBox = False
         Me.Controls.Add(Me.lblLine1)
         Me.Controls.Add(Me.lblLine0)
@@ -239,7 +240,6 @@ Partial Class FormEndMsg
         Me.Name = "dlgEndMsg"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "データの引継・復元"
         Me.fra.ResumeLayout(False)
         Me.fra.PerformLayout()
         CType(Me.img, System.ComponentModel.ISupportInitialize).EndInit()

@@ -96,6 +96,7 @@ Partial Class FormSelectTarget
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.ButtonCancel
         Me.ClientSize = New System.Drawing.Size(229, 161)
+        Me.Text = "引き継ぎ先の選択"
         Me.ControlBox = False
         Me.Controls.Add(Me.ListSource)
         Me.Controls.Add(Me.ButtonOK)
@@ -111,7 +112,6 @@ Partial Class FormSelectTarget
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "引き継ぎ先の選択"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

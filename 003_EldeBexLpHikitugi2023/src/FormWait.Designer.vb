@@ -136,6 +136,7 @@ Partial Class FormWait
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.ClientSize = New System.Drawing.Size(378, 181)
+        Me.Text = "データの引継・復元"
         Me.ControlBox = False
         Me.Controls.Add(Me.Group1)
         Me.Controls.Add(Me.LabelTitle)
@@ -151,7 +152,6 @@ Partial Class FormWait
         Me.Name = "FormWait"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "データの引継・復元"
         Me.Group1.ResumeLayout(False)
         CType(Me.ImageInst, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

@@ -55,11 +55,14 @@ Public Class WizardTests
             frmTargetDir.Show()
             Dim pick As Button = Ctl(Of Button)(frmTargetDir, "ButtonSelectTarget")
             Assert.True(pick.Visible)
+            Dim okShown As Boolean
             WhenShown(Of FormSelectTarget)(Sub(d)
+                                               okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "ButtonOK").Bounds)
                                                Ctl(Of ListBox)(d, "ListSource").SelectedItem = "2022年度\"
                                                Ctl(Of Button)(d, "ButtonOK").PerformClick()
                                            End Sub)
             pick.PerformClick()
+            Assert.True(okShown)
             Assert.Equal(tgt & "File\2022年度\", gsTargetDataPath)
         Finally
             Close()
@@ -90,12 +93,15 @@ Public Class WizardTests
             Ctl(Of Button)(frmTargetFile1, "cmdMove1").PerformClick()
             Ctl(Of CheckBox)(frmTargetFile2, "chkAll").Checked = True
             Dim said As List(Of String) = Nothing
+            Dim okShown As Boolean
             WhenShown(Of FormDir)(Sub(d)
+                                      okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "cmdOk").Bounds)
                                       said = Answer(DialogResult.OK)
                                       Ctl(Of Button)(d, "cmdOk").PerformClick()
                                       Ctl(Of Button)(d, "cmdCancel").PerformClick()
                                   End Sub)
             Ctl(Of Button)(frmTargetFile2, "cmdMove1").PerformClick()
+            Assert.True(okShown)
             Assert.Equal("見積ランド2023が見つかりません。", said.Single())
             Assert.False(gbSaveAllLastYear)
             Assert.True(frmTargetFile2.Visible)
@@ -121,11 +127,14 @@ Public Class WizardTests
         Process.Start("chmod", "+x """ & tgt & "ProgLand.exe""").WaitForExit()
         SaveAll(False)
         Dim offered() As Boolean = Nothing
+        Dim okShown As Boolean
         WhenShown(Of FormEndMsg)(Sub(m)
+                                     okShown = m.ClientRectangle.Contains(Ctl(Of Button)(m, "cmdOk").Bounds)
                                      offered = {Ctl(Of RadioButton)(m, "opt0").Checked, Ctl(Of RadioButton)(m, "opt1").Enabled}
                                      Ctl(Of Button)(m, "cmdOk").PerformClick()
                                  End Sub)
         Carry(tgt, tgt, endDialog:=True)
+        Assert.True(okShown)
         Assert.Equal({True, False}, offered)
         For i As Integer = 1 To 40
             If File.Exists(tgt & "started") Then Exit For
