@@ -51,6 +51,7 @@ Partial Class dlgWait
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(449, 106)
+        Me.Text = "しばらくお待ちください..."
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.lbl)
@@ -63,7 +64,6 @@ Partial Class dlgWait
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "しばらくお待ちください..."
         Me.ResumeLayout(False)
     End Sub
 #End Region 

@@ -129,6 +129,7 @@ Partial Class dlgRowNumber
     Me.BackColor = System.Drawing.SystemColors.Control
     Me.CancelButton = Me.cmdCancel
     Me.ClientSize = New System.Drawing.Size(276, 119)
+    Me.Text = "並順の設定 "
     Me.ControlBox = False
     Me.Controls.Add(Me.cmdCancel)
     Me.Controls.Add(Me.cmdOK)
@@ -145,7 +146,6 @@ Partial Class dlgRowNumber
     Me.RightToLeft = System.Windows.Forms.RightToLeft.No
     Me.ShowInTaskbar = False
     Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-    Me.Text = "並順の設定 "
     Me.ResumeLayout(False)
     Me.PerformLayout()
 

@@ -281,9 +281,14 @@ Public Class JobTests
     <Fact>
     Public Sub RenumberIndexInStaffMode()
         gbStaffMode = True
-        WhenShown(Of dlgRowNumber)(Sub(d) Click(d, "cmdOK"))
+        Dim countShown As Boolean
+        WhenShown(Of dlgRowNumber)(Sub(d)
+                                       countShown = d.ClientRectangle.Contains(Ctl(Of Label)(d, "lbl").Bounds)
+                                       Click(d, "cmdOK")
+                                   End Sub)
         main.mnuEditRowNumber.PerformClick()
         gbStaffMode = False
+        Assert.True(countShown)
         Assert.Equal("1", Live("SELECT [Index] FROM Cri WHERE Code='0101010001'"))
         ' Cri is read in key order: the user row 010100000001 comes first in its range.
         Assert.Equal("1", Live("SELECT [Index] FROM Cri WHERE Code='010100000001'"))
