@@ -86,6 +86,7 @@ Partial Class DialogExpSettingCalcMinPrice
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(464, 135)
+        Me.Text = "制限価格算出用の補正設定"
         Me.ControlBox = False
         Me.Controls.Add(Me.CheckExpMinPriceCalcSetting2)
         Me.Controls.Add(Me.CheckExpMinPriceCalcSetting1)
@@ -97,7 +98,6 @@ Partial Class DialogExpSettingCalcMinPrice
         Me.Name = "DialogExpSettingCalcMinPrice"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "制限価格算出用の補正設定"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

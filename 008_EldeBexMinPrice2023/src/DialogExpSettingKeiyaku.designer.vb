@@ -121,6 +121,7 @@ Partial Class DialogExpSettingKeiyaku
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(419, 149)
+        Me.Text = "契約保証費の設定"
         Me.ControlBox = False
         Me.Controls.Add(Me.cboPos)
         Me.Controls.Add(Me.opt2)
@@ -134,7 +135,6 @@ Partial Class DialogExpSettingKeiyaku
         Me.Name = "DialogExpSettingKeiyaku"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "契約保証費の設定"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

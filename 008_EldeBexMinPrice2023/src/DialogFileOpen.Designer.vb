@@ -113,6 +113,7 @@ Partial Class DialogFileOpen
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(339, 207)
+        Me.Text = "経費データベースの参照先の設定"
         Me.ControlBox = False
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdOK)
@@ -128,7 +129,6 @@ Partial Class DialogFileOpen
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "経費データベースの参照先の設定"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

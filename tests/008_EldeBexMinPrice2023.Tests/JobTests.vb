@@ -97,6 +97,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CorrectionSettingIsSavedWithTheStandard()
+        Dim f As FormHead = StartWithJob()
+        Dim okShown As Boolean
+        Try
+            MinPrice(f, 1, Sub(d)
+                               WhenShown(Of DialogExpMinPriceEdit)(Sub(x)
+                                                                       WhenShown(Of DialogExpSettingCalcMinPrice)(Sub(s)
+                                                                                                                      okShown = s.ClientRectangle.Contains(Ctl(Of Button)(s, "cmdOK").Bounds)
+                                                                                                                      Ctl(Of CheckBox)(s, "CheckExpMinPriceCalcSetting1").Checked = True
+                                                                                                                      Click(s, "cmdOK")
+                                                                                                                  End Sub)
+                                                                       Click(x, "ButtonSetting")
+                                                                       Click(x, "ButtonOK")
+                                                                   End Sub)
+                               Click(d, "cmdEdit")
+                           End Sub)
+            Assert.True(okShown)
+            Assert.Equal("1", Scalar(AppDir & "File/2023年度/LpExp.mdb", "SELECT Text1 FROM MinPrice WHERE Big=1 AND Mdl=-1 AND Sml=1"))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SavedJobIsLoadedBackAfterNew()
         Dim f As FormHead = StartWithJob()
         Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008test.MLMP")
@@ -197,11 +221,14 @@ Public Class JobTests
             IO.Directory.CreateDirectory(AppDir & "File/2024年度")
             IO.File.Copy(AppDir & "File/2023年度/LpExp.mdb", AppDir & "File/2024年度/LpExp.mdb")
             IO.File.Copy(AppDir & "File/2023年度/LpCri.mdb", AppDir & "File/2024年度/LpCri.mdb")
+            Dim okShown As Boolean
             WhenShown(Of DialogFileOpen)(Sub(d)
+                                             okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "cmdOK").Bounds)
                                              Ctl(Of ListBox)(d, "lst").SelectedItem = "2024年度"
                                              Click(d, "cmdOK")
                                          End Sub)
             Click(f, "ButtonSetting")
+            Assert.True(okShown)
             Assert.Equal("2024年度", Scalar(AppDir & "File/LpSetMinPrice.mdb", "SELECT StrValue FROM Setting WHERE Name='制限価格DbPath2'"))
             Assert.Equal(-1D, LineTotal(f, "4000"))
             Assert.Contains("10,000,000", f.LabelConstInfo.Text)
@@ -256,6 +283,7 @@ Public Class JobTests
         Try
             ConstInfo(f, "10000000")
             Dim shown As New List(Of String)
+            Dim okShown As Boolean
             ExpMain(f, Sub(x)
                            WhenShown(Of DialogExpOther)(Sub(d)
                                                             shown.Add("補正") : Click(d, "cmdOK")
@@ -263,12 +291,14 @@ Public Class JobTests
                            Click(x, "ButtonHosei")
                            WhenShown(Of DialogExpSettingKeiyaku)(Sub(d)
                                                                      shown.Add("契約保証")
+                                                                     okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "cmdOK").Bounds)
                                                                      Ctl(Of RadioButton)(d, "opt2").Checked = True
                                                                      Click(d, "cmdOK")
                                                                  End Sub)
                            Click(x, "ButtonKeiyaku")
                        End Sub)
             Assert.Equal({"補正", "契約保証"}, shown.ToArray())
+            Assert.True(okShown)
             ' 契約保証 as a separate line is kept in the job (Mdl 40, Result 1).
             Assert.True(gclsDataExp.FindFirst(1, 40, -1, -1, 0))
             Assert.Equal(1D, CDec(gclsDataExp.Result))
