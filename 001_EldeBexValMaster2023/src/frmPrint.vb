@@ -143,10 +143,10 @@ Friend Class frmPrint
 
         Dim l As Double
         ' Columns 0 and 1 share the printable width between the left and right margins, worked in
-        ' twips. The other five columns have fixed widths.
-        l = doc.PageLayout.PageSettings.Width.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip)
-        l -= doc.PageLayout.PageSettings.LeftMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip)
-        l -= doc.PageLayout.PageSettings.RightMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip)
+        ' inches, the document's unit of the plain widths. The other five columns have fixed widths.
+        l = doc.PageLayout.PageSettings.Width.ConvertUnit(C1.C1Preview.UnitTypeEnum.Inch)
+        l -= doc.PageLayout.PageSettings.LeftMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Inch)
+        l -= doc.PageLayout.PageSettings.RightMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Inch)
 
         l -= -1000 'Margin
         l /= 2

@@ -219,7 +219,8 @@ Public Class JobTests
             Dim printed As Boolean = False
             For i = 1 To 60
                 If Directory.Exists(outDir) Then
-                    printed = Directory.GetFiles(outDir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) >= since AndAlso PdfText(pdf).Contains("機械掘削"))
+                    ' The price column (複合単価) shows its value whole, not squeezed into a sliver.
+                    printed = Directory.GetFiles(outDir, "*.pdf").Select(Function(pdf) If(File.GetLastWriteTime(pdf) >= since, PdfText(pdf), "")).Any(Function(t) t.Contains("機械掘削") AndAlso t.Contains("1,000"))
                 End If
                 If printed Then Exit For
                 Threading.Thread.Sleep(500)
