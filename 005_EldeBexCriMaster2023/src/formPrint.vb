@@ -366,9 +366,9 @@ Friend Class formPrint
 
             .Cols(3).Width = 46
             'A3横の場合を基準とし、残りのPRICE列の幅に応じて相対的に変化
-            n = doc.PageLayout.PageSettings.Width.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip)
-            n = n - doc.PageLayout.PageSettings.LeftMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip) 'ページ端の余白
-            n = n - doc.PageLayout.PageSettings.RightMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Twip)
+            n = doc.PageLayout.PageSettings.Width.ConvertUnit(C1.C1Preview.UnitTypeEnum.Pixel)
+            n = n - doc.PageLayout.PageSettings.LeftMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Pixel) 'ページ端の余白
+            n = n - doc.PageLayout.PageSettings.RightMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Pixel)
             n = n - .Cols(0).Width.Value - .Cols(3).Width.Value - (dlgPrintSetTemp.PriceVisibleCount * (73) * fScale)  'PRICE列は下で指定するが、先に減じておく
             n = n / 2    '2で割る。
             Select Case geCriKind
