@@ -636,7 +636,7 @@ ErrorHandler:
         On Error Resume Next
 
         Using dlgPrintSet As New dlgPrintSet
-            Call dlgPrintSet.ShowDialog()
+            Call dlgPrintSet.ShowDialog(Me)
             Call dlgPrintSet.Close()
         End Using
 

@@ -185,6 +185,8 @@ Public Class JobTests
                                   End Sub)
         main.mnuFilePrint.PerformClick()
         Assert.True(frmPrint.doc.Pages.Count > 0)
+        ' The preview, centred on the print dialog, keeps its toolbar on the screen.
+        Assert.True(frmPrint.Left >= 0 AndAlso frmPrint.Top >= 0, frmPrint.Location.ToString())
     End Sub
 
     <Fact>
