@@ -44,13 +44,13 @@ Public Class JobTests
         Using ui As New Ui
             Start(ui)
             Dim paper = frmTop.picPaper
-            For Each tool In {genumToolButton.eText, genumToolButton.eLine, genumToolButton.eRect, genumToolButton.eTextDB}
+            For Each tool In {genumToolButton.eText, genumToolButton.eLine, genumToolButton.eRect, genumToolButton.eTextDB, genumToolButton.ePicture}
                 If tool = genumToolButton.eTextDB Then ui.OnDialog(Of DialogEditCoverItemKind)(Sub(d) PickKind(d, "工事名"))
                 frmTool.ButtonIndex = tool
-                Mouse(paper, "Down", 300, 400)
+                Mouse(paper, "Down", 310, 400)
             Next
             Dim added = Items().Skip(12).ToArray()
-            Assert.Equal({99, 0, 0, 6}, added.Select(Function(u) CInt(u.Kind)).ToArray())
+            Assert.Equal({99, 0, 0, 6, 98}, added.Select(Function(u) CInt(u.Kind)).ToArray())
             Assert.Equal({2, 3}, {added(1).Flg, added(2).Flg})
             Assert.Equal("テキスト", added(0).Data)
             ' The click point snaps to the 5 mm grid.
@@ -72,18 +72,17 @@ Public Class JobTests
             Start(ui)
             Dim u = Item(99)
             Dim x = u.X1Twip
-            Mouse(u, "Down", 2, 2)
-            Mouse(u, "Move", 80, 2)
-            Mouse(u, "Up", 80, 2)
+            Drag(u, 2, 2, 80, 2)
             Assert.True(u.X1Twip > x)
+            frmMain.mnuEditUndo_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(x, u.X1Twip)
+            Click(u)
             Dim y = u.Y1Twip
             Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Down))
             Assert.True(u.Y1Twip > y)
             Dim w = u.Width
             Dim edge = frmTop.picPaper.Controls.OfType(Of Label)().First(Function(l) TypeOf l.Tag Is Integer AndAlso CInt(l.Tag) = 3)
-            Mouse(edge, "Down", 1, 1)
-            Mouse(edge, "Move", 60, 1)
-            Mouse(edge, "Up", 60, 1)
+            Drag(edge, 1, 1, 60, 1)
             Assert.True(u.Width > w)
             Quit()
         End Using
@@ -154,7 +153,7 @@ Public Class JobTests
             frmMain.mnuEditFormLineLRLeft_Click(Nothing, EventArgs.Empty)
             Assert.Equal(a.X1Twip, b.X1Twip)
             frmMain.mnuEditIntervalTBNone_Click(Nothing, EventArgs.Empty)
-            Assert.True(c.Y1Twip - b.Y1Twip <= b.Y2Twip + 1)
+            Assert.Equal(CInt(b.Y1Twip + b.Y2ShowPosRealTwip), CInt(c.Y1Twip))
             frmMain.mnuEditSizeWidth_Click(Nothing, EventArgs.Empty)
             Assert.Equal(a.X2Twip, c.X2Twip)
             frmMain.mnuEditUCoverZOrder0_Click(Nothing, EventArgs.Empty)
@@ -164,7 +163,7 @@ Public Class JobTests
             Assert.InRange(a.Left - (frmTop.picPaper.Width - a.Width) \ 2, -1, 1)
             frmMain.mnuEditLock_Click(Nothing, EventArgs.Empty)
             Dim x = c.X1Twip
-            Mouse(c, "Down", 2, 2) : Mouse(c, "Move", 80, 2) : Mouse(c, "Up", 80, 2)
+            Drag(c, 2, 2, 80, 2)
             Assert.Equal(x, c.X1Twip)
             Quit()
         End Using
@@ -283,20 +282,10 @@ Public Class JobTests
             Assert.Equal(genumWorkMode.ePreview, geWorkMode)
             Assert.True(frmPrint.Visible)
             Assert.Equal(1, frmPrint.prev.PreviewPane.Pages.Count)
-            Dim pdf = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
             Dim since = Now.AddSeconds(-1)
             frmMain.mnuFilePrint_Click(Nothing, EventArgs.Empty)
-            If Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
-                Assert.Contains("プリンタが接続されていません。", ui.Messages)
-            Else
-                ' The CUPS PDF printer writes the job to ~/PDF; only a landscape page keeps 担当 at its right.
-                Dim t = Now.AddSeconds(20), printed = False
-                Do Until printed OrElse Now > t
-                    Threading.Thread.Sleep(200)
-                    printed = Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Any(Function(f) File.GetLastWriteTime(f) >= since AndAlso PdfText(f).Contains("担当"))
-                Loop
-                Assert.True(printed)
-            End If
+            ' Only a landscape page keeps 担当 at its right.
+            Assert.True(Printed(since, "担当"))
             frmMain.mnuFileReturn_Click(Nothing, EventArgs.Empty)
             Assert.Equal(genumWorkMode.eDesign, geWorkMode)
             Assert.True(frmTop.Visible)
@@ -332,7 +321,6 @@ Public Class JobTests
                                                End Sub)
             frmMain.mnuHelpVersion_Click(Nothing, EventArgs.Empty)
             Assert.Equal("表紙管理2023 Version 1.0.0", text)
-            frmMain.mnuHelpHelp_Click(Nothing, EventArgs.Empty)
             Quit()
         End Using
     End Sub
@@ -404,20 +392,6 @@ Public Class JobTests
             frmMain.mnuViewOption_Click(Nothing, EventArgs.Empty)
             Assert.Contains("指定ファイルから表紙データを読み込めませんでした。", ui.Messages)
             Assert.Contains("株式会社サンプル建設", Item(2).Data)
-            Quit()
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub UndoPutsAMovedItemBack()
-        Using ui As New Ui
-            Start(ui)
-            Dim u = Item(99)
-            Dim x = u.X1Twip
-            Drag(u, 2, 2, 80, 2)
-            Assert.NotEqual(x, u.X1Twip)
-            frmMain.mnuEditUndo_Click(Nothing, EventArgs.Empty)
-            Assert.Equal(x, u.X1Twip)
             Quit()
         End Using
     End Sub

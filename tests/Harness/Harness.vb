@@ -64,6 +64,17 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>Whether a job printed since then by the CUPS PDF printer (to ~/PDF) holds the text.</summary>
+    Public Function Printed(since As Date, text As String) As Boolean
+        Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim t As Date = Now.AddSeconds(20)
+        Do Until Now > t
+            Threading.Thread.Sleep(200)
+            If Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Any(Function(f) File.GetLastWriteTime(f) >= since AndAlso PdfText(f).Contains(text)) Then Return True
+        Loop
+        Return False
+    End Function
+
     Public Function Ctl(Of T As Control)(parent As Control, name As String) As T
         Return DirectCast(parent.Controls.Find(name, True)(0), T)
     End Function
