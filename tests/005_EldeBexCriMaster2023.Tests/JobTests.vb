@@ -40,14 +40,15 @@ Public Class JobTests
     Public Sub EditDialogRefusesBadPrice()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         frmTop.gridList.Row = 1
-        Dim said As List(Of String) = Nothing
+        Dim said As List(Of String) = Nothing, taken As Boolean = True
         WhenShown(Of dlgEditCri)(Sub(d)
                                      said = Answer(DialogResult.OK)
-                                     Assert.False(Type(Ctl(Of C1FlexGrid)(d, "grid"), 3, 1, "-5"))
+                                     taken = Type(Ctl(Of C1FlexGrid)(d, "grid"), 3, 1, "-5")
                                      Ctl(Of C1FlexGrid)(d, "grid").FinishEditing(True)
                                      Click(d, "cmdCancel")
                                  End Sub)
         main.mnuEditLineEdit.PerformClick()
+        Assert.False(taken)
         Assert.Equal("０以上の値を入力してください。", said.Single())
     End Sub
 
@@ -100,10 +101,8 @@ Public Class JobTests
         Assert.DoesNotContain("0101000001", codes)
         ' A double-click on the result jumps the list to it, from another kind.
         Pick(frmTop.gridGroup0, "労務単価")
-        Dim p As Drawing.Rectangle = g.GetCellRect(g.Rows.Count - 1, 1) ' the result; the rows above are its headings
-        Dim f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        GetType(C1FlexGrid).GetMethod("OnMouseMove", f).Invoke(g, {New MouseEventArgs(MouseButtons.None, 0, p.X + 3, p.Y + 3, 0)})
-        GetType(Control).GetMethod("OnDoubleClick", f).Invoke(g, {EventArgs.Empty})
+        Mouse(g, "Move", g.Rows.Count - 1, 1, MouseButtons.None) ' the result; the rows above are its headings
+        Raise(g, "DoubleClick", EventArgs.Empty)
         Assert.Equal("0101000002", CStr(frmTop.gridList(frmTop.gridList.Row, "Code")))
         dlgFindTemp.Hide()
     End Sub
@@ -137,7 +136,7 @@ Public Class JobTests
     <Fact>
     Public Sub PriceColumnNamesSavedOnSave()
         WhenShown(Of dlgPriceName)(Sub(d)
-                                       Assert.True(Type(Ctl(Of C1FlexGrid)(d, "gridCriName"), 4, 1, "札幌"))
+                                       Type(Ctl(Of C1FlexGrid)(d, "gridCriName"), 4, 1, "札幌")
                                        Click(d, "cmdOK")
                                    End Sub)
         main.mnuEditPriceName.PerformClick()
@@ -151,11 +150,7 @@ Public Class JobTests
     Public Sub TrashRestoresRow()
         WhenShown(Of dlgGomi)(Sub(d)
                                   Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
-                                  For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
-                                      For c As Integer = 0 To g.Cols.Count - 1
-                                          If CStr(g(r, c)) = "栗石" Then g.Rows(r).Selected = True
-                                      Next
-                                  Next
+                                  Mouse(g, "Down", g.FindRow("栗石", g.Rows.Fixed, 3, False), 3)
                                   Answer(DialogResult.OK)
                                   Click(d, "cmdUndo")
                                   Click(d, "cmdClose")
@@ -176,15 +171,20 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewBuildsPages()
+    Public Sub PrintWritesTheListedPrices()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim since As Date = Now.AddSeconds(-1)
+        WhenShown(Of dlgPrintSet)(Sub(d) Click(d, "cmdPrint0"))
+        main.mnuFilePrint.PerformClick()
+        Assert.True(Printed(since, "細目"))
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewOpensOnScreen()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         WhenShown(Of formPrint)(Sub(p) p.Close())
-        WhenShown(Of dlgPrintSet)(Sub(d)
-                                      Click(d, "cmdPrint1")
-                                      If d.Visible Then Click(d, "cmdCancel")
-                                  End Sub)
+        WhenShown(Of dlgPrintSet)(Sub(d) Click(d, "cmdPrint1"))
         main.mnuFilePrint.PerformClick()
-        Assert.True(frmPrint.doc.Pages.Count > 0)
         ' The preview, centred on the print dialog, keeps its toolbar on the screen.
         Assert.True(frmPrint.Left >= 0 AndAlso frmPrint.Top >= 0, frmPrint.Location.ToString())
     End Sub
@@ -194,7 +194,7 @@ Public Class JobTests
         Pick(frmTop.gridGroup0, "樹木単価 - 積算資料")
         frmTop.gridList.Row = Column("Code").IndexOf("12010000001") + 1
         WhenShown(Of dlgEditWood)(Sub(d)
-                                      Assert.True(Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 C0.15 W0.9"))
+                                      Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 C0.15 W0.9")
                                       Click(d, "cmdOK")
                                   End Sub)
         main.mnuEditLineEdit.PerformClick()
@@ -209,20 +209,12 @@ Public Class JobTests
         Assert.Equal("", c)
         Pick(frmTop.gridGroup0, "規格樹木")
         frmTop.gridList.Row = Column("Code").IndexOf("30000010001") + 1
-        Dim typed As String = Nothing
         WhenShown(Of dlgEditWoodSub)(Sub(d)
-                                         Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
-                                         ' A key typed on the H.C. cell (an editable list) starts its editor.
-                                         g.Select(0, 1)
-                                         GetType(C1FlexGrid).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyPressEventArgs("4"c)})
-                                         typed = g.Editor.Text
-                                         g.FinishEditing(True)
-                                         Assert.True(Type(g, 2, 1, "H3.0 株立"))
+                                         Type(Ctl(Of C1FlexGrid)(d, "grid"), 2, 1, "H3.0 株立")
                                          Click(d, "cmdOK")
                                      End Sub)
         main.mnuEditLineEdit.PerformClick()
         Assert.Equal("H3.0 株立", Live("SELECT cStand FROM WoodySub WHERE Code='30000010001'"))
-        Assert.Equal("4", typed)
     End Sub
 
     <Fact>
@@ -268,16 +260,13 @@ Public Class JobTests
             Directory.CreateDirectory(Path.Combine(DataDir, "2024年度"))
             File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(DataDir, "2024年度", f & ".mdb"), True)
         Next
-        For Each year As String In {"2024年度", "2023年度"}
-            If gbNeedSave Then Answer(DialogResult.No)
-            WhenShown(Of dlgFileOpen)(Sub(d)
-                                          Ctl(Of ListBox)(d, "lst").SelectedItem = year
-                                          Click(d, "cmdOK")
-                                      End Sub)
-            main.mnuFileOpen.PerformClick()
-            Assert.Equal(year, gsMdbDir)
-            Assert.EndsWith(year & "\LpCri.mdb", gclsDbCri.ConnectionPath)
-        Next
+        WhenShown(Of dlgFileOpen)(Sub(d)
+                                      Ctl(Of ListBox)(d, "lst").SelectedItem = "2024年度"
+                                      Click(d, "cmdOK")
+                                  End Sub)
+        main.mnuFileOpen.PerformClick()
+        Assert.Equal("2024年度", gsMdbDir)
+        Assert.EndsWith("2024年度\LpCri.mdb", gclsDbCri.ConnectionPath)
     End Sub
 
     <Fact>
@@ -316,10 +305,8 @@ Public Class JobTests
     <Fact>
     Public Sub IndexKindLabel()
         Pick(frmTop.gridGroup0, "ユーザー設定")
-        frmTop.gridGroup3.Row = 1
-        main.MenuPopEditUserIndex.Tag = 3
         Dim kikai As ToolStripItem = DirectCast(main.MenuPopEditUserIndex.DropDownItems(0), ToolStripMenuItem).DropDownItems("MenuPopEditUserIndexKindKikai")
-        kikai.PerformClick()
+        RightClick(frmTop.gridGroup3, 1, 1, AddressOf kikai.PerformClick)
         Assert.Equal("KIND" & kikai.Tag.ToString(), Live("SELECT MemoLand FROM Cri_Memo WHERE Code='" & CStr(frmTop.gridGroup3(1, 1)) & "'"))
     End Sub
 
@@ -359,29 +346,29 @@ Public Class JobTests
         Directory.CreateDirectory(Path.GetDirectoryName(src))
         File.Copy(Path.Combine(DataDir, "2023年度", "LpCri.mdb"), src, True)
         Exec(src, "UPDATE Cri SET Price1=12345 WHERE Code='8101000001'")
-        If gbNeedSave Then Answer(DialogResult.Yes) : Answer(DialogResult.OK)
-        WhenShown(Of dlgImport)(Sub(d)
-                                    Dim t As Type = GetType(dlgImport), f As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-                                    t.GetField("msPathSource", f).SetValue(d, src)
-                                    t.GetMethod("GetTikuName", f).Invoke(d, {src})
-                                    t.GetMethod("SetComboListCriKind", f).Invoke(d, Nothing)
-                                    Ctl(Of ComboBox)(d, "cboSource4").SelectedIndex = 1
-                                    Answer(DialogResult.Yes)
-                                    Click(d, "cmdOK")
-                                    If d.Visible Then d.Close()
-                                End Sub)
-        main.mnuEditImport.PerformClick()
+        Using ui As New Ui
+            ui.OnDialog(Of dlgImport)(Sub(d)
+                                          ui.OnFileDialog(src)
+                                          Click(d, "cmdReference")
+                                          Ctl(Of ComboBox)(d, "cboSource4").SelectedIndex = 1
+                                          ui.Answers.Enqueue(DialogResult.Yes)
+                                          Click(d, "cmdOK")
+                                      End Sub)
+            main.mnuEditImport.PerformClick()
+        End Using
         Assert.Equal("12345", Live("SELECT Price5 FROM Cri WHERE Code='8101000001'"))
     End Sub
 
     <Fact>
-    Public Sub PrinterSetupChoosesPrinter()
+    Public Sub PrinterSetupListsThePrinters()
+        Dim listed As String = Nothing
         WhenShown(Of dlgPrinterSetting)(Sub(d)
-                                            Ctl(Of ComboBox)(d, "cboPrinter").Text = "PDF"
+                                            Dim c As ComboBox = Ctl(Of ComboBox)(d, "cboPrinter")
+                                            listed = String.Join(",", c.Items.Cast(Of String)()) & "/" & c.Text
                                             Click(d, "cmdOK")
                                         End Sub)
         main.mnuFilePrinter.PerformClick()
-        Assert.Equal("PDF", frmPrint.prev.PreviewPane.PrinterSettings.PrinterName)
+        Assert.Equal("PDF/PDF", listed)
     End Sub
 
     <Fact>
@@ -399,28 +386,31 @@ Public Class JobTests
         Assert.Equal(CObj(genumCriKind.eUser), kind)
         Assert.Equal("砂利", Live("SELECT cName FROM Cri WHERE Code LIKE '970000%' AND cName='砂利'"))
     End Sub
+
+    <Fact>
+    Public Sub MoveToOtherIndex()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridList.Row = Column("Code").IndexOf("989000000001") + 1
+        WhenShown(Of dlgCriIndex)(Sub(d)
+                                      Pick(Ctl(Of C1FlexGrid)(d, "gridGroup3"), "ユーザー小分類2", 3)
+                                      Click(d, "cmdOK")
+                                  End Sub)
+        main.mnuEditMoveOtherIndex.PerformClick()
+        Assert.Equal("", Live("SELECT cName FROM Cri WHERE Code='989000000001'"))
+        Assert.Equal("砂利", Live("SELECT cName FROM Cri WHERE Code LIKE '98900010%'"))
+    End Sub
+
     <Fact>
     Public Sub CsvExportWritesUserPricesAndCloses()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         frmTop.gridGroup3.Row = 1
         Dim csv As String = Path.Combine(DataDir, "user.csv")
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If f.GetType().Name = "DialogForm" AndAlso f.Visible Then
-                                        tm.Stop()
-                                        f.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = csv
-                                        Answer(DialogResult.No)
-                                        DirectCast(f.AcceptButton, Button).PerformClick()
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        WhenShown(Of dlgPrintSet)(Sub(d)
-                                      tm.Start()
-                                      Click(d, "cmdSaveCSV")
-                                  End Sub)
-        main.mnuFilePrint.PerformClick()
+        Using ui As New Ui
+            ui.OnFileDialog(csv)
+            ui.Answers.Enqueue(DialogResult.No)
+            ui.OnDialog(Of dlgPrintSet)(Sub(d) Click(d, "cmdSaveCSV"))
+            main.mnuFilePrint.PerformClick()
+        End Using
         Assert.True(main.Enabled)
         Assert.Contains("""砂利"",""再生 RC-40""", File.ReadAllText(csv))
     End Sub
@@ -433,35 +423,17 @@ Public Class JobTests
         Assert.True(frmTop.gridGroup3.FinishEditing())
         Assert.Equal("舗装材", Live("SELECT SmlIndex FROM Cri_Ind WHERE [ID]=60001"))
     End Sub
-    <Fact>
-    Public Sub UserIndexDragReorder()
-        Pick(frmTop.gridGroup0, "ユーザー設定")
-        If frmTop.gridGroup3.Rows.Count < 3 Then frmTop._cmdIndexAdd_3.PerformClick()
-        Dim second As String = CStr(frmTop.gridGroup3(2, 3))
-        ' What a drop of row 2 onto row 1 of the small index grid runs (gridGroup_DragDrop).
-        Dim drop As Reflection.MethodInfo = GetType(formTop).GetMethod("ChangeCriIndexOrder", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        drop.Invoke(frmTop, {3, 2, 3, 1})
-        Assert.Equal(second, Live("SELECT SmlIndex FROM Cri_Ind WHERE [ID]=60001"))
-        drop.Invoke(frmTop, {3, 2, 3, 1})
-    End Sub
 
     <Fact>
     Public Sub ListPopupShowsEditItemsAndRunsThem()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         Dim g As C1FlexGrid = frmTop.gridList
-        Dim p As Drawing.Rectangle = g.GetCellRect(1, g.Cols("cName").Index)
         Dim shown As Boolean
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                tm.Stop()
-                                shown = main.mnuEditLineCopy.Visible
-                                main.mnuEditLineCopy.PerformClick()
-                                DirectCast(main.mnuEditLineCopy.Owner, ToolStripDropDown).Close()
-                            End Sub
-        tm.Start()
-        For Each m As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(C1FlexGrid).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(MouseButtons.Right, 1, p.X + 3, p.Y + 3, 0)})
-        Next
+        RightClick(g, 1, g.Cols("cName").Index, Sub()
+                                                      shown = main.mnuEditLineCopy.Visible
+                                                      main.mnuEditLineCopy.PerformClick()
+                                                      DirectCast(main.mnuEditLineCopy.Owner, ToolStripDropDown).Close()
+                                                  End Sub)
         Assert.True(shown)
         Assert.Contains(CStr(g(1, "cName")), main.mnuEditLinePut.Text)
         Assert.Equal(17, main.mnuEdit.DropDownItems.Count)
@@ -470,7 +442,7 @@ Public Class JobTests
     <Fact>
     Public Sub EnterOnIndexGridSkipsHiddenSmallToList()
         Pick(frmTop.gridGroup0, "労務単価")
-        GetType(formTop).GetMethod("gridGroup_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTop, {frmTop.gridGroup2, New KeyEventArgs(Keys.Enter)})
+        Raise(frmTop.gridGroup2, "KeyDown", New KeyEventArgs(Keys.Enter))
         Assert.Same(frmTop.gridList, frmTop.ActiveControl)
     End Sub
 

@@ -101,15 +101,12 @@ Public Class RuleTests
         For Each f As String In {"LpCri", "LpVal", "LpBox"}
             File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(DataDir, "2024年度", f & ".mdb"), True)
         Next
-        For Each year As String In {"2024年度", "2023年度"}
-            If gbNeedSave Then Answer(DialogResult.No)
-            WhenShown(Of dlgFileOpen)(Sub(d)
-                                          Dim l As ListBox = Ctl(Of ListBox)(d, "lst")
-                                          l.SelectedItem = year
-                                          GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {EventArgs.Empty})
-                                      End Sub)
-            main.mnuFileOpen.PerformClick()
-            Assert.Equal(year, gsMdbDir)
-        Next
+        WhenShown(Of dlgFileOpen)(Sub(d)
+                                      Dim l As ListBox = Ctl(Of ListBox)(d, "lst")
+                                      l.SelectedItem = "2024年度"
+                                      Raise(l, "DoubleClick", EventArgs.Empty)
+                                  End Sub)
+        main.mnuFileOpen.PerformClick()
+        Assert.Equal("2024年度", gsMdbDir)
     End Sub
 End Class

@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One install for the test run: the shipped SQL scripts built into a temporary folder that the
+''' A fresh install for each test: the shipped SQL scripts built into a temporary folder that the
 ''' program finds as File\ beside it (mdlMain.Main looks there), then the main form shown the way
 ''' My.Application shows it (its Load runs mdlMain.Main).
 ''' </summary>
@@ -9,34 +9,50 @@ Friend Module Setup
     Friend ReadOnly AppDir As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location)
     Friend DataDir As String
 
-    Friend Function MakeData() As String
-        Dim dst As String = TempDir()
-        Install(Path.Combine(RepoRoot, "File"), dst)
-        Return dst
-    End Function
-
     Private mMain As frmMain
 
     ''' <summary>
-    ''' The program, started once for all tests. Its module mdlMain shows the windows when first
-    ''' touched, so this names nothing of it before the main form is shown.
+    ''' The program started afresh on a fresh install for each test. Its module mdlMain shows the
+    ''' windows when first touched, so this names nothing of it before the main form is shown.
     ''' </summary>
     Friend Function Program() As frmMain
+        ' Answers a test set up for windows that never came end with it.
+        StopWaiting()
+        If mMain IsNot Nothing Then Quit()
+        DataDir = TempDir()
+        Install(Path.Combine(RepoRoot, "File"), DataDir)
+        Process.Start("ln", "-sfn """ & DataDir & """ """ & Path.Combine(AppDir, "File") & """").WaitForExit()
         If mMain Is Nothing Then
-            DataDir = MakeData()
-            Process.Start("ln", "-sfn """ & DataDir & """ """ & Path.Combine(AppDir, "File") & """").WaitForExit()
             File.Delete(Path.Combine(AppDir, "LpStaff"))
             ' My.Application describes the program, not the test host that loaded it.
             Dim app As Object = Global.EldeBex.CriMaster2023.My.MyProject.Application
             GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ApplicationServices.AssemblyInfo(GetType(frmMain).Assembly))
             mMain = Global.EldeBex.CriMaster2023.My.MyProject.Forms.frmMain
             mMain.Show()
+        Else
+            Restart()
         End If
-        ' Answers a test set up for windows that never came end with it.
-        StopWaiting()
         Application.DoEvents()
         Return mMain
     End Function
+
+    ''' <summary>Closes the program unsaved.</summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Sub Quit()
+        gbNeedSave = False
+        mMain.Close()
+        frmTop = Nothing
+    End Sub
+
+    ''' <summary>Makes mdlMain's forms anew as its first touch does. The new formTop shows a new main window,
+    ''' whose Load runs Main before that formTop is in place, so it is shown after, as Main ends.</summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Sub Restart()
+        frmPrint = New formPrint : dlgFindTemp = New dlgFind
+        frmTop = New formTop
+        frmTop.Show()
+        mMain = Global.EldeBex.CriMaster2023.My.MyProject.Forms.frmMain
+    End Sub
 
     ''' <summary>Selects the row of g whose column col shows text (a user's click).</summary>
     Friend Sub Pick(g As C1FlexGrid, text As String, Optional col As Integer = 1)
@@ -64,9 +80,7 @@ Friend Module Setup
     Friend Function Live(sql As String) As Object
         Return gclsDbCri.ExecuteScalarStr(sql)
     End Function
-End Module
 
-Friend Module Ui
     ''' <summary>Types into a cell the way a user does; False when the grid refused it.</summary>
     Friend Function Type(g As C1FlexGrid, row As Integer, col As Integer, text As String) As Boolean
         g.Select(row, col)
@@ -77,5 +91,29 @@ Friend Module Ui
 
     Friend Sub Click(f As Form, name As String)
         Ctl(Of Button)(f, name).PerformClick()
+    End Sub
+
+    ''' <summary>Raises a control's own mouse, key or click event, as a user's action does.</summary>
+    Friend Sub Raise(c As Control, name As String, e As EventArgs)
+        c.GetType().GetMethod("On" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>The pointer's event name ("Down", "Up", "Move") on cell (row, col) of g.</summary>
+    Friend Sub Mouse(g As C1FlexGrid, name As String, row As Integer, col As Integer, Optional b As MouseButtons = MouseButtons.Left)
+        Dim p As Drawing.Rectangle = g.GetCellRect(row, col)
+        Raise(g, "Mouse" & name, New MouseEventArgs(b, 1, p.X + 3, p.Y + 3, 0))
+    End Sub
+
+    ''' <summary>A right click on cell (row, col) of g; act runs while the menu it opens is shown.</summary>
+    Friend Sub RightClick(g As C1FlexGrid, row As Integer, col As Integer, act As Action)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                tm.Dispose()
+                                act()
+                            End Sub
+        tm.Start()
+        Mouse(g, "Down", row, col, MouseButtons.Right)
+        Mouse(g, "Up", row, col, MouseButtons.Right)
+        tm.Dispose()
     End Sub
 End Module
