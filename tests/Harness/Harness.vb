@@ -146,6 +146,8 @@ Public Class Ui
     Private ReadOnly mSeen As New HashSet(Of Form)
     Private WithEvents mTimer As New Timer With {.Interval = 50, .Enabled = True}
     Private mFile As String
+    Private mFileForm As Form
+    Private mFileTicks As Integer
     Private mInput As String
 
     ''' <summary>The next file dialog is answered with this file.</summary>
@@ -163,12 +165,16 @@ Public Class Ui
     End Sub
 
     Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
+        If mFileForm IsNot Nothing AndAlso Not mFileForm.Visible Then mFileForm = Nothing : mFile = Nothing
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
             If f.GetType().Name = "DialogForm" AndAlso mFile IsNot Nothing Then
-                mSeen.Add(f)
+                ' Answered again every half second while it stays open: Mono's dialog may still fill its name box
+                ' itself as the folder loads, after the first answer.
+                If mFileForm IsNot f Then mFileForm = f : mFileTicks = 0
+                mFileTicks += 1
+                If mFileTicks Mod 10 <> 1 Then Continue For
                 Dim name As String = mFile
-                mFile = Nothing
                 f.BeginInvoke(Sub()
                                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
                                   DirectCast(f.AcceptButton, Button).PerformClick()
