@@ -130,17 +130,20 @@ Public Class JobTests
             Dim found As New List(Of String)
             ui.OnDialog(Of dlgFilter)(
                 Sub(d)
-                    For Each w In {({"掘削", "AND", "人力"}), ({"タンパ", "OR", "人力"})}
-                        Ctl(Of ComboBox)(d, "_cbo_0").Text = w(0)
-                        Ctl(Of ComboBox)(d, "cboJoken").Text = w(1)
-                        Ctl(Of ComboBox)(d, "_cbo_1").Text = w(2)
-                        Ctl(Of Button)(d, "cmdFind").PerformClick()
-                        found.Add(CStr(Grid(d, "grid")(1, 1)))
-                    Next
-                    ' A double click on the second hit (埋戻し) shows it in the main window.
-                    Mouse(Grid(d, "grid"), "OnMouseMove", MouseButtons.None, 3, 1)
-                    Raise(Grid(d, "grid"), "OnDoubleClick", EventArgs.Empty)
-                    d.Close()
+                    Try
+                        For Each w In {({"掘削", "AND", "人力"}), ({"タンパ", "OR", "人力"})}
+                            Ctl(Of ComboBox)(d, "_cbo_0").Text = w(0)
+                            Ctl(Of ComboBox)(d, "cboJoken").Text = w(1)
+                            Ctl(Of ComboBox)(d, "_cbo_1").Text = w(2)
+                            Ctl(Of Button)(d, "cmdFind").PerformClick()
+                            found.Add(CStr(Grid(d, "grid")(1, 1)))
+                        Next
+                        ' A double click on the second hit (埋戻し) shows it in the main window.
+                        Mouse(Grid(d, "grid"), "OnMouseMove", MouseButtons.None, 3, 1)
+                        Raise(Grid(d, "grid"), "OnDoubleClick", EventArgs.Empty)
+                    Finally
+                        d.Close()
+                    End Try
                 End Sub)
             f.mnuEditFind_Click(Nothing, EventArgs.Empty)
             Assert.Equal({"一般代価 (1件)", "一般代価 (2件)"}, found)
@@ -204,28 +207,15 @@ Public Class JobTests
         Using ui As New Ui
             Dim f As frmMain = Start()
             Dim since As Date = Date.Now.AddSeconds(-1)
-            Dim pages As Integer = -1
             ui.OnDialog(Of dlgPrintSet)(Sub(d) Ctl(Of Button)(d, "cmdPrint1").PerformClick())
             ui.OnDialog(Of frmPrint)(
                 Sub(p)
-                    pages = p.doc.Pages.Count
                     p.tlbPrintAll.PerformClick()
                     p.tlbClose.PerformClick()
                 End Sub)
             f.mnuFilePrint_Click(Nothing, EventArgs.Empty)
-            Assert.True(pages > 0)
-            ' cups-pdf, the printer stand-in, writes each job to ~/PDF.
-            Dim outDir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
-            Dim printed As Boolean = False
-            For i = 1 To 60
-                If Directory.Exists(outDir) Then
-                    ' The price column (複合単価) shows its value whole, not squeezed into a sliver.
-                    printed = Directory.GetFiles(outDir, "*.pdf").Select(Function(pdf) If(File.GetLastWriteTime(pdf) >= since, PdfText(pdf), "")).Any(Function(t) t.Contains("機械掘削") AndAlso t.Contains("1,000"))
-                End If
-                If printed Then Exit For
-                Threading.Thread.Sleep(500)
-            Next
-            Assert.True(printed)
+            Assert.True(Printed(since, "機械掘削"))
+            Assert.True(Printed(since, "1,000")) ' the price column shows its value whole, not squeezed into a sliver
         End Using
     End Sub
 

@@ -64,14 +64,14 @@ Public Module Harness
         End Using
     End Function
 
-    ''' <summary>Whether a job printed since then by the CUPS PDF printer (to ~/PDF) holds the text.</summary>
+    ''' <summary>True once the CUPS PDF printer (the printer stand-in) has written to ~/PDF, since the time given, a job
+    ''' whose text holds text; False after 30 s.</summary>
     Public Function Printed(since As Date, text As String) As Boolean
-        Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim t As Date = Now.AddSeconds(20)
-        Do Until Now > t
-            Threading.Thread.Sleep(200)
-            If Directory.Exists(pdf) AndAlso Directory.GetFiles(pdf).Any(Function(f) File.GetLastWriteTime(f) >= since AndAlso PdfText(f).Contains(text)) Then Return True
-        Loop
+        Dim dir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        For i = 1 To 60
+            If Directory.Exists(dir) AndAlso Directory.GetFiles(dir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) >= since AndAlso PdfText(pdf).Contains(text)) Then Return True
+            Threading.Thread.Sleep(500)
+        Next
         Return False
     End Function
 
@@ -84,6 +84,15 @@ Public Module Harness
         Watch(Function()
                   Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
                   If f IsNot Nothing Then act(f)
+                  Return f IsNot Nothing
+              End Function)
+    End Sub
+
+    ''' <summary>Presses OK in the next common dialog (the printer dialog, ...) as soon as it shows.</summary>
+    Public Sub AcceptDialog()
+        Watch(Function()
+                  Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "DialogForm" AndAlso x.Visible)
+                  If f IsNot Nothing Then DirectCast(f.AcceptButton, Button).PerformClick()
                   Return f IsNot Nothing
               End Function)
     End Sub
