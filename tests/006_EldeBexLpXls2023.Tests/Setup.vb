@@ -43,8 +43,8 @@ Friend Module Setup
         Dim mdb As String = WorkDb(Path.GetDirectoryName(file) & "/")
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LpXlsExample.exe")
         Using p As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" ""{2}"" {3} {4}", exe, file, mdb, defId, flags)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            p.StandardOutput.ReadToEnd()
-            If Not p.WaitForExit(60000) Then p.Kill()
+            p.StandardOutput.ReadToEndAsync()
+            If Not p.WaitForExit(60000) Then p.Kill() : p.WaitForExit()
             Assert.Equal(result And &HFF, p.ExitCode)
         End Using
         Return Rows(mdb)
