@@ -11,6 +11,8 @@ Friend Module Setup
     Friend Sub MakeFiles()
         If Directory.Exists(AppDir & "File") Then Directory.Delete(AppDir & "File", True)
         Directory.CreateDirectory(AppDir & "File/2023年度")
+        ' Mono's file dialog falls back to the desktop when the folder it last used is gone; its Save fails without one.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         For Each n As String In {"LpSetMinPrice", "LpEmptyMinPrice", "2023年度/LpExp", "2023年度/LpCri"}
             Exec(AppDir & "File/" & n & ".mdb", File.ReadAllText(Path.Combine(RepoRoot, "File", n & ".sql")))
         Next
@@ -25,21 +27,14 @@ Friend Module Setup
         Return f
     End Function
 
-    ''' <summary>Closes the main form without asking, so the next test starts anew.</summary>
+    ''' <summary>Closes the main form (Yes to its question, if it asks), so the next test starts anew.</summary>
     Friend Sub Finish(f As FormHead)
-        Field(f, "mbEdited", False)
+        Answer(DialogResult.Yes)
         f.Close()
+        StopWaiting()
         f.Dispose()
         Global.EldeBex.MinPrice2023.My.MyProject.Forms.FormHead = Nothing
         Application.DoEvents()
-    End Sub
-
-    Friend Function Field(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(o)
-    End Function
-
-    Friend Sub Field(o As Object, name As String, v As Object)
-        o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).SetValue(o, v)
     End Sub
 
     ''' <summary>Clicks the button (by name) of form f, as the user would.</summary>
@@ -75,11 +70,9 @@ Friend Module Setup
 End Module
 
 Friend Module Jobs
-    ''' <summary>②経費条件: picks the first listed standard (国土交通省) and presses OK in the conditions form.</summary>
+    ''' <summary>②経費条件: takes the standard the list starts on (the first, 国土交通省) and presses OK in the conditions form.</summary>
     Friend Sub ExpMain(f As FormHead, Optional inForm As Action(Of FormExpCalc) = Nothing)
         WhenShown(Of DialogExpRateSelect)(Sub(d)
-                                              Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "gridExpSelect")
-                                              g.Row = g.Rows.Fixed
                                               WhenShown(Of FormExpCalc)(Sub(x)
                                                                             If inForm IsNot Nothing Then inForm(x)
                                                                             Click(x, "ButtonOK")
@@ -97,6 +90,13 @@ Friend Module Jobs
                                                 Click(d, "cmdOK")
                                             End Sub)
         Click(f, "ButtonMinPrice")
+    End Sub
+
+    ''' <summary>補正: puts amount into estimate 1's 共通仮設費 correction (row 80,4) and presses OK.</summary>
+    Friend Sub Correct(d As DialogExpOther, amount As Decimal)
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "gridExp")
+        g(g.FindRow("80,4", 0, g.Cols("Key").Index, True, True, False), "Mit1") = amount
+        Click(d, "cmdOK")
     End Sub
 
     ''' <summary>A job with a planned price of 10,000,000 (tax excluded) and its expenses worked out.</summary>
