@@ -13,7 +13,7 @@ CREATE TABLE [Woody_KB] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEX
 CREATE TABLE [Woody_Index] ([ID] INTEGER PRIMARY KEY, [BigIndex] TEXT(255));
 CREATE TABLE [WoodySub] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [PriceDay] TEXT(10)) WITHOUT ROWID;
 CREATE TABLE [Cri_Base] ([Code] TEXT(20) PRIMARY KEY, [HC] TEXT(50), [Index] INTEGER, [cName] TEXT(255), [cStand] TEXT(255), [cUnit] TEXT(50), [県Code] TEXT(20), [県ID] INTEGER, [種別ID] INTEGER, [Price1] DOUBLE, [Price2] DOUBLE) WITHOUT ROWID;
-CREATE TABLE [Cri_Base_Ind] ([県ID] INTEGER, [種別ID] INTEGER, [BigName] TEXT(255), [MdlName] TEXT(255), [info] TEXT(255), [Price1] TEXT(64), [Price2] TEXT(64));
+CREATE TABLE [Cri_Base_Ind] ([県ID] INTEGER, [種別ID] INTEGER, [BigName] TEXT(255), [MdlName] TEXT(255), [info] TEXT(255), [Price1] TEXT(64), [Price2] TEXT(64), [Price3] TEXT(64), [Price4] TEXT(64), [Price5] TEXT(64), [Price6] TEXT(64), [Price7] TEXT(64), [Price8] TEXT(64), [Price9] TEXT(64), [Price10] TEXT(64));
 CREATE TABLE [Cri_PackageStand] ([PStandCode] TEXT(20) PRIMARY KEY, [pName] TEXT(255), [pStand] TEXT(255), [pUnit] TEXT(50), [Price] DOUBLE, [PriceKen] DOUBLE, [PriceKei] DOUBLE, [SortOrder] INTEGER) WITHOUT ROWID;
 INSERT INTO [地区名] ([ID], [地区名], [地区名_建設物価]) VALUES (1, '東京', '東京'), (2, '大阪', '大阪'), (3, '名古屋', '名古屋'), (4, '', ''), (5, '', ''), (6, '', ''), (7, '', ''), (8, '', ''), (9, '', ''), (10, '', '');
 -- index tree: ID MOD 10000 = 1 big, ID MOD 100 = 1 middle, every row small; codes in [StrtCode, EndCode)
@@ -44,7 +44,7 @@ INSERT INTO [Woody] VALUES ('12010000002', '3.5', 'クスノキ', 'H3.5 C0.18 W1
 INSERT INTO [Woody] VALUES ('13010000001', '0.3', 'ツツジ', 'H0.3 W0.3', '本', 450, 460, 440, 0, 0, 0, 0, 0, 0, 0, '0000000000', '', '2023/04/01');
 INSERT INTO [Woody_KB] VALUES ('120100000000001', '3.0', 'クスノキ', 'H3.0 C0.15 W0.8', '本', 18200, 18600, 17600, 0, 0, 0, 0, 0, 0, 0, '0000000000', '', '2023/04/01');
 INSERT INTO [WoodySub] VALUES ('30000010000', '0', '規格高木', '', '', '2023/04/01'), ('30000010001', '3.0', '規格高木', 'H3.0', '本', '2023/04/01'), ('30000010002', '3.5', '規格高木', 'H3.5', '本', '2023/04/01');
-INSERT INTO [Cri_Base_Ind] VALUES (1, 0, '東京都', '', '', '', ''), (1, 1, '土木資材', '骨材', 'tokyo.html', '東京', '多摩');
+INSERT INTO [Cri_Base_Ind] ([県ID], [種別ID], [BigName], [MdlName], [info], [Price1], [Price2]) VALUES (1, 0, '東京都', '', '', '', ''), (1, 1, '土木資材', '骨材', 'tokyo.html', '東京', '多摩');
 INSERT INTO [Cri_Base] VALUES ('14000000000001', '', 1, '再生砕石', 'RC-40', 'm3', 'T-001', 1, 1, 2900, 3100);
 INSERT INTO [Cri_PackageStand] VALUES ('10001', '土工 掘削', '土砂 オープンカット', 'm3', 520, 500, 540, 1), ('10002', '土工 埋戻し', 'タンパ', 'm3', 1800, 1750, 1850, 2);
 -- 007 LpSpe (特殊代価): replacement codes (Cri_Same), the 積算資料⇄建設物価 relation of indexes and of prices.

@@ -482,4 +482,18 @@ Public Class JobTests
         Next
         Assert.True(colors.Count > 1)
     End Sub
+
+    <Fact>
+    Public Sub PrefPricePrintPreviewShowsPrices()
+        Pick(frmTop.gridGroup0, "県単価")
+        WhenShown(Of formPrint)(Sub(p) p.Close())
+        WhenShown(Of dlgPrintSet)(Sub(d)
+                                      Click(d, "cmdPrint1")
+                                      If d.Visible Then Click(d, "cmdCancel")
+                                  End Sub)
+        main.mnuFilePrint.PerformClick()
+        ' Rows: the header, the group 東京都 / 土木資材 / 骨材, then 再生砕石 with its first price.
+        Dim rt As C1.C1Preview.RenderTable = CType(frmPrint.doc.Body.Children.First(), C1.C1Preview.RenderTable)
+        Assert.Equal("2,900", rt.Cells(2, 4).Text)
+    End Sub
 End Class
