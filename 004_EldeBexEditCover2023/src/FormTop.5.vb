@@ -410,10 +410,10 @@ Partial Friend Class FormTop
                                 Select Case eKind
                                     Case genumCoverItemKind.ePicture
                                         '画像フル名（メモ）からファイル名を得る
-                                        If InStr(ThatsNull(.Value(nItem)), "\") > 0 Then
+                                        If InStr(ThatsNull(.Value(nItem)), IO.Path.DirectorySeparatorChar) > 0 Then
                                             ' The item's own value is cut down to the file name as
                                             ' well, not only the saved copy.
-                                            .Value(nItem) = Mid(ThatsNull(.Value(nItem)), InStrRev(ThatsNull(.Value(nItem)), "\") + 1)
+                                            .Value(nItem) = Mid(ThatsNull(.Value(nItem)), InStrRev(ThatsNull(.Value(nItem)), IO.Path.DirectorySeparatorChar) + 1)
                                         End If
                                         clsDb.AddData(nItem, .Value(nItem))
 

@@ -35,7 +35,7 @@ Partial Friend Class FormTop
                 Select Case eProperty
                     Case genumCovProp.eData
                         Select Case .Kind
-                            Case genumCoverItemKind.eLogo
+                            Case genumCoverItemKind.ePicture
                                 .BmpFile = ThatsNull(vValue)
                                 .ResizeFromPicSize()
                                 .X2ShowPos = .Width

@@ -2368,7 +2368,7 @@ Friend Class UserCover
             End If
 
             Using themImg As Drawing.Image = New Bitmap(img.Image)
-                themImg.Save(gsDataPath & BmpName)
+                themImg.Save(IO.Path.GetFullPath(gsDataPath & BmpName))
             End Using
             OutputBmp = True
 

@@ -60,6 +60,38 @@ Public Class JobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PictureIsChosenSavedAndReloaded()
+        Using ui As New Ui
+            Start(ui)
+            ' The picture lies outside Cover\, where the file dialog opens.
+            Dim pic As String = TempDir() & "logo.png"
+            Using b As New Bitmap(120, 80)
+                b.Save(pic, Imaging.ImageFormat.Png)
+            End Using
+            frmTool.ButtonIndex = genumToolButton.ePicture
+            Mouse(frmTop.picPaper, "Down", 310, 400)
+            Dim g = Ctl(Of C1FlexGrid)(frmProp, "grid")
+            g.Select(g.FindRow("ファイル名", g.Rows.Fixed, 1, False, True, False), 2)
+            ui.OnFileDialog(pic)
+            g.StartEditing()
+            Assert.Equal(New Size(120, 80), Ctl(Of PictureBox)(Item(98), "img").Image.Size)
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "上書き保存"))
+            frmMain.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            Assert.Equal("logo.png", Scalar(CoverMdb, "SELECT Data FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1 AND [種別]=98"))
+            Using s As New MemoryStream(DirectCast(Scalar(CoverMdb, "SELECT Logo FROM 印刷 WHERE Ptn1=1 AND Ptn2=2 AND Ptn3=1 AND [種別]=98"), Byte())), img As Image = Image.FromStream(s)
+                Assert.Equal(New Size(120, 80), img.Size)
+            End Using
+            ' The style dialog is the one shown at the start: a new Ui answers it again.
+            Using again As New Ui
+                again.OnDialog(Of DialogStyle)(Sub(d) PickStyle(d, 1, False))
+                frmMain.mnuFileStyle_Click(Nothing, EventArgs.Empty)
+            End Using
+            Assert.Equal(New Size(120, 80), Ctl(Of PictureBox)(Item(98), "img").Image.Size)
+            Quit()
+        End Using
+    End Sub
+
     Private Shared Sub PickKind(d As DialogEditCoverItemKind, name As String)
         Dim g = Ctl(Of C1FlexGrid)(d, "grid")
         g.Select(g.FindRow(name, g.Rows.Fixed, g.Cols("Name").Index, False, True, False), g.Cols("TD").Index)
