@@ -16,7 +16,8 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 -- the breakdown (Field2 name, Field3 shown, Field4 level column, Field5 row code). 機器間接費 (DialogExpCalcKiki): Mdl 35
 -- 設備等分類 (Field1 the engineers' rate %; Sml 18 the SI rate), Mdl 36 the 機器管理費 rate on the equipment cost (bands as
 -- above), Mdl 37 its corrections (Field1; Sml 4 takes the user's); Exp_Marume 80/7, 81/4, 82/3 (LclStr1 1: subtracted) keep
--- the equipment cost out of the rate bases. Mdl 10 Sml 2: a 契約保証 rate. Figures are sample values.
+-- the equipment cost out of the rate bases. Mdl 10 Sml 2: a 契約保証 rate. Sml -1 heads each group: 式Name names its term in
+-- the formula list (DialogExpItiran); Mdl 5's Field1 '補正係数' makes the place a factor. Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
 CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Value] TEXT(255),
@@ -28,17 +29,13 @@ INSERT INTO [Exp_Marume] ([ID], [Mdl], [Sml], [Value], [LclStr1], [LclStr2], [Lc
  (4, 81, 4, '機器単体費（現場管理費）', '1', '0', '', ''),
  (5, 82, 3, '機器単体費（一般管理費等）', '1', '0', '', '');
 INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Name1], [Field1], [Field2], [Field3], [Field4], [Field5], [Field6]) VALUES
- (1, 1, 2, -1, '工種区分', '工事の種類を選びます', '', '', '', '', '', '', ''),
  (2, 1, 2, 1, '一般土木工事', '', '', '21.00', '100', '-0.1', '12.59', '6000000', '1000000000'),
  (3, 1, 2, 2, '舗装工事', '', '', '18.90', '90', '-0.1', '11.33', '6000000', '1000000000'),
  (4, 1, 1, 1, '一般土木工事', '', '', '42.00', '200', '-0.1', '25.18', '6000000', '1000000000'),
  (5, 1, 1, 2, '舗装工事', '', '', '37.80', '180', '-0.1', '22.66', '6000000', '1000000000'),
  (6, 1, 3, 1, '一般管理費', '', '', '23.00', '-5', '56.49', '9.10', '5000000', '3000000000'),
- (7, 1, 5, -1, '工事場所', '施工地域を選びます', '', '', '', '', '', '', ''),
- (8, 1, 5, 1, '一般', '', '', '0', '', '', '', '', ''),
- (9, 1, 7, -1, '前払金', '前払金の支出割合', '', '', '', '', '', '', ''),
+ (8, 1, 5, 1, '一般', '', '', '1', '', '', '', '', ''),
  (10, 1, 7, 1, '前払金支出割合が35%を超え40%以下', '', '', '0', '', '', '', '', ''),
- (11, 1, 10, -1, '契約保証', '契約の保証の方法', '', '', '', '', '', '', ''),
  (12, 1, 10, 1, '保証なし', '', '', '0', '', '', '', '', ''),
  (15, 1, 10, 2, '金銭的保証を必要とする', '', '', '0.04', '', '', '', '', ''),
  (13, 1, 9, -1, '再計算', '', '', '', '', '', '', '', ''),
@@ -67,6 +64,15 @@ INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip]
  (32, 1, 99, 17, '', '', '', '', '工事価格', '1', '4', '4000', ''),
  (33, 1, 99, 18, '', '', '', '', '消費税等相当額', '1', '4', '4001', ''),
  (34, 1, 99, 19, '', '', '', '', '工事費計（税込）', '1', '4', '5000', '');
+INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Field1], [式Name]) VALUES
+ (1, 1, 2, -1, '工種区分', '工事の種類を選びます', '', '共通仮設費率'),
+ (43, 1, 1, -1, '工種区分', '', '', '現場管理費率'),
+ (44, 1, 3, -1, '一般管理費', '', '', '一般管理費等率'),
+ (7, 1, 5, -1, '工事場所', '施工地域を選びます', '補正係数', '工事場所補正'),
+ (45, 1, 4, -1, '工事場所', '', '', '工事場所補正'),
+ (9, 1, 7, -1, '前払金', '前払金の支出割合', '', '前払金補正'),
+ (11, 1, 10, -1, '契約保証', '契約の保証の方法', '', '契約保証率'),
+ (46, 1, 21, -1, '施工時期補正', '', '', '施工時期補正率');
 INSERT INTO [ExpOption] ([ID], [Big], [Mdl], [Kind], [Result], [LclStr1]) VALUES
  (1, 1, 2, -1, 1, ''), (2, 1, 5, -1, 1, ''), (3, 1, 7, -1, 1, ''), (4, 1, 10, -1, 1, ''), (5, 1, 9, -1, 0, '');
 INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [MakedLand]) VALUES

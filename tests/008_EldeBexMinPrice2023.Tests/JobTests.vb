@@ -167,13 +167,17 @@ Public Class JobTests
         Dim f As FormHead = StartWithJob()
         Try
             Dim seen As String = ""
+            Dim terms As String = ""
             WhenShown(Of DialogExpItiran)(Sub(d)
                                               seen = Ctl(Of Label)(d, "LabelBig").Text & "|" & CStr(Ctl(Of C1FlexGrid)(d, "GridExpFormula")(1, 2))
+                                              terms = CStr(Ctl(Of C1FlexGrid)(d, "GridExpFormula")(2, 2))
                                               Click(d, "ButtonOK")
                                           End Sub)
             Click(f, "ButtonExpItiran")
             ' 共通仮設費 as worked out: the direct cost, its rate, the amount.
             Assert.Matches("^省庁: 国土交通省\|4,774,554 × .*0\.21.*＝ 1,002,000$", seen)
+            ' Its terms by the names the standard gives them: the rate and the place factor (1 for 一般).
+            Assert.StartsWith("共通仮設費率 = 21％, 工事場所補正 = 1, ", terms)
         Finally
             Finish(f)
         End Try
