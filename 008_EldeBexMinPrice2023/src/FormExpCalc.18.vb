@@ -68,7 +68,7 @@ Partial Friend Class FormExpCalc
         If nCount > 0 Then
             ' The height must be set before the position below, because the top is computed from
             ' it.
-            ButtonKeiyaku.Height = 20                               '高さ指定  v4.5.0
+            ButtonKeiyaku.Height = 21                               '高さ指定  v4.5.0
             GroupKeiyaku.Height = GroupKeiyaku.Height + 4           'ボタン1個分拡張
             ' Only the location changes, so the button keeps its width and sits 4px inside the
             ' group's bottom-right corner.

@@ -342,9 +342,7 @@ Public Class JobTests
                            Dim b As Button = Ctl(Of Button)(x, "ButtonKikiKansetu")
                            inside = b.Parent.ClientRectangle.Contains(b.Bounds)
                            Ctl(Of CheckBox)(x, "CheckKikiKansetu").CheckState = CheckState.Checked
-                           Dim bmp As New Drawing.Bitmap(b.Width, b.Height)
-                           b.DrawToBitmap(bmp, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
-                           caption = Enumerable.Range(4, b.Width - 8).Any(Function(px) Enumerable.Range(4, b.Height - 8).Any(Function(py) bmp.GetPixel(px, py).GetBrightness() < 0.3))
+                           caption = Captioned(b)
                            WhenShown(Of DialogExpCalcKiki)(Sub(d)
                                                                Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridSetubiList")
                                                                For r As Integer = g.Rows.Fixed To g.Rows.Fixed + 1
@@ -377,9 +375,10 @@ Public Class JobTests
         Dim f As FormHead = Start()
         Try
             ConstInfo(f, "10000000")
-            Dim okShown As Boolean
+            Dim okShown, caption As Boolean
             ExpMain(f, Sub(x)
                            Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKeiyaku")
+                           caption = Captioned(Ctl(Of Button)(x, "ButtonKeiyaku"))
                            ClickCell(g, g.FindRow("2", 0, g.Cols("Sml").Index, True, True, False))
                            WhenShown(Of DialogExpSettingKeiyaku)(Sub(d)
                                                                      okShown = d.ClientRectangle.Contains(Ctl(Of Button)(d, "cmdOK").Bounds)
@@ -394,6 +393,7 @@ Public Class JobTests
             Assert.Equal(Math.Floor(LineTotal(f, "3000") * 0.0004D / 10D) * 10D, LineTotal(f, "3010"))
             Assert.Equal(LineTotal(f, "3001") + LineTotal(f, "3010"), LineTotal(f, "3999"))
             Assert.True(okShown)
+            Assert.True(caption)
         Finally
             Finish(f)
         End Try

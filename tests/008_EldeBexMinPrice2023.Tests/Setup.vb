@@ -107,6 +107,13 @@ Friend Module Jobs
         Return f
     End Function
 
+    ''' <summary>Whether button b draws its caption (Mono draws no line of text that does not fit whole).</summary>
+    Friend Function Captioned(b As Button) As Boolean
+        Dim bmp As New Drawing.Bitmap(b.Width, b.Height)
+        b.DrawToBitmap(bmp, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
+        Return Enumerable.Range(4, b.Width - 8).Any(Function(px) Enumerable.Range(4, b.Height - 8).Any(Function(py) bmp.GetPixel(px, py).GetBrightness() < 0.3))
+    End Function
+
     Friend Function ExplainText(f As FormHead) As String
         Dim sb As New Text.StringBuilder
         For r As Integer = 0 To f.GridExplain.Rows.Count - 1
