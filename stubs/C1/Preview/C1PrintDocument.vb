@@ -1,4 +1,4 @@
-﻿' Stand-in for ComponentOne C1.C1Preview.C1PrintDocument: a document whose body (tables, texts) is laid out into
+' Stand-in for ComponentOne C1.C1Preview.C1PrintDocument: a document whose body (tables, texts) is laid out into
 ' pages of the page settings given, or drawn page by page between StartDoc and EndDoc (RenderDirect...), and
 ' printed through System.Drawing.Printing.PrintDocument.
 
