@@ -73,7 +73,7 @@ Public Class JobTests
             Mouse(frmTop.picPaper, "Down", 310, 400)
             Dim g = Ctl(Of C1FlexGrid)(frmProp, "grid")
             g.Select(g.FindRow("ファイル名", g.Rows.Fixed, 1, False, True, False), 2)
-            ui.OnFileDialog(pic)
+            AnswerFileDialog(pic)
             g.StartEditing()
             Assert.Equal(New Size(120, 80), Ctl(Of PictureBox)(Item(98), "img").Image.Size)
             ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "上書き保存"))
@@ -266,7 +266,7 @@ Public Class JobTests
             ui.OnDialog(Of DialogOption)(
                 Sub(d)
                     Ctl(Of TextBox)(d, "txtDragUnit").Text = "2"
-                    ui.OnFileDialog(mit)
+                    AnswerFileDialog(mit)
                     Ctl(Of Button)(d, "cmdLoadMituFile").PerformClick()
                     Ctl(Of Button)(d, "cmdOK").PerformClick()
                 End Sub)
@@ -417,7 +417,7 @@ Public Class JobTests
             File.Copy(Path.Combine(AppDir, "File", "LpWork.mdb"), mit, True)
             Exec(mit, "DELETE FROM SaveData WHERE ID=4")
             ui.OnDialog(Of DialogOption)(Sub(d)
-                                              ui.OnFileDialog(mit)
+                                              AnswerFileDialog(mit)
                                               Ctl(Of Button)(d, "cmdLoadMituFile").PerformClick()
                                               Ctl(Of Button)(d, "cmdCancel").PerformClick()
                                           End Sub)

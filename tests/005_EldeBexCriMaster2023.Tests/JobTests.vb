@@ -348,7 +348,7 @@ Public Class JobTests
         Exec(src, "UPDATE Cri SET Price1=12345 WHERE Code='8101000001'")
         Using ui As New Ui
             ui.OnDialog(Of dlgImport)(Sub(d)
-                                          ui.OnFileDialog(src)
+                                          AnswerFileDialog(src)
                                           Click(d, "cmdReference")
                                           Ctl(Of ComboBox)(d, "cboSource4").SelectedIndex = 1
                                           ui.Answers.Enqueue(DialogResult.Yes)
@@ -406,7 +406,7 @@ Public Class JobTests
         frmTop.gridGroup3.Row = 1
         Dim csv As String = Path.Combine(DataDir, "user.csv")
         Using ui As New Ui
-            ui.OnFileDialog(csv)
+            AnswerFileDialog(csv)
             ui.Answers.Enqueue(DialogResult.No)
             ui.OnDialog(Of dlgPrintSet)(Sub(d) Click(d, "cmdSaveCSV"))
             main.mnuFilePrint.PerformClick()

@@ -127,14 +127,14 @@ Public Class JobTests
         IO.File.Delete(p)
         Try
             MinPrice(f, 1)
-            FileAnswer(f.DialogSave, p)
+            AnswerFileDialog(p)
             Click(f, "ButtonSave")
             Assert.True(IO.File.Exists(p))
             Answer(DialogResult.Yes)
             Click(f, "ButtonInit")
             Assert.Equal(-1D, LineTotal(f, "4000"))
             Assert.DoesNotContain("10,000,000", f.LabelConstInfo.Text)
-            FileAnswer(f.DialogOpen, p)
+            AnswerFileDialog(p)
             Click(f, "ButtonLoad")
             Assert.Contains("10,000,000", f.LabelConstInfo.Text)
             Assert.Equal(9999554D, LineTotal(f, "4000"))
@@ -398,6 +398,7 @@ Public Class JobTests
             Finish(f)
         End Try
     End Sub
+
     <Fact>
     Public Sub ReopenedJobKeepsItsBreakdownLevels()
         Dim f As FormHead = StartWithJob()
@@ -407,9 +408,9 @@ Public Class JobTests
             Dim levels = Function() String.Join("|", Enumerable.Range(1, 12).Select(Function(r) f.GridHead0.GetCellRange(r, 4, r, 8).Clip)) & "|" & f.GridHead0.MergedRanges.Cast(Of Object)().Count()
             Dim saved As String = levels()
             Assert.Contains("直接工事費" & vbTab & "直接工事費", saved)
-            FileAnswer(f.DialogSave, p)
+            AnswerFileDialog(p)
             Click(f, "ButtonSave")
-            FileAnswer(f.DialogOpen, p)
+            AnswerFileDialog(p)
             Click(f, "ButtonLoad")
             Assert.Equal(saved, levels())
         Finally

@@ -126,27 +126,6 @@ Friend Module Jobs
     End Function
 End Module
 
-Friend Module Files
-    ''' <summary>Answers the program's next file dialog dlg with the full path p (typed as the file name, then the button).</summary>
-    Friend Sub FileAnswer(dlg As FileDialog, p As String)
-        Dim tm As New Timer With {.Interval = 50}
-        Dim answered As Boolean
-        AddHandler tm.Tick, Sub()
-                                Dim frm As Form = TryCast(GetType(FileDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Form)
-                                If frm Is Nothing OrElse Not frm.Visible Then
-                                    If answered Then tm.Stop()
-                                    Exit Sub
-                                End If
-                                ' Answered again every half second while it stays open (Mono may fill the name box as the folder loads).
-                                answered = True
-                                tm.Interval = 500
-                                DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ComboBox).Text = p
-                                DirectCast(GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
-                            End Sub
-        tm.Start()
-    End Sub
-End Module
-
 Friend Module Mouse
     ''' <summary>A click on the current cell of grid g, as the user makes it.</summary>
     Friend Sub ClickCell(g As C1.Win.C1FlexGrid.C1FlexGrid, r As Integer)

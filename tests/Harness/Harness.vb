@@ -97,6 +97,24 @@ Public Module Harness
               End Function)
     End Sub
 
+    ''' <summary>Answers the next file dialog with this file (typed as its name, then its OK), until it closes.</summary>
+    Public Sub AnswerFileDialog(file As String)
+        Dim shown As Form = Nothing, ticks As Integer
+        Watch(Function()
+                  Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "DialogForm" AndAlso x.Visible)
+                  If f Is Nothing Then Return shown IsNot Nothing
+                  shown = f
+                  ticks += 1
+                  ' Answered again every half second while it stays open: Mono's dialog may still fill its name box
+                  ' itself as the folder loads, after the first answer.
+                  If ticks Mod 10 = 1 Then f.BeginInvoke(Sub()
+                                                             AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                                             DirectCast(f.AcceptButton, Button).PerformClick()
+                                                         End Sub)
+                  Return False
+              End Function)
+    End Sub
+
     ''' <summary>Answers the next message boxes in turn with the given results; returns their texts.</summary>
     Public Function Answer(ParamArray r As DialogResult()) As List(Of String)
         Dim said As New List(Of String)
@@ -144,7 +162,7 @@ Public Module Harness
 End Module
 
 ''' <summary>
-''' Answers message boxes (in order, OK when none is queued), the next file dialog and input box, and runs an
+''' Answers message boxes (in order, OK when none is queued) and the next input box, and runs an
 ''' action on a dialog of a given type once it shows, all from the message loop the dialog itself runs.
 ''' </summary>
 Public Class Ui
@@ -154,15 +172,7 @@ Public Class Ui
     Private ReadOnly mActs As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly mSeen As New HashSet(Of Form)
     Private WithEvents mTimer As New Timer With {.Interval = 50, .Enabled = True}
-    Private mFile As String
-    Private mFileForm As Form
-    Private mFileTicks As Integer
     Private mInput As String
-
-    ''' <summary>The next file dialog is answered with this file.</summary>
-    Public Sub OnFileDialog(file As String)
-        mFile = file
-    End Sub
 
     ''' <summary>The next input box is answered with this text.</summary>
     Public Sub OnInputBox(text As String)
@@ -174,21 +184,9 @@ Public Class Ui
     End Sub
 
     Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
-        If mFileForm IsNot Nothing AndAlso Not mFileForm.Visible Then mFileForm = Nothing : mFile = Nothing
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If Not f.Visible OrElse mSeen.Contains(f) Then Continue For
-            If f.GetType().Name = "DialogForm" AndAlso mFile IsNot Nothing Then
-                ' Answered again every half second while it stays open: Mono's dialog may still fill its name box
-                ' itself as the folder loads, after the first answer.
-                If mFileForm IsNot f Then mFileForm = f : mFileTicks = 0
-                mFileTicks += 1
-                If mFileTicks Mod 10 <> 1 Then Continue For
-                Dim name As String = mFile
-                f.BeginInvoke(Sub()
-                                  AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                                  DirectCast(f.AcceptButton, Button).PerformClick()
-                              End Sub)
-            ElseIf f.GetType() Is GetType(Form) AndAlso mInput IsNot Nothing Then
+            If f.GetType() Is GetType(Form) AndAlso mInput IsNot Nothing Then
                 mSeen.Add(f)
                 f.Controls.OfType(Of TextBox)().First().Text = mInput
                 mInput = Nothing
