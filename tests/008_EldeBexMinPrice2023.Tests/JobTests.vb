@@ -123,8 +123,7 @@ Public Class JobTests
     <Fact>
     Public Sub SavedJobIsLoadedBackAfterNew()
         Dim f As FormHead = StartWithJob()
-        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008test.MLMP")
-        IO.File.Delete(p)
+        Dim p As String = TempDir() & "008test.MLMP"   ' a folder of its own: Mono's file dialog lists it, and /tmp changes meanwhile
         Try
             MinPrice(f, 1)
             AnswerFileDialog(p)
@@ -402,8 +401,7 @@ Public Class JobTests
     <Fact>
     Public Sub ReopenedJobKeepsItsBreakdownLevels()
         Dim f As FormHead = StartWithJob()
-        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "008levels.MLMP")
-        IO.File.Delete(p)
+        Dim p As String = TempDir() & "008levels.MLMP"   ' a folder of its own: Mono's file dialog lists it, and /tmp changes meanwhile
         Try
             Dim levels = Function() String.Join("|", Enumerable.Range(1, 12).Select(Function(r) f.GridHead0.GetCellRange(r, 4, r, 8).Clip)) & "|" & f.GridHead0.MergedRanges.Cast(Of Object)().Count()
             Dim saved As String = levels()
