@@ -113,8 +113,8 @@ Public Class JobTests
                     cut.PerformClick()
                     DirectCast(cut.Owner, ToolStripDropDown).Close()
                 End Sub
-            Mouse(list, "OnMouseMove", MouseButtons.None, 2, 3)
-            Mouse(list, "OnMouseUp", MouseButtons.Right, 2, 3)
+            Mouse(list, "MouseMove", MouseButtons.None, 2, 3)
+            Mouse(list, "MouseUp", MouseButtons.Right, 2, 3)
             f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
             ' Midway between its own code and the end of the small group: 100010 and 200000 give 150005.
             Assert.Equal("1501000000150005", list(2, 1))
@@ -139,8 +139,8 @@ Public Class JobTests
                             found.Add(CStr(Grid(d, "grid")(1, 1)))
                         Next
                         ' A double click on the second hit (埋戻し) shows it in the main window.
-                        Mouse(Grid(d, "grid"), "OnMouseMove", MouseButtons.None, 3, 1)
-                        Raise(Grid(d, "grid"), "OnDoubleClick", EventArgs.Empty)
+                        Mouse(Grid(d, "grid"), "MouseMove", MouseButtons.None, 3, 1)
+                        Raise(Grid(d, "grid"), "DoubleClick", EventArgs.Empty)
                     Finally
                         d.Close()
                     End Try
@@ -253,7 +253,7 @@ Public Class JobTests
         Using ui As New Ui
             Dim f As frmMain = Start()
             Dim list = Grid(f, "gridValList")
-            Mouse(list, "OnMouseMove", MouseButtons.None, 0, 9)
+            Mouse(list, "MouseMove", MouseButtons.None, 0, 9)
             Assert.True(Ctl(Of Panel)(f, "PicTip").Visible)
             Assert.Contains("[IndB] → 大分類", Ctl(Of Label)(f, "LabelTip").Text)
         End Using

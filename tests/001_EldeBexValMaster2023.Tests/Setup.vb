@@ -39,13 +39,9 @@ Friend Module Setup
     End Function
 
     ''' <summary>The pointer over a cell: raises the grid's own mouse event there.</summary>
-    Friend Sub Mouse(g As C1FlexGrid, handler As String, button As MouseButtons, row As Integer, col As Integer)
+    Friend Sub Mouse(g As C1FlexGrid, name As String, button As MouseButtons, row As Integer, col As Integer)
         Dim cell As Drawing.Rectangle = g.GetCellRect(row, col)
-        Raise(g, handler, New MouseEventArgs(button, 1, cell.X + 2, cell.Y + 2, 0))
-    End Sub
-
-    Friend Sub Raise(c As Control, handler As String, e As EventArgs)
-        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        Raise(g, name, New MouseEventArgs(button, 1, cell.X + 2, cell.Y + 2, 0))
     End Sub
 
     ''' <summary>Types into a cell the way a user does: select, edit, Enter.</summary>

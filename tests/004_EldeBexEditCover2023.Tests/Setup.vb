@@ -55,11 +55,6 @@ Friend Module Setup
         Return Items().First(Function(u) u.Kind = kind AndAlso (flg < 0 OrElse u.Flg = flg))
     End Function
 
-    ''' <summary>Raises a control's own mouse or key event, as a user's action does.</summary>
-    Friend Sub Raise(c As Control, name As String, e As EventArgs)
-        GetType(Control).GetMethod("On" & name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     Friend Sub Mouse(c As Control, name As String, x As Integer, y As Integer)
         Raise(c, "Mouse" & name, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub

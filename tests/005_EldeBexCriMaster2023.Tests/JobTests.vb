@@ -468,7 +468,7 @@ Public Class JobTests
                                       colW = g.Cols(0).Width : rowH = g.Rows(0).HeightDisplay
                                       shot = New Drawing.Bitmap(g.ClientSize.Width, g.ClientSize.Height)
                                       Using gr As Drawing.Graphics = Drawing.Graphics.FromImage(shot)
-                                          GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New PaintEventArgs(gr, g.ClientRectangle)})
+                                          Raise(g, "Paint", New PaintEventArgs(gr, g.ClientRectangle))
                                       End Using
                                       Click(d, "cmdCancel")
                                   End Sub)

@@ -93,11 +93,6 @@ Friend Module Setup
         Ctl(Of Button)(f, name).PerformClick()
     End Sub
 
-    ''' <summary>Raises a control's own mouse, key or click event, as a user's action does.</summary>
-    Friend Sub Raise(c As Control, name As String, e As EventArgs)
-        c.GetType().GetMethod("On" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     ''' <summary>The pointer's event name ("Down", "Up", "Move") on cell (row, col) of g.</summary>
     Friend Sub Mouse(g As C1FlexGrid, name As String, row As Integer, col As Integer, Optional b As MouseButtons = MouseButtons.Left)
         Dim p As Drawing.Rectangle = g.GetCellRect(row, col)

@@ -130,7 +130,7 @@ Friend Module Mouse
     ''' <summary>A click on the current cell of grid g, as the user makes it.</summary>
     Friend Sub ClickCell(g As C1.Win.C1FlexGrid.C1FlexGrid, r As Integer)
         g.Row = r
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        Raise(g, "Click", EventArgs.Empty)
         Application.DoEvents()
     End Sub
 End Module

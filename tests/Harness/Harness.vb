@@ -130,6 +130,11 @@ Public Module Harness
         Return said
     End Function
 
+    ''' <summary>Raises a control's own mouse, key or click event (name without "On"), as a user's action does.</summary>
+    Public Sub Raise(c As Control, name As String, e As EventArgs)
+        GetType(Control).GetMethod("On" & name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
     ''' <summary>The text of a message box form.</summary>
     Public Function MessageText(f As Form) As String
         Return CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
