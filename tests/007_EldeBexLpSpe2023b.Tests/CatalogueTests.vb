@@ -7,55 +7,42 @@ Public Class CatalogueTests
     <Fact>
     Public Sub PriceGrid_SearchTwoKeywords_UnitCheck_PutsPickedPriceInSheet()
         Dim sDir As String = MakeDatabases()
-        Dim spe As ClassSpecialB = NewSpe(sDir)
         Dim names As New List(Of String)
-        OnForm(Of FormSpe)(
-            Sub(f)
-                Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
-                OnForm(Of FormIntoCri)(
-                    Sub(c)
-                        Ctl(Of TabControl)(c, "tabPage").SelectedIndex = 1
-                        Ctl(Of ComboBox)(c, "cboFind0").Text = "作業員"
-                        Ctl(Of ComboBox)(c, "cboFind1").Text = "特殊"
-                        Ctl(Of ComboBox)(c, "cboCase").SelectedIndex = 1            ' OR, AND
-                        Click(c, "cmdFind0")
-                        Dim gf = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridFind")
-                        For r As Integer = gf.Rows.Fixed To gf.Rows.Count - 1
-                            names.Add(gf(r, "NAME") & "/" & gf(r, "CODE"))
-                        Next
-                        gf.Row = gf.Rows.Count - 1
-                        OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))   ' 人 ≠ 回
-                        Click(c, "ButtonOK")
-                    End Sub)
-                Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
-                Invoke(g, "OnDoubleClick", EventArgs.Empty)
-                Click(f, "ButtonOK")
-            End Sub)
-        Dim sCode As String
-        Using parent As New Form
-            sCode = spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
-        End Using
+        Dim sCode As String = InCatalogue(NewSpe(sDir), Sub(c)
+                                                            Ctl(Of TabControl)(c, "tabPage").SelectedIndex = 1
+                                                            Ctl(Of ComboBox)(c, "cboFind0").Text = "作業員"
+                                                            Ctl(Of ComboBox)(c, "cboFind1").Text = "特殊"
+                                                            Ctl(Of ComboBox)(c, "cboCase").SelectedIndex = 1            ' OR, AND
+                                                            Click(c, "cmdFind0")
+                                                            Dim gf = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridFind")
+                                                            For r As Integer = gf.Rows.Fixed To gf.Rows.Count - 1
+                                                                names.Add(gf(r, "NAME") & "/" & gf(r, "CODE"))
+                                                            Next
+                                                            gf.Row = gf.Rows.Count - 1
+                                                            OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))   ' 人 ≠ 回
+                                                        End Sub, "ButtonOK")
         Assert.Equal({"労務単価 / 労務 / 土木一般 / 特殊作業員/", "特殊作業員/8101000001"}, names)   ' index heading, then the price
         Assert.Contains("8101000001", Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT substr(Code,1,10) FROM Val150s WHERE ValCode='" & sCode & "'"))
         Assert.Equal({"作業員", "特殊"}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT LclStr1 FROM _Public WHERE ID IN (851,901) ORDER BY ID"))
     End Sub
 
-    ''' <summary>単価の組込画面を特殊代価の単価表から開き、act の後は両方キャンセルで閉じる</summary>
-    Private Shared Sub InCatalogue(ByVal spe As ClassSpecialB, ByVal act As Action(Of FormIntoCri))
+    ''' <summary>単価の組込画面を特殊代価の単価表から開き、act の後は両方を sButton で閉じる。戻り値は ShowForm の代価コード</summary>
+    Private Shared Function InCatalogue(ByVal spe As ClassSpecialB, ByVal act As Action(Of FormIntoCri), Optional ByVal sButton As String = "ButtonCancel") As String
         OnForm(Of FormSpe)(Sub(f)
                                Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
                                OnForm(Of FormIntoCri)(Sub(c)
                                                           act(c)
-                                                          Click(c, "ButtonCancel")
+                                                          ' closed once shown again: a click of act's that closed it is seen
+                                                          OnForm(Of FormIntoCri)(Sub(c2) Click(c2, sButton))
                                                       End Sub)
                                Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
                                Invoke(g, "OnDoubleClick", EventArgs.Empty)
-                               Click(f, "ButtonCancel")
+                               Click(f, sButton)
                            End Sub)
         Using parent As New Form
-            spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
+            Return spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
         End Using
-    End Sub
+    End Function
 
     Private Shared Function Codes(ByVal g As C1.Win.C1FlexGrid.C1FlexGrid) As String
         Dim l As New List(Of String)
@@ -98,33 +85,17 @@ Public Class CatalogueTests
     <Fact>
     Public Sub UnitCheckCancelledAfterATabChange_KeepsTheCatalogueOpen()
         Dim sDir As String = MakeDatabases()
-        Dim spe As ClassSpecialB = NewSpe(sDir)
-        OnForm(Of FormSpe)(
-            Sub(f)
-                Dim g As Control = f.Controls.Find("gridCri_1", True).Single()
-                OnForm(Of FormIntoCri)(
-                    Sub(c)
-                        Dim t = Ctl(Of TabControl)(c, "tabPage")
-                        For Each sTag As String In {"FIND", "CRI"}
-                            t.SelectedTab = t.TabPages.Cast(Of TabPage).Single(Function(p) CStr(p.Tag) = sTag)
-                        Next
-                        Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup0").Row = 1   ' 労務単価
-                        Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup3").Row = 2   ' 特殊作業員 (人 ≠ 回)
-                        OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonCancel"))
-                        Click(c, "ButtonOK")
-                        OnForm(Of FormIntoCri)(Sub(c2)
-                                                   OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))
-                                                   Click(c2, "ButtonOK")
-                                               End Sub)
-                    End Sub)
-                Invoke(g, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 30, 25, 0))
-                Invoke(g, "OnDoubleClick", EventArgs.Empty)
-                Click(f, "ButtonOK")
-            End Sub)
-        Dim sCode As String
-        Using parent As New Form
-            sCode = spe.ShowForm("150100000001", "15010000002000301", parent, "", "", 0, "", "")
-        End Using
+        Dim sCode As String = InCatalogue(NewSpe(sDir), Sub(c)
+                                                            Dim t = Ctl(Of TabControl)(c, "tabPage")
+                                                            For Each sTag As String In {"FIND", "CRI"}
+                                                                t.SelectedTab = t.TabPages.Cast(Of TabPage).Single(Function(p) CStr(p.Tag) = sTag)
+                                                            Next
+                                                            Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup0").Row = 1   ' 労務単価
+                                                            Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridCriGroup3").Row = 2   ' 特殊作業員 (人 ≠ 回)
+                                                            OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonCancel"))
+                                                            Click(c, "ButtonOK")
+                                                            OnForm(Of FormIntoCriCheck)(Sub(k) Click(k, "ButtonOK"))
+                                                        End Sub, "ButtonOK")
         Assert.Contains("8101000001", Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT substr(Code,1,10) FROM Val150s WHERE ValCode='" & sCode & "'"))
     End Sub
 
