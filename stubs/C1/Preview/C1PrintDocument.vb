@@ -64,7 +64,7 @@ Namespace C1.C1Preview
         Inherits Component
         Implements ISupportInitialize
 
-        Private ReadOnly _pageLayout As New PageLayout()
+        Private _pageLayout As New PageLayout()
         Private ReadOnly _documentInfo As New DocumentInfo()
         Private ReadOnly _style As New Style()
         Private ReadOnly _body As RenderArea
@@ -237,7 +237,9 @@ Namespace C1.C1Preview
             Generate()
         End Sub
 
+        ''' <summary>Empties the document and sets its page layout (paper, margins, header, footer) back as new.</summary>
         Public Sub Clear()
+            _pageLayout = New PageLayout()
             _body.Children.Clear()
             _pages.List.Clear()
             _direct = False
@@ -436,12 +438,14 @@ Namespace C1.C1Preview
                 pd.DocumentName = If(doc IsNot Nothing AndAlso doc.DocumentInfo.Title <> "", doc.DocumentInfo.Title, "C1PrintDocument")
                 pd.PrintController = New StandardPrintController()
                 Dim idx As Integer = 0
-                ' Mono takes the job's page size from the default page settings, the first page's.
+                ' Mono takes the job's page size from the default page settings, the first page's. Mono lists
+                ' every CUPS paper as Custom, so a paper of the page's size (hundredths of an inch) is taken too.
                 Dim setPage As Action(Of PageSettings, Page) = Sub(pgs, pg)
                                                                    pgs.Landscape = pg.Landscape
+                                                                   Dim w As Single = Math.Min(pg.SizePt.Width, pg.SizePt.Height) / 0.72F, h As Single = Math.Max(pg.SizePt.Width, pg.SizePt.Height) / 0.72F
                                                                    Try
                                                                        For Each ps As PaperSize In pgs.PrinterSettings.PaperSizes
-                                                                           If ps.Kind = pg.PaperKind Then pgs.PaperSize = ps : Exit For
+                                                                           If ps.Kind = pg.PaperKind OrElse Math.Abs(ps.Width - w) + Math.Abs(ps.Height - h) < 10 Then pgs.PaperSize = ps : Exit For
                                                                        Next
                                                                    Catch
                                                                    End Try
