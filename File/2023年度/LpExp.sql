@@ -17,7 +17,9 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 -- 設備等分類 (Field1 the engineers' rate %; Sml 18 the SI rate), Mdl 36 the 機器管理費 rate on the equipment cost (bands as
 -- above), Mdl 37 its corrections (Field1; Sml 4 takes the user's); Exp_Marume 80/7, 81/4, 82/3 (LclStr1 1: subtracted) keep
 -- the equipment cost out of the rate bases. Mdl 10 Sml 2: a 契約保証 rate. Sml -1 heads each group: 式Name names its term in
--- the formula list (DialogExpItiran); Mdl 5's Field1 '補正係数' makes the place a factor. Figures are sample values.
+-- the formula list (DialogExpItiran); Mdl 5's Field1 '補正係数' makes the place a factor. The heads of Mdl 13, 31/32,
+-- 33/34 and 46/47 also show their corrections' checks in the conditions form; with no rows of their own, ticked or not,
+-- they leave the rates as they are. Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
 CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Value] TEXT(255),
@@ -72,7 +74,17 @@ INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip]
  (45, 1, 4, -1, '工事場所', '', '', '工事場所補正'),
  (9, 1, 7, -1, '前払金', '前払金の支出割合', '', '前払金補正'),
  (11, 1, 10, -1, '契約保証', '契約の保証の方法', '', '契約保証率'),
- (46, 1, 21, -1, '施工時期補正', '', '', '施工時期補正率');
+ (46, 1, 21, -1, '施工時期補正', '', '', '施工時期補正率'),
+ (47, 1, 13, -1, '砂防構造物の補正', '', '', '砂防補正率'),
+ (48, 1, 33, -1, '被災地労働補正', '', '', '被災地労働補正'),
+ (49, 1, 34, -1, '被災地労働補正', '', '', '被災地労働補正'),
+ (50, 1, 46, -1, '週休２日補正', '', '', '週休２日補正'),
+ (51, 1, 47, -1, '週休２日補正', '', '', '週休２日補正'),
+ (52, 1, 31, -1, 'ICT導入補正', '', '', 'ICT導入補正'),
+ (53, 1, 32, -1, 'ICT導入補正', '', '', 'ICT導入補正'),
+ (54, 1, 35, -1, '設備等分類', '', '', '技術者間接費率'),
+ (55, 1, 36, -1, '機器管理費', '', '', '機器管理費率'),
+ (56, 1, 37, -1, '機器管理費の補正', '', '', '機器管理費補正');
 INSERT INTO [ExpOption] ([ID], [Big], [Mdl], [Kind], [Result], [LclStr1]) VALUES
  (1, 1, 2, -1, 1, ''), (2, 1, 5, -1, 1, ''), (3, 1, 7, -1, 1, ''), (4, 1, 10, -1, 1, ''), (5, 1, 9, -1, 0, '');
 INSERT INTO [MinPrice] ([Big], [Mdl], [Sml], [Text1], [SortOrder], [NewItem], [MakedLand]) VALUES
