@@ -85,6 +85,11 @@ Err_Renamed:
 
     End Sub
 
+    ' Enter in a search box is taken here (Mono moves the focus to the OK button before clicking it).
+    Private Sub cboFind_PreviewKeyDown(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles cboFind0.PreviewKeyDown, cboFind1.PreviewKeyDown
+        If e.KeyCode = Keys.Enter Then e.IsInputKey = True : ButtonOK_Click(ButtonOK, New System.EventArgs)
+    End Sub
+
     Private Sub FormIntoCri_FormClosing(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Each layout value is saved independently, so one failed save does not stop the others.

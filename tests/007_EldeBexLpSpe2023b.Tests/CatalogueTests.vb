@@ -83,6 +83,24 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
+    Public Sub EnterInSearchBox_SearchesAndKeepsTheCatalogueOpen()
+        Dim sDir As String = MakeDatabases()
+        Dim sFound As String = "", result As DialogResult
+        InCatalogue(NewSpe(sDir), Sub(c)
+                                      Dim t = Ctl(Of TabControl)(c, "tabPage")
+                                      t.SelectedTab = t.TabPages.Cast(Of TabPage).Single(Function(p) CStr(p.Tag) = "FIND")   ' focuses cboFind0
+                                      Dim cbo = Ctl(Of ComboBox)(c, "cboFind0")
+                                      cbo.Text = "2t"
+                                      cbo.PreProcessControlMessage(Message.Create(cbo.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))   ' Enter, as the message loop hands a key press on (WM_KEYDOWN)
+                                      sFound = Codes(Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(c, "gridFind"))
+                                      result = c.DialogResult
+                                  End Sub)
+        Assert.Equal(DialogResult.None, result)
+        Assert.Equal(",9700000001", sFound)                                                      ' index heading, then the price
+        Assert.Equal({"2t"}, Query(IO.Path.Combine(sDir, "LpWork.mdb"), "SELECT LclStr1 FROM _Public WHERE ID=851"))
+    End Sub
+
+    <Fact>
     Public Sub UnitCheckCancelledAfterATabChange_KeepsTheCatalogueOpen()
         Dim sDir As String = MakeDatabases()
         Dim sCode As String = InCatalogue(NewSpe(sDir), Sub(c)
