@@ -173,14 +173,6 @@ Namespace C1.C1Preview
         End Sub
 
         Private Function F(font As Font) As Font
-            If Not _scaled AndAlso Math.Abs(_fontScale - 1.0F) > 0.01F Then
-                Dim pf As Font = Nothing
-                If Not _fonts.TryGetValue(font, pf) Then
-                    pf = New Font(font.FontFamily, Math.Max(0.5F, font.SizeInPoints * _fontScale), font.Style, GraphicsUnit.Point, font.GdiCharSet)
-                    _fonts(font) = pf
-                End If
-                Return pf
-            End If
             If Not _scaled Then Return font
             Dim sf As Font = Nothing
             If Not _fonts.TryGetValue(font, sf) Then
@@ -220,7 +212,16 @@ Namespace C1.C1Preview
                     sf.LineAlignment = StringAlignment.Near
                     rect = New RectangleF(rect.X, rect.Y, rect.Width, need.Height + 1)
                 End If
+                ' The printer gets the font measured, drawn smaller with the page: a font made smaller has each glyph's
+                ' advance rounded to a whole point there (6 pt for a half-width 11 pt glyph measured 5.25 pt), so a line
+                ' measured to fit wrapped and lost its tail.
+                Dim gs As GraphicsState = _g.Save()
+                If Not _scaled Then
+                    _g.ScaleTransform(_fontScale, _fontScale)
+                    rect = New RectangleF(rect.X / _fontScale, rect.Y / _fontScale, rect.Width / _fontScale, rect.Height / _fontScale)
+                End If
                 _g.DrawString(text, fnt, b, R(rect), sf)
+                _g.Restore(gs)
             End Using
         End Sub
 
