@@ -230,6 +230,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub PrintedStandardKeepsItsFormulaWhole()
+        Dim f As FormHead = StartWithJob()
+        Try
+            MinPrice(f, 1)
+            Dim formula As String = f.GridExplain(f.GridExplain.FindRow("計算式", 0, 0, True, True, False), 1)
+            Dim since As Date = Date.Now.AddSeconds(-1)
+            WhenShown(Of FormPrint)(Sub(d)
+                                        AcceptDialog()
+                                        d.tlbPrintAll.PerformClick()
+                                        d.tlbClose.PerformClick()
+                                    End Sub)
+            Click(f, "ButtonPrint")
+            ' The row was measured one line high: the formula is on paper on one line, not broken with its tail cut off.
+            Assert.True(Printed(since, formula))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CloseAsksBeforeDiscardingAJob()
         Dim f As FormHead = StartWithJob()
         Try
