@@ -193,9 +193,9 @@ Friend Class FormSpecial
 					oRange.Clip = ""
 				End If
 			End With
-			' The close is cancelled and the form only hidden, so ShowDialog returns and the form
-			' can be shown again. The cleared prices stop ShowMethod0 from saving anything.
-			Cancel = 1
+			' The form is hidden and the close let through, so ShowDialog returns: Mono gives the
+			' owner back only when the close goes on (a cancelled one sets DialogResult back to None).
+			' The cleared prices stop ShowMethod0 from saving anything.
 			Me.Visible = False
 		End If
 		eventArgs.Cancel = Cancel

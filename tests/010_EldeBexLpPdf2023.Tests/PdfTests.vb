@@ -106,20 +106,23 @@ Public Class PdfTests
     <InlineData("FormAskAnalyzePage")>
     <InlineData("FormCheckMultipleBook")>
     <InlineData("FormSpecial")>
-    Public Sub Dialog_GivesTheHostItsWindowBack(dialog As String)
+    <InlineData("FormSpecial", True)>
+    Public Sub Dialog_GivesTheHostItsWindowBack(dialog As String, Optional closeBox As Boolean = False)
         Using host As New Form
             host.Show()
             Dim pdf As Byte() = If(dialog = "FormSpecial", TestPdf.Build({TestPdf.UtiwakePage(RowsA)}), TwoPages())
             Dim rules As New Dictionary(Of String, Func(Of String, String)) From {{"FormAskAnalyzePage", AddressOf AskPage}, {"FormCheckMultipleBook", AddressOf Books}, {"FormSpecial", AddressOf Special}}
             Dim shown As New List(Of String)
-            Convert(pdf, rules(dialog), answer:=Sub(f)
+            Dim cls = Convert(pdf, rules(dialog), answer:=Sub(f)
                                             shown.Add(f.GetType().Name)
                                             Dim book = TryCast(f, FormCheckMultipleBook)
                                             If book IsNot Nothing Then book.vsgHead.Select(book.vsgHead.Rows.Count - 1, 0) : book.vsgHead.StartEditing()
                                             Dim ok As Button = CType(f.Controls.Find("cmdOK", True).Single(), Button)
-                                            f.BeginInvoke(Sub() ok.PerformClick())
+                                            If closeBox Then DirectCast(f, FormSpecial).GridList.Rows(1)("Price1") = "5000"   ' the close box clears it
+                                            f.BeginInvoke(Sub() If closeBox Then f.Close() Else ok.PerformClick())
                                         End Sub, host:=host)
             Assert.Equal({dialog}, shown.Distinct())
+            If closeBox Then Assert.Equal({"0", "0"}, Col(cls, "Price1"))
             Assert.True(host.Enabled)
         End Using
     End Sub
