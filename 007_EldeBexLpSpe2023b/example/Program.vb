@@ -54,6 +54,7 @@ Module Program
 
         Application.EnableVisualStyles()
         Using frmParent As New Form
+            frmParent.Show()   ' 親アプリの主画面の代わり（表示して渡す）
             Dim sNewCode As String = spe.ShowForm(sSpeCode, sValCode, frmParent, sAutoCalc, "", 0, sBeforeVal, sBookAutoCalc)
             Console.WriteLine(sNewCode)
             Dim dtUsed As DataTable = spe.DataTableUsedCri

@@ -23,6 +23,7 @@ Module Program
         Using frmParent As New Form
             ' 親アプリの主画面の代わり（ダイアログは親の中央に出る）。
             frmParent.Bounds = Screen.PrimaryScreen.WorkingArea
+            frmParent.Show()
             mclsPdf.PdfToMdb(IO.Path.GetFullPath(args(0)), IO.Path.GetFullPath(args(1)), IO.Path.GetTempPath(), If(args.Length > 2, CInt(Val(args(2))), 0), frmParent)
         End Using
         For Each dr As DataRow In mclsPdf.DataHead.Rows
