@@ -288,6 +288,11 @@ Partial Friend Class FormTop
     Private Sub lblEdge_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         On Error Resume Next
         Dim Index As Integer = ThatsNullInt(TryCast(sender, System.Windows.Forms.Label).Tag)
+        ' MouseDown hides the handles, and Mono gives a hidden handle's mouse events the coordinates
+        ' of the window under the pointer, so the pointer is read relative to the handle, as
+        ' Windows gives it.
+        Dim p As Point = lblEdges(Index).PointToClient(MousePosition)
+        e = New System.Windows.Forms.MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta)
 
         Dim wLeft As Integer
         Dim wTop As Integer
@@ -511,6 +516,9 @@ Partial Friend Class FormTop
     Private Sub lblEdge_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         On Error Resume Next
         Dim Index As Integer = ThatsNullInt(TryCast(sender, System.Windows.Forms.Label).Tag)
+        ' The pointer relative to the handle, as in lblEdge_MouseMove.
+        Dim p As Point = lblEdges(Index).PointToClient(MousePosition)
+        e = New System.Windows.Forms.MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta)
 
         Dim bX As Boolean
         Dim bY As Boolean
