@@ -114,8 +114,14 @@ Public Class JobTests
             Assert.True(u.Y1Twip > y)
             Dim w = u.Width
             Dim edge = frmTop.picPaper.Controls.OfType(Of Label)().First(Function(l) TypeOf l.Tag Is Integer AndAlso CInt(l.Tag) = 3)
-            Drag(edge, 1, 1, 60, 1)
-            Assert.True(u.Width > w)
+            ' Room right of the handle, off the scrolling margin, in a corner of the screen that the windows of other
+            ' parts' tests (run at the same time on the same display) leave free.
+            frmMain.SetBounds(500, 500, 1270, 1000)
+            frmMain.BringToFront()
+            Dim p = edge.PointToScreen(New Point(1, 1))
+            Xdo($"mousemove {p.X} {p.Y} mousedown 1")
+            Xdo($"mousemove {p.X + 40} {p.Y} mouseup 1")
+            Assert.InRange(u.Width - w, 20, 40) ' 40 px, snapped down to the 5 mm grid
             Quit()
         End Using
     End Sub
