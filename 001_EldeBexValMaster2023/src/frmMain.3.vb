@@ -38,6 +38,7 @@ Partial Friend Class frmMain
                     .Col = lCol
 
                     menuRightClick = New ContextMenuStrip
+                    mnuEdit.DropDownItems.Clear()
                     menuRightClick.Items.Add(mnuEditLineCut)
                     menuRightClick.Items.Add(mnuEditLinePut)
                     menuRightClick.Items.Add(mnuEditFind)
@@ -62,8 +63,8 @@ Partial Friend Class frmMain
                     menuRightClick.Items.Clear()
                     menuRightClick.Dispose()
 
-                    ' Adding the items to the context menu took them out of mnuEdit, so they are
-                    ' put back here in their original order.
+                    ' The items were taken out of mnuEdit above (Mono's Add leaves an item in its old
+                    ' strip), so they are put back here in their original order.
                     mnuEdit.DropDownItems.Add(mnuEditLineCut)
                     mnuEdit.DropDownItems.Add(mnuEditLinePut)
                     mnuEdit.DropDownItems.Add(mnuEditFind)

@@ -105,16 +105,21 @@ Public Class JobTests
             Assert.True(gbStaffMode)
             Dim list = Grid(f, "gridValList")
             ' 移動元指定 from the menu a right click on the item opens, then 移動実行 on the same row.
-            Dim cut As ToolStripItem = DirectCast(Ctl(Of MenuStrip)(f, "mnuMain").Items("mnuEdit"), ToolStripMenuItem).DropDownItems("mnuEditLineCut")
+            Dim edit = DirectCast(Ctl(Of MenuStrip)(f, "mnuMain").Items("mnuEdit"), ToolStripMenuItem)
+            Dim cut As ToolStripItem = edit.DropDownItems("mnuEditLineCut"), shown As Boolean
             Dim pick As New Timer With {.Interval = 300, .Enabled = True}
             AddHandler pick.Tick,
                 Sub()
                     pick.Stop()
+                    shown = cut.Visible
                     cut.PerformClick()
                     DirectCast(cut.Owner, ToolStripDropDown).Close()
                 End Sub
             Mouse(list, "MouseMove", MouseButtons.None, 2, 3)
             Mouse(list, "MouseUp", MouseButtons.Right, 2, 3)
+            ' Shown in the menu, and back in 編集 once it closes.
+            Assert.True(shown)
+            Assert.Same(edit.DropDown, cut.Owner)
             f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
             ' Midway between its own code and the end of the small group: 100010 and 200000 give 150005.
             Assert.Equal("1501000000150005", list(2, 1))
