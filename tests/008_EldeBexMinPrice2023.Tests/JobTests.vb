@@ -213,26 +213,6 @@ Public Class JobTests
     Public Sub PrintPreviewLaysOutTheResult()
         Dim f As FormHead = StartWithJob()
         Try
-            Dim since As Date = Date.Now.AddSeconds(-1)
-            WhenShown(Of FormPrint)(Sub(d)
-                                        AcceptDialog()
-                                        d.tlbPrintAll.PerformClick()
-                                        d.tlbClose.PerformClick()
-                                    End Sub)
-            Click(f, "ButtonPrint")
-            Assert.True(Printed(since, "9,999,554"))
-            ' 戻る gives the main window back: ① opens.
-            ConstInfo(f, "12000000")
-            Assert.Contains("12,000,000", f.LabelConstInfo.Text)
-        Finally
-            Finish(f)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub PrintedStandardKeepsItsFormulaWhole()
-        Dim f As FormHead = StartWithJob()
-        Try
             MinPrice(f, 1)
             Dim formula As String = f.GridExplain(f.GridExplain.FindRow("計算式", 0, 0, True, True, False), 1)
             Dim since As Date = Date.Now.AddSeconds(-1)
@@ -242,8 +222,12 @@ Public Class JobTests
                                         d.tlbClose.PerformClick()
                                     End Sub)
             Click(f, "ButtonPrint")
-            ' The row was measured one line high: the formula is on paper on one line, not broken with its tail cut off.
+            Assert.True(Printed(since, "9,999,554"))
+            ' The standard's formula row was measured one line high: on paper it is on one line, its tail not cut off.
             Assert.True(Printed(since, formula))
+            ' 戻る gives the main window back: ① opens.
+            ConstInfo(f, "12000000")
+            Assert.Contains("12,000,000", f.LabelConstInfo.Text)
         Finally
             Finish(f)
         End Try
