@@ -183,33 +183,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ExpenseFormulasListNamesEveryTerm()
-        Dim f As FormHead = Start()
-        Try
-            ConstInfo(f, "10000000")
-            ExpMain(f, Sub(x)
-                           Ctl(Of CheckBox)(x, "CheckKikiKansetu").CheckState = CheckState.Checked
-                           WhenShown(Of DialogExpCalcKiki)(Sub(d) Click(d, "cmdOK"))
-                           Click(x, "ButtonKikiKansetu")
-                       End Sub)
-            Dim terms As String = ""
-            WhenShown(Of DialogExpItiran)(Sub(d)
-                                              Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "GridExpFormula")
-                                              For r As Integer = 2 To g.Rows.Count - 1 Step 2
-                                                  terms &= CStr(g(r, 2)) & vbLf
-                                              Next
-                                              Click(d, "ButtonOK")
-                                          End Sub)
-            Click(f, "ButtonExpItiran")
-            ' Every term of every expense, 機器間接費's two included, by its name: none starts a line or follows ", " bare.
-            Assert.DoesNotMatch("(^|[\n,]) *= ", terms)
-            Assert.Contains("機器管理費率 = 3％, 機器管理費補正 = 1", terms)
-        Finally
-            Finish(f)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub PrintPreviewLaysOutTheResult()
         Dim f As FormHead = StartWithJob()
         Try
@@ -396,6 +369,18 @@ Public Class JobTests
             Assert.True(caption)
             ' The chosen equipment class's option mark is not the other's.
             Assert.NotEqual(marks(0), marks(1))
+            Dim terms As String = ""
+            WhenShown(Of DialogExpItiran)(Sub(d)
+                                              Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "GridExpFormula")
+                                              For r As Integer = 2 To g.Rows.Count - 1 Step 2
+                                                  terms &= CStr(g(r, 2)) & vbLf
+                                              Next
+                                              Click(d, "ButtonOK")
+                                          End Sub)
+            Click(f, "ButtonExpItiran")
+            ' Every term of every expense, 機器間接費's two included, by its name: none starts a line or follows ", " bare.
+            Assert.DoesNotMatch("(^|[\n,]) *= ", terms)
+            Assert.Contains("機器管理費率 = 3％, 機器管理費補正 = 1", terms)
         Finally
             Finish(f)
         End Try
