@@ -1,9 +1,5 @@
 Public Class CatalogueTests
 
-    Private Shared Sub Invoke(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     <Fact>
     Public Sub PriceGrid_SearchTwoKeywords_UnitCheck_PutsPickedPriceInSheet()
         Dim sDir As String = MakeDatabases()

@@ -1,10 +1,6 @@
 ''' <summary>特殊代価の画面の中の仕事（上書き前の代価表・Info2・既定の履歴・グリッドのクリップボード）</summary>
 Public Class DialogTests
 
-    Private Shared Sub Invoke(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     Private Shared Function Run(ByVal spe As ClassSpecialB, ByVal sBeforeVal As String, ByVal act As Action(Of FormSpe)) As String
         OnForm(Of FormSpe)(Sub(f)
                                act(f)

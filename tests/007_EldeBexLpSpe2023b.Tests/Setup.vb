@@ -89,4 +89,9 @@ Friend Module Setup
         CType(f.Controls.Find(sButton, True).Single(), Button).PerformClick()
     End Sub
 
+    ''' <summary>コントロール自身の On… メソッド（マウス・キー・クリック）を呼ぶ：利用者の操作と同じ</summary>
+    Friend Sub Invoke(ByVal c As Control, ByVal sMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
 End Module
