@@ -228,9 +228,9 @@ Public Class JobTests
     Public Sub PrintB5ThenReprintWithoutPageNumbers()
         Using ui As New Ui
             Dim f As frmMain = Start()
-            Dim since As Date
+            Dim pdf As String = Nothing
             For Each numbered In {True, False}
-                since = Date.Now
+                Dim since As Date = Date.Now
                 ui.OnDialog(Of dlgPrintSet)(
                     Sub(d)
                         Ctl(Of RadioButton)(d, "optOrientationTate").Checked = True
@@ -239,11 +239,11 @@ Public Class JobTests
                         Ctl(Of Button)(d, "cmdPrint0").PerformClick()
                     End Sub)
                 f.mnuFilePrint_Click(Nothing, EventArgs.Empty)
-                Assert.True(Printed(since, "機械掘削"))
+                pdf = PrintedPdf(since, "機械掘削")
+                Assert.NotNull(pdf)
             Next
             ' The reprint is one page of the PDF printer's B5 (JIS) (518 x 727 pt, as Mono rounds it), without the
             ' page number "1" the first print had.
-            Dim pdf As String = Directory.GetFiles(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"), "*.pdf").Last(Function(x) File.GetLastWriteTime(x) >= since AndAlso PdfText(x).Contains("機械掘削"))
             Assert.Contains("/MediaBox [0 0 517 726]", File.ReadAllText(pdf))
             Assert.Equal(2, Split(PdfText(pdf), vbFormFeed).Length)
             Assert.DoesNotContain("1", Split(PdfText(pdf), vbLf))

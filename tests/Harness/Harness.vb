@@ -64,15 +64,21 @@ Public Module Harness
         End Using
     End Function
 
-    ''' <summary>True once the CUPS PDF printer (the printer stand-in) has written to ~/PDF, since the time given, a job
-    ''' whose text holds text; False after 30 s.</summary>
-    Public Function Printed(since As Date, text As String) As Boolean
+    ''' <summary>The job that the CUPS PDF printer (the printer stand-in) has written to ~/PDF since the time given, whose
+    ''' text holds text, once it is there; Nothing after 30 s.</summary>
+    Public Function PrintedPdf(since As Date, text As String) As String
         Dim dir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
         For i = 1 To 60
-            If Directory.Exists(dir) AndAlso Directory.GetFiles(dir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) >= since AndAlso PdfText(pdf).Contains(text)) Then Return True
+            Dim found As String = If(Directory.Exists(dir), Directory.GetFiles(dir, "*.pdf").FirstOrDefault(Function(pdf) File.GetLastWriteTime(pdf) >= since AndAlso PdfText(pdf).Contains(text)), Nothing)
+            If found IsNot Nothing Then Return found
             Threading.Thread.Sleep(500)
         Next
-        Return False
+        Return Nothing
+    End Function
+
+    ''' <summary>True once the printer has written such a job (PrintedPdf); False after 30 s.</summary>
+    Public Function Printed(since As Date, text As String) As Boolean
+        Return PrintedPdf(since, text) IsNot Nothing
     End Function
 
     Public Function Ctl(Of T As Control)(parent As Control, name As String) As T
