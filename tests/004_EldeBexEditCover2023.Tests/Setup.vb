@@ -80,13 +80,6 @@ Friend Module Setup
         Mouse(c, "Up", x2, y2)
     End Sub
 
-    ''' <summary>Works the real pointer (xdotool), as a user's hand does, and lets the program take its events.</summary>
-    Friend Sub Xdo(args As String)
-        Diagnostics.Process.Start("xdotool", args).WaitForExit()
-        Dim t = Date.Now.AddSeconds(0.5)
-        Do While Date.Now < t : Application.DoEvents() : Loop
-    End Sub
-
     Friend Sub ClickButton(d As Form, caption As String)
         AllControls(d).OfType(Of Button)().First(Function(b) b.Text.StartsWith(caption)).PerformClick()
     End Sub

@@ -57,6 +57,13 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>Works the real pointer (xdotool) and keys, as a user's hand does, and lets the program take its events.</summary>
+    Public Sub Xdo(args As String)
+        Diagnostics.Process.Start("xdotool", args).WaitForExit()
+        Dim t = Date.Now.AddSeconds(0.5)
+        Do While Date.Now < t : Application.DoEvents() : Loop
+    End Sub
+
     ''' <summary>The text of a printed PDF (pdftotext).</summary>
     Public Function PdfText(pdf As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
