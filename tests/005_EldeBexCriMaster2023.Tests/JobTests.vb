@@ -176,7 +176,10 @@ Public Class JobTests
         Dim since As Date = Now.AddSeconds(-1)
         WhenShown(Of dlgPrintSet)(Sub(d) Click(d, "cmdPrint0"))
         main.mnuFilePrint.PerformClick()
-        Assert.True(Printed(since, "細目"))
+        Dim pdf As String = PrintedPdf(since, "細目")
+        Assert.NotNull(pdf)
+        ' The group's title row: one cell spanning the row from the hidden (zero-width) HC column.
+        Assert.Contains("ユーザー小分類", PdfText(pdf))
     End Sub
 
     <Fact>

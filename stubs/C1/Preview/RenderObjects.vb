@@ -594,7 +594,6 @@ Namespace C1.C1Preview
             Dim gl As GridLines = Style.GridLines
             For c As Integer = 0 To _cols.Count - 1
                 Dim w As Single = widths(c)
-                If w <= 0 Then Continue For
                 If CoveredBy(r, c) Then x += w : Continue For
                 Dim cell As TableCell = _cells.Find(r, c)
                 Dim cw As Single = w, ch As Single = heights(r)
@@ -606,6 +605,7 @@ Namespace C1.C1Preview
                         If r + k < heights.Length Then ch += heights(r + k)
                     Next
                 End If
+                If cw <= 0 Then Continue For
                 Dim rect As New RectangleF(x, ctx.Y, cw, ch)
                 Dim st As Style = CellDisplayStyle(r, c)
                 If st.HasBackColor Then ctx.Page.Items.Add(New FillItem With {.Rect = rect, .Color = st.BackColor})
