@@ -18,8 +18,10 @@ CREATE TABLE [MinPrice] ([Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER, [NewItem] 
 -- above), Mdl 37 its corrections (Field1; Sml 4 takes the user's); Exp_Marume 80/7, 81/4, 82/3 (LclStr1 1: subtracted) keep
 -- the equipment cost out of the rate bases. Mdl 10 Sml 2: a 契約保証 rate. Sml -1 heads each group: 式Name names its term in
 -- the formula list (DialogExpItiran); Mdl 5's Field1 '補正係数' makes the place a factor. The heads of Mdl 13, 31/32,
--- 33/34 and 46/47 also show their corrections' checks in the conditions form; with no rows of their own, ticked or not,
--- they leave the rates as they are. Figures are sample values.
+-- 33/34 and 46/47 show their corrections' checks in the conditions form; a check saves 0 or 1, the Sml of the row whose
+-- Field1 the code takes (経費Name names the choice in the conditions): 33/46/31 現場管理費 and 34/47/32 共通仮設費 factors
+-- (Sml 0: 1), Mdl 13 points added to the 現場管理費率 (Sml 0: 0), which 工種区分 Sml 8 (砂防工事) alone enables.
+-- Figures are sample values.
 CREATE TABLE [Exp_Ind] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Name] TEXT(255), [Visible] BIT);
 INSERT INTO [Exp_Ind] ([ID], [Big], [Name], [Visible]) VALUES (1, 1, '国土交通省', -1);
 CREATE TABLE [Exp_Marume] ([ID] INTEGER PRIMARY KEY, [Mdl] INTEGER, [Sml] INTEGER, [Value] TEXT(255),
@@ -33,13 +35,29 @@ INSERT INTO [Exp_Marume] ([ID], [Mdl], [Sml], [Value], [LclStr1], [LclStr2], [Lc
 INSERT INTO [Expenses] ([ID], [Big], [Mdl], [Sml], [経費Name], [経費ToolTip], [Name1], [Field1], [Field2], [Field3], [Field4], [Field5], [Field6]) VALUES
  (2, 1, 2, 1, '一般土木工事', '', '', '21.00', '100', '-0.1', '12.59', '6000000', '1000000000'),
  (3, 1, 2, 2, '舗装工事', '', '', '18.90', '90', '-0.1', '11.33', '6000000', '1000000000'),
+ (57, 1, 2, 8, '砂防工事', '', '', '23.10', '110', '-0.1', '13.85', '6000000', '1000000000'),
  (4, 1, 1, 1, '一般土木工事', '', '', '42.00', '200', '-0.1', '25.18', '6000000', '1000000000'),
  (5, 1, 1, 2, '舗装工事', '', '', '37.80', '180', '-0.1', '22.66', '6000000', '1000000000'),
+ (58, 1, 1, 8, '砂防工事', '', '', '46.20', '220', '-0.1', '27.70', '6000000', '1000000000'),
  (6, 1, 3, 1, '一般管理費', '', '', '23.00', '-5', '56.49', '9.10', '5000000', '3000000000'),
  (8, 1, 5, 1, '一般', '', '', '1', '', '', '', '', ''),
  (10, 1, 7, 1, '前払金支出割合が35%を超え40%以下', '', '', '0', '', '', '', '', ''),
  (12, 1, 10, 1, '保証なし', '', '', '0', '', '', '', '', ''),
  (15, 1, 10, 2, '金銭的保証を必要とする', '', '', '0.04', '', '', '', '', ''),
+ (59, 1, 13, 0, '対象外', '', '', '0', '', '', '', '', ''),
+ (60, 1, 13, 1, '対象', '', '', '2.00', '', '', '', '', ''),
+ (61, 1, 33, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (62, 1, 33, 1, '対象', '', '', '1.2', '', '', '', '', ''),
+ (63, 1, 34, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (64, 1, 34, 1, '対象', '', '', '1.5', '', '', '', '', ''),
+ (65, 1, 46, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (66, 1, 46, 1, '対象', '', '', '1.05', '', '', '', '', ''),
+ (67, 1, 47, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (68, 1, 47, 1, '対象', '', '', '1.02', '', '', '', '', ''),
+ (69, 1, 31, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (70, 1, 31, 1, '対象', '', '', '1.1', '', '', '', '', ''),
+ (71, 1, 32, 0, '補正なし', '', '', '1', '', '', '', '', ''),
+ (72, 1, 32, 1, '対象', '', '', '1.2', '', '', '', '', ''),
  (13, 1, 9, -1, '再計算', '', '', '', '', '', '', '', ''),
  (14, 1, 29, -1, '機器間接費を計上する', '機器の間接費を計算します', '', '', '', '', '', '', ''),
  (16, 1, 35, 1, '機械設備', '', '', '40.00', '', '', '', '', ''),

@@ -415,6 +415,33 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CorrectionChecksChangeTheRatesTheyFeed()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            Dim sabou As Boolean
+            ExpMain(f, Sub(x)
+                           Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridKousyu")
+                           ClickCell(g, g.FindRow("8", 0, g.Cols("Sml").Index, True, True, False))
+                           sabou = Ctl(Of CheckBox)(x, "CheckHoseiSabou").Enabled
+                           For Each n As String In {"CheckHoseiSabou", "CheckHoseiIct", "CheckHisaiRoumu", "CheckHoseiHoliday"}
+                               Ctl(Of CheckBox)(x, n).Checked = True
+                           Next
+                       End Sub)
+            Assert.True(sabou)
+            ' 砂防工事 23.10% × ICT 1.2 = 27.72, × 被災地 1.5 × 週休２日 1.02 = 42.41%;
+            ' (46.20% + 砂防 2.00) × ICT 1.1 = 53.02, × 被災地 1.2 × 週休２日 1.05 = 66.81%.
+            Assert.Equal(Math.Floor(LineTotal(f, "1000") * 0.4241D / 1000D) * 1000D, LineTotal(f, "1001"))
+            Assert.Equal(Math.Floor(LineTotal(f, "2000") * 0.6681D / 1000D) * 1000D, LineTotal(f, "2001"))
+            For Each c As String In {"工種区分：砂防工事", "砂防構造物の補正：対象", "被災地労働補正：対象", "週休２日補正：対象", "ICT導入補正：対象"}
+                Assert.Contains(c, f.LabelExpMain.Text)
+            Next
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ReopenedJobKeepsItsBreakdownLevels()
         Dim f As FormHead = StartWithJob()
         Dim p As String = TempDir() & "008levels.MLMP"   ' a folder of its own: Mono's file dialog lists it, and /tmp changes meanwhile
