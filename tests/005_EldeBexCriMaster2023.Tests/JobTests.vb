@@ -173,13 +173,23 @@ Public Class JobTests
     <Fact>
     Public Sub PrintWritesTheListedPrices()
         Pick(frmTop.gridGroup0, "ユーザー設定")
+        For i As Integer = 10 To 69     ' rows enough for three pages
+            gclsDbCri.Execute("INSERT INTO Cri (Code, cName, [Index]) VALUES (?, ?, ?)", "9890000000" & i, "砂" & i, i)
+        Next
         Dim since As Date = Now.AddSeconds(-1)
-        WhenShown(Of dlgPrintSet)(Sub(d) Click(d, "cmdPrint0"))
+        WhenShown(Of dlgPrintSet)(Sub(d)
+                                      Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "gridPrice")
+                                      For r As Integer = g.Rows.Fixed To g.Rows.Count - 1
+                                          g.SetCellCheck(r, 0, CheckEnum.Checked)
+                                      Next
+                                      Click(d, "cmdPrint0")
+                                  End Sub)
         main.mnuFilePrint.PerformClick()
-        Dim pdf As String = PrintedPdf(since, "細目")
-        Assert.NotNull(pdf)
+        Dim text As String = PdfText(PrintedPdf(since, "細目"))
         ' The group's title row: one cell spanning the row from the hidden (zero-width) HC column.
-        Assert.Contains("ユーザー小分類", PdfText(pdf))
+        Assert.Contains("ユーザー小分類", text)
+        ' The default landscape A4: each of the three pages upright and whole, out to the tenth price.
+        Assert.Equal(3, Split(text, vbFormFeed).Count(Function(p) p.Contains("単価10")))
     End Sub
 
     <Fact>

@@ -440,8 +440,11 @@ Namespace C1.C1Preview
                 Dim idx As Integer = 0
                 ' Mono takes the job's page size from the default page settings, the first page's. Mono lists
                 ' every CUPS paper as Custom, so a paper of the page's size (hundredths of an inch) is taken too.
+                ' A landscape page is given as a paper of its own shape, not as Landscape: Mono would both turn the
+                ' paper and ask CUPS for "landscape", and pstops turns each page once more (only the first page's
+                ' own page-size change undoes it).
                 Dim setPage As Action(Of PageSettings, Page) = Sub(pgs, pg)
-                                                                   pgs.Landscape = pg.Landscape
+                                                                   pgs.Landscape = False
                                                                    Dim w As Single = Math.Min(pg.SizePt.Width, pg.SizePt.Height) / 0.72F, h As Single = Math.Max(pg.SizePt.Width, pg.SizePt.Height) / 0.72F
                                                                    Try
                                                                        For Each ps As PaperSize In pgs.PrinterSettings.PaperSizes
@@ -449,6 +452,7 @@ Namespace C1.C1Preview
                                                                        Next
                                                                    Catch
                                                                    End Try
+                                                                   If pg.Landscape Then pgs.PaperSize = New PaperSize(pgs.PaperSize.PaperName, CInt(h), CInt(w))
                                                                End Sub
                 setPage(pd.DefaultPageSettings, pagesToPrint(0))
                 AddHandler pd.QueryPageSettings, Sub(s, e)
