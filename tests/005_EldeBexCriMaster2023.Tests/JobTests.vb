@@ -173,6 +173,7 @@ Public Class JobTests
     <Fact>
     Public Sub PrintWritesTheListedPrices()
         Pick(frmTop.gridGroup0, "ユーザー設定")
+        Assert.True(Type(frmTop.gridList, 1, frmTop.gridList.Cols("cName").Index, "再生クラッシャーラン砂利混合骨材（粒度調整済み）道路舗装用路盤材料・歩道及び駐車場の基層用、公園園路及び広場の下層路盤用"))
         For i As Integer = 10 To 69     ' rows enough for three pages
             gclsDbCri.Execute("INSERT INTO Cri (Code, cName, [Index]) VALUES (?, ?, ?)", "9890000000" & i, "砂" & i, i)
         Next
@@ -190,6 +191,8 @@ Public Class JobTests
         Assert.Contains("ユーザー小分類", text)
         ' The default landscape A4: each of the three pages upright and whole, out to the tenth price.
         Assert.Equal(3, Split(text, vbFormFeed).Count(Function(p) p.Contains("単価10")))
+        ' The long name is kept to its 15pt row: its lines below the row are not printed over the next row.
+        Assert.DoesNotContain("下層路盤用", text)
     End Sub
 
     <Fact>

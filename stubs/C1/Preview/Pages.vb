@@ -205,12 +205,10 @@ Namespace C1.C1Preview
             If String.IsNullOrEmpty(text) OrElse rect.Width <= 0 OrElse rect.Height <= 0 Then Return
             Dim fnt As Font = F(font)
             Using sf As StringFormat = MakeFormat(alignH, alignV, wrap), b As New SolidBrush(color)
-                ' DrawString clips to its box. Text taller than its box is drawn from the top (a box too low for one
-                ' line draws nothing otherwise).
+                ' DrawString clips to its box. Text taller than its box is drawn from the top and cut at its bottom.
                 Dim need As SizeF = C1PrintDocument.MeasureTextPt(text, font, rect.Width, wrap)
                 If need.Height > rect.Height + 0.5F Then
                     sf.LineAlignment = StringAlignment.Near
-                    rect = New RectangleF(rect.X, rect.Y, rect.Width, need.Height + 1)
                 End If
                 ' The printer gets the font measured, drawn smaller with the page: a font made smaller has each glyph's
                 ' advance rounded to a whole point there (6 pt for a half-width 11 pt glyph measured 5.25 pt), so a line

@@ -137,6 +137,9 @@ Namespace C1.Win.C1Preview
                 If String.IsNullOrEmpty(text) OrElse rect.Width <= 0 OrElse rect.Height <= 0 Then Return
                 Dim xf As XFont = ToXFont(font, text)
                 Dim lines As List(Of String) = WrapLines(text, xf, rect.Width, wrap)
+                ' As on paper: a closing line break starts no line, and text taller than its box is drawn from the top.
+                If lines.Count > 1 AndAlso lines(lines.Count - 1) = "" Then lines.RemoveAt(lines.Count - 1)
+                If C1PrintDocument.MeasureTextPt(text, font, rect.Width, wrap).Height > rect.Height + 0.5F Then alignV = AlignVertEnum.Top
                 Dim lineH As Double = xf.GetHeight()
                 Dim total As Double = lineH * lines.Count
                 Dim y As Double = rect.Y
@@ -163,7 +166,8 @@ Namespace C1.Win.C1Preview
                         result.Add(para)
                         Continue For
                     End If
-                    ' Break at the last space that fits, else between any two characters (Japanese text).
+                    ' Break at the last space that fits after some text (not in a leading indent), else between any two
+                    ' characters (Japanese text).
                     Dim rest As String = para
                     While rest.Length > 0
                         Dim n As Integer = 1
@@ -172,7 +176,7 @@ Namespace C1.Win.C1Preview
                         End While
                         If n < rest.Length Then
                             Dim sp As Integer = rest.LastIndexOf(" "c, n)
-                            If sp > 0 Then n = sp + 1
+                            If sp > 0 AndAlso rest.Substring(0, sp).Trim() <> "" Then n = sp + 1
                         End If
                         result.Add(rest.Substring(0, n).TrimEnd())
                         rest = rest.Substring(n)
