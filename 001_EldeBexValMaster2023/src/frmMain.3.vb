@@ -50,10 +50,12 @@ Partial Friend Class frmMain
                     menuRightClick.Show(Cursor.Position)
 
                     menuRightClick.Focus()
+                    ' With the mouse captured, a click outside the menu reaches it and closes it (Mono
+                    ' closes it otherwise only in its own message loop, which DoEvents does not run).
+                    menuRightClick.Capture = True
                     mbMenuRightClickClose = False
-                    ' This pumps messages every 250 ms until mbMenuRightClickClose becomes True;
-                    ' this method only ever sets it to False, so the loop ends only when other
-                    ' code sets it.
+                    ' This pumps messages every 250 ms until the menu closes (an item chosen, Escape or a
+                    ' click outside it) and its Closing sets mbMenuRightClickClose.
                     Do While mbMenuRightClickClose = False
                         Application.DoEvents()
                         Thread.Sleep(250)

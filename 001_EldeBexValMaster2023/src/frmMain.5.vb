@@ -366,4 +366,14 @@ ExitError:
             Call Err.Clear()
         End If
     End Sub
+    Private Sub menuRightClick_KeyDown(sender As Object, e As KeyEventArgs) Handles menuRightClick.KeyDown
+        On Error Resume Next
+        ' Mono's DoEvents (the wait loop in gridValList_MouseUp) hands keys to the menu but skips the dialog-key
+        ' step in which it closes itself on Escape and lets go of the keyboard (Close alone keeps that hold, and
+        ' the next click in the main window then fails on the disposed menu), so that step is taken here.
+        If e.KeyCode = Keys.Escape Then menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+        If Err.Number Then
+            Call Err.Clear()
+        End If
+    End Sub
 End Class

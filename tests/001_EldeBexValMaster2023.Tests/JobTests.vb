@@ -129,6 +129,45 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub StaffMenuClosesOnEscapeAndOnAClickOutside()
+        Using ui As New Ui
+            Dim f As frmMain = Start(staff:=True)
+            Dim list = Grid(f, "gridValList")
+            Dim edit = DirectCast(Ctl(Of MenuStrip)(f, "mnuMain").Items("mnuEdit"), ToolStripMenuItem)
+            Dim cut As ToolStripItem = edit.DropDownItems("mnuEditLineCut")
+            Dim name = list.GetCellRect(2, 2)
+            Dim first = list.PointToScreen(New Drawing.Point(name.Right - 5, name.Y + 5))
+            Dim second = list.PointToScreen(New Drawing.Point(name.X + 5, name.Y + 5)) ' left of the first menu
+            Dim blank = list.PointToScreen(New Drawing.Point(list.Width \ 2, list.Height - 30))
+            ' A right click on the item's name and Escape; again, and a click on the grid's blank part. The program
+            ' waits in the right click, so the hand runs on its own, the events taken by a message loop as the
+            ' program's (Application.Run: where Mono would trip over a menu that kept hold of the keyboard).
+            Dim hand = Process.Start("xdotool", $"mousemove {first.X} {first.Y} click 3 sleep 1 key Escape sleep 1 mousemove {second.X} {second.Y} click 3 sleep 1 mousemove {blank.X} {blank.Y} click 1 sleep 1")
+            Dim opened As New List(Of ToolStrip), leftOpen As Integer, pump As New ApplicationContext
+            Using watch As New Timer With {.Interval = 100, .Enabled = True}
+                AddHandler watch.Tick,
+                    Sub()
+                        If TypeOf cut.Owner Is ContextMenuStrip AndAlso Not opened.Contains(cut.Owner) Then opened.Add(cut.Owner)
+                        If Not hand.HasExited Then Return
+                        ' Menus still open once the hand is done are closed here, ending the program's wait; then
+                        ' the loop ends (asked on each tick: a wait loop's DoEvents may swallow the request).
+                        If TypeOf cut.Owner Is ContextMenuStrip Then
+                            leftOpen += 1
+                            DirectCast(cut.Owner, ToolStripDropDown).Close()
+                        Else
+                            pump.ExitThread()
+                        End If
+                    End Sub
+                Application.Run(pump)
+            End Using
+            Assert.Equal(0, leftOpen)
+            Assert.Equal(2, opened.Count)
+            Assert.Equal(6, edit.DropDownItems.Count)
+            Assert.Same(edit.DropDown, cut.Owner)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SearchWithTwoKeywords()
         Using ui As New Ui
             Dim f As frmMain = Start()
