@@ -285,6 +285,9 @@ ERR_:
                     ' to client coordinates first.
                     MenuRightClick.Show(Me, PointToClient(MousePosition), ToolStripDropDownDirection.Default)
                     MenuRightClick.Focus()
+                    ' The pointer grab sends every click to the menu, which closes on one outside it; DoEvents
+                    ' below skips the message loop's own closing on such a click (and on Escape: KeyDown).
+                    MenuRightClick.Capture = True
 
                     '閉じるまで待つ
                     mbMenuRightClickClose = False

@@ -187,6 +187,14 @@ Partial Friend Class formTop
     Private Sub MenuRightClick_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles MenuRightClick.Closing
         mbMenuRightClickClose = True
     End Sub
+    ''' <summary>
+    ''' DoEvents in the wait loop hands Escape to the menu here, not to its dialog-key step, where the
+    ''' message loop would close it. The key goes to that step (WM_KEYDOWN): Close alone leaves the menu
+    ''' holding the keyboard, and the first mouse press after it is disposed ends the program.
+    ''' </summary>
+    Private Sub MenuRightClick_KeyDown(sender As Object, e As KeyEventArgs) Handles MenuRightClick.KeyDown
+        If e.KeyCode = Keys.Escape Then MenuRightClick.PreProcessMessage(Message.Create(MenuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+    End Sub
 
     Private Sub LoadCriPackageBig()
 

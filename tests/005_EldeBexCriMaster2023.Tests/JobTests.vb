@@ -456,6 +456,42 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ListPopupClosesOnEscapeAndClickOutside()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        Dim g As C1FlexGrid = frmTop.gridList
+        main.Activate()
+        ' The menu opens down and right of the right click, near the right edge of row 1's name; the click outside
+        ' is a right click on row 2's name, left of the menu, which without the grab opened a second menu.
+        Dim r1 As Drawing.Rectangle = g.RectangleToScreen(g.GetCellRect(1, g.Cols("cName").Index))
+        Dim r2 As Drawing.Rectangle = g.RectangleToScreen(g.GetCellRect(2, g.Cols("cName").Index))
+        Dim capture As Reflection.PropertyInfo = GetType(Application).GetProperty("KeyboardCapture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        For Each closer As String In {"key Escape", $"mousemove {r2.X + 3} {r2.Y + 3} click 3"}
+            ' Both timers tick inside the program's wait: act works the closer; watch closes a menu still open
+            ' (the first, or a second that the right click opened), so the wait ends and the test fails, not hangs.
+            Dim opened, leftOpen As Boolean
+            Dim act As New Timer With {.Interval = 1000}, watch As New Timer With {.Interval = 3000}
+            AddHandler act.Tick, Sub()
+                                     act.Stop()
+                                     opened = TypeOf main.mnuEditLineAdd.Owner Is ContextMenuStrip
+                                     Xdo(closer)
+                                 End Sub
+            AddHandler watch.Tick, Sub()
+                                       Dim menu As ContextMenuStrip = TryCast(main.mnuEditLineAdd.Owner, ContextMenuStrip)
+                                       If menu IsNot Nothing Then leftOpen = True : menu.Close()
+                                   End Sub
+            act.Start() : watch.Start()
+            Xdo($"mousemove {r1.Right - 5} {r1.Y + 3} click 3")
+            act.Dispose() : watch.Dispose()
+            Assert.True(opened, closer)
+            Assert.False(leftOpen, closer)
+            ' Mono's message loop reads its keyboard strip at every mouse press: a disposed menu left there threw and
+            ' ended the program at the next press.
+            Assert.Null(capture.GetValue(Nothing))
+            Assert.Equal(17, main.mnuEdit.DropDownItems.Count)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EnterOnIndexGridSkipsHiddenSmallToList()
         Pick(frmTop.gridGroup0, "労務単価")
         Raise(frmTop.gridGroup2, "KeyDown", New KeyEventArgs(Keys.Enter))
