@@ -77,6 +77,7 @@ Partial Friend Class formTop
                                         ' The stored value is KIND plus the index, e.g. KIND5.
                                         gclsDbCri.Execute("INSERT INTO Cri_Memo(Code,MemoLand) VALUES ('" & strSqlCode & "','KIND" & nKindIndex.ToString() & "');")
                                     End If
+                                    gbNeedSave = True
                                 End If
                             End If
                         Next

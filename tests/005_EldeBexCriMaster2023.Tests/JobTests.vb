@@ -324,6 +324,9 @@ Public Class JobTests
         Dim kikai As ToolStripItem = DirectCast(main.MenuPopEditUserIndex.DropDownItems(0), ToolStripMenuItem).DropDownItems("MenuPopEditUserIndexKindKikai")
         RightClick(frmTop.gridGroup3, 1, 1, AddressOf kikai.PerformClick)
         Assert.Equal("KIND" & kikai.Tag.ToString(), Live("SELECT MemoLand FROM Cri_Memo WHERE Code='" & CStr(frmTop.gridGroup3(1, 1)) & "'"))
+        Dim said As List(Of String) = Answer(DialogResult.Cancel)
+        main.Close()
+        Assert.Contains("変更を保存しますか", said.Single())
     End Sub
 
     <Fact>
