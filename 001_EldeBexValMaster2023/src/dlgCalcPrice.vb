@@ -268,6 +268,7 @@ Friend Class dlgCalcPrice
     '2020/03/23 桁数増加の為終了後再読み込み▼ ここから
     frmMain.RefreshValList()
     '2020/03/23 桁数増加の為終了後再読み込み▲ ここまで
+    gbNeedSave = True '変更有りフラグON
     MsgBox("複合単価の計算が終了しました", , "確認メッセージ")
     cmdCalc.Enabled = True
     cmdDel.Enabled = True
@@ -746,6 +747,7 @@ Friend Class dlgCalcPrice
     End With
 
     frmMain.RefreshValList()
+    gbNeedSave = True '変更有りフラグON
     MsgBox("複合単価の削除が終了しました", , "確認メッセージ")
     cmdCalc.Enabled = True
     cmdDel.Enabled = True

@@ -351,6 +351,7 @@ PROC_ERR:
             sValNew = sSelStr & Format(Int((sKey1 + sKey2) / 2), New String("0"c, nLen - 6))
             mnOldTable = 0
             Call ValCodeChange(msClip, sValNew)
+            mdlMain.gbNeedSave = True '変更有りフラグON
             'リフレッシュ
             Call RefreshValList()
             'クリア

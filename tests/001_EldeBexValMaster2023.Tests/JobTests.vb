@@ -225,6 +225,29 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub MoveAndCompoundPricesAskToSaveOnExit()
+        Using ui As New Ui
+            Dim f As frmMain = Start(staff:=True)
+            Grid(f, "gridValList").Select(2, 2)
+            f.mnuEditLineCut_Click(Nothing, EventArgs.Empty)
+            f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
+            ' 終了 after the move asks (Cancel stays, and 保存 keeps the move); after 計算 it asks again, and Yes keeps it.
+            ui.Answers.Enqueue(DialogResult.Cancel)
+            f.mnuFileExit_Click(Nothing, EventArgs.Empty)
+            f.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            ui.OnDialog(Of dlgCalcPrice)(Sub(d)
+                Ctl(Of Button)(d, "cmdCalc").PerformClick()
+                d.Close()
+            End Sub)
+            f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
+            ui.Answers.Enqueue(DialogResult.Yes)
+            f.mnuFileExit_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(2, ui.Messages.Where(Function(m) m.Contains("変更を保存しますか")).Count)
+            Assert.Equal(1100D, CDec(Saved(mVal, "SELECT ValPrice1 FROM Val150 WHERE Code='1501000000150005'")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UserIndexAddRenameMoveDelete()
         Using ui As New Ui
             Dim f As frmMain = Start()
