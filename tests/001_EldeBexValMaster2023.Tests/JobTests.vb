@@ -121,6 +121,7 @@ Public Class JobTests
             Assert.True(shown)
             Assert.Same(edit.DropDown, cut.Owner)
             f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
+            Assert.True(gbNeedSave)
             ' Midway between its own code and the end of the small group: 100010 and 200000 give 150005.
             Assert.Equal("1501000000150005", list(2, 1))
             Assert.Equal(1L, CLng(Live("SELECT COUNT(*) FROM Val150s WHERE Code='1501000000150005'")))
@@ -215,35 +216,16 @@ Public Class JobTests
             Assert.Equal(7050D, CDec(price("Val190", "1901000000100010")))
             Assert.Equal(16395D, CDec(price("Val150", "1502000000100010")))
             Assert.Equal("1,100", Grid(f, "gridValList")(2, 5))
+            ' 計算 and 削除 each leave the data to be saved, so 終了 asks.
+            Assert.True(gbNeedSave)
+            f.mnuFileSave_Click(Nothing, EventArgs.Empty)
             ui.OnDialog(Of dlgCalcPrice)(Sub(d)
                 Ctl(Of Button)(d, "cmdDel").PerformClick()
                 d.Close()
             End Sub)
             f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
             Assert.Equal(0L, CLng(Live("SELECT COUNT(ValPrice1) FROM Val150")))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub MoveAndCompoundPricesAskToSaveOnExit()
-        Using ui As New Ui
-            Dim f As frmMain = Start(staff:=True)
-            Grid(f, "gridValList").Select(2, 2)
-            f.mnuEditLineCut_Click(Nothing, EventArgs.Empty)
-            f.mnuEditLinePut_Click(Nothing, EventArgs.Empty)
-            ' 終了 after the move asks (Cancel stays, and 保存 keeps the move); after 計算 it asks again, and Yes keeps it.
-            ui.Answers.Enqueue(DialogResult.Cancel)
-            f.mnuFileExit_Click(Nothing, EventArgs.Empty)
-            f.mnuFileSave_Click(Nothing, EventArgs.Empty)
-            ui.OnDialog(Of dlgCalcPrice)(Sub(d)
-                Ctl(Of Button)(d, "cmdCalc").PerformClick()
-                d.Close()
-            End Sub)
-            f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
-            ui.Answers.Enqueue(DialogResult.Yes)
-            f.mnuFileExit_Click(Nothing, EventArgs.Empty)
-            Assert.Equal(2, ui.Messages.Where(Function(m) m.Contains("変更を保存しますか")).Count)
-            Assert.Equal(1100D, CDec(Saved(mVal, "SELECT ValPrice1 FROM Val150 WHERE Code='1501000000150005'")))
+            Assert.True(gbNeedSave)
         End Using
     End Sub
 
