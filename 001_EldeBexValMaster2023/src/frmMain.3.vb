@@ -54,8 +54,8 @@ Partial Friend Class frmMain
                     ' closes it otherwise only in its own message loop, which DoEvents does not run).
                     menuRightClick.Capture = True
                     mbMenuRightClickClose = False
-                    ' This pumps messages every 250 ms until the menu closes (an item chosen, Escape or a
-                    ' click outside it) and its Closing sets mbMenuRightClickClose.
+                    ' This pumps messages every 250 ms until the menu closes (an item chosen, Escape or any
+                    ' other click) and its Closing sets mbMenuRightClickClose.
                     Do While mbMenuRightClickClose = False
                         Application.DoEvents()
                         Thread.Sleep(250)

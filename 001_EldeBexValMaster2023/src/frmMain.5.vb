@@ -369,9 +369,19 @@ ExitError:
     Private Sub menuRightClick_KeyDown(sender As Object, e As KeyEventArgs) Handles menuRightClick.KeyDown
         On Error Resume Next
         ' Mono's DoEvents (the wait loop in gridValList_MouseUp) hands keys to the menu but skips the dialog-key
-        ' step in which it closes itself on Escape and lets go of the keyboard (Close alone keeps that hold, and
-        ' the next click in the main window then fails on the disposed menu), so that step is taken here.
-        If e.KeyCode = Keys.Escape Then menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+        ' step in which it moves through its items (arrow keys), chooses one (Enter) or closes itself (Escape) and
+        ' lets go of the keyboard (Close alone keeps that hold, and the next click in the main window then fails on
+        ' the disposed menu), so that step is taken here.
+        menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(e.KeyCode), IntPtr.Zero))
+        If Err.Number Then
+            Call Err.Clear()
+        End If
+    End Sub
+    Private Sub menuRightClick_MouseDown(sender As Object, e As MouseEventArgs) Handles menuRightClick.MouseDown
+        On Error Resume Next
+        ' Mono hides the menu on any but a left button's release over an item without closing it (no Closing, so
+        ' the wait never ends, and it keeps the keyboard), so such a press closes it as Escape does.
+        If e.Button <> MouseButtons.Left Then menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
         If Err.Number Then
             Call Err.Clear()
         End If

@@ -130,7 +130,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub StaffMenuClosesOnEscapeAndOnAClickOutside()
+    Public Sub StaffMenuClosesOnEscapeAndOnAnyClickAndChoosesByKeys()
         Using ui As New Ui
             Dim f As frmMain = Start(staff:=True)
             Dim list = Grid(f, "gridValList")
@@ -140,20 +140,23 @@ Public Class JobTests
             Dim first = list.PointToScreen(New Drawing.Point(name.Right - 5, name.Y + 5))
             Dim second = list.PointToScreen(New Drawing.Point(name.X + 5, name.Y + 5)) ' left of the first menu
             Dim blank = list.PointToScreen(New Drawing.Point(list.Width \ 2, list.Height - 30))
-            ' A right click on the item's name and Escape; again, and a click on the grid's blank part. The program
-            ' waits in the right click, so the hand runs on its own, the events taken by a message loop as the
+            ' A right click on the item's name and Escape; again, and a click on the grid's blank part; again, and a
+            ' right click on the menu's first item (移動元指定); again, and Down and Enter (choosing 移動元指定). The
+            ' program waits in the right click, so the hand runs on its own, the events taken by a message loop as the
             ' program's (Application.Run: where Mono would trip over a menu that kept hold of the keyboard).
-            Dim hand = Process.Start("xdotool", $"mousemove {first.X} {first.Y} click 3 sleep 1 key Escape sleep 1 mousemove {second.X} {second.Y} click 3 sleep 1 mousemove {blank.X} {blank.Y} click 1 sleep 1")
+            Dim hand = Process.Start("xdotool", $"mousemove {first.X} {first.Y} click 3 sleep 1 key Escape sleep 1 mousemove {second.X} {second.Y} click 3 sleep 1 mousemove {blank.X} {blank.Y} click 1 sleep 1 " &
+                                     $"mousemove {first.X} {first.Y} click 3 sleep 1 mousemove {first.X + 40} {first.Y + 12} click 3 sleep 1 mousemove {first.X} {first.Y} click 3 sleep 1 key Down Return sleep 1")
             Dim opened As New List(Of ToolStrip), leftOpen As Integer, pump As New ApplicationContext
             Using watch As New Timer With {.Interval = 100, .Enabled = True}
                 AddHandler watch.Tick,
                     Sub()
                         If TypeOf cut.Owner Is ContextMenuStrip AndAlso Not opened.Contains(cut.Owner) Then opened.Add(cut.Owner)
                         If Not hand.HasExited Then Return
-                        ' Menus still open once the hand is done are closed here, ending the program's wait; then
-                        ' the loop ends (asked on each tick: a wait loop's DoEvents may swallow the request).
+                        ' Menus still open (or hidden unclosed) once the hand is done are closed here, ending the
+                        ' program's wait; then the loop ends (asked on each tick: a wait loop's DoEvents may swallow it).
                         If TypeOf cut.Owner Is ContextMenuStrip Then
                             leftOpen += 1
+                            DirectCast(cut.Owner, ToolStripDropDown).Show()
                             DirectCast(cut.Owner, ToolStripDropDown).Close()
                         Else
                             pump.ExitThread()
@@ -162,9 +165,10 @@ Public Class JobTests
                 Application.Run(pump)
             End Using
             Assert.Equal(0, leftOpen)
-            Assert.Equal(2, opened.Count)
+            Assert.Equal(4, opened.Count)
             Assert.Equal(6, edit.DropDownItems.Count)
             Assert.Same(edit.DropDown, cut.Owner)
+            Assert.True(edit.DropDownItems("mnuEditLinePut").Enabled)
         End Using
     End Sub
 
