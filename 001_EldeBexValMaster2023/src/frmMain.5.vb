@@ -377,10 +377,10 @@ ExitError:
             Call Err.Clear()
         End If
     End Sub
-    Private Sub menuRightClick_MouseDown(sender As Object, e As MouseEventArgs) Handles menuRightClick.MouseDown
+    Private Sub menuRightClick_MouseClick(sender As Object, e As MouseEventArgs) Handles menuRightClick.MouseClick
         On Error Resume Next
         ' Mono hides the menu on any but a left button's release over an item without closing it (no Closing, so
-        ' the wait never ends, and it keeps the keyboard), so such a press closes it as Escape does.
+        ' the wait never ends, and it keeps the keyboard), so such a click, raised before that, closes it as Escape.
         If e.Button <> MouseButtons.Left Then menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
         If Err.Number Then
             Call Err.Clear()

@@ -141,11 +141,11 @@ Public Class JobTests
             Dim second = list.PointToScreen(New Drawing.Point(name.X + 5, name.Y + 5)) ' left of the first menu
             Dim blank = list.PointToScreen(New Drawing.Point(list.Width \ 2, list.Height - 30))
             ' A right click on the item's name and Escape; again, and a click on the grid's blank part; again, and a
-            ' right click on the menu's first item (移動元指定); again, and Down and Enter (choosing 移動元指定). The
+            ' slow right click on the menu's first item (移動元指定); again, and Down and Enter (choosing 移動元指定). The
             ' program waits in the right click, so the hand runs on its own, the events taken by a message loop as the
             ' program's (Application.Run: where Mono would trip over a menu that kept hold of the keyboard).
             Dim hand = Process.Start("xdotool", $"mousemove {first.X} {first.Y} click 3 sleep 1 key Escape sleep 1 mousemove {second.X} {second.Y} click 3 sleep 1 mousemove {blank.X} {blank.Y} click 1 sleep 1 " &
-                                     $"mousemove {first.X} {first.Y} click 3 sleep 1 mousemove {first.X + 40} {first.Y + 12} click 3 sleep 1 mousemove {first.X} {first.Y} click 3 sleep 1 key Down Return sleep 1")
+                                     $"mousemove {first.X} {first.Y} click 3 sleep 1 mousemove {first.X + 40} {first.Y + 12} mousedown 3 sleep 0.5 mouseup 3 sleep 1 mousemove {first.X} {first.Y} click 3 sleep 1 key Down Return sleep 1")
             Dim opened As New List(Of ToolStrip), leftOpen As Integer, pump As New ApplicationContext
             Using watch As New Timer With {.Interval = 100, .Enabled = True}
                 AddHandler watch.Tick,
