@@ -188,12 +188,21 @@ Partial Friend Class formTop
         mbMenuRightClickClose = True
     End Sub
     ''' <summary>
-    ''' DoEvents in the wait loop hands Escape to the menu here, not to its dialog-key step, where the
-    ''' message loop would close it. The key goes to that step (WM_KEYDOWN): Close alone leaves the menu
-    ''' holding the keyboard, and the first mouse press after it is disposed ends the program.
+    ''' DoEvents in the wait loop hands each key to the menu here, not to its dialog-key step, where the
+    ''' message loop would move through the items (arrow keys), choose one (Enter) or close the menu
+    ''' (Escape). The key goes to that step (WM_KEYDOWN): Close alone leaves the menu holding the keyboard,
+    ''' and the first mouse press after it is disposed ends the program.
     ''' </summary>
     Private Sub MenuRightClick_KeyDown(sender As Object, e As KeyEventArgs) Handles MenuRightClick.KeyDown
-        If e.KeyCode = Keys.Escape Then MenuRightClick.PreProcessMessage(Message.Create(MenuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+        MenuRightClick.PreProcessMessage(Message.Create(MenuRightClick.Handle, &H100, New IntPtr(e.KeyCode), IntPtr.Zero))
+    End Sub
+    ''' <summary>
+    ''' At the release of a button other than the left over an item, Mono hides the menu without closing
+    ''' it (no Closing: the wait in gridList_MouseUp never ends; the menu keeps the keyboard). The click
+    ''' comes here before that and closes the menu as Escape does.
+    ''' </summary>
+    Private Sub MenuRightClick_MouseClick(sender As Object, e As MouseEventArgs) Handles MenuRightClick.MouseClick
+        If e.Button <> MouseButtons.Left Then MenuRightClick.PreProcessMessage(Message.Create(MenuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
     End Sub
 
     Private Sub LoadCriPackageBig()

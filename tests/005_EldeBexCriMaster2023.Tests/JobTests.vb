@@ -459,40 +459,54 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ListPopupClosesOnEscapeAndClickOutside()
+    Public Sub ListPopupClosesOnEscapeClickOutsideAndRightClickOnItem()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         Dim g As C1FlexGrid = frmTop.gridList
         main.Activate()
         ' The menu opens down and right of the right click, near the right edge of row 1's name; the click outside
-        ' is a right click on row 2's name, left of the menu, which without the grab opened a second menu.
+        ' is a right click on row 2's name, left of the menu, which without the grab opened a second menu. A right
+        ' click on an item hid the menu unclosed; Down and Enter did nothing (four Downs reach 行コピー: 行切り取り shows
+        ' in staff mode only).
         Dim r1 As Drawing.Rectangle = g.RectangleToScreen(g.GetCellRect(1, g.Cols("cName").Index))
         Dim r2 As Drawing.Rectangle = g.RectangleToScreen(g.GetCellRect(2, g.Cols("cName").Index))
-        Dim capture As Reflection.PropertyInfo = GetType(Application).GetProperty("KeyboardCapture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        For Each closer As String In {"key Escape", $"mousemove {r2.X + 3} {r2.Y + 3} click 3"}
-            ' Both timers tick inside the program's wait: act works the closer; watch closes a menu still open
-            ' (the first, or a second that the right click opened), so the wait ends and the test fails, not hangs.
-            Dim opened, leftOpen As Boolean
-            Dim act As New Timer With {.Interval = 1000}, watch As New Timer With {.Interval = 3000}
-            AddHandler act.Tick, Sub()
-                                     act.Stop()
-                                     opened = TypeOf main.mnuEditLineAdd.Owner Is ContextMenuStrip
-                                     Xdo(closer)
-                                 End Sub
-            AddHandler watch.Tick, Sub()
-                                       Dim menu As ContextMenuStrip = TryCast(main.mnuEditLineAdd.Owner, ContextMenuStrip)
-                                       If menu IsNot Nothing Then leftOpen = True : menu.Close()
-                                   End Sub
-            act.Start() : watch.Start()
-            Xdo($"mousemove {r1.Right - 5} {r1.Y + 3} click 3")
-            act.Dispose() : watch.Dispose()
-            Assert.True(opened, closer)
-            Assert.False(leftOpen, closer)
-            ' Mono's message loop reads its keyboard strip at every mouse press: a disposed menu left there threw and
-            ' ended the program at the next press.
-            Assert.Null(capture.GetValue(Nothing))
+        For Each closer As Action In {Sub() Xdo("key Escape"), Sub() Xdo($"mousemove {r2.X + 3} {r2.Y + 3} click 3"),
+                                      Sub() Xdo($"mousemove {At(main.mnuEditLineCopy)} click 3"), Sub() Xdo("key Down Down Down Down Return")}
+            Assert.True(Closes($"mousemove {r1.Right - 5} {r1.Y + 3} click 3", main.mnuEditLineAdd, closer))
             Assert.Equal(17, main.mnuEdit.DropDownItems.Count)
         Next
+        Assert.Contains(CStr(g(1, "cName")), main.mnuEditLinePut.Text)
     End Sub
+
+    ''' <summary>
+    ''' Opens a right-click menu (item's) with the real pointer and works closer on it while the program waits on it: True
+    ''' when the menu was open and closer closed it, ending the wait, and no strip holds Mono's keyboard (its message loop
+    ''' reads that strip at every mouse press: a disposed menu there threw and ended the program). A wait still on 4 s after
+    ''' (the menu open, hidden unclosed, or a second one opened) is ended by closing the menu, so a test fails, not hangs.
+    ''' </summary>
+    Private Function Closes(open As String, item As ToolStripItem, closer As Action) As Boolean
+        Dim opened, leftOpen As Boolean
+        Dim act As New Timer With {.Interval = 1000}, watch As New Timer With {.Interval = 4000}
+        AddHandler act.Tick, Sub()
+                                 act.Stop()
+                                 opened = TypeOf item.Owner Is ContextMenuStrip AndAlso item.Owner.Visible
+                                 closer()
+                             End Sub
+        AddHandler watch.Tick, Sub()
+                                   leftOpen = True
+                                   item.Owner.Visible = True
+                                   DirectCast(item.Owner, ToolStripDropDown).Close()
+                               End Sub
+        act.Start() : watch.Start()
+        Xdo(open)
+        act.Dispose() : watch.Dispose()
+        Return opened AndAlso Not leftOpen AndAlso GetType(Application).GetProperty("KeyboardCapture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing) Is Nothing
+    End Function
+
+    ''' <summary>An item of an open menu as a place for xdotool ("x y" on the screen).</summary>
+    Private Function At(item As ToolStripItem) As String
+        Dim p As Drawing.Point = item.Owner.PointToScreen(New Drawing.Point(item.Bounds.X + 30, item.Bounds.Y + item.Bounds.Height \ 2))
+        Return $"{p.X} {p.Y}"
+    End Function
 
     <Fact>
     Public Sub EnterOnIndexGridSkipsHiddenSmallToList()
