@@ -368,6 +368,9 @@ Partial Friend Class formTop
                             MenuGroupCri.Items.Clear()
                             frmMain.MenuPopEditUserIndex.DropDownItems.Clear()
                             MenuGroupCri.Items.Add(frmMain.MenuPopEditUserIndexKind)
+                            ' Its submenu, while open, takes the pointer grab (below), or its items could not be clicked.
+                            AddHandler frmMain.MenuPopEditUserIndexKind.DropDown.Opened, Sub() frmMain.MenuPopEditUserIndexKind.DropDown.Capture = True
+                            AddHandler frmMain.MenuPopEditUserIndexKind.DropDown.Closed, AddressOf MenuGroupCri_Closed
                         End If
                         If MenuGroupCri.Items.Count > 0 Then
                             ' In eDob mode, the move items (tags 3 and 4) are hidden. This code
@@ -390,6 +393,8 @@ Partial Friend Class formTop
                             MenuGroupCri.Show(Me, Me.PointToClient(MousePosition), ToolStripDropDownDirection.Default)
 
                             MenuGroupCri.Focus()
+                            ' As in gridList_MouseUp: the grab closes the menu on a click outside it (KeyDown on Escape).
+                            MenuGroupCri.Capture = True
 
                             '複合メニューイベント(フォーカスが外れるまで)
                             mbMenuRightClickClose = False
@@ -414,6 +419,24 @@ Partial Friend Class formTop
     End Sub
     Private Sub MenuGroupCri_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles MenuGroupCri.Closing
         mbMenuRightClickClose = True
+    End Sub
+    ''' <summary>
+    ''' The menu and its submenu let go of the pointer grab as they close: the reused menu, still counted
+    ''' as holding it, would not grab again. The submenu closing (its item chosen, Escape, a click outside
+    ''' it) closes the menu with it: Escape goes to both as a key does, and lets go of the keyboard.
+    ''' </summary>
+    Private Sub MenuGroupCri_Closed(sender As Object, e As EventArgs) Handles MenuGroupCri.Closed
+        CType(sender, Control).Capture = False
+        MenuGroupCri_KeyDown(sender, New KeyEventArgs(Keys.Escape))
+    End Sub
+    ''' <summary>
+    ''' As MenuRightClick_KeyDown, first to the submenu, which holds the keyboard while it is open (the one
+    ''' not holding it ignores the key).
+    ''' </summary>
+    Private Sub MenuGroupCri_KeyDown(sender As Object, e As KeyEventArgs) Handles MenuGroupCri.KeyDown
+        For Each menu As ToolStripDropDown In {frmMain.MenuPopEditUserIndexKind.DropDown, MenuGroupCri}
+            menu.PreProcessMessage(Message.Create(menu.Handle, &H100, New IntPtr(e.KeyCode), IntPtr.Zero))
+        Next
     End Sub
 
 End Class

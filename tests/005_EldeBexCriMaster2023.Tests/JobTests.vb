@@ -477,6 +477,27 @@ Public Class JobTests
         Assert.Contains(CStr(g(1, "cName")), main.mnuEditLinePut.Text)
     End Sub
 
+    <Fact>
+    Public Sub IndexPopupClosesOnEscapeAndClickOutside()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        main.Activate()
+        Dim kind As ToolStripMenuItem = main.MenuPopEditUserIndexKind
+        Dim r As Drawing.Rectangle = frmTop.gridGroup3.RectangleToScreen(frmTop.gridGroup3.GetCellRect(1, 3))
+        Dim list As Drawing.Rectangle = frmTop.gridList.RectangleToScreen(frmTop.gridList.GetCellRect(1, 2))
+        ' Closed by Escape and by a right click on the list (which opened the list's menu over it), then the same with its
+        ' submenu open (the pointer on 目次に科目を設定), whose item a click still chooses.
+        Dim outside As String = $"mousemove {list.X + 3} {list.Y + 3} click 3"
+        For Each closer As Action In {Sub() Xdo("key Escape"), Sub() Xdo(outside),
+                                      Sub() Xdo($"mousemove {At(kind)} sleep 1 key Escape"), Sub() Xdo($"mousemove {At(kind)} sleep 1 {outside}"),
+                                      Sub()
+                                          Xdo($"mousemove {At(kind)}")
+                                          Xdo($"mousemove {At(kind.DropDownItems("MenuPopEditUserIndexKindWood"))} click 1")
+                                      End Sub}
+            Assert.True(Closes($"mousemove {r.X + 3} {r.Y + 3} click 3", kind, closer))
+        Next
+        Assert.Equal("樹木", frmTop.gridGroup3(1, 4))
+    End Sub
+
     ''' <summary>
     ''' Opens a right-click menu (item's) with the real pointer and works closer on it while the program waits on it: True
     ''' when the menu was open and closer closed it, ending the wait, and no strip holds Mono's keyboard (its message loop
