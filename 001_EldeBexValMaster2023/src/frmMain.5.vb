@@ -381,7 +381,7 @@ ExitError:
         On Error Resume Next
         ' Mono hides the menu on any but a left button's release over an item without closing it (no Closing, so
         ' the wait never ends, and it keeps the keyboard), so such a click, raised before that, closes it as Escape.
-        If e.Button <> MouseButtons.Left Then menuRightClick.PreProcessMessage(Message.Create(menuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+        If e.Button <> MouseButtons.Left Then menuRightClick_KeyDown(sender, New KeyEventArgs(Keys.Escape))
         If Err.Number Then
             Call Err.Clear()
         End If

@@ -202,7 +202,7 @@ Partial Friend Class formTop
     ''' comes here before that and closes the menu as Escape does.
     ''' </summary>
     Private Sub MenuRightClick_MouseClick(sender As Object, e As MouseEventArgs) Handles MenuRightClick.MouseClick
-        If e.Button <> MouseButtons.Left Then MenuRightClick.PreProcessMessage(Message.Create(MenuRightClick.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero))
+        If e.Button <> MouseButtons.Left Then MenuRightClick_KeyDown(sender, New KeyEventArgs(Keys.Escape))
     End Sub
 
     Private Sub LoadCriPackageBig()
