@@ -128,7 +128,7 @@ Public Class classHandleDatabase
             If con.State <> ConnectionState.Closed Then
                 ' Closes only when vKey equals the key stored by ConnectionOpen. Any other key
                 ' leaves the connection open.
-                If mvConnectionCloseKey.Equals(vKey) Then
+                If Not mvConnectionCloseKey Is Nothing AndAlso mvConnectionCloseKey.Equals(vKey) Then
                     con.Close()
                     mvConnectionCloseKey = Nothing
                 End If
@@ -244,14 +244,17 @@ Public Class classHandleDatabase
             con.Open()
             bOpenCon = True
         End If
-        Using cmd As New OleDbCommand(sQuery, con)
-            cmd.UpdatedRowSource = UpdateRowSource.OutputParameters
-            ' While a transaction is pending on con, every command must carry it, or OleDb refuses
-            ' to execute the command. The same line recurs in each helper below.
-            If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
-            Dim lExecutedNum As Integer = cmd.ExecuteNonQuery()
-        End Using
-        If bOpenCon = True Then con.Close()
+        Try
+            Using cmd As New OleDbCommand(sQuery, con)
+                cmd.UpdatedRowSource = UpdateRowSource.OutputParameters
+                ' While a transaction is pending on con, every command must carry it, or OleDb refuses
+                ' to execute the command. The same line recurs in each helper below.
+                If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
+                Dim lExecutedNum As Integer = cmd.ExecuteNonQuery()
+            End Using
+        Finally
+            If bOpenCon = True Then con.Close()
+        End Try
     End Sub
 
     ' データアダプタを返す(参照のみの時に使用するため他のSQL構文では使用はできない)
@@ -262,12 +265,11 @@ Public Class classHandleDatabase
             con.Open()
             bOpenCon = True
         End If
-        Using cmd As New OleDbCommand()
-            cmd.Connection = con
-            cmd.CommandText = sQuery
-            If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
-            da.SelectCommand = cmd
-        End Using
+        Dim cmd As New OleDbCommand()
+        cmd.Connection = con
+        cmd.CommandText = sQuery
+        If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
+        da.SelectCommand = cmd
         ' The connection is left open here even when this call opened it. newCon hands it to the
         ' caller.
         newCon = con
@@ -284,9 +286,9 @@ Public Class classHandleDatabase
             con.Open()
             bOpenCon = True
         End If
-        ' Up to 10 attempts. Any exception closes and reopens the connection and retries, and both
-        ' Catch branches do the same. Setting the count to -1 ends the loop on success. After the
-        ' last failed attempt the table is returned as filled so far, and no exception reaches the
+        ' Up to 10 attempts. Any exception retries, closing and reopening the connection first only
+        ' when this call opened it, and both Catch branches do the same. Setting the count to -1
+        ' ends the loop on success. After the last failed attempt the exception reaches the
         ' caller.
         Dim lRetryCount As Integer = 10
         While lRetryCount > 0
@@ -299,16 +301,29 @@ Public Class classHandleDatabase
                         cmd.CommandTimeout = 2
                         If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
                         da.SelectCommand = cmd
+                        dt.Clear()
                         da.Fill(dt)
                         lRetryCount = -1
                     Catch ex As Exception When ex.Message = "レコードは削除されています。"        ' V21.04対策
                         lRetryCount -= 1
-                        con.Close()
-                        con.Open()
+                        If lRetryCount = 0 Then
+                            If bOpenCon = True Then con.Close()
+                            Throw
+                        End If
+                        If bOpenCon = True Then
+                            con.Close()
+                            con.Open()
+                        End If
                     Catch ex As Exception
                         lRetryCount -= 1
-                        con.Close()
-                        con.Open()
+                        If lRetryCount = 0 Then
+                            If bOpenCon = True Then con.Close()
+                            Throw
+                        End If
+                        If bOpenCon = True Then
+                            con.Close()
+                            con.Open()
+                        End If
                     End Try
                 End Using
             End Using
@@ -348,7 +363,7 @@ Public Class classHandleDatabase
         Using cmd As New OleDbCommand()
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
 
             ' CloseConnection makes closing the reader close con as well, even if con was already
@@ -368,7 +383,7 @@ Public Class classHandleDatabase
         Using cmd As New OleDbCommand()
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
             ExecuteScalarNum = ThatsNullNum(cmd.ExecuteScalar, 0D)
         End Using
@@ -385,7 +400,7 @@ Public Class classHandleDatabase
         Using cmd As New OleDbCommand()
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then cmd.Transaction = mOleDbTransaction
             ExecuteScalarStr = ThatsNull(cmd.ExecuteScalar)
         End Using
@@ -628,7 +643,7 @@ Public Class classHandleDatabase
                 ocb.Dispose()
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             ' Outside loop mode the add state is torn down whether or not the write succeeded. The
             ' next row needs a fresh AddNew.
@@ -665,6 +680,7 @@ Public Class classHandleDatabase
         End If
         mbAddOpenCon = False
         msAddTableName = ""
+        mbAddLoopBegin = False
     End Sub
 
     ' 新規追加ループの初め(AddNewの代わりに使用する)
@@ -692,13 +708,16 @@ Public Class classHandleDatabase
     Public Sub AddLoopEnd()
         On Error Resume Next
         Dim ocb As OleDbCommandBuilder = Nothing
+        Dim exUpdate As Exception = Nothing
         If Not mAddAdapter Is Nothing Then
             ocb = New OleDbCommandBuilder(mAddAdapter)
             ocb.QuotePrefix = "["
             ocb.QuoteSuffix = "]"
 
             ' Writes every row collected since AddLoopBegin in one Update call.
+            Err.Clear()
             mAddAdapter.Update(mAddTable)
+            exUpdate = Err.GetException()
             ocb.Dispose()
 
             If Not mOleDbTransaction Is Nothing Then
@@ -718,6 +737,8 @@ Public Class classHandleDatabase
         mbAddOpenCon = False
         msAddTableName = ""
         mbAddLoopBegin = False
+        On Error GoTo 0
+        If Not exUpdate Is Nothing Then Throw exUpdate
 
     End Sub
 #End Region
@@ -777,7 +798,7 @@ Public Class classHandleDatabase
 
             mEditAdapter.Update(mEditTable)
         Catch ex As Exception
-
+            Throw
         Finally
             ocb.Dispose()
             If Not mOleDbTransaction Is Nothing Then

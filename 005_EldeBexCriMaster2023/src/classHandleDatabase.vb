@@ -222,19 +222,22 @@ Friend Class classHandleDatabase
             con.Open()
             sd = True
         End If
-        Using command As New OleDbCommand(sQuery, con)
-            command.UpdatedRowSource = System.Data.UpdateRowSource.OutputParameters
-            For Each vValue As Object In vValues
-                command.Parameters.AddWithValue("?", vValue)
-            Next
-            If Not mOleDbTransaction Is Nothing Then
-                command.Transaction = mOleDbTransaction
+        Try
+            Using command As New OleDbCommand(sQuery, con)
+                command.UpdatedRowSource = System.Data.UpdateRowSource.OutputParameters
+                For Each vValue As Object In vValues
+                    command.Parameters.AddWithValue("?", vValue)
+                Next
+                If Not mOleDbTransaction Is Nothing Then
+                    command.Transaction = mOleDbTransaction
+                End If
+                Dim result As Integer = command.ExecuteNonQuery()
+            End Using
+        Finally
+            If sd Then
+                con.Close()
             End If
-            Dim result As Integer = command.ExecuteNonQuery()
-        End Using
-        If sd Then
-            con.Close()
-        End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -249,14 +252,13 @@ Friend Class classHandleDatabase
             con.Open()
             sd = True
         End If
-        Using command As New OleDbCommand
-            command.Connection = con
-            command.CommandText = sQuery
-            If Not mOleDbTransaction Is Nothing Then
-                command.Transaction = mOleDbTransaction
-            End If
-            adapter.SelectCommand = command
-        End Using
+        Dim command As New OleDbCommand
+        command.Connection = con
+        command.CommandText = sQuery
+        If Not mOleDbTransaction Is Nothing Then
+            command.Transaction = mOleDbTransaction
+        End If
+        adapter.SelectCommand = command
         newCon = con
 
         Return adapter
@@ -273,9 +275,9 @@ Friend Class classHandleDatabase
             con.Open()
             sd = True
         End If
-        ' Up to 10 attempts. Each failure closes and reopens the connection, and closing rolls
-        ' back any pending transaction. After the tenth failure dt is returned, possibly empty,
-        ' and no exception reaches the caller.
+        ' Up to 10 attempts. Each failure closes and reopens the connection first only when this
+        ' call opened it, so a pending transaction is kept. After the tenth failure the exception
+        ' reaches the caller.
         Dim sdRetry As Integer = 10
         While sdRetry > 0
             Using command As New OleDbCommand
@@ -289,18 +291,31 @@ Friend Class classHandleDatabase
                             command.Transaction = mOleDbTransaction
                         End If
                         adapter.SelectCommand = command
+                        dt.Clear()
                         adapter.Fill(dt)
                         ' -1 ends the loop; a count of 0 means all 10 attempts failed.
                         sdRetry = -1
                     Catch ex As Exception _
                         When ex.Message = "レコードは削除されています。"
                         sdRetry -= 1
-                        con.Close()
-                        con.Open()
+                        If sdRetry = 0 Then
+                            If sd Then con.Close()
+                            Throw
+                        End If
+                        If sd Then
+                            con.Close()
+                            con.Open()
+                        End If
                     Catch ex As Exception
                         sdRetry -= 1
-                        con.Close()
-                        con.Open()
+                        If sdRetry = 0 Then
+                            If sd Then con.Close()
+                            Throw
+                        End If
+                        If sd Then
+                            con.Close()
+                            con.Open()
+                        End If
                     End Try
                 End Using
             End Using
@@ -347,7 +362,7 @@ Friend Class classHandleDatabase
         Using command As New OleDbCommand
             command.Connection = con
             command.CommandText = sQuery
-            command.CommandType = CommandType.TableDirect
+            command.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then
                 command.Transaction = mOleDbTransaction
             End If
@@ -373,7 +388,7 @@ Friend Class classHandleDatabase
         Using command As New OleDbCommand
             command.Connection = con
             command.CommandText = sQuery
-            command.CommandType = CommandType.TableDirect
+            command.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then
                 command.Transaction = mOleDbTransaction
             End If
@@ -398,7 +413,7 @@ Friend Class classHandleDatabase
         Using command As New OleDbCommand
             command.Connection = con
             command.CommandText = sQuery
-            command.CommandType = CommandType.TableDirect
+            command.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then
                 command.Transaction = mOleDbTransaction
             End If
@@ -424,7 +439,7 @@ Friend Class classHandleDatabase
         Using command As New OleDbCommand
             command.Connection = con
             command.CommandText = sQuery
-            command.CommandType = CommandType.TableDirect
+            command.CommandType = CommandType.Text
             If Not mOleDbTransaction Is Nothing Then
                 command.Transaction = mOleDbTransaction
             End If
@@ -678,9 +693,9 @@ Friend Class classHandleDatabase
             ' and only the new row is inserted.
             mAddAdapter.Update(mAddTable)
         Catch ex As Exception
+            Throw
         Finally
-            ' Runs whether or not the insert threw, and exceptions from the insert are not passed
-            ' to the caller.
+            ' Runs whether or not the insert threw. Exceptions from the insert reach the caller.
             myCommandBuilder.Dispose()
             ' Between AddLoopBegin and AddLoopEnd the objects and connection are kept for the next
             ' row. Outside a loop every AddUpdate ends the add session.
@@ -812,8 +827,8 @@ Friend Class classHandleDatabase
     End Sub
 
     ''' <summary>
-    ''' Saves and ends the edit session. The cleanup runs even if Update failed, and that failure is
-    ''' not passed on.
+    ''' Saves and ends the edit session. The cleanup runs even if Update failed, and that failure
+    ''' reaches the caller.
     ''' </summary>
     Friend Sub EditTableUpdate()
         Dim myCommandBuilder As OleDbCommandBuilder = Nothing
@@ -821,6 +836,7 @@ Friend Class classHandleDatabase
         Try
             mEditAdapter.Update(mEditTable)
         Catch ex As Exception
+            Throw
         Finally
             mEditCommandBuilder.Dispose()
             mEditCommandBuilder = Nothing
