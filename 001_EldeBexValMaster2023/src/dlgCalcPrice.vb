@@ -97,6 +97,7 @@ Friend Class dlgCalcPrice
 
     '抽出用SQL文発行
     lOneRoop = 0
+    mlReCalcCntTotalBak = 0
     Do While bCalcFlg = True
       For lcriI = 0 To UBound(msTableName)
         'テーブル名を取得
@@ -137,10 +138,10 @@ Friend Class dlgCalcPrice
               'データがない場合
               bPriceExcpFlg = True
               '数量抽出SQL
-              sSql = "SELECT Vals.ValCode, Vals.Zappi, Vals.ID, Vals.Code, Vals.Quantity, Cri.Price1, Vals.Quantity, Cri.Price1 "
-              ' Without linked tables, prices come straight from Cri; rows with no Cri match are
-              ' dropped by the inner join.
-              sSql = sSql & "FROM [" & gsAppPath & "File\" & gsMdbDir & "\LpCri.mdb;PWD=" & GetShortP() & "].Cri AS Cri INNER JOIN " & sTable & "s AS Vals ON Cri.Code = Vals.Code "
+              sSql = "SELECT Vals.ValCode, Vals.Zappi, Vals.ID, Vals.Code, Vals.Quantity, IIf(IsNull(Cri.Price1)=0,Cri.Price1,Woody.Price1) AS Price1 "
+              ' Without linked tables, prices come from Cri, then Woody; rows with neither stay
+              ' without a price.
+              sSql = sSql & "FROM ((" & sTable & "s AS Vals LEFT JOIN [" & gsAppPath & "File\" & gsMdbDir & "\LpCri.mdb;PWD=" & GetShortP() & "].Cri AS Cri ON Vals.Code = Cri.Code) LEFT JOIN [" & gsAppPath & "File\" & gsMdbDir & "\LpCri.mdb;PWD=" & GetShortP() & "].Woody AS Woody ON Vals.Code = Woody.Code) "
               sSql = sSql & "ORDER BY Vals.ValCode,Vals.ID"
               dtCodeList = gclsDbVal.DataTable(sSql)
             Else
@@ -246,7 +247,7 @@ Friend Class dlgCalcPrice
       '再計算すべき物がない場合計算を終了する
       If mlReCalcCntTotal = mlReCalcCntTotalBak Then
         ' Passes stop when the unresolved total equals the previous pass's total, including when
-        ' both are 0. mlReCalcCntTotalBak is a field this method does not reset.
+        ' both are 0. mlReCalcCntTotalBak is reset to 0 before the first pass.
         bCalcFlg = False
       Else
         mlReCalcCntTotalBak = mlReCalcCntTotal
@@ -297,7 +298,7 @@ Friend Class dlgCalcPrice
 
     For i As Integer = 0 To aTableNames.Length - 1
       Select Case aTableNames(i).ToUpper
-        Case "VAL150", "VAL190", "VAL810"
+        Case "VAL150", "VAL190", "VAL810", "VAL800"
         Case Else
           ' # matches one digit, so only VAL plus three digits qualifies, in any letter case.
           If aTableNames(i).ToUpper Like "VAL###" Then
@@ -414,8 +415,8 @@ Friend Class dlgCalcPrice
 
     '複合単価用
     If Len(sParentCode) > 0 Then
-      ' mlValLevel counts every nested call since the top-level row and is not decremented on
-      ' return. Past 32 the row is handled like a special row (mode 2), which also ends cycles
+      ' mlValLevel counts the nesting depth below the top-level row and is decremented when a
+      ' nested call returns. Past 32 the row is handled like a special row (mode 2), which also ends cycles
       ' between composites.
       mlValLevel += 1 '複合単価を参照された場合カウントアップ
     Else
@@ -565,6 +566,7 @@ Friend Class dlgCalcPrice
               '所定の複合単価が計算されていない場合は、計算実施
               ' 循環して複合単価を再計算 2022/04/06 ここから
               vQuite = CalcVal(dtVal, dtVals, lTableCnt, ThatsNull(dtVal.Rows(lv)("Code")), typeValsLst(i).sCode, sTableName)
+              mlValLevel -= 1
               ' 循環して複合単価を再計算 2022/04/06 ここまで
             Else
               ' An empty price is what mode 2 records, so that composite stays at 0 here and is
@@ -587,10 +589,10 @@ Friend Class dlgCalcPrice
 
       '代価中の複合単価のリンクフラグを取得
       For i = 0 To lValCodeN - 1
-        ' The first component still at 0 ends the scan: the same table gives mode 2, another table
+        ' The first component still without a price or quantity ends the scan: the same table gives mode 2, another table
         ' mode 3, and a code of 15 characters or fewer mode 4. Components after it are not
         ' examined.
-        If typeValsLst(i).cuSum = 0 AndAlso typeValsLst(i).sCode > "0000002000" Then
+        If (typeValsLst(i).cuPrice = 0 OrElse typeValsLst(i).cuQuantity = 0) AndAlso typeValsLst(i).sCode > "0000002000" Then
           If Len(typeValsLst(i).sCode) > 15 Then
             If Strings.Left(typeValsLst(i).sCode, 3) = Strings.Right(msTableName(lTableCnt), 3) Then
               lExcMode = 2
@@ -684,12 +686,12 @@ Friend Class dlgCalcPrice
         Next i
         ' The 0.001 keeps a total just under a whole amount from losing one: 1234.9995 becomes
         ' 1235.
-        packageStandardSum(0) = Int(packageStandardSum(0) + 0.001D)
+        packageStandardSum(0) = Int(packageStandardSum(1) + 0.001D)
       End If
     End If
     ' Modes -1, 3 and 4 match neither branch, so the call returns the 0 set at the start and adds
     ' nothing to msValSum. Rows left without a price are read again on the next pass.
-    If lExcMode = 0 Then
+    If lExcMode = 0 AndAlso ThatsNullNum(dtVal.Rows(lv)("vQuite"), 0) <> 0 Then
       ' Unit price = (plain sum + layered sum) ÷ vQuite, truncated after adding 0.0001. Example:
       ' (12,000 + 500) ÷ 2.5 = 5,000.
       Dim cuValPrice As Decimal = Int((packageStandardPriceSum + packageStandardSum(0)) / ThatsNullNum(dtVal.Rows(lv)("vQuite"), 0) + 0.0001D)
@@ -697,7 +699,7 @@ Friend Class dlgCalcPrice
       gclsDbVal.Execute("UPDATE " & sTableName & " SET ValPrice1=" & cuValPrice & " WHERE Code='" & Replace(ThatsNull(dtVal.Rows(lv)("Code")), "'", "''") & "'")
       ReDim Preserve msValSum(1, UBound(msValSum, 2) + 1)
       '2018/12/01 計算された物はここに返ってくる
-      msValSum(0, UBound(msValSum, 2)) = lWariCodeTmp
+      msValSum(0, UBound(msValSum, 2)) = ThatsNull(dtVal.Rows(lv)("Code"))
       msValSum(1, UBound(msValSum, 2)) = ThatsNull(cuValPrice)
       CalcVal = msValSum(1, UBound(msValSum, 2))
     ElseIf lExcMode = 2 Then

@@ -230,6 +230,14 @@ Public Class JobTests
             f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
             Assert.Equal(0L, CLng(Live("SELECT COUNT(ValPrice1) FROM Val150")))
             Assert.True(gbNeedSave)
+            ' A Woody price counts in a table without linked tables too (Val190): 7,050 + 2 × 450.
+            gclsDbVal.Execute("INSERT INTO Val190s (ValCode, Code, Zappi, ID, Quantity) VALUES ('1901000000100010', '13010000001', '', 2, 2)")
+            ui.OnDialog(Of dlgCalcPrice)(Sub(d)
+                Ctl(Of Button)(d, "cmdCalc").PerformClick()
+                d.Close()
+            End Sub)
+            f.mnuEditCalcPrice_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(7950D, CDec(price("Val190", "1901000000100010")))
         End Using
     End Sub
 
