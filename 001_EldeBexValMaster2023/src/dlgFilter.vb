@@ -409,11 +409,17 @@ Friend Class dlgFilter
 			' INSTR returns the match position, so any nonzero result counts as a hit in one of
 			' the seven columns.
 			sFind1 = "(INSTR([vName],'" & sFind1 & "') OR INSTR([vStand],'" & sFind1 & "') OR INSTR([vStand2],'" & sFind1 & "') OR INSTR([KanriCode],'" & sFind1 & "') OR INSTR([UserCode],'" & sFind1 & "') OR INSTR([Search1],'" & sFind1 & "') OR INSTR([Search2],'" & sFind1 & "')) "
+		Else
+			sFind1 = ""
 		End If
 		If Len(RTrim(sFind2)) > 0 Then
 			sFind2 = Replace(sFind2, "'", "''")
 			sFind2 = "(INSTR([vName],'" & sFind2 & "') OR INSTR([vStand],'" & sFind2 & "') OR INSTR([vStand2],'" & sFind2 & "') OR INSTR([KanriCode],'" & sFind2 & "') OR INSTR([UserCode],'" & sFind2 & "') OR INSTR([Search1],'" & sFind2 & "') OR INSTR([Search2],'" & sFind2 & "')) "
+		Else
+			sFind2 = ""
 		End If
+		
+		If sFind1 = "" And sFind2 = "" Then Return ""
 		
 		If Len(sFind1) = 0 Then
 			sWhere = "WHERE " & sHideCombi & " AND " & sFind2
@@ -450,7 +456,7 @@ Friend Class dlgFilter
 		
 		On Error GoTo ERR_Renamed
 		
-		If _cbo_0.Text = "" And _cbo_1.Text = "" Then
+		If RTrim(_cbo_0.Text) = "" And RTrim(_cbo_1.Text) = "" Then
 			Exit Sub
 		End If
 		

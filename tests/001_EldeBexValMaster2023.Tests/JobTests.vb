@@ -180,7 +180,8 @@ Public Class JobTests
             ui.OnDialog(Of dlgFilter)(
                 Sub(d)
                     Try
-                        For Each w In {({"掘削", "AND", "人力"}), ({"タンパ", "OR", "人力"})}
+                        ' A keyword box holding only spaces counts as empty.
+                        For Each w In {({"埋戻し", "AND", "  "}), ({"掘削", "AND", "人力"}), ({"タンパ", "OR", "人力"})}
                             Ctl(Of ComboBox)(d, "_cbo_0").Text = w(0)
                             Ctl(Of ComboBox)(d, "cboJoken").Text = w(1)
                             Ctl(Of ComboBox)(d, "_cbo_1").Text = w(2)
@@ -195,7 +196,7 @@ Public Class JobTests
                     End Try
                 End Sub)
             f.mnuEditFind_Click(Nothing, EventArgs.Empty)
-            Assert.Equal({"一般代価 (1件)", "一般代価 (2件)"}, found)
+            Assert.Equal({"一般代価 (1件)", "一般代価 (1件)", "一般代価 (2件)"}, found)
             Dim list = Grid(f, "gridValList")
             Assert.Equal("1501000000300010", list(list.Row, 1))
         End Using
