@@ -278,8 +278,8 @@ Friend Class dlgPrintSet
             frmPrint.Hide()
         Else
             '画面いっぱいに表示
-            frmPrint.ShowDialog(frmMain)        '画面表示
             frmPrint.SetBounds(0, 0, frmMain.ClientRectangle.Width - 4, frmMain.ClientRectangle.Height - frmMain.mnuMain.Height - 4)
+            frmPrint.ShowDialog(frmMain)        '画面表示
         End If
         ' ----- マウスポインタを戻す ----
         frmMain.Cursor = System.Windows.Forms.Cursors.Default     'デフォルトのカーソル
@@ -587,7 +587,7 @@ Friend Class dlgPrintSet
             CR = grid.GetCellRange(CurID, 3)
             CR.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
 
-            If Not ((CurID >= grid.BottomRow) And (CurID <= grid.TopRow)) Then
+            If Not ((CurID >= grid.TopRow) And (CurID <= grid.BottomRow)) Then
                 grid.TopRow = CurID
             End If
         End If

@@ -51,7 +51,7 @@ Partial Friend Class frmMain
         If gridBigValIndex.Rows.Count > mtListInd(nTopIndex \ 10).Big Then
             gridBigValIndex.Row = mtListInd(nTopIndex \ 10).Big
             'トップ行にあるかを確認
-            If gridBigValIndex.Row >= gridBigValIndex.BottomRow And gridBigValIndex.Row <= gridBigValIndex.TopRow Then
+            If gridBigValIndex.Row >= gridBigValIndex.TopRow And gridBigValIndex.Row <= gridBigValIndex.BottomRow Then
 
             Else
                 gridBigValIndex.TopRow = gridBigValIndex.Row
@@ -216,7 +216,7 @@ ErrorHandler:
                 If gridMdlValIndex.Rows.Count > 1 Then gridMdlValIndex.Row = 1
             End If
             'トップ行にあるかを確認
-            If gridMdlValIndex.Row >= gridMdlValIndex.BottomRow And gridMdlValIndex.Row <= gridMdlValIndex.TopRow Then
+            If gridMdlValIndex.Row >= gridMdlValIndex.TopRow And gridMdlValIndex.Row <= gridMdlValIndex.BottomRow Then
 
             Else
                 gridMdlValIndex.TopRow = gridMdlValIndex.Row
@@ -334,7 +334,7 @@ ErrorHandler:
             Else
                 If gridSmlValIndex.Rows.Count > 1 Then gridSmlValIndex.Row = 1
             End If
-            If gridSmlValIndex.Row >= gridSmlValIndex.BottomRow And gridSmlValIndex.Row <= gridSmlValIndex.TopRow Then
+            If gridSmlValIndex.Row >= gridSmlValIndex.TopRow And gridSmlValIndex.Row <= gridSmlValIndex.BottomRow Then
 
             Else
                 gridSmlValIndex.TopRow = gridSmlValIndex.Row
