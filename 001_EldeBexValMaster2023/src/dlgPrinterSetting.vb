@@ -109,7 +109,7 @@ Friend Class dlgPrinterSetting
             ' must unlock and free it.
             Dim pHdevmode As IntPtr = goPreviewPane.PrinterSettings.GetHdevmode(goPreviewPane.PrinterSettings.DefaultPageSettings)
             Dim pDevMode As IntPtr = GlobalLock(pHdevmode)
-            Dim pNewDevMode As IntPtr = Marshal.AllocCoTaskMem(sizeNeeded)
+            Dim pNewDevMode As IntPtr = Marshal.AllocHGlobal(sizeNeeded)
             Try
                 ' Flags 2 Or 4 Or 8 are DM_OUT_BUFFER, DM_IN_PROMPT and DM_IN_BUFFER: show the
                 ' driver's sheet seeded from pDevMode and write the result to pNewDevMode. A
@@ -129,7 +129,7 @@ Friend Class dlgPrinterSetting
                 ' are released here.
                 GlobalUnlock(pHdevmode)
                 GlobalFree(pHdevmode)
-                Marshal.FreeCoTaskMem(pNewDevMode)
+                Marshal.FreeHGlobal(pNewDevMode)
             End Try
         Finally
             ClosePrinter(hPrinter)
