@@ -77,6 +77,8 @@ Partial Friend Class frmMain
         Exit Sub
 
 ErrorHandler:
+        mbCboLoading = False
+        Me.Cursor = Cursors.Default
         MsgBox(Err.Description, MsgBoxStyle.Critical, "エラーメッセージ")
     End Sub
 
