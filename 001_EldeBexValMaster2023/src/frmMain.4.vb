@@ -240,9 +240,11 @@ Partial Friend Class frmMain
         ' long list scrolls instead of growing taller.
         nCount = cboTopValIndex.Items.Count
         If nCount > 32 Then nCount = 32
-        cboTopValIndex.MaxDropDownItems = nCount
+        If nCount > 0 Then
+            cboTopValIndex.MaxDropDownItems = nCount
 
-        cboTopValIndex.SelectedIndex = 0
+            cboTopValIndex.SelectedIndex = 0
+        End If
 
         If Err.Number Then
             MsgBox(Err.Description, MsgBoxStyle.Critical, "エラーメッセージ")
