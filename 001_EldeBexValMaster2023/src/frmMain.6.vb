@@ -268,6 +268,7 @@ Partial Friend Class frmMain
                 sParentNos(1) = "-"
                 sParentNos(2) = "-"
 
+                lNewUserID = lStartCode
                 sqlstr = "SELECT [ID] FROM Val160_Ind " _
                             & "WHERE [ID] BETWEEN " & lStartCode & " AND " & lEndCode & " AND ([ID] MOD 100=1);"
                 Using ds As DataTable = gclsDbVal.DataTable(sqlstr)
@@ -318,6 +319,7 @@ Partial Friend Class frmMain
                 sParentNos(1) = ""
                 sParentNos(2) = "-"
 
+                lNewUserID = lStartCode
                 sqlstr = "SELECT [ID] FROM Val160_Ind " _
                             & "WHERE [ID] BETWEEN " & lStartCode & " AND " & lEndCode & ";"
                 Using ds As DataTable = gclsDbVal.DataTable(sqlstr)
@@ -370,6 +372,7 @@ Partial Friend Class frmMain
         'DBから新規コード範囲を取得
         GetNewUserCodeRange(lStartNoStr, lEndNoStr)
 
+        Err.Clear()
         gclsDbVal.AddNew("Val160_Ind")
         gclsDbVal.AddData("ID", lNewUserID)
         gclsDbVal.AddData("StrtCode", lStartNoStr)
@@ -378,6 +381,19 @@ Partial Friend Class frmMain
         gclsDbVal.AddData("MdlIndex", sParentNos(1))
         gclsDbVal.AddData("SmlIndex", sParentNos(2))
         gclsDbVal.AddUpdate()
+        If Err.Number <> 0 Then
+            Dim sErrDesc As String = Err.Description
+            Err.Clear()
+            'リンク項目を元に戻す
+            Using ds As DataTable = gclsDbVal.EditTable("SELECT [ID],BigIndex,MdlIndex FROM Val160_Ind WHERE [ID] = " & lCodeValue & ";")
+                If cIdx > 0 AndAlso Len(sParentNos(0)) > 0 Then ds.Rows(0).Item("BigIndex") = sParentNos(0)
+                If cIdx = 2 AndAlso Len(sParentNos(1)) > 0 Then ds.Rows(0).Item("MdlIndex") = sParentNos(1)
+                gclsDbVal.EditTableUpdate()
+            End Using
+            Err.Clear()
+            MsgBox(sErrDesc, vbOKOnly, "確認メッセージ")
+            Exit Sub
+        End If
 
         '表示順略
         ResetIndexOrder(lStartCode, lEndCode, lNewUserID, lNewUserID, lCodeValue, True, cIdx)
