@@ -51,6 +51,7 @@ Partial Friend Class frmMain
                                     ' target at position 5 gives 4.0001, which falls between keys
                                     ' 4 and 5.
                                     dt.Rows(li)(lIND) = lTempsub(0) - 1 + 0.0001 * (sID2 + 1)
+                                    sID2 = sID2 + 1
                                     If Not bMoveSameLevel Then
                                         ' Headings are lifted off the moved rows only for levels
                                         ' above 1 (column 4) and above 2 (column 5).
