@@ -213,7 +213,7 @@ Partial Friend Class frmMain
                                     lngReply = MsgBox("中分類「" + ThatsNull(gridMdlValIndex.Item(gridMdlValIndex.Row, 1)) + "」の内容がなくなりました。" & Chr(13) & Chr(10) & _
                                                                     "中分類「" + ThatsNull(gridMdlValIndex.Item(gridMdlValIndex.Row, 1)) + "」も削除してよろしいですか？", _
                                                                 MsgBoxStyle.YesNo, "確認メッセージ")
-                                    intGrid = 2
+                                    intGrid = 2 : intResetFrom = CInt(Int(intId * 0.0001)) * 10000 + 1 : intResetTo = intResetFrom + 9998
                                 End If
                             End Using
                         End If
@@ -325,10 +325,10 @@ ReProc:
             Case 0
                 ' The ranges are half-open ([ID] < intIdx), so a move covers intFrom..intIdx-1.
                 ' For a minor row this is the single row intId.
-                intFrom = CInt(Int(intId * 0.0001)) * 10000 + 1 : intIdx = intFrom + 9998
+                intFrom = CInt(Int(intId * 0.0001)) * 10000 + 1 : intIdx = intFrom + 9999
                 Base = 10000
             Case 1
-                intFrom = CInt(Int(intId * 0.01)) * 100 + 1 : intIdx = intFrom + 98
+                intFrom = CInt(Int(intId * 0.01)) * 100 + 1 : intIdx = intFrom + 99
                 Base = 100
             Case 2
                 intFrom = intId : intIdx = intId + 1
@@ -339,8 +339,8 @@ ReProc:
         If blnUp Then Base = Base * -1
 
         ' The swap runs in three steps through negative IDs so the two blocks never share an ID
-        ' mid-way. For moving middle 30201 down: 30301..30398 first becomes -30201..-30298, then
-        ' 30201..30298 becomes 30301..30398, and finally the negatives flip to 30201..30298.
+        ' mid-way. For moving middle 30201 down: 30301..30399 first becomes -30201..-30299, then
+        ' 30201..30299 becomes 30301..30399, and finally the negatives flip to 30201..30299.
         gclsDbVal.Execute("UPDATE Val160_Ind SET [ID]=([ID]-(" & Base.ToString & "))*(-1)  " _
                         & "WHERE [ID]>=" & intFrom + Base & " AND [ID]<" & intIdx + Base & ";")
 
