@@ -27,6 +27,7 @@ Partial Friend Class frmMain
         '保存
         If nResponse = vbYes Then
             Call mnuFileSave_Click(mnuFileSave, New System.EventArgs())
+            If mdlMain.gbNeedSave Then Exit Sub
         ElseIf nResponse = vbCancel Then
             Exit Sub
         End If
@@ -52,7 +53,7 @@ Partial Friend Class frmMain
         '------------------------------------------------------
         'フォーム タイトル
         '------------------------------------------------------
-        Me.Text = "代価管理2023 - " & mdlMain.gsAppPath & "File\" & mdlMain.gsMdbDir
+        Me.Text = IIf(gbStaffMode, "代価管理2023 - スタッフモード", "代価管理2023") & " - " & mdlMain.gsAppPath & "File\" & mdlMain.gsMdbDir
         RefreshValList()
         Exit Sub
         '------------------------------------------------------
@@ -97,7 +98,7 @@ PROC_ERR:
             Me.Text = "代価管理2023"
         End If
 
-        Me.Text = "代価管理2023 - " & mdlMain.gsAppPath & "File\" & mdlMain.gsMdbDir
+        Me.Text = Me.Text & " - " & mdlMain.gsAppPath & "File\" & mdlMain.gsMdbDir
 
         '------------------------------------------------------
         '選択位置を初期化
@@ -210,6 +211,11 @@ PROC_ERR:
                 '保存
                 If nResponse = vbYes Then
                     SaveFile()
+                    If mdlMain.gbNeedSave Then
+                        Me.Cursor = Cursors.Default
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                 End If
                 ' The database is closed on both Yes and No, after the save when Yes was chosen.
                 mdlMain.GL_Mdb(2)
@@ -378,6 +384,7 @@ PROC_ERR:
         Me.Cursor = Cursors.WaitCursor
         SaveFile()
         Me.Cursor = Cursors.Default
+        If mdlMain.gbNeedSave Then Exit Sub
         MsgBox("保存しました", MsgBoxStyle.OkOnly, "確認メッセージ")
     End Sub
 
@@ -394,6 +401,8 @@ PROC_ERR:
         '-------------------------------------------------------
 PROC_ERR:
         MsgBox(Err.Description, MsgBoxStyle.Critical, "エラーメッセージ")
+        '保存できなかったので
+        mdlMain.gbNeedSave = True
     End Sub
 
     Friend Sub mnuEditFind_Click(eventSender As Object, e As EventArgs) Handles mnuEditFind.Click

@@ -103,6 +103,7 @@ Public Class JobTests
         Using ui As New Ui
             Dim f As frmMain = Start(staff:=True)
             Assert.True(gbStaffMode)
+            Assert.StartsWith("代価管理2023 - スタッフモード - ", f.Text)
             Dim list = Grid(f, "gridValList")
             ' 移動元指定 from the menu a right click on the item opens, then 移動実行 on the same row.
             Dim edit = DirectCast(Ctl(Of MenuStrip)(f, "mnuMain").Items("mnuEdit"), ToolStripMenuItem)
