@@ -93,8 +93,9 @@ Friend Class frmPrint
 
         dt = gclsDbVal.DataTable(sSQL)
 
-        ' When the query fails, dt is left unassigned and the error is shown only in staff mode.
+        ' When the query fails, dt is replaced by an empty table and the error is shown only in staff mode.
         If Err.Number Then
+            dt = New DataTable
             If gbStaffMode Then
                 Call MsgBox(Err.Description, MsgBoxStyle.Critical, "LoadVal")
             End If
@@ -436,12 +437,12 @@ Retrial_Dmax:
 
         ' Pads the last page with blank Height2 rows, each one row unit, so the ruled grid reaches
         ' the page bottom. Rows 0 and 1 are the page header, so the body holds Int(count/2) - 1
-        ' units. Example: 22 rows and xx 23 give 11 pairs and remainder 11, so 23 - 10 = 13 rows
-        ' are added and the page holds 23 units. Nothing is added when the pair count is a
+        ' units. Example: 22 rows and xx 23 give 11 pairs and 10 body units, so 23 - 10 = 13 rows
+        ' are added and the page holds 23 units. Nothing is added when the body unit count is a
         ' multiple of xx.
-        If Int(rtChild.Rows.Count / 2) Mod xx <> 0 Then
+        If (Int(rtChild.Rows.Count / 2) - 1) Mod xx <> 0 Then
             y = rtChild.Rows.Count
-            rtChild.Rows.Count = rtChild.Rows.Count + xx - (CType(Int(rtChild.Rows.Count / 2), Integer) Mod xx - 1)
+            rtChild.Rows.Count = rtChild.Rows.Count + xx - ((CType(Int(rtChild.Rows.Count / 2), Integer) - 1) Mod xx)
 
             For Row = y To rtChild.Rows.Count - 1
                 rtChild.Cells(Row, 1).Text = "　"
