@@ -44,8 +44,9 @@ Public Class FormBeforeVal
         For r = 0 To 38
             Dim c As Integer
             For c = 0 To 3
-                ' Under On Error Resume Next, a failing cell assignment is skipped and the loop
-                ' carries on.
+                ' The cell is cleared first, so under On Error Resume Next a failing cell
+                ' assignment leaves it empty and the loop carries on.
+                GridMakeVal.Item(r + 1, c) = Nothing
                 GridMakeVal.Item(r + 1, c) = sContents(r, c)
                 ' Each data row is twice the header row height, which leaves room for two text
                 ' lines.

@@ -14,6 +14,9 @@ Public Class InfoTests
             Assert.Equal("トラック運搬", frm.GridMakeVal(2, 0))
             Assert.Equal("0.5", frm.GridMakeVal(1, 3))
             Assert.Equal(frm.GridMakeVal.Rows(0).HeightDisplay * 2, frm.GridMakeVal.Rows(2).HeightDisplay)
+            info.ShowFormBeforeVal("特殊掘削", "軟岩", "1m3当り", New String(,) {{"特殊作業員", "", "人", "0.2"}}, parent)
+            Assert.Equal("特殊作業員", frm.GridMakeVal(1, 0))
+            Assert.Equal("", frm.GridMakeVal.GetDataDisplay(2, 0))   ' the earlier sheet's row is gone
             frm.Close()                      ' the user's close only hides it
             Assert.False(frm.IsDisposed)
             Assert.False(frm.Visible)
