@@ -215,9 +215,10 @@ Friend Class ClassCov
         Call ShowPercent(100)
         Exit Sub
 
-' The error is swallowed. A failed run differs from a good one only in that NeedCompact is left
+' After the connections are closed, the error is passed on to the caller. NeedCompact is left
 ' unchanged.
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
         If Not clsDb Is Nothing Then
             Call clsDb.ConnectionClose()
             Call clsDb.ConnectionDispose()
@@ -227,7 +228,7 @@ Err_Renamed:
             Call clsDbNew.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     '2008年以降
@@ -297,6 +298,7 @@ Err_Renamed:
         Exit Sub
 
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
         If Not clsDb Is Nothing Then
             Call clsDb.ConnectionClose()
             Call clsDb.ConnectionDispose()
@@ -306,7 +308,7 @@ Err_Renamed:
             Call clsDbNew.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ''' <summary>
