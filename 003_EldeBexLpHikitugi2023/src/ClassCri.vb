@@ -567,6 +567,7 @@ ErrorExit:
 
                         clsDbSet1.ConnectionClose()
                         clsDbSet1.ConnectionDispose()
+                        clsDbSet1 = Nothing
                     End If
                 Case Else
                     CopyTable(clsDbSource, clsDbTarget, sTableNames(i), "", "")
@@ -602,6 +603,10 @@ ErrorExit:
         If Not clsDbTarget Is Nothing Then
             clsDbTarget.ConnectionClose()
             clsDbTarget.ConnectionDispose()
+        End If
+        If Not clsDbSet1 Is Nothing Then
+            clsDbSet1.ConnectionClose()
+            clsDbSet1.ConnectionDispose()
         End If
         ShowPercent(100)
         Err.Clear()
