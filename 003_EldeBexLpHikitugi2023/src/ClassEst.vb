@@ -244,14 +244,14 @@ Err_Renamed:
         h2 = New Handle.ClassHandleDatabase
 
         On Error GoTo Err_Renamed
-        ShowPercent(0)
+        ShowPercent(60)
 
         If Not System.IO.File.Exists(sSourcePath) Or Not System.IO.File.Exists(sTargetPath) Then
             ShowPercent(100)
             Exit Sub
         End If
 
-        ShowPercent(10)
+        ShowPercent(60)
 
         '読込関連
         h1.ConnectionPath = sSourcePath
@@ -305,6 +305,12 @@ Err_Renamed:
 
         Exit Sub
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
+        If Not hCover Is Nothing Then
+            hCover.WaitEndProc()
+            hCover.Close()
+            hCover = Nothing
+        End If
 
         If Not h1 Is Nothing Then
             h1.ConnectionClose()
@@ -317,6 +323,6 @@ Err_Renamed:
 
         'エラー発生時は100%
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 End Class
