@@ -30,15 +30,15 @@ Public Class ClassEstGetCover
     End Sub
 
     Friend Sub Close()
-        mbStop = True  '中止要求
         Clear()
+        mbStop = True  '中止要求
     End Sub
 
     ''' <summary>
-    ''' Blocks the caller until no task in mListTask reports Running, polling without a pause.
-    ''' nTaskCount is the position of the first running task; it is shown as 'n/total' and rewritten
-    ''' only when it changes. Only the Running status keeps the loop going; a task that is still
-    ''' queued or already finished does not.
+    ''' Blocks the caller until every task in mListTask has completed, polling without a pause.
+    ''' nTaskCount is the position of the first unfinished task; it is shown as 'n/total' and
+    ''' rewritten only when it changes. A task that is still queued or running keeps the loop
+    ''' going; only a finished task does not.
     ''' </summary>
     Friend Sub WaitEndProc()
         Console.Write("WaitEndProc")
@@ -50,7 +50,7 @@ Public Class ClassEstGetCover
             nTaskCount = 0
             For Each i As Task In mListTask
                 nTaskCount += 1
-                If i.Status = TaskStatus.Running Then
+                If Not i.IsCompleted Then
                     bProcessing = True
                     Exit For
                 End If
@@ -79,7 +79,7 @@ Public Class ClassEstGetCover
 
     ''' <summary>
     ''' Waits while IsProcessing is true, for at most 11 polls of 200 ms (about 2.2 s). It then
-    ''' resets the new-data count whether or not the work has ended.
+    ''' resets the new-data count and the stop flag whether or not the work has ended.
     ''' </summary>
     Friend Sub Clear()
         mbStop = True
@@ -93,14 +93,14 @@ Public Class ClassEstGetCover
             End If
         Loop
         mnNewDataCount = 0
+        mbStop = False
     End Sub
 
     ''' <summary>
-    ''' Task.CurrentId has a value only while the calling code itself runs inside a task. The tasks
-    ''' in mListTask are not inspected.
+    ''' True while any task in mListTask has not yet completed.
     ''' </summary>
     Friend Function IsProcessing() As Boolean
-        Return ThatsNullInt(Task.CurrentId) > 0
+        Return mListTask.Exists(Function(t As Task) Not t.IsCompleted)
     End Function
 
     Friend Function GetNewDataCount() As Integer
@@ -156,6 +156,7 @@ Public Class ClassEstGetCover
         Dim tCoverValues As New TypeCoverStandardItem
 
         tCoverValues.Clear()
+        If mbStop Then Return -1
         If sFilePathName.Length = 0 Then Return -1
         If Not System.IO.File.Exists(sFilePathName) Then Return -1
 
@@ -200,7 +201,7 @@ Public Class ClassEstGetCover
                     tCoverValues.EstCode = nNewEstCodePart
                     ' The count is raised before GetCover2 runs, so a file that then fails or gets
                     ' no EstIndex row is still included in GetNewDataCount.
-                    mnNewDataCount += 1
+                    Threading.Interlocked.Increment(mnNewDataCount)
                 End If
 
                 '既にある場合は更新
@@ -255,6 +256,7 @@ Public Class ClassEstGetCover
                 ' Name and path go into the VALUES list unescaped, so the row is written only when
                 ' neither contains an apostrophe.
                 If sFileName.IndexOf("'") > -1 OrElse sFilePath.IndexOf("'") > -1 Then
+                    mclsDbEstIndex.Execute("DELETE FROM EstContents WHERE EstCode=" & nNewEstCodePart & ";")
                 Else
                     mclsDbEstIndex.Execute("INSERT INTO EstIndex (" & sFieldCode & ") VALUES (" & sValueCode & ");")
                 End If
@@ -814,9 +816,9 @@ GetCover_ERR:
                     Dim nID As Integer = ThatsNullInt(dtTmp.Rows(nRow)("Field1"))
                     Select Case nID
                         Case 9, 11, 13, 15
-                            ' Field2 is passed as text here; with Option Strict Off it is
-                            ' converted to the Decimal lList at the call.
-                            bRet = GetCoverOpenFileAddNewRecord(clsDbEstIndex, lCode, ThatsNull(dtTmp.Rows(nRow)("Field2")), GetOpenFileConvertCoverPrice(ThatsNull(dtTmp.Rows(nRow)("Field3"))), nID)
+                            ' Field2 goes through ThatsNullNum, as for the other IDs, before it
+                            ' becomes the Decimal lList.
+                            bRet = GetCoverOpenFileAddNewRecord(clsDbEstIndex, lCode, ThatsNullNum(ThatsNull(dtTmp.Rows(nRow)("Field2"))), GetOpenFileConvertCoverPrice(ThatsNull(dtTmp.Rows(nRow)("Field3"))), nID)
                         Case 34
                         Case Else
                             bRet = GetCoverOpenFileAddNewRecord(clsDbEstIndex, lCode, ThatsNullNum(ThatsNull(dtTmp.Rows(nRow)("Field2"))), ThatsNull(dtTmp.Rows(nRow)("Field3")), nID)
@@ -1046,6 +1048,7 @@ GetCover_ERR:
                 With New ClassHandleDatabase
                     .ConnectionPath = sFileFullName
                     .ConnectionMode = ClassHandleDatabase.enumDbOpenMode.eReadOnly
+                    .ConnectionOpen("")
                     iVersion = ThatsNullInt(.ExecuteScalarString("SELECT Field2 FROM SaveData WHERE [ID]=4 AND Field1='999';"))
                     .ConnectionClose("", True)
                     .ConnectionDispose()
@@ -1092,6 +1095,7 @@ GetCover_ERR:
                 Dim clsDbWorkFile As New ClassHandleDatabase
                 clsDbWorkFile.ConnectionPath = sFileName
                 clsDbWorkFile.ConnectionMode = ClassHandleDatabase.enumDbOpenMode.eReadOnly
+                clsDbWorkFile.ConnectionOpen("")
                 If clsDbWorkFile.GetDbTableCount() >= 8 Then
                     iVersion = EnumEstFileVersion.eVer2A
                 Else

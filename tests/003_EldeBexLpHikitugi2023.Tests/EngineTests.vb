@@ -36,7 +36,7 @@ Public Class EngineTests
     Public Sub EstimateIndex_From2019_ReadsEachEstimateFileInAWorkerTask()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(src & "見積.ml8", "CREATE TABLE SaveData ([ID] INTEGER, Field1 TEXT(255), Field2 TEXT(255), Field3 TEXT(255));" &
-             "INSERT INTO SaveData VALUES (4, '6', '', 'No.15'), (4, '39', '', '緑化建設'), (4, '999', '12', '');")
+             "INSERT INTO SaveData VALUES (4, '6', '', 'No.15'), (4, '39', '', '緑化建設'), (4, '9', '', '1,200円'), (4, '999', '12', '');")
         Exec(src & "File/LpEstWork.mdb", "INSERT INTO EstIndex (EstCode, EstPath, EstFileName) VALUES (3, '" & src & "', '見積.ml8');")
         SaveAll(False)
         gbSaveSetting = True
@@ -49,5 +49,6 @@ Public Class EngineTests
         Dim w As String = tgt & "File/LpEstWork.mdb"
         Assert.Equal("No.15 緑化建設", Scalar(w, "SELECT EstData1 || ' ' || EstData2 FROM EstIndex WHERE EstFileName='見積.ml8'"))
         Assert.Equal("緑化建設", Scalar(w, "SELECT Data FROM EstContents WHERE [ID]=39"))
+        Assert.Equal("1200", Scalar(w, "SELECT Data FROM EstContents WHERE [ID]=9"))
     End Sub
 End Class
