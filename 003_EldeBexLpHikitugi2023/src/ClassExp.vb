@@ -124,9 +124,12 @@ Friend Class ClassExp
     Friend Sub OldToNewLastYear()
         If mnSourceYear < 2005 Then Exit Sub
         Call OldToNewLastYearFrom2004(mnSourceYear, mnTargetYearLastYear, msSourcePath, msTargetPathLastYear, mbNeedCompactLastYear)
-        ' ConvertTo2015 opens msTargetPath, not msTargetPathLastYear, so it works on the
-        ' current-year file here too.
+        ' ConvertTo2015 opens msTargetPath, so it is pointed at msTargetPathLastYear for this
+        ' call and restored afterwards.
+        Dim sTargetPathBak As String = msTargetPath
+        msTargetPath = msTargetPathLastYear
         Call ConvertTo2015()
+        msTargetPath = sTargetPathBak
     End Sub
 
     '今年度データ作成
@@ -270,6 +273,9 @@ Friend Class ClassExp
         Call OldToNewFrom2003Sub(clsDbSource, clsDbTarget, 283, 11, 16, 1, "Result")
         Call OldToNewFrom2003Sub(clsDbSource, clsDbTarget, 283, 11, 53, 1, "Contents")
         Call OldToNewFrom2003Sub(clsDbSource, clsDbTarget, 284, 11, 54, 1, "Contents")
+        If clsDbTarget.IsExistTable("LinkHikitugi") Then
+            Call clsDbTarget.Execute("DROP Table LinkHikitugi;")
+        End If
 
         Call clsDbSource.ConnectionClose()
         Call clsDbSource.ConnectionDispose()
@@ -278,6 +284,7 @@ Friend Class ClassExp
         Call clsDbTarget.ConnectionDispose()
 
         Call ShowPercent(100)
+        bNeedCompact = True
         Exit Sub
 
 Err_:
@@ -814,9 +821,11 @@ Err_:
 
 ' This label is reached both after a normal run and on any error.
 L2:
+        Dim exErr As Exception = Err.GetException()
         If clsDbTarget.IsExistTable("LinkHikitugi") Then
             Call clsDbTarget.Execute("DROP Table LinkHikitugi;")
         End If
+        If exErr IsNot Nothing Then Throw exErr
     End Sub
 
 #End Region
