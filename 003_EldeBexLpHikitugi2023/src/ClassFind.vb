@@ -135,9 +135,8 @@ Friend Class ClassFind
     '2007年以前の仕上り年までのMDBファイルを2008年以降仕様に変換（昨年分）
     Private Sub OldToNewLastYearFrom2008(ByRef nSourceYear As Integer, ByRef nTargetYear As Integer, _
                                    ByRef sSourcePath As String, ByRef sTargetPath As String, ByRef bNeedCompact As Boolean)
-        ' Each failing step is skipped so the later steps still run, and any error left at the end
-        ' is cleared, so nothing is raised to the caller.
-        On Error Resume Next
+        ' Any failing step raises its error to the caller, so the later steps do not run.
+        On Error GoTo 0
 
         '上塗りコピー先を移動
         If System.IO.File.Exists(sTargetPath) And Len(gsToday) > 0 Then
@@ -226,9 +225,10 @@ Friend Class ClassFind
         bNeedCompact = True
         Exit Sub
 L_Err:
+        Dim exErr As Exception = Err.GetException()
         If Not (clsSource Is Nothing) Then clsSource.ConnectionClose() : clsSource.ConnectionDispose()
         If Not (clsTarget Is Nothing) Then clsTarget.ConnectionClose() : clsTarget.ConnectionDispose()
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 End Class

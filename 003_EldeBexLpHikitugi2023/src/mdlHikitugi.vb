@@ -1426,7 +1426,10 @@ ErrHandle:
             clsFind.PerRange1 = 90
             clsFind.PerRange2 = 95
 
+            ' A failed last-year part ends only that part; the current-year part below still runs.
+            On Error Resume Next
             clsFind.OldToNewLastYear()
+            On Error GoTo ErrHandle
         End If
 
         If gbSaveFindDic = True Then
