@@ -209,7 +209,7 @@ Public Class ClassHandleDatabase
         On Error Resume Next
         If Not bForce Then
             If con.State <> 0 Then
-                If mvConnectionCloseKey.Equals(vKey) Then
+                If mvConnectionCloseKey IsNot Nothing AndAlso mvConnectionCloseKey.Equals(vKey) Then
                     con.Close()
                     mvConnectionCloseKey = Nothing
                 End If
@@ -329,7 +329,7 @@ Public Class ClassHandleDatabase
     ''' SQL文実行
     ''' </summary>
     Public Sub Execute(ByVal sQuery As String)
-        ' Execution errors are swallowed; the connection is closed afterwards only if this call
+        ' Execution errors are recorded for GetLastErrNumber; the connection is closed afterwards only if this call
         ' opened it.
         Dim bOpenCon As Boolean
 
@@ -343,6 +343,8 @@ Public Class ClassHandleDatabase
             Try
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
+                mlLastErrNumber = Err.Number
+                msLastErrDescription = ex.Message
             End Try
         End Using
         If bOpenCon Then con.Close()
@@ -358,12 +360,11 @@ Public Class ClassHandleDatabase
         If con.State <> ConnectionState.Open Then
             ConnectionOpenProc()
         End If
-        Using cmd As OleDbCommand = New OleDbCommand()
-            cmd.Connection = con
-            cmd.CommandText = sQuery
-            If mOleDbTransaction IsNot Nothing Then cmd.Transaction = mOleDbTransaction
-            DataAdapter.SelectCommand = cmd
-        End Using
+        Dim cmd As OleDbCommand = New OleDbCommand()
+        cmd.Connection = con
+        cmd.CommandText = sQuery
+        If mOleDbTransaction IsNot Nothing Then cmd.Transaction = mOleDbTransaction
+        DataAdapter.SelectCommand = cmd
         newCon = con
     End Function
 
@@ -401,8 +402,13 @@ Public Class ClassHandleDatabase
                             cmd.Transaction = mOleDbTransaction
                         End If
                         da.SelectCommand = cmd
+                        retTable.Clear()
                         da.Fill(retTable)
                         i = -1
+                    Catch ex As Exception When mOleDbTransaction IsNot Nothing
+                        mlLastErrNumber = Err.Number
+                        msLastErrDescription = ex.Message
+                        Exit While
                     Catch ex As Exception When ex.Message = "レコードは削除されています。"    '追加
                         i -= 1
                         con.Close()
@@ -466,13 +472,15 @@ Public Class ClassHandleDatabase
     Public Function ExecuteReader(ByVal sQuery As String) As OleDbDataReader
         On Error Resume Next
         ExecuteReader = Nothing
+        Dim bOpenCon As Boolean
         If con.State <> ConnectionState.Open Then
             ConnectionOpenProc()
+            bOpenCon = True
         End If
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then
                 cmd.Transaction = mOleDbTransaction
             End If
@@ -481,6 +489,7 @@ Public Class ClassHandleDatabase
             ' execution fails.
             ExecuteReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End Using
+        If ExecuteReader Is Nothing AndAlso bOpenCon Then con.Close()
         If Err.Number Then Err.Clear()
     End Function
 
@@ -498,7 +507,7 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then
                 cmd.Transaction = mOleDbTransaction
             End If
@@ -529,7 +538,7 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then
                 cmd.Transaction = mOleDbTransaction
             End If
@@ -917,6 +926,8 @@ Public Class ClassHandleDatabase
                 oleCommandBuilder.Dispose()
             End If
         Catch ex As Exception
+            mlLastErrNumber = Err.Number
+            msLastErrDescription = ex.Message
         Finally
             If Not mbAddLoopBegin Then
                 mAddTable.Dispose()
@@ -993,6 +1004,10 @@ Public Class ClassHandleDatabase
             ' AddLoopBegin loaded every existing row, so only rows in the Added state are sent.
             ' For 500 loaded rows and 3 new ones, only 3 INSERTs run.
             mAddAdapter.Update(mAddTable.Select(Nothing, Nothing, DataViewRowState.Added))
+            If Err.Number Then
+                mlLastErrNumber = Err.Number
+                msLastErrDescription = Err.Description
+            End If
             cb.Dispose()
             If mOleDbTransaction IsNot Nothing Then
                 mAddCommand.Transaction = Nothing
@@ -1036,14 +1051,15 @@ Public Class ClassHandleDatabase
                 s1 &= "[" & .Columns(i).Caption & "]" & ","
                 s2 &= "@" & .Columns(i).Caption & ","
                 ' Only a column captioned "ID" gets an Integer parameter defaulting to 0. Every
-                ' other column is sent as Char defaulting to "", so fields not set through
-                ' AddLoopDataQuery are inserted with these defaults.
+                ' other column is sent as Char defaulting to "" for text columns and to Null
+                ' otherwise, so fields not set through AddLoopDataQuery are inserted with these
+                ' defaults.
                 If .Columns(i).Caption = "ID" Then
                     mAddCommand.Parameters.Add("@" & .Columns(i).Caption, OleDbType.Integer)
                     mAddCommand.Parameters("@" & .Columns(i).Caption).Value = 0
                 Else
                     mAddCommand.Parameters.Add("@" & .Columns(i).Caption, OleDbType.Char)
-                    mAddCommand.Parameters("@" & .Columns(i).Caption).Value = ""
+                    mAddCommand.Parameters("@" & .Columns(i).Caption).Value = If(.Columns(i).DataType Is GetType(String), CObj(""), DBNull.Value)
                 End If
             Next i
         End With
@@ -1072,6 +1088,8 @@ Public Class ClassHandleDatabase
         On Error Resume Next
         mAddCommand.ExecuteNonQuery()
         If Err.Number Then
+            mlLastErrNumber = Err.Number
+            msLastErrDescription = Err.Description
             Err.Clear()
         End If
     End Sub
@@ -1148,6 +1166,8 @@ Public Class ClassHandleDatabase
             cb.QuoteSuffix = "]"
             mEditAdapter.Update(mEditTable)
         Catch ex As Exception
+            mlLastErrNumber = Err.Number
+            msLastErrDescription = ex.Message
         Finally
             cb.Dispose()
             ' Detaches the finished transaction from the command before it is disposed.
