@@ -74,7 +74,7 @@ Friend Class ClassHandleIniFile
                 ElseIf Line.Length > 0 Then
                     '次のセクション
                     Line = Line.Trim
-                    If Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
+                    If Line.Length > 0 AndAlso Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
                         '次のセクション
                         Line = ""
                         Exit For
@@ -141,13 +141,13 @@ Friend Class ClassHandleIniFile
 
         Dim Line As String = ""
         'ファイルの先頭から最後まで
-        For i2 As Integer = 0 To sBuf.Length - 1
-            Dim c As String = sBuf.Substring(i2, 1)
+        For i2 As Integer = 0 To sBuf.Length
+            Dim c As String = If(i2 < sBuf.Length, sBuf.Substring(i2, 1), vbLf)
             If c <> vbCr AndAlso c <> vbLf Then
                 Line += c
             ElseIf Line.Length > 0 Then
                 Line = Line.Trim
-                If Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
+                If Line.Length > 0 AndAlso Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
                     'セクションが見つかった
                     EnumSection += 1
                     ReDim Preserve sSection(EnumSection - 1)
@@ -189,19 +189,19 @@ Friend Class ClassHandleIniFile
 
             Dim Line As String = ""
             '次のセクションの開始位置まで（見つかるか最後まで）
-            For i2 As Integer = i + sSTr.Length To sBuf.Length - 1
-                Dim c As String = sBuf.Substring(i2, 1)
+            For i2 As Integer = i + sSTr.Length To sBuf.Length
+                Dim c As String = If(i2 < sBuf.Length, sBuf.Substring(i2, 1), vbLf)
                 If c <> vbCr AndAlso c <> vbLf Then
                     Line += c
                 ElseIf Line.Length > 0 Then
                     '次のセクション
                     Line = Line.Trim
-                    If Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
+                    If Line.Length > 0 AndAlso Line.Substring(0, 1) = "[" AndAlso Line.Substring(Line.Length - 1, 1) = "]" Then
                         '次のセクション
                         Exit For
                     End If
 
-                    If Line.IndexOf("=") > 1 Then
+                    If Line.IndexOf("=") > 0 Then
                         'キーが見つかった
                         EnumSectionKey += 1
                         ReDim Preserve sKey(EnumSectionKey - 1)
