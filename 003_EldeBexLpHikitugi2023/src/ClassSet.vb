@@ -252,7 +252,7 @@ Friend Class ClassSet
                     bNext = True
                 Case UCase("単価摘要")
                     ' 単価摘要 is skipped only for sources before 2011.
-                    If mnSourceYear < 2011 Then bNext = True
+                    bNext = (mnSourceYear < 2011)
                 ' o-prefixed sections are skipped in a CsvConv file and copied from any other
                 ' settings file.
                 Case "OSYOSIKI", "OFONT", "OVAL", "OHEAD", "OREPORT", "OENTRY",
@@ -269,7 +269,8 @@ Friend Class ClassSet
                             bNext = True
                         Else
                             bNext = True
-                            sValue = clsIniFile.GetString(Keys(nIdxKey))
+                            clsIniFile.Section = Sections(nIdxSec)
+                            sValue = clsIniFile.GetString("WIDTH")
                             ' A value in double quotes loses the quotes but keeps its inner
                             ' spaces, and a bare "" becomes empty. An unquoted value is trimmed.
                             If sValue.Length >= 2 AndAlso sValue.Substring(0, 1) = """" AndAlso sValue.Substring(sValue.Length - 1, 1) = """" Then
@@ -302,7 +303,8 @@ Friend Class ClassSet
                                 Case "VALCHECK"
                                     sOprSec = "oValCheck"
                             End Select
-                            sPriSec = clsIniFile.GetString(sOprSec)
+                            clsIniFile.Section = sOprSec
+                            sPriSec = clsIniFile.GetString("WIDTH")
                             If sPriSec.Length >= 2 AndAlso sPriSec.Substring(0, 1) = """" AndAlso sPriSec.Substring(sPriSec.Length - 1, 1) = """" Then
                                 If sPriSec.Length = 2 Then
                                     sPriSec = ""
@@ -486,6 +488,7 @@ Friend Class ClassSet
         For nIdxLen As Integer = nLens To suTemps.Length - 1
             dblZenkei += (ThatsNullNum(suTemps(nIdxLen)))
         Next
+        If dblZenkei = 0 Then Exit Sub
         Dim sValue As String = ""
         For nIdxLen As Integer = 1 To nLens
             sValue += ",0"
@@ -717,6 +720,7 @@ ErrorHand:
                     End If
                 Loop
                 FileClose(nFileNum)
+                nFileNum = 0
 
             End If
             ShowPercent(75)
@@ -876,6 +880,7 @@ ErrorHand:
         bNeedCompact = True
         Exit Sub
 ErrorHand:
+        If nFileNum <> 0 Then FileClose(nFileNum)
         If Not clsSour Is Nothing Then clsSour.ConnectionClose() : clsSour.ConnectionDispose()
         If Not clsDest Is Nothing Then clsDest.ConnectionClose() : clsDest.ConnectionDispose()
         ShowPercent(100)
@@ -1110,10 +1115,11 @@ ErrorHand:
     End Sub
 
     ''' <summary>
-    ''' All updates are unconditional, so running twice gives the same result. There is no handler
-    ''' of its own, so an error goes to the caller's handler.
+    ''' All updates are unconditional, so running twice gives the same result. Errors are handled
+    ''' here, so the remaining updates run and the connection is closed.
     ''' </summary>
     Private Sub ConvertTo2008()
+        On Error Resume Next
         Dim cDB As ClassHandleDatabase
         cDB = New ClassHandleDatabase
         cDB.ConnectionPath = msTargetPath

@@ -51,4 +51,19 @@ Public Class EngineTests
         Assert.Equal("緑化建設", Scalar(w, "SELECT Data FROM EstContents WHERE [ID]=39"))
         Assert.Equal("1200", Scalar(w, "SELECT Data FROM EstContents WHERE [ID]=9"))
     End Sub
+
+    <Fact>
+    Public Sub Settings_From2010_RescaleTheCsvConvColumnWidths()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        File.WriteAllText(src & "CSVConv.ini", "[Val]" & vbCrLf & "WIDTH=10,20,30,60" & vbCrLf)
+        SaveAll(False)
+        gbSaveSetting = True
+        UseTarget(tgt)
+        gnSourceYear = 2010
+        gsSourceAppPath = src
+        geHikitugiType = genmHikitugiType.insHikitugi
+        gbCommandNoMessage = True
+        HikitugiFukugen()
+        Assert.Contains("<Val>0,0,30,60,90,180</Val>", File.ReadAllText(tgt & "CSVConv.xml"))
+    End Sub
 End Class
