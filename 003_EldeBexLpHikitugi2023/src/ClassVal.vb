@@ -219,6 +219,13 @@ Friend Class ClassVal
         Return Replace(sValue, "'", "''")
     End Function
 
+    ' 数値項目用：空の場合はNULLを返す
+    Private Function SqlNumOrNull(ByVal vValue As Object) As String
+        Dim sValue As String = ThatsNull(vValue)
+        If sValue.Length = 0 Then Return "NULL"
+        Return sValue
+    End Function
+
     Friend Sub OldToNewLastYear()
         ' Runs only when mnSourceYear and mnTargetYear are both 2005 or later. It writes to the
         ' last-year target path and year, and its result sets mbNeedCompactLastYear.
@@ -537,6 +544,10 @@ HIKITUGI_ERR:
         If clsDbDoboku Is Nothing = False Then
             clsDbDoboku.ConnectionClose()
             clsDbDoboku.ConnectionDispose()
+        End If
+        If clsDbHikitugiSet Is Nothing = False Then
+            clsDbHikitugiSet.ConnectionClose()
+            clsDbHikitugiSet.ConnectionDispose()
         End If
 
         ShowPercent(100)
@@ -1876,6 +1887,8 @@ L_ERR_OldToNewFrom2002_970:
                     'NO1110
                     '6桁のIDについては最大値を採用してはじめて安全である
                     nCntStand = ThatsNullInt(clsDbTarget.ExecuteScalarString("SELECT MAX(PStandCode) FROM LinkNewCriPS WHERE PStandCode>'900000' AND PStandCode<'999999' AND LEN(PStandCode)=6;"))
+                    Dim nCntStandVal As Integer = ThatsNullInt(clsDbTarget.ExecuteScalarString("SELECT MAX(PackageStandardCode) FROM Val970s WHERE PackageStandardCode>'900000' AND PackageStandardCode<'999999' AND LEN(PackageStandardCode)=6;"))
+                    If nCntStandVal > nCntStand Then nCntStand = nCntStandVal
                     ' New package-standard codes continue after the highest six-character
                     ' PStandCode between '900000' and '999999', compared as text. If there is none
                     ' they start at 900001. A maximum of 900012 gives 900013, 900014 and so on.
@@ -1910,11 +1923,11 @@ L_ERR_OldToNewFrom2002_970:
                                 sSQL = sSQL & "'(参考)" & SqlText(ThatsNull(datCriOldPS.Rows(0).Item("pName"))) & "',"
                                 sSQL = sSQL & "'" & SqlText(ThatsNull(datCriOldPS.Rows(0).Item("pStand"))) & "',"
                                 sSQL = sSQL & "'" & SqlText(ThatsNull(datCriOldPS.Rows(0).Item("pUnit"))) & "',"
-                                sSQL = sSQL & ThatsNull(datCriOldPS.Rows(0).Item("Price")) & ","
-                                sSQL = sSQL & ThatsNull(datCriOldPS.Rows(0).Item("PriceAvg")) & ","
-                                sSQL = sSQL & ThatsNull(datCriOldPS.Rows(0).Item("PriceMin")) & ","
-                                sSQL = sSQL & ThatsNull(datCriOldPS.Rows(0).Item("PriceKen")) & ","
-                                sSQL = sSQL & ThatsNull(datCriOldPS.Rows(0).Item("PriceKei")) & ","
+                                sSQL = sSQL & SqlNumOrNull(datCriOldPS.Rows(0).Item("Price")) & ","
+                                sSQL = sSQL & SqlNumOrNull(datCriOldPS.Rows(0).Item("PriceAvg")) & ","
+                                sSQL = sSQL & SqlNumOrNull(datCriOldPS.Rows(0).Item("PriceMin")) & ","
+                                sSQL = sSQL & SqlNumOrNull(datCriOldPS.Rows(0).Item("PriceKen")) & ","
+                                sSQL = sSQL & SqlNumOrNull(datCriOldPS.Rows(0).Item("PriceKei")) & ","
                                 sSQL = sSQL & "'" & SqlText(ThatsNull(datCriOldPS.Rows(0).Item("LandCode"))) & "',"
                                 sSQL = sSQL & ThatsNull(nSortOrder) & ")"
                                 clsDbTarget.Execute(sSQL)
