@@ -126,6 +126,7 @@ Friend Class FormDir
             w.RootFolder = Environment.SpecialFolder.MyComputer
             w.SelectedPath = AddYenMark(sPath)
             w.ShowNewFolderButton = False
+            tmr.Enabled = False
             If w.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 Me.lblDir.Text = w.SelectedPath
             End If
