@@ -517,11 +517,11 @@ ErrHandle:
                     If File.Exists(gsTargetAppPath & "LpNumber.ini") = True Then
                         File.Copy(gsTargetAppPath & "LpNumber.ini", gsTargetAppPath & "LpNumber" & msDay & ".old")
                     End If
-                    If File.Exists(gsTargetAppPath & "CSVConv" & msDay & ".old") = True Then
-                        File.Delete(gsTargetAppPath & "CSVConv" & msDay & ".old")
+                    If File.Exists(gsTargetAppPath & "CSVConvIni" & msDay & ".old") = True Then
+                        File.Delete(gsTargetAppPath & "CSVConvIni" & msDay & ".old")
                     End If
                     If File.Exists(gsTargetAppPath & "CSVConv.ini") = True Then
-                        File.Copy(gsTargetAppPath & "CSVConv.ini", gsTargetAppPath & "CSVConv" & msDay & ".old")
+                        File.Copy(gsTargetAppPath & "CSVConv.ini", gsTargetAppPath & "CSVConvIni" & msDay & ".old")
                     End If
 
                     'To LandSetting.xml設定のパス(2021) STR

@@ -15,6 +15,7 @@ Public Class EngineTests
         Exec(tgt & "File/2023年度/LpCri.mdb", "INSERT INTO Cri (Code, cName) VALUES ('U00000000001', '新単価');")
         Exec(d & "LpVal.mdb", "INSERT INTO PlantTable ([ID], Kind, Col, HC, Code) VALUES (50, '901', 1, 0.1, 'A');")
         Exec(d & "LpFind.mdb", "INSERT INTO FindDictionary ([ID], Word, DefaultValue) VALUES (5, '旧語句', 0);")
+        File.WriteAllText(tgt & "CSVConv.ini", "[Val]" & vbCrLf)
         SaveAll(True)
 
         Carry(src, tgt)
@@ -30,6 +31,7 @@ Public Class EngineTests
         Assert.Equal("A", Scalar(n & "LpVal.mdb", "SELECT Code FROM PlantTable WHERE Kind='901'"))
         Assert.Equal("旧語句", Scalar(n & "LpFind.mdb", "SELECT Word FROM FindDictionary WHERE [ID]=5"))
         Assert.Single(Directory.GetFiles(tgt & "File", "LpSet20*.old"))
+        Assert.Equal("[Val]" & vbCrLf, File.ReadAllText(Directory.GetFiles(tgt, "CSVConvIni20*.old").Single()))
     End Sub
 
     <Fact>
