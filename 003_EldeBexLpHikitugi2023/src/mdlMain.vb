@@ -182,10 +182,12 @@ Module mdlMain
             clsHdb.ConnectionOpen()
 
             Dim sAppName As String = clsHdb.ExecuteScalarString("SELECT SetName FROM Environ WHERE [ID]=60;")
-            Select Case ThatsNullNum(sAppName)
-                Case 0 : GetAppType = genmAppType.appZouen
-                Case 1 : GetAppType = genmAppType.appDoboku
-            End Select
+            If Len(sAppName) > 0 Then
+                Select Case ThatsNullNum(sAppName)
+                    Case 0 : GetAppType = genmAppType.appZouen
+                    Case 1 : GetAppType = genmAppType.appDoboku
+                End Select
+            End If
 
             ' Reached even after a failed query, because errors are skipped.
             clsHdb.ConnectionClose()
