@@ -79,7 +79,7 @@ Public Module mdlMeasureText
                 nMargin = GetTextCorrectWidth("─", fnt, False) * 2
             End If
             Dim format As New StringFormat(StringFormat.GenericDefault)
-            Dim size2 As SizeF = g.MeasureString(s, fnt, 1000, format)
+            Dim size2 As SizeF = g.MeasureString(s, fnt, New PointF(0, 0), format)
             ' The bitmap is 1.5 times the MeasureString box, leaving room for ink that overhangs
             ' it.
             Dim area2 As Rectangle = MeasureStringPrecisely(g, s, fnt, New Size(CInt(CInt(size2.Width) * 1.5), CInt(CInt(size2.Height) * 1.5)), format)
@@ -217,9 +217,9 @@ Public Module mdlMeasureText
             fh = fy
         End If
 
-        ' Width and height are the last minus the first inked index; ink in columns 2 to 9 gives a
-        ' width of 7.
-        Return New Rectangle(fx, fy, fw - fx, fh - fy)
+        ' Width and height count the inked columns and rows; ink in columns 2 to 9 gives a
+        ' width of 8.
+        Return New Rectangle(fx, fy, fw - fx + 1, fh - fy + 1)
     End Function
 
     '行の高さと文字列の幅を取得するfunction
@@ -313,6 +313,9 @@ Public Module mdlMeasureText
             Dim nRet As Single = regions(0).GetBounds(g).Height
 
             textWidths.Add(hash, regions(0).GetBounds(g).Height)
+            For Each r As Region In regions
+                r.Dispose()
+            Next
 
             sf.Dispose()
             g.Dispose()
@@ -347,7 +350,7 @@ Public Module mdlMeasureText
                 nMargin += g.MeasureString("__", fnt).Width - g.MeasureString("_", fnt).Width
             End If
 
-            Dim format As StringFormat = New StringFormat
+            Dim format As StringFormat = New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
             Dim ranges() As CharacterRange = {New CharacterRange(0, s.Length)}
             format.SetMeasurableCharacterRanges(ranges)
             Dim size2 As RectangleF = New RectangleF(0, 0, 500, 250)
@@ -355,6 +358,9 @@ Public Module mdlMeasureText
             ' Range bounds leave out the padding MeasureString adds, so this is the tight width.
             Dim nRet As Single = regions(0).GetBounds(g).Width
             nRet -= nMargin
+            For Each r As Region In regions
+                r.Dispose()
+            Next
 
             textWidths.Add(hash, nRet)
 
