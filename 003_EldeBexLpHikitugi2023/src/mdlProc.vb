@@ -108,8 +108,9 @@ PROC_ERR:
     On Error GoTo PROC_ERR
 
     Dim nReturn As Integer
+    Dim clsDb As ClassHandleDatabase = Nothing
     If System.IO.File.Exists(sAppDirOld & "File\LpSet.mdb") Then
-      Dim clsDb As New ClassHandleDatabase
+      clsDb = New ClassHandleDatabase
       clsDb.ConnectionPath = sAppDirOld & "File\LpSet.mdb"
       clsDb.ConnectionOpen()
       If clsDb.IsExistTable("Version") Then
@@ -120,6 +121,7 @@ PROC_ERR:
       End If
       clsDb.ConnectionClose()
       clsDb.ConnectionDispose()
+      clsDb = Nothing
     End If
 
     ' Folder fallback, with 2000 as the default. The era-named loop runs last, so the highest
@@ -141,6 +143,10 @@ PROC_ERR:
     Return nReturn
 
 PROC_ERR:
+    If clsDb IsNot Nothing Then
+      clsDb.ConnectionClose()
+      clsDb.ConnectionDispose()
+    End If
     GetYearOld = nReturn
     Err.Clear()
   End Function
@@ -476,11 +482,11 @@ PROC_ERR:
     Dim sAns As String = sWhere
     Dim sSplits As String() = Split(sKey, ",")
     For nKeyCount = 0 To UBound(sSplits)
-      nTanbunCount = InStr(sWhere, sSplits(nKeyCount))
+      nTanbunCount = InStr(sAns, sSplits(nKeyCount))
       Do While nTanbunCount > 0
         ' A key at the very first character makes Mid fail, and the handler returns sWhere
         ' unchanged.
-        Select Case Mid(sWhere, nTanbunCount - 1, 1)
+        Select Case Mid(sAns, nTanbunCount - 1, 1)
           Case ".", "!"
             nTanbunCount = nTanbunCount + 1
           Case Else
@@ -557,6 +563,7 @@ PROC_ERR:
               aResult(count) = aResult(count) & strCommand
             End If
           Case Else
+            If count < 0 Then count = 0
             aResult(count) = aResult(count) & strCommand
         End Select
       Next i
@@ -1103,7 +1110,7 @@ PROC_ERR:
       sWork = ThatsNull(o)
     End If
     Call CompareFormat("FormatDate", sWork, o, DateFormat)
-    If bMonou = True AndAlso DateFormat.StartsWith("仮") Then
+    If bMonou = True AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
       sWork = sWork.Substring(1)
     End If
     If Err.Number<>0 Then Err.Clear()
@@ -1137,7 +1144,7 @@ PROC_ERR:
     ' point.
     DateFormat = DateFormat.Replace("y", "e")
     Call CompareFormat("FormatDateWareki", sWork, o, DateFormat)
-    If bMonou = True AndAlso DateFormat.StartsWith("仮") Then
+    If bMonou = True AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
       sWork = sWork.Substring(1)
     End If
     If Err.Number<>0 Then Err.Clear()
