@@ -1037,7 +1037,7 @@ Friend Class ClassCover
         Else
             '領域をブランクに広げる
             If lRow > UBound(msML4Head, 2) Then
-                ReDim Preserve msML4Head(UBound(msML4Head, 1), lRow + lRows)
+                ReDim Preserve msML4Head(UBound(msML4Head, 1), lRow + lRows - 1)
             Else
                 ReDim Preserve msML4Head(UBound(msML4Head, 1), UBound(msML4Head, 2) + lRows)
             End If
@@ -1077,7 +1077,7 @@ Friend Class ClassCover
             If lRow > UBound(msML4HeadTop, 2) Then
                 Exit Sub
             Else
-                If lRow + lRows > UBound(msML4HeadTop, 2) Then lRows = UBound(msML4HeadTop, 2) - lRow
+                If lRow + lRows > UBound(msML4HeadTop, 2) + 1 Then lRows = UBound(msML4HeadTop, 2) - lRow + 1
             End If
             'データを移動する
             For rdr = lRow + lRows To UBound(msML4HeadTop, 2)
@@ -1090,7 +1090,7 @@ Friend Class ClassCover
             If lRow > UBound(msML4Head, 2) Then
                 Exit Sub
             Else
-                If lRow + lRows > UBound(msML4Head, 2) + 1 Then lRows = UBound(msML4Head, 2) - lRow
+                If lRow + lRows > UBound(msML4Head, 2) + 1 Then lRows = UBound(msML4Head, 2) - lRow + 1
             End If
             'データを移動する
             For rdr = lRow + lRows To UBound(msML4Head, 2)
