@@ -293,8 +293,8 @@ Public Class ClassHandleDatabase
 
             If Not (con Is Nothing) Then
                 ' Forced, so the empty key is never compared.
-                If con.State <> ConnectionState.Closed Then ConnectionClose("", True)
-                con.Dispose()
+                If con.State <> ConnectionState.Closed AndAlso Not mbNotCloseConnection Then ConnectionClose("", True)
+                If Not mbNotCloseConnection Then con.Dispose()
                 con = Nothing
             End If
 
@@ -406,14 +406,13 @@ Public Class ClassHandleDatabase
                 Call ConnectionOpenProc()
             End If
 
-            Using Cmd As OleDbCommand = New OleDbCommand()
-                Cmd.Connection = con
-                Cmd.CommandText = sQuery
-                If Not (mOleDbTransaction Is Nothing) Then
-                    Cmd.Transaction = mOleDbTransaction
-                End If
-                DataAdapter.SelectCommand = Cmd
-            End Using
+            Dim Cmd As OleDbCommand = New OleDbCommand()
+            Cmd.Connection = con
+            Cmd.CommandText = sQuery
+            If Not (mOleDbTransaction Is Nothing) Then
+                Cmd.Transaction = mOleDbTransaction
+            End If
+            DataAdapter.SelectCommand = Cmd
 
             '引数にコネクションをセット
             newCon = con
@@ -439,10 +438,10 @@ Public Class ClassHandleDatabase
 
             Dim ErrCount As Integer
             ErrCount = 10
-            ' Up to 10 attempts. Each failure closes and reopens the connection before retrying.
-            ' Both catch branches retry the same way. After 10 failures the table is returned as
-            ' filled so far. Unlike the other query methods, errors from opening or from the
-            ' connection string check are not suppressed here.
+            ' Up to 10 attempts. Each failure closes and reopens the connection before retrying, if
+            ' this call opened it. Both catch branches retry the same way. After 10 failures the
+            ' table is returned as filled so far. Unlike the other query methods, errors from
+            ' opening or from the connection string check are not suppressed here.
             While ErrCount > 0
                 Using Cmd As OleDbCommand = New OleDbCommand()
                     Using DataAdapter As OleDbDataAdapter = New OleDbDataAdapter()
@@ -457,16 +456,21 @@ Public Class ClassHandleDatabase
                                 Cmd.Transaction = mOleDbTransaction
                             End If
                             DataAdapter.SelectCommand = Cmd
+                            dt.Clear()
                             DataAdapter.Fill(dt)
                             ErrCount = -1
                         Catch ex As Exception When ex.Message = "レコードは削除されています。"
                             ErrCount = ErrCount - 1
-                            con.Close()
-                            Call ConnectionOpenProc()
+                            If bCloseCon = True Then
+                                con.Close()
+                                Call ConnectionOpenProc()
+                            End If
                         Catch ex As Exception
                             ErrCount = ErrCount - 1
-                            con.Close()
-                            Call ConnectionOpenProc()
+                            If bCloseCon = True Then
+                                con.Close()
+                                Call ConnectionOpenProc()
+                            End If
                         End Try
                     End Using
                 End Using
@@ -518,15 +522,16 @@ Public Class ClassHandleDatabase
             On Error Resume Next
             ' Returns Nothing if the command fails.
             ExecuteReader = Nothing
+            Dim bCloseCon As Boolean
             If con.State <> ConnectionState.Open Then
                 Call ConnectionOpenProc()
+                bCloseCon = True
             End If
 
             Using Cmd As OleDbCommand = New OleDbCommand()
                 Cmd.Connection = con
                 Cmd.CommandText = sQuery
-                ' TableDirect means sQuery is taken as a table name, not as SQL.
-                Cmd.CommandType = CommandType.TableDirect
+                Cmd.CommandType = CommandType.Text
                 If Not (mOleDbTransaction Is Nothing) Then
                     Cmd.Transaction = mOleDbTransaction
                 End If
@@ -534,6 +539,9 @@ Public Class ClassHandleDatabase
                 ' another caller opened it.
                 ExecuteReader = Cmd.ExecuteReader(CommandBehavior.CloseConnection)
             End Using
+            If ExecuteReader Is Nothing AndAlso bCloseCon = True Then
+                con.Close()
+            End If
 
             If Err.Number Then Err.Clear()
 
@@ -966,6 +974,8 @@ Public Class ClassHandleDatabase
                     c.Dispose()
                 End If
             Catch ex As Exception
+                mlLastErrNumber = Err.Number
+                msLastErrDescription = ex.Message
             Finally
                 ' Teardown runs even when Update failed, so a failed row is discarded rather than
                 ' kept for retry.
@@ -1204,7 +1214,7 @@ Public Class ClassHandleDatabase
 
         ''' <summary>
         ''' Writes all changes in the edit table, then always clears and disposes it. The reference
-        ''' returned by EditTable is unusable afterwards. Exceptions are swallowed and not recorded.
+        ''' returned by EditTable is unusable afterwards. Exceptions are swallowed and recorded as the last error.
         ''' </summary>
         Public Sub EditTableUpdate()
             Dim c As OleDbCommandBuilder = Nothing
@@ -1215,6 +1225,8 @@ Public Class ClassHandleDatabase
                 c.QuoteSuffix = "]"
                 mEditAdapter.Update(mEditTable)
             Catch ex As Exception
+                mlLastErrNumber = Err.Number
+                msLastErrDescription = ex.Message
             Finally
                 c.Dispose()
                 If Not (mOleDbTransaction Is Nothing) Then
