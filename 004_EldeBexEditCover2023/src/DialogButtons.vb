@@ -88,7 +88,7 @@ Friend Class DialogButtons
 
         ' Shifts Left by half the width change to keep the centre; growing 340 to 440 moves it 50
         ' left.
-        Me.SetBounds(CInt(Me.Left - (Me.Width - nWidth) / 2), 0, nWidth, 0, BoundsSpecified.X Or BoundsSpecified.Width)
+        Me.SetBounds(CInt(Me.Left - (nWidth - Me.Width) / 2), 0, nWidth, 0, BoundsSpecified.X Or BoundsSpecified.Width)
 
         '全ボタンの幅
         If nWidthMax > cmd(0).Width Then
