@@ -85,13 +85,18 @@ Friend Class DialogCoverEditItem
 		On Error Resume Next
 		Dim strTemp() As String
 		Dim lIndex As Integer
+		Dim lTarget As Integer
 		With GridContentB
 			If .Row < .Rows.Fixed Then
 				Beep()
 			ElseIf sender.Equals(ButtonExMove0) Then
 				' The first data row cannot move up and the last row cannot move down; both cases
 				' beep instead.
-				If .Row <= .Rows.Fixed Then
+				lTarget = .Row - 1
+				Do While lTarget >= .Rows.Fixed AndAlso Not .Rows(lTarget).Visible
+					lTarget = lTarget - 1
+				Loop
+				If lTarget < .Rows.Fixed Then
 					Beep()
 				Else
 					' Only cell values are swapped, as strings. Row visibility, height and cell
@@ -101,15 +106,19 @@ Friend Class DialogCoverEditItem
 						strTemp(lIndex) = ThatsNull(.Item(.Row, lIndex))
 					Next
 					For lIndex = 0 To .Cols.Count - 1
-						.Item(.Row, lIndex) = ThatsNull(.Item(.Row - 1, lIndex))
+						.Item(.Row, lIndex) = ThatsNull(.Item(lTarget, lIndex))
 					Next
 					For lIndex = 0 To .Cols.Count - 1
-						.Item(.Row - 1, lIndex) = strTemp(lIndex)
+						.Item(lTarget, lIndex) = strTemp(lIndex)
 					Next
-					.Row = .Row - 1
+					.Row = lTarget
 				End If
 			Else
-				If .Row >= .Rows.Count - 1 Then
+				lTarget = .Row + 1
+				Do While lTarget <= .Rows.Count - 1 AndAlso Not .Rows(lTarget).Visible
+					lTarget = lTarget + 1
+				Loop
+				If lTarget > .Rows.Count - 1 Then
 					Beep()
 				Else
 					ReDim strTemp(.Cols.Count - 1)
@@ -117,12 +126,12 @@ Friend Class DialogCoverEditItem
 						strTemp(lIndex) = ThatsNull(.Item(.Row, lIndex))
 					Next
 					For lIndex = 0 To .Cols.Count - 1
-						.Item(.Row, lIndex) = ThatsNull(.Item(.Row + 1, lIndex))
+						.Item(.Row, lIndex) = ThatsNull(.Item(lTarget, lIndex))
 					Next
 					For lIndex = 0 To .Cols.Count - 1
-						.Item(.Row + 1, lIndex) = strTemp(lIndex)
+						.Item(lTarget, lIndex) = strTemp(lIndex)
 					Next
-					.Row = .Row + 1
+					.Row = lTarget
 				End If
 			End If
 		End With
@@ -404,7 +413,7 @@ Friend Class DialogCoverEditItem
 			.Cols(2).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
 			.ExtendLastCol = True
 			SetGridAllRowHeight(.Rows, mlRowHeight)
-			.Height = (.Rows.Count * .Rows.DefaultSize) + (.Height - .ClientSize.Height)
+			.Height = (.Rows.Count * .Rows(0).Height) + (.Height - .ClientSize.Height)
 		End With
 		With GridTaxFormat
 			.Rows.Count = 6
@@ -422,7 +431,7 @@ Friend Class DialogCoverEditItem
 			.Cols(2).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
 			.ExtendLastCol = True
 			SetGridAllRowHeight(.Rows, mlRowHeight)
-			.Height = (.Rows.Count * .Rows.DefaultSize) + (.Height - .ClientSize.Height)
+			.Height = (.Rows.Count * .Rows(0).Height) + (.Height - .ClientSize.Height)
 		End With
 		LoadCoverItem()
 		LoadKingakuFormat()
@@ -1126,6 +1135,7 @@ Friend Class DialogCoverEditItem
 						Exit For
 					End If
 				Next
+				If CheckValueCancel Then Exit For
 			Next
 		End With
 		If Len(TextName.Tag) > 0 Then

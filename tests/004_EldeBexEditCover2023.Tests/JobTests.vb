@@ -313,6 +313,34 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CoverItemEditorMovesAnItemPastADeletedOne()
+        Using ui As New Ui
+            Start(ui)
+            ui.OnDialog(Of DialogCoverEditItem)(
+                Sub(d)
+                    Ctl(Of TabControl)(d, "vstTab").SelectedIndex = 2
+                    For Each name In {"項目甲", "項目乙", "項目丙"}
+                        ui.OnInputBox(name)
+                        Ctl(Of Button)(d, "ButtonExAdd").PerformClick()
+                    Next
+                    Dim g = Ctl(Of C1FlexGrid)(d, "GridContentB")
+                    g.Row = g.FindRow("項目乙", g.Rows.Fixed, g.Cols("Name").Index, False, True, False)
+                    ui.Answers.Enqueue(DialogResult.Yes)
+                    Ctl(Of Button)(d, "ButtonExDel").PerformClick()
+                    ' 項目丙 is now selected; up moves it over the deleted row, above 項目甲.
+                    Ctl(Of Button)(d, "ButtonExMove0").PerformClick()
+                    Ctl(Of Button)(d, "ButtonOK").PerformClick()
+                End Sub)
+            frmMain.mnuViewCoverItems_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(1L, Scalar(CoverMdb, "SELECT COUNT(*) FROM CoverItem WHERE Name='項目丙'"))
+            Assert.Equal(0L, Scalar(CoverMdb, "SELECT COUNT(*) FROM CoverItem WHERE Name='項目乙'"))
+            Assert.True(CLng(Scalar(CoverMdb, "SELECT CoverOrder FROM CoverItem WHERE Name='項目丙'")) <
+                        CLng(Scalar(CoverMdb, "SELECT CoverOrder FROM CoverItem WHERE Name='項目甲'")))
+            Quit()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PreviewPrintsAndReturns()
         Using ui As New Ui
             Start(ui)
