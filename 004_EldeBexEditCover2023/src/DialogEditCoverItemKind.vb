@@ -236,6 +236,10 @@ Friend Class DialogEditCoverItemKind
                         ' the next pass of the outer loop sets it again.
                         For fColumn = 0 To .Cols.Count - 1 ' 全ての列を設定
                             .Item(fRow, fColumn) = .Item(srcRow, fColumn)
+                            If GetGridCellBackColor(grid, srcRow, fColumn) = ColorTranslator.FromOle(mlNotSelectColor) Then
+                                Call SetGridBackColor(grid, fRow, fColumn, ColorTranslator.FromOle(mlNotSelectColor))
+                                .GetCellRange(fRow, fColumn).StyleNew.TextAlign = TextAlignEnum.CenterCenter
+                            End If
                         Next
                         .Item(fRow, "CoverID") = itemKind
                         .Item(fRow, "Name") = ThatsNull(.Item(fRow, "Name")) & "(下段)"
