@@ -19,7 +19,9 @@ Friend Class DialogOption
 	Private Sub cmdClearBackPic_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClearBackPic.Click
 		On Error Resume Next
 		
+		Dim oldBackPic As Image = frmTop.imgBackPic.Image
 		frmTop.imgBackPic.Image = Nothing
+		If oldBackPic IsNot Nothing Then oldBackPic.Dispose()
 		frmTop.RefreshPaper()
 		
 		If Err.Number <> 0 Then
@@ -63,7 +65,9 @@ Friend Class DialogOption
 				If ThatsNull(CommonDialog.FileName).Length > 0 Then
 					' Image.FromFile keeps the picture file open for as long as the image is in
 					' use.
+					Dim oldBackPic As Image = frmTop.imgBackPic.Image
 					frmTop.imgBackPic.Image = Image.FromFile(CommonDialog.FileName)
+					If oldBackPic IsNot Nothing AndAlso oldBackPic IsNot frmTop.imgBackPic.Image Then oldBackPic.Dispose()
 					frmTop.RefreshPaper()
 				End If
 			End If

@@ -129,7 +129,9 @@ Partial Friend Class FormTop
         gbLoadedInputText = False
         Call DragEnd()
 
+        Dim oldBackPic As Image = imgBackPic.Image
         imgBackPic.Image = Nothing
+        If oldBackPic IsNot Nothing Then oldBackPic.Dispose()
         Call InitUndoEditData()
 
         '表紙をロード
