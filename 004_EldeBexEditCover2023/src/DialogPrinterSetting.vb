@@ -98,7 +98,7 @@ Public Class DialogPrinterSetting
 
         Dim lRes As Boolean = ShowPrinterProperty()
         If lRes = False Then
-            If moPreviewPane.PrinterSettings.PrinterName <> ComboBox1.Text Then
+            If moPreviewPane.PrinterSettings.PrinterName <> sPrinterName Then
                 ' 失敗したら、元に戻す
                 moPreviewPane.PrinterSettings.PrinterName = sPrinterName
             End If
@@ -139,7 +139,7 @@ Public Class DialogPrinterSetting
             DevModeIn = ClassHandleNativeMethodsPrinter.GlobalLock(hDevMode)
 
             ' DEVMODEを入れるメモリを確保
-            Dim pDevMode As IntPtr = Marshal.AllocCoTaskMem(size)
+            Dim pDevMode As IntPtr = Marshal.AllocHGlobal(size)
 
             Try
                 ' プロパティダイアログを表示する
@@ -162,7 +162,7 @@ Public Class DialogPrinterSetting
                 ' unlocked first and then freed.
                 ClassHandleNativeMethodsPrinter.GlobalFree(hDevMode)
                 ' pDevMode is freed here on every path, so it must not be used after this block.
-                Marshal.FreeCoTaskMem(pDevMode)
+                Marshal.FreeHGlobal(pDevMode)
             End Try
         Finally
             ' プリンタを閉じる
