@@ -675,9 +675,9 @@ Partial Friend Class FormTop
                     ReDim mtSelectCtrNo(0)
                     Select Case ClassifyKind(nKind)
                         Case genumCoverItemKind.eTextDB
-                            ' The edited text is stored under the eMitumori type, and Data is then
+                            ' The edited text is stored under the eNothing type, and Data is then
                             ' read back under eNothing.
-                            gclsCover.Value(nKind, nFlg, 0, 0, genumCoverSyoruiType.eMitumori, genumHeadSyoruiType.eNothing) = uTextBoxs(nSelect).Text(0)
+                            gclsCover.Value(nKind, nFlg, 0, 0, genumCoverSyoruiType.eNothing, genumHeadSyoruiType.eNothing) = uTextBoxs(nSelect).Text(0)
                             uCovers(nSelectCtr).Data = gclsCover.Value(nKind, nFlg, 0, 0, genumCoverSyoruiType.eNothing, genumHeadSyoruiType.eNothing)
                         Case genumCoverItemKind.eText
                             uCovers(nSelectCtr).Data = uTextBoxs(nSelect).Text(0)
