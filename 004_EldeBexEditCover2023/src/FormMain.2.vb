@@ -8,13 +8,13 @@ Partial Friend Class FormMain
 	'保存
 	Friend Sub mnuFileSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileSave.Click
 		' Under On Error Resume Next a failing step is skipped and the rest still runs. If
-		' SaveCover fails, the completion message still shows and the need-save flags below are
-		' still cleared.
+		' SaveCover fails, a failure message shows and the need-save flags below are kept.
 		On Error Resume Next
 		Dim sBuf As String
 		Dim sTitle As String
 		Dim nSyorui As Integer
 		Dim nInput As Integer
+		Dim bSaved As Boolean
 
 		Select Case geAppMode
 			Case genumAppMode.eDesign
@@ -46,9 +46,11 @@ Partial Friend Class FormMain
 						Cursor = Cursors.WaitCursor
 						dlgStyle.SaveTitle(frmTool.txtStyleName.Text)
 						ShowInfo(dlgStyle.StyleLongName & "を保存中...")
+						Err.Clear()
 						frmTop.SaveCover(dlgStyle.Normal, dlgStyle.Ptn1, dlgStyle.Ptn2, dlgStyle.Ptn3)	 '表紙１書式保存
+						bSaved = (Err.Number = 0)
 						ShowInfo("")
-						MsgBox("上書き保存が完了しました", 0 , "確認メッセージ")
+						If bSaved Then MsgBox("上書き保存が完了しました", 0 , "確認メッセージ") Else MsgBox("保存できませんでした", 0 , "確認メッセージ")
 					Case 1		'保存先を選択
 						' Lists the standard slots of the current kind (Flg equals Ptn3) in Ptn1
 						' order. The button order therefore follows slot order.
@@ -71,17 +73,20 @@ Partial Friend Class FormMain
 								Using frm As New DialogButtons
 									nInput = frm.ShowForm("書式の保存（保存書式の選択）", "保存先を選択してください。", sTitle & ",キャンセル（保存しない）")
 								End Using
-								' A button index of 0 to 4 is accepted and saved to slot index+1;
+								' A slot button index (below the cancel index nSyorui - 1) is
+								' accepted and saved to slot index+1;
 								' for example, the third button (index 2) saves to slot 3.
-								If nInput < 5 Then
+								If nInput < nSyorui - 1 Then
 									Cursor = Cursors.WaitCursor
 									ShowInfo("保存中...")
 									nSyorui = nInput + 1
 									' Always saved as a standard style (Normal = True), whatever
 									' dlgStyle.Normal holds.
+									Err.Clear()
 									frmTop.SaveCover(True, nSyorui, dlgStyle.Ptn2, dlgStyle.Ptn3)	 '表紙１書式保存
+									bSaved = (Err.Number = 0)
 									ShowInfo("")
-									MsgBox("保存が完了しました", 0 , "確認メッセージ")
+									If bSaved Then MsgBox("保存が完了しました", 0 , "確認メッセージ") Else MsgBox("保存できませんでした", 0 , "確認メッセージ")
 								End If
 							End If
 							rs.Dispose()
@@ -115,9 +120,11 @@ Partial Friend Class FormMain
 									' Button index n saves to user slot n+11; for example, the
 									' second button (index 1) saves to slot 12.
 									nSyorui = nInput + 11
+									Err.Clear()
 									frmTop.SaveCover(True, nSyorui, dlgStyle.Ptn2, dlgStyle.Ptn3)	 '表紙単票書式保存
+									bSaved = (Err.Number = 0)
 									ShowInfo("")
-									MsgBox("保存が完了しました", 0 , "確認メッセージ")
+									If bSaved Then MsgBox("保存が完了しました", 0 , "確認メッセージ") Else MsgBox("保存できませんでした", 0 , "確認メッセージ")
 								End If
 							End If
 							rs.Dispose()
@@ -126,14 +133,15 @@ Partial Friend Class FormMain
 
 			' In print mode only the messages are shown; nothing is written here.
 			Case genumAppMode.ePrint
+				bSaved = True
 				ShowInfo(dlgStyle.StyleLongName & "を保存中...")
 				ShowInfo("")
 				MsgBox("保存が完了しました", 0 , "確認メッセージ")
 		End Select
 		ShowInfo("")
 
-		' Runs after every path, including cancel, so all three need-save flags are cleared.
-		glNeedSave0 = 0 : glNeedSave1 = 0 : glNeedSave2 = 0
+		' All three need-save flags are cleared only when a save completed.
+		If bSaved Then glNeedSave0 = 0 : glNeedSave1 = 0 : glNeedSave2 = 0
 		Cursor = Cursors.Default
 		If Err.Number Then Err.Clear()
 	End Sub

@@ -433,6 +433,13 @@ Public Class JobTests
     Public Sub SaveToAnotherSlotWritesThatStyle()
         Using ui As New Ui
             Start(ui)
+            ' Cancel in the slot list saves nothing, so the change stays unsaved.
+            Click(Item(99))
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Right))
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "保存先を選択"))
+            ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "キャンセル"))
+            frmMain.mnuFileSave_Click(Nothing, EventArgs.Empty)
+            Assert.Equal(1, glNeedSave0)
             ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "保存先を選択"))
             ui.OnDialog(Of DialogButtons)(Sub(d) ClickButton(d, "表紙3横"))
             frmMain.mnuFileSave_Click(Nothing, EventArgs.Empty)
