@@ -127,6 +127,8 @@ Partial Friend Class FormMain
 
         If gclsCover(0) <> genumHeadSyoruiType.eNothing Then
             With cboSyoruiHead0
+                Me.lblSyoruiHead0.Visible = True
+                .Visible = True
 
                 If bSelected = True Then
                     If (.Items.Count > 0) Then
