@@ -591,9 +591,10 @@ Friend Class FormPrint
         On Error Resume Next
 
         With doc
-            ' The document-type check applies only when Kind is eLine. Any other kind reaching
-            ' here always prints.
+            ' SData5 = 2 is never printed. The document-type check applies only when Kind is
+            ' eLine. Any other kind with values 11 to 16 always prints.
             Select Case uCoverTarget.SData5
+                Case 2 : Exit Sub
                 Case 11 : If uCoverTarget.Kind = genumCoverItemKind.eLine And gclsCover.CoverSyorui <> genumCoverSyoruiType.eAll Then Exit Sub
                 Case 12 : If uCoverTarget.Kind = genumCoverItemKind.eLine And gclsCover.CoverSyorui <> genumCoverSyoruiType.eSeikyu Then Exit Sub
                 Case 13 : If uCoverTarget.Kind = genumCoverItemKind.eLine And gclsCover.CoverSyorui <> genumCoverSyoruiType.eTyumon Then Exit Sub
