@@ -278,7 +278,7 @@ Friend Class FormProp
             ' Flags 1 and 4 hide the visibility row for database text items.
             If nFlg = 1 Or nFlg = 4 Then bHide = True
             .Rows(mtValue(5).Row).Height = MyClass.GetBlnToHeight(eSyubetu = mdlMain.genumCoverItemKind.eLine Or eSyubetu = mdlMain.genumCoverItemKind.eGridT Or eSyubetu = mdlMain.genumCoverItemKind.ePicture)
-            .Rows(mtValue(16).Row).Height = MyClass.GetBlnToHeight(eSyubetu) 'eLineStyle
+            .Rows(mtValue(16).Row).Height = MyClass.GetBlnToHeight(eSyubetu <> mdlMain.genumCoverItemKind.eLine) 'eLineStyle
             .Rows(mtValue(6).Row).Height = MyClass.GetBlnToHeight(eSyubetu = mdlMain.genumCoverItemKind.eLine Or eSyubetu = mdlMain.genumCoverItemKind.eTextDB Or eSyubetu = mdlMain.genumCoverItemKind.eGridT) 'eData
             .Rows(mtValue(21).Row).Height = MyClass.GetBlnToHeight((eSyubetu = mdlMain.genumCoverItemKind.eTextDB And Not bHide) Or eSyubetu = mdlMain.genumCoverItemKind.eGridT Or eSyubetu = mdlMain.genumCoverItemKind.ePicture)
             .Rows(mtValue(7).Row).Height = MyClass.GetBlnToHeight(eSyubetu = mdlMain.genumCoverItemKind.eLine Or eSyubetu = mdlMain.genumCoverItemKind.eGridT Or eSyubetu = mdlMain.genumCoverItemKind.ePicture) 'eFont
@@ -514,15 +514,15 @@ END_PROC:
 				v(0) = Me.grid.Item(e.Row, e.Col)
 				' Line style and bold exclude each other. A nonzero style clears bold, and a
 				' nonzero bold resets the style to 0.
-				If mdlProc.ThatsNullInt(v(0)) Then p(1) = mdlMain.genumCovProp.eFontBold : v(1) = False
+				If mdlProc.ThatsNullInt(GetComboListToItem(mtValue(16).ComboList, mtValue(16).ComboItem, mdlProc.ThatsNull(v(0)))) Then p(1) = mdlMain.genumCovProp.eFontBold : v(1) = False
 			Case mdlMain.genumCovProp.eFontBold
 				v(0) = Me.grid.Item(e.Row, e.Col)
-				If mdlProc.ThatsNullInt(v(0)) Then p(1) = mdlMain.genumCovProp.eLineStyle : v(1) = 0
+				If mdlProc.ThatsNullInt(GetComboListToItem(mtValue(9).ComboList, mtValue(9).ComboItem, mdlProc.ThatsNull(v(0)))) Then p(1) = mdlMain.genumCovProp.eLineStyle : v(1) = 0
 			Case mdlMain.genumCovProp.eProtect
 				v(0) = Me.grid.Item(e.Row, e.Col)
 				Dim nKind As Integer = mdlProc.ThatsNullInt(mtValue(5).Value)
-				Dim nFlg As Integer = mdlProc.ThatsNullInt(v(0))
-				Dim bProtect As Boolean = mdlProc.ThatsNullBln((mtValue(25).Value), False)
+				Dim nFlg As Integer = mdlProc.ThatsNullInt(mtValue(4).Value)
+				Dim bProtect As Boolean = mdlProc.ThatsNullBln(GetComboListToItem(mtValue(25).ComboList, mtValue(25).ComboItem, mdlProc.ThatsNull(v(0))), False)
 				Call SetForeColor(nKind, nFlg, bProtect)
 			Case mdlMain.genumCovProp.eFont, mdlMain.genumCovProp.eFontSize
 				v(0) = Me.grid.Item(e.Row, e.Col)
@@ -1230,7 +1230,7 @@ LEXIT:
 					lMin = 0
 					lMax = _
 						  mdlProc.GetScalePixelsToTwips(((mdlMain.frmTop.picPaper.ClientRectangle.Height) / mdlMain.gcZoomEditPer)) - _
-						  mdlProc.GetScaleMmToPixels(mdlProc.ThatsNullNum(mdlMain.dlgOption.GetOption(genumPrintOption.eMarginBottom))) - _
+						  mdlProc.GetScalePixelsToTwips(mdlProc.GetScaleMmToPixels(mdlProc.ThatsNullNum(mdlMain.dlgOption.GetOption(genumPrintOption.eMarginBottom)))) - _
 						  mdlProc.GetScalePixelsToTwips(20)
 				End If
 			Case mdlMain.genumCovProp.eX2Twip

@@ -135,6 +135,14 @@ Public Class JobTests
             Assert.True(EditCell(Ctl(Of C1FlexGrid)(frmProp, "grid"), 18, 2, "20"))
             Assert.Equal(20.0F, u.FontSize)
             Assert.Equal(1, glNeedSave0 + glNeedSave1)
+            ' For a line, a broken style and a bold (thick) line exclude each other.
+            Dim line = Item(0, 2)
+            Click(line)
+            Dim g = Ctl(Of C1FlexGrid)(frmProp, "grid")
+            Assert.True(EditCell(g, 20, 2, "はい"))
+            Assert.True(EditCell(g, 23, 2, "破線"))
+            Assert.Equal(1, CInt(line.Value(genumCovProp.eLineStyle)))
+            Assert.False(line.FontBold)
             Quit()
         End Using
     End Sub
