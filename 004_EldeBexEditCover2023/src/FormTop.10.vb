@@ -54,6 +54,9 @@ Partial Friend Class FormTop
         nRetCode = 0
         For i = 1 To Len(sWord)
             sDat = Mid(sWord, i, 1)
+            ' Spaces and line breaks draw nothing in any font, so they count as found.
+            If Char.IsWhiteSpace(sDat, 0) Then nRetCode += 1 : Continue For
+            g.Clear(Color.White)
             g.DrawString(sDat, datFont, Brushes.Black(), 0, 0)
             datWidth = GetTextWidth(sDat, datFont)
             datHeight = GetTextHeight(sDat, datFont)
@@ -62,7 +65,7 @@ Partial Friend Class FormTop
             ' nRetCode.
             For j = 0 To datWidth
                 For k As Integer = 0 To datHeight
-                    If bmpA.GetPixel(j, k) <> Color.White Then
+                    If bmpA.GetPixel(j, k).ToArgb() <> Color.White.ToArgb() Then
                         nRetCode += 1
                         bFind = True
                         Exit For
@@ -73,6 +76,7 @@ Partial Friend Class FormTop
         Next
         g.Dispose()
         bmpA.Dispose()
+        datFont.Dispose()
         '
         '見つかったドット数と
         '検索文字数が
@@ -247,7 +251,7 @@ Partial Friend Class FormTop
                         AddUCover(ThatsNullInt(.GetData(i, 10)) +
                                     3 + lX,
                                   ThatsNullInt(.GetData(i, 11)) +
-                                    3 + lX,
+                                    3 + lY,
                                   lCurrentCtrNo,
                                   nAddX)
                         '論理座標が欲しい
