@@ -550,6 +550,12 @@ Partial Friend Class FormTop
 
             End Select
 
+            ' A drag cancelled with Escape writes nothing back to the item.
+            If Not mbDragState Then
+                bX = False
+                bY = False
+            End If
+
             ' This is the position before CheckSize, compared further down to decide whether the
             ' control must be moved.
             Dim wLeft As Integer = mcDragRect.LeftPos
@@ -562,7 +568,7 @@ Partial Friend Class FormTop
             End If
 
             ' For items of kind 0, the direction chosen during the drag is stored in Align.
-            If ThatsNullInt(aCopy.Kind) = 0 Then
+            If ThatsNullInt(aCopy.Kind) = 0 AndAlso mbDragState Then
                 aCopy.Align = shpDrag.Muki
             End If
 

@@ -122,6 +122,13 @@ Public Class JobTests
             Xdo($"mousemove {p.X} {p.Y} mousedown 1")
             Xdo($"mousemove {p.X + 40} {p.Y} mouseup 1")
             Assert.InRange(u.Width - w, 20, 40) ' 40 px, snapped down to the 5 mm grid
+            ' Escape during a handle drag cancels it: the item keeps its size.
+            w = u.Width
+            p = edge.PointToScreen(New Point(1, 1))
+            Xdo($"mousemove {p.X} {p.Y} mousedown 1")
+            Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Escape))
+            Xdo($"mousemove {p.X + 40} {p.Y} mouseup 1")
+            Assert.Equal(w, u.Width)
             Quit()
         End Using
     End Sub
