@@ -122,7 +122,7 @@ Partial Friend Class FormTop
                     ' The text box shares the cover's index, so uTextBoxs(i) belongs to
                     ' uCovers(i). Slot 0 of both is never filled by this loop.
                     t = i
-                    If t > uTextBoxs.Length Then
+                    If t >= uTextBoxs.Length Then
                         MakeUTextBoxInstance(t)
                     End If
                     With uTextBoxs(t)
@@ -132,6 +132,8 @@ Partial Friend Class FormTop
                         .FontBold = uCovers(i).FontBold
                         .ParentControlIndex = i
 
+                        s(0) = ""
+                        s(1) = ""
                         Select Case ThatsNullInt(uCovers(i).Kind)
                             Case genumCoverItemKind.eText
                                 uTextBoxs(t)(1) = False
@@ -221,7 +223,7 @@ Partial Friend Class FormTop
                 Case genumCoverItemKind.eBuf, genumCoverItemKind.eText, genumCoverItemKind.eZenhanText, genumCoverItemKind.eKouhanText
                 Case Else
                     t = i
-                    If t > uTextBoxs.Length Then
+                    If t >= uTextBoxs.Length Then
                         MakeUTextBoxInstance(t)
                     End If
                     With uTextBoxs(t)
@@ -647,6 +649,7 @@ Partial Friend Class FormTop
 
                     If mtSelectCtrNo(i).IsCurrent Then
                         currentUCover.ItemZOrder = -2
+                        j = i
                     Else
                         currentUCover.ItemZOrder = -1
                     End If
