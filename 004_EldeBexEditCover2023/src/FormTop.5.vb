@@ -368,6 +368,9 @@ Partial Friend Class FormTop
 
         ' Every row of the pattern is deleted, then all items are inserted again, so items removed
         ' in the editor disappear from the table.
+        On Error GoTo 0
+        clsDb.ClearErr()
+
         sSQL = "DELETE * "
         sSQL = sSQL & "FROM 印刷 "
         sSQL = sSQL & "WHERE [Ptn1]=" & nPtn1 & " AND " & "[Ptn2]=" & nPtn2 & " AND " & "[Ptn3]=" & nPtn3 & ";"
@@ -491,6 +494,8 @@ Partial Friend Class FormTop
             clsDb.AddUpdate()   '印刷
 
         Next nCtr
+        ' clsDb records a failed insert instead of raising it, so it is raised here for the caller.
+        If clsDb.GetLastErrNumber <> 0 Then Err.Raise(clsDb.GetLastErrNumber, , clsDb.GetLastErrDescription)
 
         If Err.Number Then Err.Clear()
 
