@@ -68,11 +68,11 @@ Partial Friend Class FormTop
                         End Select
                     Case genumCovProp.eFont
                         ' A protected item only takes a font that CheckEnabledFont accepts for its
-                        ' Data. Otherwise the sub leaves before the value is recorded, and later
+                        ' Data. Otherwise the loop ends before the value is recorded, and later
                         ' selected items are not edited.
                         If cUCover.Protect = True Then
                             If Not CheckEnabledFont(ThatsNull(vValue), cUCover.Data) Then
-                                Exit Sub
+                                GoTo FinishEdit
                             End If
                         End If
                 End Select
@@ -145,6 +145,7 @@ Partial Friend Class FormTop
 
             End With
         Next
+FinishEdit:
         mbNoRefreshMode = False
 
         Call ShowprOp()
@@ -182,9 +183,10 @@ Partial Friend Class FormTop
 
     ''' <summary>
     ''' Writes the logo bytes of a cover row to a free temporary bitmap in the Cover folder and
-    ''' returns its path. It falls back to the Cover\ path named by the row's Data column in two
-    ''' cases: the Logo column can't be read as bytes, or the written file does not load as an
-    ''' image. It returns an empty string when the Cover folder does not exist.
+    ''' returns its path. It falls back to the Cover\ path named by the row's Data column in three
+    ''' cases: the Logo column can't be read as bytes, the temporary file can't be written, or the
+    ''' written file does not load as an image. It returns an empty string when the Cover folder
+    ''' does not exist.
     ''' </summary>
     Private Function SaveBinaryToFile(ByRef dr As DataRow) As String
         Dim strPath As String = ""
@@ -221,6 +223,7 @@ Partial Friend Class FormTop
             End If
         Catch
             If Err.Number Then Err.Clear()
+            Return gsAppPath & "Cover\" & ThatsNull(dr("Data"))
         End Try
 
         Dim img As Image = Nothing
