@@ -615,7 +615,7 @@ L0:
                 nX = p.X
                 nY = p.Y
                 With scrH
-                    If nX > Left + Width - wSB * 2 Then
+                    If nX > ClientSize.Width - wSB * 2 Then
                         ' Maximum-LargeChange+1 is the highest value a Windows Forms scroll bar
                         ' reaches by user scrolling, so the value is kept at or below it.
                         If .Value < .Maximum - .LargeChange + 1 Then
@@ -627,7 +627,7 @@ L0:
                             bMove = True
                         End If
                     Else
-                        If nX < Left + wSB Then
+                        If nX < wSB Then
                             If .Value > 0 Then
                                 If .Value - .SmallChange >= 0 Then
                                     .Value = .Value - .SmallChange
@@ -640,7 +640,7 @@ L0:
                     End If
                 End With
                 With scrV
-                    If nY > Top + Height - wSB * 2 Then
+                    If nY > ClientSize.Height - wSB * 2 Then
                         If .Value < .Maximum - .LargeChange + 1 Then
                             If .Value + .SmallChange < .Maximum - .LargeChange + 1 Then
                                 .Value = .Value + .SmallChange
@@ -650,7 +650,7 @@ L0:
                             End If
                         End If
                     Else
-                        If nY < Top + wSB Then
+                        If nY < wSB Then
                             If .Value > 0 Then
                                 If .Value - .SmallChange > 0 Then
                                     .Value = .Value - .SmallChange
