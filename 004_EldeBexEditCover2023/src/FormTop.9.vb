@@ -152,6 +152,7 @@ Partial Friend Class FormTop
                         .Item(lCount, "CtrID") = uTmpCover.ID      'コントロールのIDをセットする
 
                         '追加時は特に設定する値は無し
+                        lCount += 1
                     Next  'For idx = 1 To mtSelectCtrNo.Length - 1
 
                 Case genumUndoFlag.eUndoDelCtr
