@@ -1312,14 +1312,15 @@ Friend Class UserCover
                         If mbFontBold Then fstyle = fstyle Or FontStyle.Bold
                         If mbFontItalic Then fstyle = fstyle Or FontStyle.Italic
 
-                        Dim fontData = New Font(msFont, mwFontSize, fstyle)
+                        Using fontData = New Font(msFont, mwFontSize, fstyle)
 
-                        ' A protected text item is widened to the measured width of its data at
-                        ' the new size. Its height is reset to 0 so it is recomputed from the
-                        ' text.
-                        If mcX2 < mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), fontData) Then
-                            Me.Value(mdlMain.genumCovProp.eX2) = mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), fontData)
-                        End If
+                            ' A protected text item is widened to the measured width of its data at
+                            ' the new size. Its height is reset to 0 so it is recomputed from the
+                            ' text.
+                            If mcX2 < mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), fontData) Then
+                                Me.Value(mdlMain.genumCovProp.eX2) = mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), fontData)
+                            End If
+                        End Using
 
                         If mcY2 <> 0 Then
                             Me.Value(mdlMain.genumCovProp.eY2) = 0
@@ -1330,7 +1331,7 @@ Friend Class UserCover
 
             Select Case eProperty
 
-                Case mdlMain.genumCovProp.eData, mdlMain.genumCovProp.eFont, mdlMain.genumCovProp.eFontBold, mdlMain.genumCovProp.eFontItalic
+                Case mdlMain.genumCovProp.eData, mdlMain.genumCovProp.eFont, mdlMain.genumCovProp.eFontBold, mdlMain.genumCovProp.eFontItalic, mdlMain.genumCovProp.eFontSize
 
                     ' Font is rebuilt only when a font name is set and the size is not 0.
                     ' Otherwise the previous Font stays.
@@ -1683,7 +1684,9 @@ Friend Class UserCover
                     ' Files of 2 bytes or less are not decoded.
                     If stm.Length > 2 Then
 
-                        img.Image = Drawing.Image.FromStream(stm)
+                        Using srcImg As Drawing.Image = Drawing.Image.FromStream(stm)
+                            img.Image = New Bitmap(srcImg)
+                        End Using
 
                     End If
                 End Using
@@ -2253,9 +2256,9 @@ Friend Class UserCover
             Case Else
                 If eProperty = mdlMain.genumCovProp.eX2Twip Then
 
-                    If lValue < mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), Font) Then
+                    If lValue < mdlProc.GetScalePixelsToTwips(mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), Font)) Then
 
-                        lValue = mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), Font)
+                        lValue = mdlProc.GetScalePixelsToTwips(mdlMeasureText.GetTextWidth(mdlProc.ThatsNull(msData), Font))
                         Beep()
 
                     End If
@@ -2359,7 +2362,7 @@ Friend Class UserCover
 
         On Error Resume Next
 
-        If Len(msBmpFile) > 0 Then
+        If Len(msBmpFile) > 0 AndAlso img.Image IsNot Nothing Then
 
             BmpName = IO.Path.GetFileName(msBmpFile)
 
@@ -2630,24 +2633,25 @@ Friend Class UserCover
         ' 文字の描画
         twLeft = 0
 
-        Dim fontData = New Font(msDefaultFont, 9 * mcZoomPer)
+        Using fontData = New Font(msDefaultFont, 9 * mcZoomPer)
 
-        For m = 0 To UBound(lColWidth)
+            For m = 0 To UBound(lColWidth)
 
-            ' テキスト幅の取得
-            lTextWidth = mdlMeasureText.GetTextWidth(sColText(m), fontData) * mcZoomPer
+                ' テキスト幅の取得
+                lTextWidth = mdlMeasureText.GetTextWidth(sColText(m), fontData)
 
-            ' テキスト高さの取得
-            lTextHeight = mdlMeasureText.GetTextHeight(sColText(m), fontData)
-
-
-            ' 文字の描画
-            gra.DrawString(sColText(m), fontData, Drawing.Brushes.Black, nStandLeft + (twLeft + lColWidth(m) / 2 - lTextWidth / 2), nStandTop + (lHeight - lTextHeight) / 2)
-
-            twLeft = twLeft + lColWidth(m)
+                ' テキスト高さの取得
+                lTextHeight = mdlMeasureText.GetTextHeight(sColText(m), fontData)
 
 
-        Next
+                ' 文字の描画
+                gra.DrawString(sColText(m), fontData, Drawing.Brushes.Black, nStandLeft + (twLeft + lColWidth(m) / 2 - lTextWidth / 2), nStandTop + (lHeight - lTextHeight) / 2)
+
+                twLeft = twLeft + lColWidth(m)
+
+
+            Next
+        End Using
 
 
         If Err.Number <> 0 Then
@@ -2840,7 +2844,10 @@ Friend Class UserCover
 
                 End If
 
+                Dim oldRegion As Drawing.Region = Region
                 Region = New Region(gPath)
+                gPath.Dispose()
+                If oldRegion IsNot Nothing Then oldRegion.Dispose()
 
             Case Else
 
@@ -2886,7 +2893,10 @@ Friend Class UserCover
                 gPath.AddRectangle(New Rectangle(x2 - x1, 1 + x1, 1 + x1, y2 - 1 - y1))
                 gPath.AddRectangle(New Rectangle(0, y2 - x1, x2 + 1, 1 + x1))
 
+                Dim oldRegion As Drawing.Region = Region
                 Region = New Region(gPath)
+                gPath.Dispose()
+                If oldRegion IsNot Nothing Then oldRegion.Dispose()
 
         End Select
 
@@ -3063,7 +3073,7 @@ Friend Class UserCover
                 ' Text taller than the box is cut to the most lines whose height fits.
                 ' GetTextLines appends the rest to the last kept line with spaces. When not even
                 ' two lines fit, one line is kept.
-                If mdlMeasureText.GetTextHeight(sData, skyFont) * mcZoomPer > mcY2ShowPos Then
+                If mdlMeasureText.GetTextHeight(sData, skyFont) > mcY2ShowPos Then
                     lLines = CheckTextLines(sData)
 
                     If lLines > 1 Then
@@ -3074,7 +3084,7 @@ Friend Class UserCover
 
                             ' A string of i - 1 CR characters is measured, so the fit test depends
                             ' on the line count, not on the line contents.
-                            If mdlMeasureText.GetTextHeight(New String(ControlChars.Cr, i - 1), skyFont) * mcZoomPer <= mcY2ShowPos Then
+                            If mdlMeasureText.GetTextHeight(New String(ControlChars.Cr, i - 1), skyFont) <= mcY2ShowPos Then
                                 Exit For
                             End If
 
@@ -3311,7 +3321,7 @@ Friend Class UserCover
         End If
 
         skyBrush.Dispose()
-        skyFont.Dispose()
+        If skyFont IsNot Font Then skyFont.Dispose()
 
         mbNotPaint = False
 
