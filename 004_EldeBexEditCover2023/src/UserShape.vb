@@ -108,6 +108,7 @@ Friend Class UserShape
         Dim nX2 As Integer
         Dim nY2 As Integer
         Dim gp As GraphicsPath
+        Dim rgnOld As Region = Me.Region
         Select Case meLineFlg
             Case mdlMain.genumCoverItemLineFlg.eLine
                 nX = n1
@@ -231,6 +232,8 @@ Friend Class UserShape
                 gp.AddRectangle(New Rectangle(nX1, nY1 + nH - 1, nW, 1))
                 Me.Region = New Region(gp)
         End Select
+        If rgnOld IsNot Nothing AndAlso rgnOld IsNot Me.Region Then rgnOld.Dispose()
+        If gp IsNot Nothing Then gp.Dispose()
 
         mbResizing = False
         If Err.Number Then Err.Clear()
