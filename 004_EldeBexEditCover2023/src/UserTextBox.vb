@@ -16,6 +16,7 @@ Friend Class UserTextBox
     Private meMode As genumUserTextMode
     Private mlSourceCtrWidth As Integer
     Private mlSourceCtrHeight As Integer
+    Private mlAddedWidth As Integer
     Private mnMeIndex As Integer
     Private mnParentControlIndex As Integer
 
@@ -71,10 +72,10 @@ Friend Class UserTextBox
         Set(ByVal Value As Boolean)
             On Error Resume Next
             mbMultiLine = Value
-            ' mbTextVisible is not updated here. After switching back to single-line, both fields
-            ' are shown, but the layout still follows the stored flags.
-            txt0.Visible = Not Value
-            txt1.Visible = Not Value
+            ' mbTextVisible is not updated here. After switching back to single-line, each field
+            ' is shown only if its stored flag says so, matching the layout.
+            txt0.Visible = mbTextVisible(0) AndAlso Not Value
+            txt1.Visible = mbTextVisible(1) AndAlso Not Value
             txt2.Visible = Value
 
             uTextBox_Resize(Me, New System.EventArgs)
@@ -341,10 +342,10 @@ Friend Class UserTextBox
         Dim sText As String
         txt = TryCast(sender, TextBox)
         sText = ThatsNull(txt.Text)
-        If Not txt.Equals(txt0) Then
+        If txt.Equals(txt0) Then
             RaiseEvent Change(Me, New UserTextChangeEventArgs(0, sText))
         Else
-            If Not txt.Equals(txt1) Then
+            If txt.Equals(txt1) Then
                 RaiseEvent Change(Me, New UserTextChangeEventArgs(1, sText))
             Else
                 RaiseEvent Change(Me, New UserTextChangeEventArgs(0, sText))
@@ -384,7 +385,7 @@ Friend Class UserTextBox
         uTextBox_Resize(Me, New System.EventArgs)
         If Err.Number <> 0 Then Err.Clear()
     End Sub
-    Private Sub uTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub uTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown, txt0.KeyDown, txt1.KeyDown, txt2.KeyDown
         On Error Resume Next
 
         ' Escape is acted on only in eDesign mode. It leaves that mode, which hides the close
@@ -414,7 +415,8 @@ Friend Class UserTextBox
             Exit Sub
         End If
         mbResizing = True
-        ' When no source size has been set (zero), the control's own size is used. Either way 4 is
+        ' When no source size has been set (zero), the control's own size is used (for the width,
+        ' less what the previous layout added). Either way 4 is
         ' added: a source of 100 x 19 gives fields 104 wide and 23 high.
         If mlSourceCtrHeight = 0 Then
             lZero2 = Height()
@@ -426,7 +428,7 @@ Friend Class UserTextBox
         Else
             lHeight = lZero2 + 4
         End If
-        If mlSourceCtrWidth = 0 Then lLeft1 = Width Else lLeft1 = mlSourceCtrWidth
+        If mlSourceCtrWidth = 0 Then lLeft1 = Width - mlAddedWidth Else lLeft1 = mlSourceCtrWidth
         If lLeft1 < 0 Then lWidth = 0 Else lWidth = lLeft1 + 4
         ' The extra width grows by 20 for the close button in eDesign mode and by the scroll bar
         ' width when multi-line. The control becomes lWidth plus this extra, for example 104 + 20
@@ -436,6 +438,7 @@ Friend Class UserTextBox
         End If
         If mbMultiLine Then lLeft2 = lLeft2 + SystemInformation.VerticalScrollBarWidth   '// +縦スクロールバー
         l2WayHeight = lWidth + lLeft2
+        mlAddedWidth = l2WayHeight - lLeft1
         If mbMultiLine = True Then
             txt2.SetBounds(0, 0, lWidth + SystemInformation.VerticalScrollBarWidth, lHeight)
             SetBounds(Left, Top, l2WayHeight, txt2.Height)
