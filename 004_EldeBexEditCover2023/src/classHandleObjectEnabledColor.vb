@@ -103,7 +103,8 @@ Friend Class classHandleObjectEnabledColor
                                    c.Enabled = bEnabled
                                    bFind = True
                                Case menumObjectType.eLabel
-                                   If c.Appearance = 1 Then
+                                   If CType(c, Label).FlatStyle = FlatStyle.Flat Or _
+                                       CType(c, Label).FlatStyle = FlatStyle.Standard Then
                                        SetEnabledControl(c, bEnabled)
                                        bFind = True
                                    End If
@@ -155,7 +156,7 @@ Friend Class classHandleObjectEnabledColor
                            '親と子を見つけた
                            Select Case GetObjectType(c)
                                Case menumObjectType.eFrame
-                                   SetEnabledChildFindControls(c, ctrParent, bEnabled)
+                                   SetEnabledChildFindControls(c, c, bEnabled)
                                    c.Enabled = bEnabled
                                    bFind = True
                                Case menumObjectType.eCombo, menumObjectType.eText, menumObjectType.eOption, menumObjectType.eListBox, menumObjectType.eNumericUpDown
@@ -634,7 +635,7 @@ Friend Class classHandleObjectEnabledColor
 			GetObjectType = menumObjectType.eDoNothing
 		ElseIf Left(strTmp, 3) = "opt" Then 
 			GetObjectType = menumObjectType.eOption
-		ElseIf strTmp.Length > 0 Then 
+		Else
 			GetObjectType = menumObjectType.eDoNothing
 		End If
 
