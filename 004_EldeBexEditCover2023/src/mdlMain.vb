@@ -237,10 +237,9 @@ ErrorTrap:
         Dim sYear As String = gclsDbSet.ExecuteScalarString("SELECT SetName FROM Environ WHERE [ID]=61;")
 
         Dim nYear As Integer
-        ' Only a setting longer than four characters is read, and only its first four characters
-        ' count: "2023/04" gives 2023, while a bare "2023" is skipped and falls to the
-        ' current-year branch.
-        If (ThatsNull(sYear).Length > 4) Then
+        ' Only a setting of at least four characters is read, and only its first four characters
+        ' count: "2023/04" gives 2023, and a bare "2023" gives 2023 as well.
+        If (ThatsNull(sYear).Length >= 4) Then
             nYear = ThatsNullInt(sYear.Substring(0, 4))
         End If
 
