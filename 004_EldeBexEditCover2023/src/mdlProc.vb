@@ -2406,7 +2406,7 @@ ErrLine:
                     bOverflow = True
                 End If
             End If
-            If Len(sNewText) = 0 Then
+            If nCnt = 0 Then
                 sNewText = sLine(nCnt)
             Else
                 sNewText = sNewText & vbNewLine & sLine(nCnt)
