@@ -395,8 +395,10 @@ Friend Class dlgEditCri
             cRng = .GetCellRange(1, 1, 1, 3)
             .MergedRanges.Add(cRng)
 
-            cRng = .GetCellRange(2, 2, 2, 3)
-            .MergedRanges.Add(cRng)
+            If meCriKind <> menumCriKind.ePref Then
+                cRng = .GetCellRange(2, 2, 2, 3)
+                .MergedRanges.Add(cRng)
+            End If
 
             cRng = .GetCellRange(.Rows.Count - 1, 1, .Rows.Count - 1, 3)
             .MergedRanges.Add(cRng)
