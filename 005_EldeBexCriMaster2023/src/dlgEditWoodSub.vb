@@ -549,7 +549,7 @@ Friend Class dlgEditWoodSub
 							strTmp = My.Computer.Clipboard.GetText
 							' When the clipboard text has no tab, InStr returns 0 and the whole
 							' text is pasted.
-							strTmp = VB.Left(strTmp, Len(strTmp) - InStr(1, strTmp, vbTab))
+							If InStr(1, strTmp, vbTab) > 0 Then strTmp = VB.Left(strTmp, InStr(1, strTmp, vbTab) - 1)
 							
 							If strTmp <> "" Then
 								.StartEditing()
