@@ -139,8 +139,10 @@ Friend Class dlgEditWoodUser
             Next i
         Next n
 
-        mbResult = True
-        Me.DialogResult = DialogResult.OK
+        If Err.Number = 0 Then
+            mbResult = True
+            Me.DialogResult = DialogResult.OK
+        End If
 
         If Err.Number Then
             If gbStaffMode Then MsgBox(Err.Description, MsgBoxStyle.Critical, "cmdOK_Click")
