@@ -106,7 +106,7 @@ HANDLER:
 		On Error Resume Next
 		Dim msDir_Renamed As String
 		
-		If lst.Items.Count < 0 Then Exit Sub
+		If lst.Items.Count < 1 Then Exit Sub
 		
 		' MDBがVer5以降であるかをチェックする
 		msDir_Renamed = gsAppPath & "File\" & lst.Text & "\"

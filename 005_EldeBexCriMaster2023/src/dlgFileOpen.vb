@@ -155,7 +155,7 @@ Friend Class dlgFileOpen
 
         Dim vPath As String
 
-        If lst.Items.Count < 0 Then Exit Sub
+        If lst.Items.Count < 1 Then Exit Sub
 
         vPath = gsAppPath & "File\" & lst.Text & "\"
 
