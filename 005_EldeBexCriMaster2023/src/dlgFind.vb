@@ -835,7 +835,7 @@ L0:
 		sSql = sSql & "SELECT Cri_Base_Ind.県ID, Cri_Base_Ind.種別ID, Ken.BigName AS IND1, Cri_Base_Ind.BigName AS IND2, Cri_Base_Ind.MdlName AS IND3, Cri_Base.Code, Cri_Base.cName, Cri_Base.cStand, Cri_Base.cUnit "
 		sSql = sSql & "FROM (Cri_Base INNER JOIN Cri_Base_Ind ON (Cri_Base_Ind.種別ID = Cri_Base.種別ID) AND (Cri_Base.県ID = Cri_Base_Ind.県ID)) INNER JOIN Cri_Base_Ind AS Ken ON Cri_Base_Ind.県ID = Ken.県ID "
 		' Ken is the same index table restricted to 種別ID 0; it supplies IND1 for every row.
-		sSql = sSql & "Where KEN.種別ID = 0 " & Replace(sFindSQL, "WHERE", "AND")
+		sSql = sSql & "Where KEN.種別ID = 0 " & Replace(sFindSQL, "WHERE", "AND", 1, 1)
 		
 		' Ordering by 県ID, 種別ID and Index keeps rows of one index together, so a heading is added
 		' only when IND1, IND2 or IND3 changes.
