@@ -458,7 +458,7 @@ Friend Class dlgGomi
                         Case genumCriKind.eWood
                             '木造・上   なら、Woodyへ戻す,ダブりなら新しいコード 2020.06.02
 
-                            If sTab.Length = 15 Then
+                            If sCou.Length = 15 Then
                                 STB = "Woody_KB"
                             Else
                                 STB = "Woody"
@@ -475,22 +475,25 @@ Friend Class dlgGomi
                             End Using
                             If Len(sTab) > 0 Then
                                 ' とにかく追加してから
+                                Err.Clear()
                                 gclsDbCri.Execute("INSERT INTO " & STB & "(Code,HC,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
                                                   "Price6,Price7,Price8,Price9,Price10,Extra1,Extra2,PriceDay) VALUES(" &
-                                                  AddSingleQuote(sTab) & "," & ThatsNull(.Item(nRow, 2)) & "," & AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &
-                                                  ThatsNull(.Item(nRow, 6)) & "," & ThatsNull(.Item(nRow, 7)) & "," & ThatsNull(.Item(nRow, 8)) & "," & ThatsNull(.Item(nRow, 9)) & "," & ThatsNull(.Item(nRow, 10)) & "," &
-                                                  ThatsNull(.Item(nRow, 11)) & "," & ThatsNull(.Item(nRow, 12)) & "," & ThatsNull(.Item(nRow, 13)) & "," & ThatsNull(.Item(nRow, 14)) & "," & ThatsNull(.Item(nRow, 15)) & "," &
+                                                  AddSingleQuote(sTab) & "," & ToNullString(.Item(nRow, 2)) & "," & AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &
+                                                  ToNullString(.Item(nRow, 6)) & "," & ToNullString(.Item(nRow, 7)) & "," & ToNullString(.Item(nRow, 8)) & "," & ToNullString(.Item(nRow, 9)) & "," & ToNullString(.Item(nRow, 10)) & "," &
+                                                  ToNullString(.Item(nRow, 11)) & "," & ToNullString(.Item(nRow, 12)) & "," & ToNullString(.Item(nRow, 13)) & "," & ToNullString(.Item(nRow, 14)) & "," & ToNullString(.Item(nRow, 15)) & "," &
                                                   AddSingleQuote(.Item(nRow, 16)) & "," & AddSingleQuote(.Item(nRow, 17)) & "," & AddSingleQuote(.Item(nRow, 21)) & ");")
+                                If Err.Number = 0 Then
+                                    gclsDbBox.Execute("DELETE FROM Woody WHERE [Code]=" & AddSingleQuote(.Item(nRow, 1)))
+                                    .RemoveItem(nRow)
+                                    nRow = nRow - 1
+                                    gbNeedSave = True
+                                End If
                             End If
-                            gclsDbBox.Execute("DELETE FROM Woody WHERE [Code]=" & AddSingleQuote(.Item(nRow, 1)))
-                            .RemoveItem(nRow)
-                            nRow = nRow - 1
-                            gbNeedSave = True
 
                         Case Else
                             ' Millのデータの場合 戻すが、ここも新しいコードが必要 2020.06.02
                             Dim sChangeCode As String
-                            If sTab.Length = 15 Then
+                            If sCou.Length = 15 Then
                                 STB = "Cri_KB"
                             Else
                                 STB = "Cri"
@@ -514,19 +517,22 @@ Friend Class dlgGomi
                                 ' Column 18 holds Index. It is written to [Index], and column 20
                                 ' to ChangeCode.
                                 sChangeCode = ThatsNull(.Item(nRow, 18))
+                                Err.Clear()
                                 gclsDbCri.Execute("INSERT INTO " & STB & "(Code,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
                                                   "Price6,Price7,Price8,Price9,Price10,[Index],ChangeCode,PriceDay) VALUES(" &
                                                   AddSingleQuote(sTab) & "," &
                                                   AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &
-                                                  ThatsNull(.Item(nRow, 6)) & "," & ThatsNull(.Item(nRow, 7)) & "," & ThatsNull(.Item(nRow, 8)) & "," & ThatsNull(.Item(nRow, 9)) & "," & ThatsNull(.Item(nRow, 10)) & "," &
-                                                  ThatsNull(.Item(nRow, 11)) & "," & ThatsNull(.Item(nRow, 12)) & "," & ThatsNull(.Item(nRow, 13)) & "," & ThatsNull(.Item(nRow, 14)) & "," & ThatsNull(.Item(nRow, 15)) & "," &
+                                                  ToNullString(ThatsNull(.Item(nRow, 6))) & "," & ToNullString(ThatsNull(.Item(nRow, 7))) & "," & ToNullString(ThatsNull(.Item(nRow, 8))) & "," & ToNullString(ThatsNull(.Item(nRow, 9))) & "," & ToNullString(ThatsNull(.Item(nRow, 10))) & "," &
+                                                  ToNullString(ThatsNull(.Item(nRow, 11))) & "," & ToNullString(ThatsNull(.Item(nRow, 12))) & "," & ToNullString(ThatsNull(.Item(nRow, 13))) & "," & ToNullString(ThatsNull(.Item(nRow, 14))) & "," & ToNullString(ThatsNull(.Item(nRow, 15))) & "," &
                                                   ToNullString(sChangeCode) & "," & AddSingleQuote(.Item(nRow, 20)) & "," & AddSingleQuote(.Item(nRow, 21)) & ");")
                                 ' The delete uses the original code in column 1, not sTab. When no
                                 ' code could be found, the row stays in the bin.
-                                gclsDbBox.Execute("DELETE FROM Cri WHERE [Code]=" & AddSingleQuote(.Item(nRow, 1)))
-                                .RemoveItem(nRow)
-                                nRow = nRow - 1
-                                gbNeedSave = True
+                                If Err.Number = 0 Then
+                                    gclsDbBox.Execute("DELETE FROM Cri WHERE [Code]=" & AddSingleQuote(.Item(nRow, 1)))
+                                    .RemoveItem(nRow)
+                                    nRow = nRow - 1
+                                    gbNeedSave = True
+                                End If
                             End If
 
                     End Select
