@@ -294,7 +294,11 @@ ErrorHandle:
 
         Dim bExist As Boolean = sDbR.IsExistTable("Cri_KB")
         ' A source without Cri_KB counts as a successful import with nothing to copy.
-        If bExist = False Then ImportKensetu = True : Exit Function
+        If bExist = False Then
+            sDbR.ConnectionClose("", True)
+            sDbR.ConnectionDispose()
+            ImportKensetu = True : Exit Function
+        End If
 
         Dim sSourceTable As String
         Dim sTargetTable As String
@@ -456,7 +460,7 @@ ErrorHandle:
             If sDbR.IsExistTable("Cri_KB") Then
                 Dim dbCnt As Decimal = sDbR.ExecuteScalarNum("SELECT COUNT(Code) FROM Cri_KB;")
                 If dbCnt > 0 Then
-                    Using dtTika As DataTable = sDbR.DataTable("SELECT 地区名_建設物価 FROM 地区名 ORDER BY [ID]")
+                    Using dtTika As DataTable = sDbR.DataTable("SELECT * FROM 地区名 ORDER BY [ID]")
                         If dtTika Is Nothing OrElse dtTika.Rows.Count = 0 OrElse dtTika.Columns.Count < 3 Then
                         Else
                             Dim i As Int32 = 0
@@ -480,6 +484,10 @@ ErrorHandle:
         Exit Sub
 ErrorHandle:
         sDbR2 = Nothing
+        If Not (sDbR Is Nothing) Then
+            sDbR.ConnectionClose("", True)
+            sDbR.ConnectionDispose()
+        End If
         sDbR = Nothing
         If Err.Number Then Err.Clear()
     End Sub
