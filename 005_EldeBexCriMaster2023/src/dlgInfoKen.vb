@@ -51,9 +51,9 @@ Friend Class dlgInfoKen
         End If
 
         If lLef > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width Then
-            ' SetBounds has not run yet, so Me.Width is still the form's current width here, not
-            ' lWid.
-            lLef = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width - Me.Width
+            ' SetBounds has not run yet, so the corrected lWid is used here rather than
+            ' Me.Width.
+            lLef = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width - lWid
         ElseIf lLef < 0 Then
             lLef = 0
         End If
@@ -111,10 +111,14 @@ Friend Class dlgInfoKen
         Dim nWidth As Integer
 
         On Error Resume Next
-        nTop = mdlProc.ThatsNullInt(Me.Top)
-        nLeft = mdlProc.ThatsNullInt(Me.Left)
-        nHeight = mdlProc.ThatsNullInt(Me.Height)
-        nWidth = mdlProc.ThatsNullInt(Me.Width)
+        Dim rcPos As System.Drawing.Rectangle = Me.Bounds
+        If Me.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+            rcPos = Me.RestoreBounds
+        End If
+        nTop = mdlProc.ThatsNullInt(rcPos.Top)
+        nLeft = mdlProc.ThatsNullInt(rcPos.Left)
+        nHeight = mdlProc.ThatsNullInt(rcPos.Height)
+        nWidth = mdlProc.ThatsNullInt(rcPos.Width)
 
         Dim sql As String = "SELECT * FROM SetPlace WHERE [FormName] = 'Dlg県単価Info';"
         Using dtMaster As DataTable = gclsDBSet.DataTable(sql)
