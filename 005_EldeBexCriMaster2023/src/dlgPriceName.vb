@@ -179,9 +179,13 @@ Friend Class dlgPriceName
                         If e.Control Then
                             s = My.Computer.Clipboard.GetText
                             Dim iTab As Integer = VB.InStr(1, s, vbTab)
-                            ' Keeps only the text before the first tab, so a multi-cell copy
+                            ' Keeps only the text before the first tab or line break, so a multi-cell copy
                             ' pastes just its first cell. For example, "A<Tab>B" becomes "A".
                             If iTab > 0 Then s = VB.Left(s, iTab - 1)
+                            Dim iBreak As Integer = VB.InStr(1, s, vbCr)
+                            If iBreak > 0 Then s = VB.Left(s, iBreak - 1)
+                            iBreak = VB.InStr(1, s, vbLf)
+                            If iBreak > 0 Then s = VB.Left(s, iBreak - 1)
                             If s <> "" Then
                                 .StartEditing()
                                 .Editor.Text = s
