@@ -1340,13 +1340,19 @@ Friend Class dlgPrintSet
             End If
             MyDialog.FileName = "無題1"
             If MyDialog.ShowDialog() = DialogResult.OK Then
+                Err.Clear()
                 frmPrint.MakeCsv(Me, MyDialog.FileName)
-                ' ChrW(12288) is an ideographic space that indents the path line.
-                myRet = MsgBox("ファイルを保存しました" & vbCrLf & "作成したCSVファイルを表示しますか？" & vbCrLf & vbCrLf &
-                               "保存した場所：" & vbCrLf & ChrW(12288) & MyDialog.FileName, MsgBoxStyle.YesNo, "確認メッセージ")
-                ' 6 is the Yes answer.
-                If myRet = 6 Then
-                    ExecuteFile(MyDialog.FileName, False, ProcessWindowStyle.Maximized)
+                If Err.Number <> 0 Then
+                    MsgBox("ファイルを保存できませんでした" & vbCrLf & Err.Description, vbCritical + vbOKOnly, "確認メッセージ")
+                    Err.Clear()
+                Else
+                    ' ChrW(12288) is an ideographic space that indents the path line.
+                    myRet = MsgBox("ファイルを保存しました" & vbCrLf & "作成したCSVファイルを表示しますか？" & vbCrLf & vbCrLf &
+                                   "保存した場所：" & vbCrLf & ChrW(12288) & MyDialog.FileName, MsgBoxStyle.YesNo, "確認メッセージ")
+                    ' 6 is the Yes answer.
+                    If myRet = 6 Then
+                        ExecuteFile(MyDialog.FileName, False, ProcessWindowStyle.Maximized)
+                    End If
                 End If
             End If
         End Using

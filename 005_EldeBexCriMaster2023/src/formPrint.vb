@@ -1144,6 +1144,12 @@ Friend Class formPrint
         Dim hFile As Integer = FreeFile()
         ' OpenMode.Output replaces any existing file of that name.
         FileOpen(hFile, sFileName, OpenMode.Output)
+        ' A file that cannot be written leaves Err set for the caller, which tells the user.
+        If Err.Number <> 0 Then
+            dlgPrintSetTemp.Enabled = True
+            frmMain.Enabled = True
+            Exit Sub
+        End If
 
         '-------------------------------------------------------
         '出力実行＆データグリッドコピー

@@ -434,6 +434,19 @@ Public Class JobTests
         Assert.Contains("""砂利"",""再生 RC-40""", File.ReadAllText(csv))
     End Sub
     <Fact>
+    Public Sub CsvExportToALockedFileSaysNotSaved()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        Dim csv As String = Path.Combine(DataDir, "user.csv")
+        Using lk As New FileStream(csv, FileMode.Create, FileAccess.ReadWrite, FileShare.None), ui As New Ui
+            AnswerFileDialog(csv)
+            ui.OnDialog(Of dlgPrintSet)(Sub(d) Click(d, "cmdSaveCSV"))
+            main.mnuFilePrint.PerformClick()
+            Assert.Contains("ファイルを保存できませんでした", ui.Messages.Last())
+        End Using
+        Assert.True(main.Enabled)
+    End Sub
+    <Fact>
     Public Sub UserIndexRename()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         frmTop.gridGroup3.Row = 1
