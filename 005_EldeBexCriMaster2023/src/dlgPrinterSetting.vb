@@ -83,7 +83,7 @@ Friend Class dlgPrinterSetting
 
         If bSuccess = False Then
             ' プロパティページが表示できない場合、以前のプリンターに戻る
-            If goPreviewPane.PrinterSettings.PrinterName <> cboPrinter.Text Then
+            If goPreviewPane.PrinterSettings.PrinterName <> sOldPrinterName Then
                 goPreviewPane.PrinterSettings.PrinterName = sOldPrinterName
             End If
         End If
@@ -107,7 +107,7 @@ Friend Class dlgPrinterSetting
                 Dim hDevMode As IntPtr = goPreviewPane.PrinterSettings.GetHdevmode(goPreviewPane.PrinterSettings.DefaultPageSettings)
                 Dim pDevMode As IntPtr = GlobalLock(hDevMode)
 
-                Dim ptbuffer As IntPtr = Marshal.AllocCoTaskMem(i)
+                Dim ptbuffer As IntPtr = Marshal.AllocHGlobal(i)
                 Try
                     ' The driver's property page opens, starting from the preview's current
                     ' DEVMODE, and the user's choices are written to ptbuffer; 1 means the page
@@ -128,7 +128,7 @@ Friend Class dlgPrinterSetting
                     ' GetHdevmode hands over a new global handle that this method owns, so it is
                     ' unlocked and then freed here.
                     GlobalFree(hDevMode)
-                    Marshal.FreeCoTaskMem(ptbuffer)
+                    Marshal.FreeHGlobal(ptbuffer)
                 End Try
             Finally
                 ClosePrinter(hPrinter)
