@@ -74,6 +74,7 @@ Friend Class dlgRowNumber
     gclsDbCri.Execute("UPDATE Cri SET [Index]=NULL;")
 
     If Err.Number Then
+      MsgBox(Err.Description, MsgBoxStyle.Critical, "SetNull")
       Err.Clear()
     End If
   End Sub
