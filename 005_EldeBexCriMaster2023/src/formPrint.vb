@@ -564,7 +564,7 @@ Friend Class formPrint
                                     Case 14
                                         txtColor = Drawing.ColorTranslator.FromOle(24576)
                                 End Select
-                                For c = 0 To dt.Columns.Count - 1
+                                For c = 0 To rt.Cols.Count - 1
                                     rt.Cells(k, c).Style.TextColor = txtColor
                                 Next c
                             End If
