@@ -358,9 +358,9 @@ Partial Friend Class formTop
         ' splitter's Top.
         pic.SetBounds(4, lTop + gridGroup0.Height + 4, lWidth, lHeight)
 
-        ' When gridGroup0's current row is not past Rows.Fixed, nothing below gridGroup0 is laid
+        ' When gridGroup0's current row is before Rows.Fixed, nothing below gridGroup0 is laid
         ' out: not the heights of grids 1 to 3, the buttons, or gridList.
-        If gridGroup0.Row <= gridGroup0.Rows.Fixed Then
+        If gridGroup0.Row < gridGroup0.Rows.Fixed Then
             '作業台帳データがない場合は何もしてない
         Else
             ' Only a selected gridGroup0 row whose UserData is 32 gets the add/edit/delete buttons
@@ -572,7 +572,11 @@ Partial Friend Class formTop
             End Select
 
             ' Column 0 holds the category ID loaded from Cri_Ind or Cri_IndKB.
-            gclsDbCri.Execute("UPDATE Cri_Ind SET " & sField & "=" & sValue & " WHERE [ID]=" & ThatsNull(uTgt.Item(e.Row, 0)))
+            If geCriKind <> genumCriKind.eSizaiKensetu Then
+                gclsDbCri.Execute("UPDATE Cri_Ind SET " & sField & "=" & sValue & " WHERE [ID]=" & ThatsNull(uTgt.Item(e.Row, 0)))
+            Else
+                gclsDbCri.Execute("UPDATE Cri_IndKB SET " & sField & "=" & sValue & " WHERE [ID]=" & ThatsNull(uTgt.Item(e.Row, 0)))
+            End If
 
             gbNeedSave = True
 
