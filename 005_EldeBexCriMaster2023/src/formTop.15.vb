@@ -190,9 +190,9 @@ Partial Friend Class formTop
                             ' and bUnit. DelDate gets the current gsPriceDay, and PriceDay keeps
                             ' the row's own value.
                             gclsDbBox.Execute("INSERT INTO Woody([Code],[HC],[bName],[bStand],[bUnit],[Price1],[Price2],[Price3],[Price4],[Price5],[Price6],[Price7],[Price8],[Price9],[Price10],[Extra1],[Extra2],[DelDate],PriceDay)" &
-                                              " VALUES(" & AddSingleQuote(sCode) & "," & ThatsNull(dT.Rows(0)("HC")) & "," & AddSingleQuote(dT.Rows(0)("cName")) & "," & AddSingleQuote(dT.Rows(0)("cStand")) & "," & AddSingleQuote(dT.Rows(0)("cUnit")) & "," &
-                                              ThatsNull(dT.Rows(0)("Price1")) & "," & ThatsNull(dT.Rows(0)("Price2")) & "," & ThatsNull(dT.Rows(0)("Price3")) & "," & ThatsNull(dT.Rows(0)("Price4")) & "," & ThatsNull(dT.Rows(0)("Price5")) & "," &
-                                              ThatsNull(dT.Rows(0)("Price6")) & "," & ThatsNull(dT.Rows(0)("Price7")) & "," & ThatsNull(dT.Rows(0)("Price8")) & "," & ThatsNull(dT.Rows(0)("Price9")) & "," & ThatsNull(dT.Rows(0)("Price10")) & "," &
+                                              " VALUES(" & AddSingleQuote(sCode) & "," & ToNullString(dT.Rows(0)("HC")) & "," & AddSingleQuote(dT.Rows(0)("cName")) & "," & AddSingleQuote(dT.Rows(0)("cStand")) & "," & AddSingleQuote(dT.Rows(0)("cUnit")) & "," &
+                                              ToNullString(dT.Rows(0)("Price1")) & "," & ToNullString(dT.Rows(0)("Price2")) & "," & ToNullString(dT.Rows(0)("Price3")) & "," & ToNullString(dT.Rows(0)("Price4")) & "," & ToNullString(dT.Rows(0)("Price5")) & "," &
+                                              ToNullString(dT.Rows(0)("Price6")) & "," & ToNullString(dT.Rows(0)("Price7")) & "," & ToNullString(dT.Rows(0)("Price8")) & "," & ToNullString(dT.Rows(0)("Price9")) & "," & ToNullString(dT.Rows(0)("Price10")) & "," &
                                               AddSingleQuote(dT.Rows(0)("Extra1")) & "," & AddSingleQuote(dT.Rows(0)("Extra2")) & "," & AddSingleQuote(gsPriceDay) & "," & AddSingleQuote(dT.Rows(0)("PriceDay")) & ");")
                         End If
                     End If
@@ -217,8 +217,8 @@ Partial Friend Class formTop
                             ' and ChangeCode and PriceDay are copied from the source row.
                             gclsDbBox.Execute("INSERT INTO Cri([Code],[bName],[bStand],[bUnit],[Price1],[Price2],[Price3],[Price4],[Price5],[Price6],[Price7],[Price8],[Price9],[Price10],[Index],[DelDate],[ChangeCode],[PriceDay])" &
                                               " VALUES(" & AddSingleQuote(sCode) & "," & AddSingleQuote(dT.Rows(0)("cName")) & "," & AddSingleQuote(dT.Rows(0)("cStand")) & "," & AddSingleQuote(dT.Rows(0)("cUnit")) & "," &
-                                              ThatsNull(dT.Rows(0)("Price1")) & "," & ThatsNull(dT.Rows(0)("Price2")) & "," & ThatsNull(dT.Rows(0)("Price3")) & "," & ThatsNull(dT.Rows(0)("Price4")) & "," & ThatsNull(dT.Rows(0)("Price5")) & "," &
-                                              ThatsNull(dT.Rows(0)("Price6")) & "," & ThatsNull(dT.Rows(0)("Price7")) & "," & ThatsNull(dT.Rows(0)("Price8")) & "," & ThatsNull(dT.Rows(0)("Price9")) & "," & ThatsNull(dT.Rows(0)("Price10")) & "," &
+                                              ToNullString(dT.Rows(0)("Price1")) & "," & ToNullString(dT.Rows(0)("Price2")) & "," & ToNullString(dT.Rows(0)("Price3")) & "," & ToNullString(dT.Rows(0)("Price4")) & "," & ToNullString(dT.Rows(0)("Price5")) & "," &
+                                              ToNullString(dT.Rows(0)("Price6")) & "," & ToNullString(dT.Rows(0)("Price7")) & "," & ToNullString(dT.Rows(0)("Price8")) & "," & ToNullString(dT.Rows(0)("Price9")) & "," & ToNullString(dT.Rows(0)("Price10")) & "," &
                                               ToNullString(dT.Rows(0)("Index")) & "," & AddSingleQuote(gsPriceDay) & "," & AddSingleQuote(dT.Rows(0)("ChangeCode")) & "," & AddSingleQuote(dT.Rows(0)("PriceDay")) & ");")
                         End If
                     End If
