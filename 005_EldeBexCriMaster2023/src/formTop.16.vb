@@ -205,7 +205,7 @@ Partial Friend Class formTop
                 Next
             End If
 
-            If geCriKind = genumCriKind.eWood OrElse geCriKind = genumCriKind.eWood Then
+            If geCriKind = genumCriKind.eWood OrElse geCriKind = genumCriKind.eWoodKensetu Then
                 .Item(lRow, "Extra1") = sAry(.Cols("Extra1").Index + 1)
                 .Item(lRow, "Extra2") = sAry(.Cols("Extra2").Index + 1)
 
