@@ -74,10 +74,9 @@ Partial Friend Class formTop
                         If sMessage = "" Then
                             With gridList
                                 ' Scans from the first data row to the second-to-last row, so the
-                                ' last row and the current row are never compared. Column 2 is
-                                ' read by index, not by name.
+                                ' last row and the current row are never compared.
                                 For i = .Rows.Fixed To .Rows.Count - 2
-                                    If i <> .Row And ThatsNull(.Item(i, 2)) = sWork Then
+                                    If i <> .Row And ThatsNull(.Item(i, "HC")) = GetPlantHCWord2Num(StrConv(sWork, VbStrConv.Narrow)) Then
                                         sMessage = "すでに同じH.C.のデータが存在します。H.C.の値を確認してください。"
                                         Exit For
                                     End If
@@ -104,7 +103,7 @@ Partial Friend Class formTop
                         If sMessage = "" Then
                             With gridList
                                 For i = .Rows.Fixed To .Rows.Count - 2
-                                    If i <> .Row And ThatsNull(.Item(i, 2)) = sWork Then
+                                    If i <> .Row And ThatsNull(.Item(i, "HC")) = StrConv(sWork, VbStrConv.Narrow) Then
                                         sMessage = "すでに同じH.C.のデータが存在します。H.C.の値を確認してください。"
                                         Exit For
                                     End If
@@ -198,11 +197,11 @@ Partial Friend Class formTop
                     Case Keys.V
                         If e.Control = True Then
                             sText = My.Computer.Clipboard.GetText()
-                            ' Keeps the text before the first tab: "abc<Tab>def" has length 7 and
-                            ' the tab at 4, so 7 − 4 = 3 leaves "abc". With no tab, InStr returns
+                            ' Keeps the text before the first tab: "abc<Tab>def" has
+                            ' the tab at 4, so 4 − 1 = 3 leaves "abc". With no tab, InStr returns
                             ' 0 and the whole text is kept. An empty clipboard gives "" and
                             ' nothing is pasted.
-                            sText = Strings.Left(sText, Len(sText) - InStr(1, sText, vbTab))
+                            If InStr(1, sText, vbTab) > 0 Then sText = Strings.Left(sText, InStr(1, sText, vbTab) - 1)
                             '2010/7/21 最後のタブを削除Left([string], Len([string]) - InStr(1, [string], vbTab))
                             If sText <> "" Then
                                 .StartEditing()
@@ -401,7 +400,7 @@ Partial Friend Class formTop
                         End If
                         gridGroup3.ComboList = ""
                 End Select
-                If eKind = genumCriKind.eUser Then
+                If geCriKind = genumCriKind.eUser Then
                     '2012/1/12 カーソルのらく方向による日本語入力制御を使いたいので処理追加）
                     gridGroups(f).ImeMode = ImeMode.On
                     f = 3
