@@ -166,11 +166,16 @@ Partial Friend Class formTop
                             .Rows.Count = lRow + 1
 
                             sWork = ""
+                            Dim sGap As String = ""
                             For z As Integer = 1 To glPrefPriceFieldMax
-                                ' Empty price names are skipped, so the names join as "A;B;" with
-                                ' a trailing ";" and later names move forward.
+                                ' Empty price names before a set name keep their place as empty
+                                ' entries and trailing empty names are dropped, so the names join
+                                ' as "A;B;" with a trailing ";".
                                 If Len(ThatsNull(oRs.Rows(i).Item("Price" & CStr(z)))) > 0 Then
-                                    sWork = sWork & ThatsNull(oRs.Rows(i).Item("Price" & CStr(z))) & ";"
+                                    sWork = sWork & sGap & ThatsNull(oRs.Rows(i).Item("Price" & CStr(z))) & ";"
+                                    sGap = ""
+                                Else
+                                    sGap = sGap & ";"
                                 End If
                             Next
 
@@ -488,6 +493,10 @@ Partial Friend Class formTop
         With Me.gridList
             '2016/08/18. IndexはIndex欄で管理する
             sBuf = CStr(CDbl(sBuf) + GetCriBaseIndexMax())
+            If Err.Number <> 0 Then
+                Err.Clear()
+                Exit Sub
+            End If
             ' The Index value from before the edit is kept in msBeforeEdit.
             msBeforeEdit = ThatsNull(.Item(lRow, "Index"))
             .Item(lRow, "Index") = sBuf
