@@ -132,7 +132,11 @@ Partial Friend Class formTop
 
         ' The range is half-open, like the package filter: Code >= start and Code < end. If the
         ' highest Index in range is 57, the copy gets 58.
-        sSQL = "SELECT Max([Index]) FROM Cri WHERE Code>='" & sStartCode & "' AND Code<'" & sEndCode & "'"
+        If geCriKind <> genumCriKind.eSizaiKensetu Then
+            sSQL = "SELECT Max([Index]) FROM Cri WHERE Code>='" & sStartCode & "' AND Code<'" & sEndCode & "'"
+        Else
+            sSQL = "SELECT Max([Index]) FROM Cri_KB WHERE Code>='" & sStartCode & "' AND Code<'" & sEndCode & "'"
+        End If
         'Index取得
         GetNewIndex = gclsDbCri.ExecuteScalarInt(sSQL) + 1
 
