@@ -178,7 +178,7 @@ Friend Class dlgPrintSet
                 If ThatsNullInt(.Item(X, 0)) = WkKey Then
                     aRng = .GetCellRange(X, 3)
                     aRng.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
-                    If X >= .BottomRow And X <= .TopRow Then
+                    If X >= .TopRow And X <= .BottomRow Then
                     Else
                         .TopRow = X
                     End If
@@ -254,7 +254,7 @@ Friend Class dlgPrintSet
                 If ThatsNullInt(.Item(X, 0)) = WkKey Then
                     aRng = .GetCellRange(X, 3)
                     aRng.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
-                    If X >= .BottomRow And X <= .TopRow Then
+                    If X >= .TopRow And X <= .BottomRow Then
                     Else
                         .ShowCell(X, 3)
                         Exit For
@@ -723,7 +723,7 @@ Friend Class dlgPrintSet
                 aRng = .GetCellRange(tCnt, 3)
                 aRng.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
 
-                If tCnt >= .BottomRow And tCnt <= .TopRow Then
+                If tCnt >= .TopRow And tCnt <= .BottomRow Then
                 Else
                     .ShowCell(tCnt, 3)
                 End If
@@ -1215,7 +1215,7 @@ Friend Class dlgPrintSet
                 '上位の予定工区があればチェックを入れる
                 aRng = .GetCellRange(tCnt, 3)
                 aRng.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
-                If tCnt >= .BottomRow And tCnt <= .TopRow Then
+                If tCnt >= .TopRow And tCnt <= .BottomRow Then
                 Else
                     .ShowCell(tCnt, 3)
                 End If

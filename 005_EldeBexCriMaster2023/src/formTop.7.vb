@@ -223,7 +223,7 @@ FindSml_ERR:
             If lRow >= 0 Then
                 .Row = lRow
                 '    TopRowを当たりのさせれば、row移動でVisibleが働いてTopRowがずれる
-                If lRow >= .BottomRow And lRow <= .TopRow Then
+                If lRow >= .TopRow And lRow <= .BottomRow Then
                 Else
                     .TopRow = lRow
                 End If
