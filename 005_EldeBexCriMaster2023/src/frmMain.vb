@@ -372,10 +372,11 @@ Friend Class frmMain
 
     Friend Sub mnuEditLineCut_Click(sender As Object, e As EventArgs) Handles mnuEditLineCut.Click
         On Error Resume Next
+        Dim vsClipBefore() As String = msClip
         mnuEditLineCopy_Click(mnuEditLineCopy, New EventArgs())
 
-        ' The flag is cleared after the copy so a later paste takes the cut path.
-        msClip(0) = ""
+        ' When the copy stored a new clip, its flag is cleared so a later paste takes the cut path.
+        If msClip IsNot vsClipBefore Then msClip(0) = ""
 
         Call frmTop.LineDel(1, True)
 
@@ -613,6 +614,10 @@ Friend Class frmMain
         '単価名称の取得追加 2003.06.04
         InitPriceName()
 
+        If Not gbMakeHelpMode Then
+            Me.Text = gsTitle & " - " & gsAppPath & "File\" & gsMdbDir
+        End If
+
         Me.Cursor = Cursors.WaitCursor
         Call frmTop.RefreshAll()
         Me.Cursor = Cursors.Default
@@ -674,7 +679,7 @@ ErrorHandler:
         gclsDbCri.BeginTrans()
 
         'データを更新した（変更なし状態）
-        gbNeedSave = False
+        If Err.Number = 0 Then gbNeedSave = False
 
         Me.Cursor = Cursors.Default
 
