@@ -210,10 +210,9 @@ Module mdlGrid
                 For cLoopIndex = c1 To c2
                     cr = grid.GetCellRange(rLoopIndex, cLoopIndex)
                     If Not cr.Style Is Nothing Then
-                        ' cr.Style is the shared named style. Clearing its ForeColor changes every
-                        ' cell that uses the same style, including cells outside this range, while
-                        ' the style keeps its name.
-                        cr.Style.Clear(Global.C1.Win.C1FlexGrid.StyleElementFlags.ForeColor)
+                        ' cr.Style is the shared named style, so the cell is moved to the style
+                        ' named without its FC: word and other cells keep their colour.
+                        Call ClearGridStyleWord(grid, cr, "FC:")
                     End If
                 Next
             Next
@@ -330,9 +329,9 @@ Module mdlGrid
                 For cLoopIndex = c1 To c2
                     cr = grid.GetCellRange(rLoopIndex, cLoopIndex)
                     If Not cr.Style Is Nothing Then
-                        ' Same shared-style rule as the fore colour clear: every cell using this
-                        ' style loses its background colour.
-                        cr.Style.Clear(Global.C1.Win.C1FlexGrid.StyleElementFlags.BackColor)
+                        ' Same shared-style rule as the fore colour clear: the cell is moved to
+                        ' the style named without its BC: word.
+                        Call ClearGridStyleWord(grid, cr, "BC:")
                     End If
                 Next
             Next
@@ -686,6 +685,26 @@ Module mdlGrid
         SortStyleName = s
 
     End Function
+
+    Private Sub ClearGridStyleWord( _
+                    ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid, _
+                    ByVal cr As CellRange, _
+                    ByVal sPrefix As String)
+
+        Dim s As String = ""
+        For Each sWord As String In Split(cr.Style.Name, "_")
+            If Left(sWord.ToUpper, 3) <> sPrefix Then s = s & "_" & sWord
+        Next
+        If s.Length > 0 Then s = s.Substring(1)
+        If s = cr.Style.Name Then Exit Sub
+        If s.Length = 0 Then
+            cr.Style = Nothing
+        Else
+            If grid.Styles(s) Is Nothing Then MakeGridStyle(grid, s)
+            cr.Style = grid.Styles(s)
+        End If
+
+    End Sub
 
     Private Function GetStyleName( _
                     ByVal sStyleName As String, _
