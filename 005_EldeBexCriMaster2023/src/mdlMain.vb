@@ -637,12 +637,8 @@ L0:
             If gbStaffMode = True Then
                 MsgBox(Err.Description, MsgBoxStyle.Critical, "Save")
             End If
-            Err.Clear()
-        End If
-
-        If Err.Number <> 0 Then
-            '連絡処理
-            Err.Clear()
+            ' The error is left set: the caller (mnuFileSave_Click) tells the user and keeps the
+            ' unsaved state.
         End If
 
     End Sub
