@@ -469,7 +469,7 @@ NEXT_STEP:
         '           　引数２：桁数
         ' 返り値    : 答え
         '-------------------------------------------------------------------------------
-        GetRoundDown = Fix(cValue * 10 ^ nDecimalBeam) / (10 ^ nDecimalBeam)
+        GetRoundDown = Fix(cValue * CDec(10 ^ nDecimalBeam)) / CDec(10 ^ nDecimalBeam)
     End Function
     ''' <summary>
     ''' Rounds away from zero: 1.231 with pos 2 gives 1.24, and -1.231 gives -1.24. Zero stays 0
@@ -482,7 +482,7 @@ NEXT_STEP:
         '           　引数２：桁数
         ' 返り値    : 答え
         '-------------------------------------------------------------------------------
-        Return Math.Sign(cur) * -Int(-System.Math.Abs(cur * System.Math.Pow(10, pos))) / System.Math.Pow(10, pos)
+        Return Math.Sign(cur) * -Int(-System.Math.Abs(cur * CDec(System.Math.Pow(10, pos)))) / CDec(System.Math.Pow(10, pos))
     End Function
     ''' <summary>
     ''' Rounds half away from zero: 2.5 with pos 0 gives 3, and -2.5 gives -3. A negative pos rounds
@@ -497,7 +497,7 @@ NEXT_STEP:
         ' 返り値    : 答え
         '-------------------------------------------------------------------------------
 
-        Return Fix(cur * System.Math.Pow(10, pos) + Math.Sign(cur) * 0.5D) / System.Math.Pow(10, pos)
+        Return Fix(cur * CDec(System.Math.Pow(10, pos)) + Math.Sign(cur) * 0.5D) / CDec(System.Math.Pow(10, pos))
     End Function
     ''' <summary>
     ''' A value of zero or less is treated as missing and the other value is returned. Example: 100
