@@ -111,7 +111,7 @@ Public Class ClassHandleDatabase
     Public Sub ConnectionClose(ByVal vKey As Object, Optional ByVal bForce As Boolean = False)
         If bForce = False Then
             If Not con.State = ConnectionState.Closed Then
-                If mvConnectionCloseKey.Equals(vKey) Then
+                If mvConnectionCloseKey IsNot Nothing AndAlso mvConnectionCloseKey.Equals(vKey) Then
                     con.Close()
                     mvConnectionCloseKey = Nothing
                 End If
@@ -263,24 +263,26 @@ Public Class ClassHandleDatabase
             bDisConnect = True
         End If
 
-        Using Cmd As New OleDbCommand(sQuery, con)
+        Try
+            Using Cmd As New OleDbCommand(sQuery, con)
 
-            Cmd.UpdatedRowSource = UpdateRowSource.OutputParameters
+                Cmd.UpdatedRowSource = UpdateRowSource.OutputParameters
 
-            'トランザクション中の場合
-            If Not mOleDbTransaction Is Nothing Then
-                ' OLE DB requires a command on a connection with a pending transaction to carry
-                ' that transaction. Without this line the command throws instead of running.
-                Cmd.Transaction = mOleDbTransaction
+                'トランザクション中の場合
+                If Not mOleDbTransaction Is Nothing Then
+                    ' OLE DB requires a command on a connection with a pending transaction to carry
+                    ' that transaction. Without this line the command throws instead of running.
+                    Cmd.Transaction = mOleDbTransaction
+                End If
+
+                Cmd.ExecuteNonQuery()
+            End Using
+        Finally
+            '切断
+            If bDisConnect = True Then
+                con.Close()
             End If
-
-            Cmd.ExecuteNonQuery()
-        End Using
-
-        '切断
-        If bDisConnect = True Then
-            con.Close()
-        End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -298,19 +300,18 @@ Public Class ClassHandleDatabase
         If Not con.State = ConnectionState.Open Then con.Open()
 
         'コマンドセット
-        Using Cmd As New OleDbCommand()
-            ' The shared connection is opened here and left open. newCon receives that same
-            ' object, so closing it affects every other method of this class.
-            Cmd.Connection = con
-            Cmd.CommandText = sQuery
-            'トランザクション中の場合
-            If Not mOleDbTransaction Is Nothing Then
-                Cmd.Transaction = mOleDbTransaction
-            End If
+        Dim Cmd As New OleDbCommand()
+        ' The shared connection is opened here and left open. newCon receives that same
+        ' object, so closing it affects every other method of this class.
+        Cmd.Connection = con
+        Cmd.CommandText = sQuery
+        'トランザクション中の場合
+        If Not mOleDbTransaction Is Nothing Then
+            Cmd.Transaction = mOleDbTransaction
+        End If
 
-            'データアダプターにセット
-            DataAdp.SelectCommand = Cmd
-        End Using
+        'データアダプターにセット
+        DataAdp.SelectCommand = Cmd
 
         '返り値用にコネクションをコピー
         newCon = con
@@ -338,8 +339,9 @@ Public Class ClassHandleDatabase
             bDisConnect = True
         End If
 
-        ' Up to 10 attempts. Any exception reopens the connection and runs the query again. After
-        ' the tenth failure the loop ends without raising, and the table holds whatever Fill
+        ' Up to 10 attempts. Any exception runs the query again, first reopening the connection
+        ' only when this call opened it, so a pending transaction is kept. After the tenth
+        ' failure the loop ends without raising, and the table holds whatever the last Fill
         ' loaded, often nothing. So a bad query or a missing table looks like an empty result.
         Dim retryCount As Integer = 10
 
@@ -359,6 +361,7 @@ Public Class ClassHandleDatabase
 
                     da.SelectCommand = Cmd
 
+                    DtTbl.Clear()
                     da.Fill(DtTbl)
                     retryCount = -1
                     Continue While
@@ -366,13 +369,17 @@ Public Class ClassHandleDatabase
                     retryCount -= 1
                     ' Close and reopen before retrying. The connection is open again afterwards,
                     ' so the final close still follows bDisConnect.
-                    con.Close()
-                    con.Open()
+                    If bDisConnect = True Then
+                        con.Close()
+                        con.Open()
+                    End If
                     Continue While
                 Catch ex As Exception
                     retryCount -= 1
-                    con.Close()
-                    con.Open()
+                    If bDisConnect = True Then
+                        con.Close()
+                        con.Open()
+                    End If
                     Continue While
                 End Try
 
@@ -452,8 +459,8 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            ' With TableDirect, OLE DB takes CommandText as a table name.
-            cmd.CommandType = CommandType.TableDirect
+            ' With Text, OLE DB runs CommandText as a query.
+            cmd.CommandType = CommandType.Text
             'トランザクション中の場合
             If Not mOleDbTransaction Is Nothing Then
                 cmd.Transaction = mOleDbTransaction
@@ -485,7 +492,7 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             'トランザクション中の場合
             If Not mOleDbTransaction Is Nothing Then
                 cmd.Transaction = mOleDbTransaction
@@ -540,7 +547,7 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             'トランザクション中の場合
             If Not mOleDbTransaction Is Nothing Then
                 cmd.Transaction = mOleDbTransaction
@@ -584,7 +591,7 @@ Public Class ClassHandleDatabase
         Using cmd As New OleDbCommand
             cmd.Connection = con
             cmd.CommandText = sQuery
-            cmd.CommandType = CommandType.TableDirect
+            cmd.CommandType = CommandType.Text
             'トランザクション中の場合
             If Not mOleDbTransaction Is Nothing Then
                 cmd.Transaction = mOleDbTransaction
@@ -976,9 +983,9 @@ Public Class ClassHandleDatabase
                 cb.Dispose()
             End If
         Catch ex As Exception
-
+            Throw
         Finally
-            ' Failures above are swallowed and not recorded for GetLastErrNumber. Outside loop
+            ' Failures above are raised and not recorded for GetLastErrNumber. Outside loop
             ' mode the add state is torn down even on failure, so each AddNew and AddUpdate pair
             ' is one insert.
             If mbAddLoopBegin = False Then
@@ -1163,12 +1170,13 @@ Public Class ClassHandleDatabase
             bCommand.QuoteSuffix = "]"
             mEditAdapter.Update(mEditTable)
         Catch ex As Exception
+            Throw
         Finally
             bCommand.Dispose()
 
             ' From here the session ends whether Update worked or not. The table EditTable
             ' returned is cleared and disposed, so a caller still holding it sees no rows. Update
-            ' errors are swallowed.
+            ' errors are raised to the caller.
             If Not mOleDbTransaction Is Nothing Then
                 mEditCommand.Transaction = Nothing
             End If
