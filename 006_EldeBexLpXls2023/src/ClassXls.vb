@@ -214,6 +214,7 @@ Public Class ClassXls
                     Call ctlXls.XlsToMdb(xlsBook(nConvertFile(i)), ThatsNull(sSheetNames(i)))
                 End If
             Next
+            If Not xlsBook Is Nothing Then Call CloseXls(xlsBook)
             gclsXls.RaiseEventProgress("エクセル変換を終了中...", "4/4", 100)
             ' Duplicate removal runs before the unit fill, so rows the user deletes are not filled
             ' first.
@@ -368,7 +369,7 @@ Public Class ClassXls
                         For lp2 = 0 To UBound(nConvertFile)
                             With xlsBook(i)
                                 sSheetNames(lp2) = .Sheets(lp2).Name
-                                nConvertFile(lp2) = 0
+                                nConvertFile(lp2) = i
                             End With
                         Next
                     End If
