@@ -106,7 +106,7 @@ Public Class EstimaXlsConverter
             For iRow As Integer = 0 To .Rows.Count - 1
                 For iCol As Integer = 0 To .Columns.Count - 1
                     Dim s As String = ThatsNull(.Item(iRow, iCol).Text)
-                    If s.IndexOf("_x000D_") > 0 Then
+                    If s.IndexOf("_x000D_") >= 0 Then
                         .Item(iRow, iCol).Value = Replace(s, "_x000D_", " ")
                     End If
                 Next
@@ -128,7 +128,7 @@ Public Class EstimaXlsConverter
             Loop
             '---デフェクト ▲ -----------------------------------------------------------
 
-            Do While i < lMaxRows - 1
+            Do While i < lMaxRows
                 ' Exact match on column 0; the total row and all rows after it are ignored.
                 If .Item(i, 0).Text = "直接工事費" Then
                     Exit Do
@@ -170,7 +170,7 @@ Public Class EstimaXlsConverter
                 ' the name.
                 If s.Length > 0 Then
                     lSeq = 4
-                    s = Replace(Replace(s, Chr(13), Chr(10)), Chr(13) & Chr(10), Chr(10))
+                    s = Replace(Replace(s, Chr(13) & Chr(10), Chr(10)), Chr(13), Chr(10))
                     Dim pos As Integer = s.IndexOf(vbLf)
                     If pos > 0 Then
                         s1 = s.Substring(0, pos)

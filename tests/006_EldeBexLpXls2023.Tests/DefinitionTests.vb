@@ -20,6 +20,7 @@ Public Class DefinitionTests
     <InlineData("9320009", 2, "県道改良工事", "総括情報表!17,29=県道改良工事")>
     <InlineData("9330002", 2, "県道 改良工事", "見積参考資料!8,12=県道", "見積参考資料!13,12=改良工事")>
     <InlineData("9440001", 4, "舗装工", "ESTIMA!0,0=費目・工種・施工名称など", "ESTIMA!1,6=舗装工", "ESTIMA!1,7=10", "ESTIMA!1,8=m2", "ESTIMA!2,0=直接工事費")>
+    <InlineData("9440001", 4, "舗装工", "ESTIMA!0,0=費目・工種・施工名称など", "ESTIMA!1,6=舗装工", "ESTIMA!1,7=10", "ESTIMA!1,8=m2")>
     <InlineData("9440002", 4, "舗装工", "内訳書!0,1=工事区分・工種・種別", "内訳書!1,1=　　　　　　　　舗装工", "内訳書!1,3=10", "内訳書!1,4=m2", "内訳書!3,1=x")>
     <InlineData("9990001", 4, "舗装工", "本工事費表!2,2=        舗装工", "本工事費表!2,4=10", "本工事費表!2,5=m2", "本工事費表!4,2=直接工事費計")>
     Sub ConvertsTheDefinitionsLayout(defId As String, reportId As Integer, name As String, ParamArray cells() As String)
