@@ -121,7 +121,7 @@ Public Class EstimateSheetImporter
 
         Dim NumEnd As Integer = 0
         'NOTE:最大の時は計算中止(変動してないから)
-        If mlCalcSheetCount = xlsBook.Sheets.Count Then
+        If mlCalcSheetCount + 1 = xlsBook.Sheets.Count Then
             NumEnd = 100
         Else
             '----- 途中 -----
@@ -138,6 +138,8 @@ Public Class EstimateSheetImporter
             ' column 9 of row 1 or row 2, and a sheet matching none returns 0.
             ImportWorkbook = XlsToMdbKeihi(xlsBook, "経費計算書を読込中...", "3/4", Num, NumEnd)
         ElseIf Replace(xlsBook.Sheets(sSheetName).Item(1, 9).Text, " ", "") = "内訳書" Then
+            ImportWorkbook = XlsToMdbUtiwake(xlsBook, sSheetName, "内訳書を読込中...", "3/4", Num, NumEnd)
+        ElseIf Replace(xlsBook.Sheets(sSheetName).Item(2, 9).Text, " ", "") = "内訳書" Then
             ImportWorkbook = XlsToMdbUtiwake(xlsBook, sSheetName, "内訳書を読込中...", "3/4", Num, NumEnd)
         ElseIf Replace(xlsBook.Sheets(sSheetName).Item(1, 9).Text, " ", "") = "代価表" Then
             ImportWorkbook = XlsToMdbDaika(xlsBook, sSheetName, "代価表を読込中...", "3/4", Num, NumEnd)
@@ -185,8 +187,8 @@ Public Class EstimateSheetImporter
             lLine = 1
 
             lRow = 2
-            ' Stops three rows short because each item reads lRow and lRow+1.
-            While lRow < (lMaxRow - 3)
+            ' Stops one row short because each item reads lRow and lRow+1.
+            While lRow < (lMaxRow - 1)
                 'NOTE:対象業種があれば終了
                 If InStr(Replace(.Item(lRow, 1).Text & .Item(lRow + 1, 1).Text, " ", ""), "共通仮設費") > 0 Then Exit While
 
@@ -238,12 +240,24 @@ Public Class EstimateSheetImporter
                     alValues(Detail.DNum) = strTmp
                     alValues(Detail.DType) = genumReport.eDaika1
                 ElseIf strTmp Like "第*号代価表参照" Then
-                    ' Unlike the breakdown and analysis sheets, this path does not apply the
-                    ' 1000-per-segment encoding. Hyphens are simply dropped before the number is
-                    ' taken.
-                    strTmp = Replace(strTmp, "-", "")
-                    strTmp = GetNumInText(strTmp)
-                    alValues(Detail.DNum) = strTmp
+                    ' Same 1000-per-segment encoding as the breakdown and analysis sheets, so the
+                    ' reference matches the key of the analysis head record.
+                    Dim strArray() As String
+                    Dim lIdx As Integer
+                    Dim lDaitankaNo10 As Integer
+                    strTmp = Mid(strTmp, 2, InStr(strTmp, "号") - 2)
+                    strArray = Split(strTmp, "-")
+
+                    lDaitankaNo10 = 0
+                    For lIdx = UBound(strArray) To 0 Step -1
+                        If IsNumeric(strArray(lIdx)) Then
+                            lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
+                        Else
+                            lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
+                        End If
+                    Next
+
+                    alValues(Detail.DNum) = lDaitankaNo10
                     alValues(Detail.DType) = genumReport.eDaika2
                 End If
 
@@ -531,11 +545,6 @@ Public Class EstimateSheetImporter
             blnNextPageInit = True
             While lRow < (lMaxRow - 1)
 
-                ' "諸雑費" closes an analysis. The next item is then found by scanning forward to the
-                ' next title row, which skips the page footer and any blank rows.
-                If Replace(.Item(lRow + 1, 4).Text, " ", "") = "諸雑費" Then
-                    blnNextPageInit = True
-                End If
                 If blnNextPageInit Then
                     For lRow = lRow To lMaxRow - 1
                         If Replace(.Item(lRow, 9).Text, " ", "") = "代価表" Then
@@ -682,6 +691,12 @@ Public Class EstimateSheetImporter
 
                 If (alValues(Detail.DName) & alValues(Detail.DClass4)) <> "" Then
                     Call SaveDBLineData(genumReport.eDaika2, lHead, lPage, lLine, alValues)
+                End If
+
+                ' "諸雑費" closes an analysis. Once it is saved, the next item is found by scanning
+                ' forward to the next title row, which skips the page footer and any blank rows.
+                If Replace(.Item(lRow + 1, 4).Text, " ", "") = "諸雑費" Then
+                    blnNextPageInit = True
                 End If
 
                 lPage = lPage + 1

@@ -41,14 +41,19 @@ Public Class DefinitionTests
     ''' Sakai pattern 2 (joined by its XlsToMdb entry): a 内訳書 sheet gives a table head (ReportId 6, LineNo 0) and a line
     ''' whose 代価表 reference "第1-00-UOP-001号代価表" is encoded per segment (1,000,120,001, type 7); the head takes name,
     ''' spec and unit from the 費目 line that refers to it (第3号内訳書, UPDATE … INNER JOIN in SetMdbStreamHeadUpperStand).
+    ''' A 費目 line's 代価表 reference is encoded the same way, and a 代価表 sheet's closing 諸雑費 is one of its lines.
     ''' </summary>
     <Fact>
     Sub EncodesTheAnalysisReference()
         Dim got = Lines(Convert(Book(TempDir() & "a.xls", "費目!2,1=舗装工", "費目!2,2=車道部", "費目!3,3=式", "費目!3,5=1", "費目!3,12=第3号内訳書参照", "費目!9,0=x",
             "内訳書!1,9=内訳書", "内訳書!1,2=3", "内訳書!3,4=舗装", "内訳書!4,21=1", "内訳書!4,22=m2",
-            "内訳書!7,4=表層", "内訳書!8,11=m2", "内訳書!7,13=120", "内訳書!8,20=第1-00-UOP-001号代価表参照", "内訳書!12,0=x"), "9271402"))
+            "内訳書!7,4=表層", "内訳書!8,11=m2", "内訳書!7,13=120", "内訳書!8,20=第1-00-UOP-001号代価表参照", "内訳書!12,0=x",
+            "費目!4,1=表層工", "費目!5,3=m2", "費目!5,5=100", "費目!5,12=第1-00-UOP-001号代価表参照",
+            "代価表!1,9=代価表", "代価表!1,2=1-00-UOP-001", "代価表!2,4=表層工", "代価表!8,4=型枠", "代価表!10,4=諸雑費", "代価表!10,11=式", "代価表!9,13=1"), "9271402"))
         Assert.Contains("6 1 0 2|舗装工|車道部|式|1|3|6", got)
         Assert.Contains("6 1 1 2|表層||m2|120|1000120001|7", got)
+        Assert.Contains("4 1 2 1|表層工||m2|100|1000120001|7", got)
+        Assert.Contains("7 1 2 2|諸雑費||式|1|0|0", got)
     End Sub
 
     <Fact>
