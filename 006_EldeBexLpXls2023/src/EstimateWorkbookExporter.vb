@@ -587,7 +587,7 @@ Public Class EstimateWorkbookExporter
                         '契約名称
                         lReportNo = 1
                         sLine(21) = ThatsNull(xlsSheet(y, 6).Text)
-                    ElseIf ThatsNull(xlsSheet(y, 7).Text) <> "" Then
+                    ElseIf ThatsNull(xlsSheet(y, 8).Text) <> "" Then
                         '欄が混在している場合の処理(例:構造物)
                         If Not ThatsNull(xlsSheet(y + 3, 116).Text).StartsWith("工種") Then
                             lReportNo = 2
