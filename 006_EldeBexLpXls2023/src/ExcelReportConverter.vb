@@ -313,10 +313,10 @@ Public Class ExcelReportConverter
                 ElseIf Left(sMoji, 6) = Space(6) Then
                     'Ｂ代価名
                     sItemArr(23) = Trim(sMoji)
-                ElseIf Left(sMoji, 4) = Space(lSpaceNumber - 2) Then
+                ElseIf Left(sMoji, 4) = Space(4) Then
                     'Ｃ代価名
                     sItemArr(22) = Trim(sMoji)
-                ElseIf Left(sMoji, 2) = Space(lSpaceNumber - 4) Then
+                ElseIf Left(sMoji, 2) = Space(2) Then
                     'Ａ代価名
                     sItemArr(21) = Trim(sMoji)
                 ElseIf Left(sMoji, 1) <> Space(1) Then
