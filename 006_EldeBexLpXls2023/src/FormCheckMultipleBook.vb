@@ -114,7 +114,7 @@ Friend Class FormCheckMultipleBook
                                 If iPageNoOld < 1000 Then
                                     .Item(pUserCodeRowIndexEnd, 1) = "P." & CStr(iPageNoOld) & ThatsNull(IIf(iPageNoOld = iPageNoEnd, "", " ～ P." & iPageNoEnd))
                                 Else
-                                    .Item(pUserCodeRowIndexEnd, 1) = "P." & CStr(iPageNoOld - 1000) & ThatsNull(IIf(iPageNoOld = iPageNoEnd - 1000, "", " ～ P." & iPageNoEnd - 1000))
+                                    .Item(pUserCodeRowIndexEnd, 1) = "P." & CStr(iPageNoOld - 1000) & ThatsNull(IIf(iPageNoOld = iPageNoEnd, "", " ～ P." & iPageNoEnd - 1000))
                                 End If
                                 ' iPageCount numbers the books of each ReportId, giving labels
                                 ' such as "name - 2つ目". The settings file later matches on these
