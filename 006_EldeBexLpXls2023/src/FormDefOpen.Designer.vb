@@ -135,7 +135,7 @@ Partial Class FormDefOpen
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
-		Me.CancelButton = Me.cmdHelp
+		Me.CancelButton = Me.cmdCancel
 		Me.ClientSize = New System.Drawing.Size(621, 490)
 		Me.Controls.Add(Me.cmdOK)
 		Me.Controls.Add(Me.cmdHelp)

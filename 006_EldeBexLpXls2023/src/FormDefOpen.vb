@@ -28,8 +28,8 @@ Friend Class FormDefOpen
 		hlp.SetHelpNavigator(Me, HelpNavigator.TopicId)
 		hlp.SetShowHelp(Me, True)
 		hlp.SetHelpKeyword(Me, "120")
-		' Esc still clicks cmdHelp (CancelButton), but the click must not end the dialog: Mono closes it as
-		' soon as the button sets the form's DialogResult, before cmdHelp_Click clears it.
+		' A click on cmdHelp must not end the dialog: Mono closes it as soon as the button sets the
+		' form's DialogResult, before cmdHelp_Click clears it.
 		cmdHelp.DialogResult = System.Windows.Forms.DialogResult.None
 
 		' Defaults to cancelled, so any close other than OK reports Cancel with an empty ID.

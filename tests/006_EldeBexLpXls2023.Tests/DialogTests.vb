@@ -1,7 +1,7 @@
 ''' <summary>The definition dialog (書式ファイルの選択) and the choice of books (解析する設計書の選択).</summary>
 Public Class DialogTests
 
-    ''' <summary>From the host without a definition ID: OK converts the definition chosen in the dialog; Cancel cancels.</summary>
+    ''' <summary>From the host without a definition ID: OK converts the definition chosen in the dialog; Cancel (or Esc) cancels.</summary>
     <Fact>
     Sub ChoosesADefinition()
         Dim f As String = Book(TempDir() & "a.xls", "内訳表!3,0= 道路改良工事", "内訳表!3,1=1", "内訳表!3,2=式", "内訳表!5,0=   直接工事費計")
@@ -10,6 +10,13 @@ Public Class DialogTests
         Assert.Contains(Rows(Path.GetDirectoryName(f) & "/LpWork.mdb").Rows.Cast(Of DataRow), Function(r) r("HNAME").ToString = "道路改良工事")
         WhenDefOpenReady(Sub(frm) Ctl(Of Button)(frm, "cmdCancel").PerformClick())
         Assert.True(ConvertHere(TempDir() & "b.xls", "").Cancel)
+        Dim said As New List(Of String)
+        WhenDefOpenReady(Sub(frm)
+                             GetType(Form).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Keys.Escape})
+                             If frm.DialogResult = DialogResult.None Then Ctl(Of Button)(frm, "cmdCancel").PerformClick()
+                         End Sub)
+        Assert.True(ConvertHere(TempDir() & "c.xls", "", said).Cancel)
+        Assert.DoesNotContain("ヘルプファイル(BookDef.chm)が見つかりません。", said)
     End Sub
 
     ''' <summary>
@@ -37,7 +44,7 @@ Public Class DialogTests
         Assert.Equal("9990001", reopened)
     End Sub
 
-    ''' <summary>Its help button (also its Esc button) tells that the help file is missing and leaves the dialog open.</summary>
+    ''' <summary>Its help button tells that the help file is missing and leaves the dialog open.</summary>
     <Fact>
     Sub StaysOpenAfterItsHelp()
         Dim said As New List(Of String), stayed As Boolean
