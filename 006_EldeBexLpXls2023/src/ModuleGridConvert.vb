@@ -519,7 +519,7 @@ Module ModuleGridConvert
         With gridTarget
             For lRow = 0 To .Rows.Count - 1
                 If .Rows(lRow).Visible Then
-                    lGridAreaHeight += .Rows(lRow).Height
+                    lGridAreaHeight += .Rows(lRow).HeightDisplay
                 End If
             Next
         End With
