@@ -2003,7 +2003,7 @@ ErrLine:
         CompareFormat("FormatDate", result, o, DateFormat)
 
         If IsOneString Then
-            If DateFormat.StartsWith("仮") Then
+            If DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
                 result = result.Substring(1)
             End If
         End If
@@ -2052,7 +2052,7 @@ ErrLine:
         CompareFormat("FormatDateWareki", result, o, DateFormat)
 
         If IsOneString Then
-            If DateFormat.StartsWith("仮") Then
+            If DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
                 result = result.Substring(1)
             End If
         End If

@@ -369,11 +369,12 @@ Friend Module ModuleProc
     Friend Sub ReplaceNotReadUnicode(ByRef xlsSheet As XLSheet, ByVal lFindCharCode As Integer, ByVal sReplaceString As String)
         On Error Resume Next
 
-        Dim sTemp As String = ThatsNull(xlsSheet(1, 1).Value)
+        Dim oTemp As Object = xlsSheet(1, 1).Value
+        Dim sTemp As String = ThatsNull(oTemp)
         Dim sFindString As String = ChrW(lFindCharCode)
         ' Cell (1,1) temporarily holds the search character and its old text is saved in sTemp.
         ' The loop then replaces it like any other cell, and it is put back after the loop. Cell
-        ' (1,1) therefore never has its own text replaced, and it ends up holding a String.
+        ' (1,1) gets its own text replaced there, and otherwise keeps its original value.
         xlsSheet(1, 1).Value = sFindString
         Dim sCellValue As String
         For Row As Integer = 0 To xlsSheet.Rows.Count - 1
@@ -386,7 +387,11 @@ Friend Module ModuleProc
                 End If
             Next
         Next
-        xlsSheet(1, 1).Value = sTemp
+        If sTemp.IndexOf(sFindString) > -1 Then
+            xlsSheet(1, 1).Value = sTemp.Replace(sFindString, sReplaceString)
+        Else
+            xlsSheet(1, 1).Value = oTemp
+        End If
         If Err.Number <> 0 Then Err.Clear()
     End Sub
 
@@ -648,7 +653,7 @@ Friend Module ModuleProc
         End If
         CompareFormat("FormatDate", result, o, DateFormat)
 
-        If b仮追加 AndAlso DateFormat.StartsWith("仮") Then
+        If b仮追加 AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
             result = result.Substring(1)
         End If
 
@@ -686,7 +691,7 @@ Friend Module ModuleProc
         ' starts with "仮", so the strip below works.
         DateFormat = DateFormat.Replace("y", "e")
         CompareFormat("FormatDateWareki", result, o, DateFormat)
-        If b仮追加 AndAlso DateFormat.StartsWith("仮") Then
+        If b仮追加 AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
             result = result.Substring(1)
         End If
 

@@ -1199,7 +1199,7 @@ L0:
         End If
         CompareFormat("FormatDate", result, o, DateFormat)
         If bAdded Then
-            If DateFormat.StartsWith("仮") Then
+            If DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
                 result = result.Substring(1)
             End If
         End If
@@ -1236,7 +1236,7 @@ L0:
 
         CompareFormat("FormatDateWareki", result, o, DateFormat)
         If bAdded Then
-            If DateFormat.StartsWith("仮") Then
+            If DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
                 result = result.Substring(1)
             End If
         End If

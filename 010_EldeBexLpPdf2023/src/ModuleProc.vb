@@ -440,7 +440,7 @@ Module ModuleProc
         CompareFormat("FormatDate", sReturn, o, DateFormat)
         ' The first character is removed here. This must run after formatting so that the prefix
         ' has been written into the output.
-        If bDateOne AndAlso DateFormat.StartsWith("仮") Then
+        If bDateOne AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
             sReturn = sReturn.Substring(1)
         End If
 
@@ -482,7 +482,7 @@ Module ModuleProc
         ' not the output.
         DateFormat = DateFormat.Replace("y", "e")
         CompareFormat("FormatDateWareki", sReturn, o, DateFormat)
-        If bDateOne AndAlso DateFormat.StartsWith("仮") Then
+        If bDateOne AndAlso DateFormat.StartsWith("仮") AndAlso IsDate(o) Then
             sReturn = sReturn.Substring(1)
         End If
 
