@@ -82,7 +82,9 @@ Public Class SheetDbImporter
         ' bar runs through twice.
         XlsToMdb = XlsToMdbUtiwake(xlsBook, sSheetName, "内訳書を読込中...", "3/4", lMsgStart, lMsgEnd)
 
-        XlsToMdb = XlsToMdbDaika(xlsBook, sSheetName, "代価表を読込中...", "3/4", lMsgStart, lMsgEnd)
+        Dim lRetDaika As Integer
+        lRetDaika = XlsToMdbDaika(xlsBook, sSheetName, "代価表を読込中...", "3/4", lMsgStart, lMsgEnd)
+        If XlsToMdb = 0 Then XlsToMdb = lRetDaika
 
         If Err.Number <> 0 Then
             ShowError()
@@ -381,7 +383,7 @@ Public Class SheetDbImporter
                         sBCode = s(33)
                     End If
 
-                    For i = lRow + 6 To lRow + 38 Step 3
+                    For i = lRow + 6 To lRow + 39 Step 3
                         ' Component lines end at the total or per-unit marker row.
                         If .Item(i + 1, 1).Text = "＊＊＊合計＊＊＊" OrElse .Item(i + 1, 1).Text = "＊＊単位当り＊＊" Then
                             Exit For
