@@ -132,6 +132,7 @@ Public Class UtiwakeMeisaiXlsConverter
                 End If
 
                 ' 1行(1項目)をデータ列へ変換
+                lSeq = -1
                 Array.Clear(sData, 0, sData.Length)
                 ' Array.Clear leaves Nothing, so the numeric columns are reset to "0" for every
                 ' row.
@@ -159,15 +160,15 @@ Public Class UtiwakeMeisaiXlsConverter
                     ' columns 20 to 24. Deeper prefixes are tested first because 9 spaces also
                     ' start with 7, 5, 3 and 1; 4 spaces counts as 3, and no leading space sets no
                     ' level.
-                    sData(24) = Trim(sTemp(0))
+                    sData(24) = Trim(sTemp(0)) : lSeq = 4
                 ElseIf Left(sTemp(0), 7) = Space(7) Then
-                    sData(23) = Trim(sTemp(0))
+                    sData(23) = Trim(sTemp(0)) : lSeq = 3
                 ElseIf Left(sTemp(0), 5) = Space(5) Then
-                    sData(22) = Trim(sTemp(0))
+                    sData(22) = Trim(sTemp(0)) : lSeq = 2
                 ElseIf Left(sTemp(0), 3) = Space(3) Then
-                    sData(21) = Trim(sTemp(0))
+                    sData(21) = Trim(sTemp(0)) : lSeq = 1
                 ElseIf Left(sTemp(0), 1) = Space(1) Then
-                    sData(20) = Trim(sTemp(0))
+                    sData(20) = Trim(sTemp(0)) : lSeq = 0
                 End If
 
                 ' 名称・規格
@@ -305,7 +306,7 @@ Public Class UtiwakeMeisaiXlsConverter
             '--------------------------------------------------------------------------------
             '   データを取得する。
             '--------------------------------------------------------------------------------
-            lDispPage = 1
+            lDispPage = 0
             lDispLine = 1
             ' Row 0 is the first header, handled by the header branch in the first pass.
             i = 0 '開始行位置         '0から繰り上げ
@@ -354,7 +355,7 @@ Public Class UtiwakeMeisaiXlsConverter
                     Next i2
                     sData(24) = Mid(sTemp3, 2)
                     sData(26) = Replace(sTemp(UBound(sTemp)), "当り", "")
-                    sData(27) = ThatsNullNum(sTemp(UBound(sTemp) - 1))
+                    If UBound(sTemp) >= 1 Then sData(27) = ThatsNullNum(sTemp(UBound(sTemp) - 1))
 
                     sTemp = Split(Trim(.Item(i, 0).Text), vbLf)
                     sTemp3 = ""
@@ -384,6 +385,7 @@ Public Class UtiwakeMeisaiXlsConverter
                 End If
 
                 ' 1行(1項目)をデータ列へ変換
+                lSeq = -1
                 Array.Clear(sData, 0, sData.Length)
                 ' Item rows are split exactly as on the 内訳表 sheet.
                 sData(18) = "0"
@@ -403,15 +405,15 @@ Public Class UtiwakeMeisaiXlsConverter
 
                 ' 工種(1行)を分解
                 If Left(sTemp(0), 9) = Space(9) Then
-                    sData(24) = Trim(sTemp(0))
+                    sData(24) = Trim(sTemp(0)) : lSeq = 4
                 ElseIf Left(sTemp(0), 7) = Space(7) Then
-                    sData(23) = Trim(sTemp(0))
+                    sData(23) = Trim(sTemp(0)) : lSeq = 3
                 ElseIf Left(sTemp(0), 5) = Space(5) Then
-                    sData(22) = Trim(sTemp(0))
+                    sData(22) = Trim(sTemp(0)) : lSeq = 2
                 ElseIf Left(sTemp(0), 3) = Space(3) Then
-                    sData(21) = Trim(sTemp(0))
+                    sData(21) = Trim(sTemp(0)) : lSeq = 1
                 ElseIf Left(sTemp(0), 1) = Space(1) Then
-                    sData(20) = Trim(sTemp(0))
+                    sData(20) = Trim(sTemp(0)) : lSeq = 0
                 End If
 
                 ' 名称・規格

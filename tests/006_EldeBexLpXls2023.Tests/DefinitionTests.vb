@@ -56,6 +56,13 @@ Public Class DefinitionTests
         Assert.Contains("7 1 2 2|諸雑費||式|1|0|0", got)
     End Sub
 
+    ''' <summary>9400001's 明細書: the first table is page 1, and the blank rows of its page are no lines.</summary>
+    <Fact>
+    Sub ReadsTheDetailSheet()
+        Dim got = Lines(Convert(Book(TempDir() & "a.xls", "明細書!0,0=明細　第1号", "明細書!0,2=擁壁工 10 m当り", "明細書!3,0=         型枠", "明細書!3,1=5", "明細書!3,2=m2", "明細書!6,9=x"), "9400001"))
+        Assert.Equal({"5 1 0 1|擁壁工||m|10|1|5", "5 1 1 1|型枠||m2|5|0|0"}, got.Where(Function(l) l.StartsWith("5 1 ")))
+    End Sub
+
     <Fact>
     Sub ConvertsTheCsv()
         Dim f As String = TempDir() & "a.csv"
