@@ -506,6 +506,7 @@ Public Class XlsToMdbConverter
                 Else
                     alngPrevLineNo(25) = ""
                 End If
+                lHojyoNum = If(Len(alngPrevLineNo(20) & alngPrevLineNo(21) & alngPrevLineNo(22) & alngPrevLineNo(23) & alngPrevLineNo(24) & alngPrevLineNo(25)) > 0, 4, -1)
 
                 alngPrevLineNo(26) = .Item(j, 2).Text
                 alngPrevLineNo(27) = ThatsNullNum(.Item(j, 1).Text)
@@ -739,6 +740,7 @@ Public Class XlsToMdbConverter
                 Else
                     alngPrevLineNo(25) = ""
                 End If
+                lHojyoNum = If(Len(alngPrevLineNo(20) & alngPrevLineNo(21) & alngPrevLineNo(22) & alngPrevLineNo(23) & alngPrevLineNo(24) & alngPrevLineNo(25)) > 0, 4, -1)
 
                 alngPrevLineNo(26) = .Item(j, 2).Text
                 alngPrevLineNo(27) = ThatsNullNum(.Item(j, 1).Text)
