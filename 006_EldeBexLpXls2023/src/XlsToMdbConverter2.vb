@@ -192,7 +192,7 @@ Public Class XlsToMdbConverter2
 
         ' Spreads sheets over 10 to 90 percent. With 5 sheets and lCtr 2: 10 + Int(2 / 4 * 80) =
         ' 50. With no match in 4 sheets, lCtr is 4: 10 + Int(4 / 3 * 80) = 116.
-        gclsXls.RaiseEventProgress(lCtr.ToString & "シート目を読込中...", "", CInt(10 + Int((lCtr / (xlsBook.Sheets.Count - 1)) * 80)))
+        gclsXls.RaiseEventProgress(lCtr.ToString & "シート目を読込中...", "", CInt(10 + Int((lCtr / Math.Max(1, xlsBook.Sheets.Count - 1)) * 80)))
 
         ' Any other sheet name leaves lErr at 0, so it is reported as success with nothing
         ' written.
@@ -210,6 +210,7 @@ Public Class XlsToMdbConverter2
             lErr = XlsToMdbDaika2(xlsBook, sSheetName, lCtr, genumReport.eDaika2)
         End If
 
+        If lErr = 0 Then lErr = Err.Number
         XlsToMdb = lErr
 
         If Err.Number Then
@@ -258,7 +259,7 @@ Public Class XlsToMdbConverter2
 
                 ' Overwrites the "0" preset above: the cover is saved as quantity 1 of 式.
                 sData(27) = "1"
-                sData(35) = "式"
+                sData(26) = "式"
 
                 Call SaveDBLineData(genumReport.eCover, 1, 0, 0, sData)
             End If
@@ -389,9 +390,8 @@ Public Class XlsToMdbConverter2
                 i = i + 4
 
                 ' After every 8 saved lines (j = 9, 17, ...), scanning jumps to the next 名称
-                ' header. The test also holds while j is still 1, so a skipped first row also
-                ' jumps ahead.
-                If (j - 1) Mod 8 = 0 Then
+                ' header. Skipped rows never trigger the jump.
+                If nCol >= 0 AndAlso (j - 1) Mod 8 = 0 Then
                     ' 数量が書き込まれていないと1行幅で保存されるため、調整
                     ' 8行ごとに要素がリセットされます
                     Do While i < nRows - 1

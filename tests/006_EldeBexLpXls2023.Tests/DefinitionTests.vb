@@ -56,6 +56,12 @@ Public Class DefinitionTests
         Assert.Contains("7 1 2 2|諸雑費||式|1|0|0", got)
     End Sub
 
+    ''' <summary>9210001: the cover (設計書鏡) is one 式 of the work named in its cell (1,4).</summary>
+    <Fact>
+    Sub SavesTheCoverAsOneLumpSum()
+        Assert.Contains("2 1 0 0|県道改良工事||式|1|0|0", Lines(Convert(Book(TempDir() & "a.xls", "設計書鏡!1,4=県道改良工事"), "9210001")))
+    End Sub
+
     ''' <summary>9400001's 明細書: the first table is page 1, and the blank rows of its page are no lines.</summary>
     <Fact>
     Sub ReadsTheDetailSheet()
