@@ -109,7 +109,7 @@ Public Class ExcelToDbConverter
         ' Each sheet gets an equal share of 0 to 100. With 3 sheets, Int(100 / 3) = 33, so the
         ' second call reports from 33 to 66.
         lMsgStart = Int(100 / xlsBook.Sheets.Count) * mlCalcSheetCount
-        If mlCalcSheetCount = xlsBook.Sheets.Count Then
+        If mlCalcSheetCount + 1 = xlsBook.Sheets.Count Then
             lMsgEnd = 100
         Else
             lMsgEnd = Int(100 / xlsBook.Sheets.Count) * (mlCalcSheetCount + 1)

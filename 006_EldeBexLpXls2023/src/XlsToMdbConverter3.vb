@@ -179,9 +179,9 @@ Public Class XlsToMdbConverter3
         Dim lMsgEnd As Integer
 
         ' The progress range is one equal slice per call, taken in call order. With 3 sheets the
-        ' slice is Int(100 / 3) = 33, so the calls cover 0-33, 33-66 and 66-99.
+        ' slice is Int(100 / 3) = 33, so the calls cover 0-33, 33-66 and 66-100.
         lMsgStart = Int(100 / xlsBook.Sheets.Count) * CInt(mlCalcSheetCount)
-        If mlCalcSheetCount = xlsBook.Sheets.Count Then
+        If mlCalcSheetCount + 1 = xlsBook.Sheets.Count Then
             lMsgEnd = 100
         Else
             lMsgEnd = Int(100 / xlsBook.Sheets.Count) * CInt(mlCalcSheetCount + 1)
