@@ -122,7 +122,7 @@ Public Class XlsToMdbConverter4
 		' Each sheet gets an equal slice of 0–100 in call order, e.g. 4 sheets give 0–25, 25–50,
 		' 50–75 and 75–100. Int truncates the slice width.
 		lMsgStart = Int((100 / xlsBook.Sheets.Count)) * mlCalcSheetCount
-		If mlCalcSheetCount = xlsBook.Sheets.Count Then
+		If mlCalcSheetCount + 1 = xlsBook.Sheets.Count Then
 			lMsgEnd = 100
 		Else
 			lMsgEnd = Int((100 / xlsBook.Sheets.Count)) * (mlCalcSheetCount + 1)
@@ -451,7 +451,7 @@ Public Class XlsToMdbConverter4
 						End If
 						
 					ElseIf sDaikaNo Like "共通第*号" Then
-						If Trim(.Item(lRow + 2, 4).Text) = "(夜間)" Then
+						If Trim(.Item(lRow + 2, 2).Text) = "(夜間)" Then
 							sBuf(25) = sBuf(25) & " (夜間)"
 						End If
 						sBuf(25) = sBuf(25) & " " & Trim(.Item(lRow + 3, 6).Text)
@@ -635,7 +635,7 @@ Public Class XlsToMdbConverter4
                         End If
 
                     ElseIf sDaikaNo Like "共通第*号" Then
-                        If Trim(.Item(lRow + 2, 4).Text) = "(夜間)" Then
+                        If Trim(.Item(lRow + 2, 2).Text) = "(夜間)" Then
                             sBuf(25) = sBuf(25) & " (夜間)"
                         End If
                         sBuf(25) = sBuf(25) & " " & Trim(.Item(lRow + 3, 6).Text)
