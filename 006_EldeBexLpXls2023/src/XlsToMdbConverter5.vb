@@ -529,7 +529,7 @@ Public Class XlsToMdbConverter5
                     ElseIf ThatsNull(.Item(lRowNo, 6).Text) <> "" Then
                         ii = 1
                         strLine(21) = ThatsNull(.Item(lRowNo, 6).Text) '工種
-                    ElseIf ThatsNull(.Item(lRowNo, 7).Text) <> "" Then
+                    ElseIf ThatsNull(.Item(lRowNo, 8).Text) <> "" Then
                         If Not ThatsNull(.Item(lRowNo + 3, 116).Text).StartsWith("工種") Then
                             ii = 2
                             strLine(22) = ThatsNull(.Item(lRowNo, 8).Text) '工種
