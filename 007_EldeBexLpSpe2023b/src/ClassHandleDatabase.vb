@@ -177,7 +177,7 @@ Public Class ClassHandleDatabase
             ' Without bForce the connection closes only for the key that opened it. Any other key
             ' leaves it open. The comparison uses Equals, so two different objects with equal
             ' values count as the same key.
-            If con.State <> ConnectionState.Closed AndAlso mvConnectionCloseKey.Equals(vKey) Then
+            If con.State <> ConnectionState.Closed AndAlso mvConnectionCloseKey IsNot Nothing AndAlso mvConnectionCloseKey.Equals(vKey) Then
                 Call con.Close()
                 mvConnectionCloseKey = Nothing
             End If
@@ -284,14 +284,17 @@ Public Class ClassHandleDatabase
             ConnectionOpenProc()
             lbOpenCon = True
         End If
-        Using lComm As New System.Data.OleDb.OleDbCommand(sQuery, con)
-            lComm.UpdatedRowSource = System.Data.UpdateRowSource.OutputParameters
-            If mOleDbTransaction IsNot Nothing Then
-                lComm.Transaction = mOleDbTransaction
-            End If
-            lComm.ExecuteNonQuery()
-        End Using
-        If lbOpenCon = True Then con.Close()
+        Try
+            Using lComm As New System.Data.OleDb.OleDbCommand(sQuery, con)
+                lComm.UpdatedRowSource = System.Data.UpdateRowSource.OutputParameters
+                If mOleDbTransaction IsNot Nothing Then
+                    lComm.Transaction = mOleDbTransaction
+                End If
+                lComm.ExecuteNonQuery()
+            End Using
+        Finally
+            If lbOpenCon = True Then con.Close()
+        End Try
     End Sub
 
     Public Function DataAdapter(ByVal sQuery As String, ByRef newCon As System.Data.OleDb.OleDbConnection) As System.Data.OleDb.OleDbDataAdapter
@@ -301,7 +304,7 @@ Public Class ClassHandleDatabase
             Call ConnectionOpenProc()
         End If
 
-        Using lcomm1 As New System.Data.OleDb.OleDbCommand()
+        Dim lcomm1 As New System.Data.OleDb.OleDbCommand()
 
             lcomm1.Connection = con
             lcomm1.CommandText = sQuery
@@ -310,7 +313,6 @@ Public Class ClassHandleDatabase
             End If
 
             dr.SelectCommand = lcomm1
-        End Using
 
         ' newCon receives the shared connection itself, not a new one. The connection is left open
         ' for the adapter, and this method never closes it.
@@ -355,16 +357,21 @@ Public Class ClassHandleDatabase
                         lComm.CommandTimeout = 2
                         If mOleDbTransaction IsNot Nothing Then lComm.Transaction = mOleDbTransaction
                         lAdp.SelectCommand = lComm
+                        retDt.Clear()
                         lAdp.Fill(retDt)
                         i = -1
                     Catch e As System.Exception When e.Message = "レコードは削除されています。"
                         i -= 1
-                        con.Close()
-                        Call ConnectionOpenProc()
+                        If lbOpenCon = True Then
+                            con.Close()
+                            Call ConnectionOpenProc()
+                        End If
                     Catch ex As System.Exception
                         i -= 1
-                        con.Close()
-                        Call ConnectionOpenProc()
+                        If lbOpenCon = True Then
+                            con.Close()
+                            Call ConnectionOpenProc()
+                        End If
                     End Try
                 End Using
             End Using
@@ -402,19 +409,22 @@ Public Class ClassHandleDatabase
     Public Function ExecuteReader(ByVal sQuery As String) As System.Data.OleDb.OleDbDataReader
         On Error Resume Next
         Dim retDr As System.Data.OleDb.OleDbDataReader = Nothing
+        Dim lbOpenCon As Boolean
         If con.State <> ConnectionState.Open Then
             Call ConnectionOpenProc()
+            lbOpenCon = True
         End If
         Using lComm As New System.Data.OleDb.OleDbCommand()
             lComm.Connection = con
             lComm.CommandText = sQuery
-            lComm.CommandType = CommandType.TableDirect
+            lComm.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then lComm.Transaction = mOleDbTransaction
             ' CloseConnection means that closing the returned reader closes the shared connection,
             ' whoever opened it. The key held through ConnectionOpen stays set. On error the
             ' method returns Nothing.
             retDr = lComm.ExecuteReader(CommandBehavior.CloseConnection)
         End Using
+        If retDr Is Nothing AndAlso lbOpenCon = True Then con.Close()
 
         If Err.Number <> 0 Then
             Err.Clear()
@@ -431,7 +441,7 @@ Public Class ClassHandleDatabase
         Using lComm As New System.Data.OleDb.OleDbCommand()
             lComm.Connection = con
             lComm.CommandText = sQuery
-            lComm.CommandType = CommandType.TableDirect
+            lComm.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then lComm.Transaction = mOleDbTransaction
             Try
                 Dim obj As Object = lComm.ExecuteScalar
@@ -468,7 +478,7 @@ Public Class ClassHandleDatabase
         Using lComm As New System.Data.OleDb.OleDbCommand()
             lComm.Connection = con
             lComm.CommandText = sQuery
-            lComm.CommandType = CommandType.TableDirect
+            lComm.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then lComm.Transaction = mOleDbTransaction
             ' Null or a failed query gives 0.
             ExecuteScalarDecimal = ThatsNullNum(lComm.ExecuteScalar, 0)
@@ -495,7 +505,7 @@ Public Class ClassHandleDatabase
         Using lComm As New System.Data.OleDb.OleDbCommand()
             lComm.Connection = con
             lComm.CommandText = sQuery
-            lComm.CommandType = CommandType.TableDirect
+            lComm.CommandType = CommandType.Text
             If mOleDbTransaction IsNot Nothing Then lComm.Transaction = mOleDbTransaction
             retStr = ThatsNull(lComm.ExecuteScalar)
         End Using
@@ -801,7 +811,7 @@ Public Class ClassHandleDatabase
             If mbAddLoopBegin = False Then
                 ' The builder must exist before Update so the adapter gets an INSERT command. The
                 ' [ ] quoting lets column names with spaces or reserved words through. An Update
-                ' error is discarded without any record, and the row is lost.
+                ' error is recorded as the last error, and the row is lost.
                 lCommB = New System.Data.OleDb.OleDbCommandBuilder(mAddAdapter)
                 lCommB.QuotePrefix = "["
                 lCommB.QuoteSuffix = "]"
@@ -809,6 +819,8 @@ Public Class ClassHandleDatabase
                 lCommB.Dispose()
             End If
         Catch ex As System.Exception
+            mlLastErrNumber = Err.Number
+            msLastErrDescription = ex.Message
         Finally
             ' Outside loop mode each AddUpdate tears down the schema objects. The next AddNew
             ' reads the schema again.
@@ -1035,10 +1047,12 @@ Public Class ClassHandleDatabase
             lcb = New System.Data.OleDb.OleDbCommandBuilder(mEditAdapter)
             lcb.QuotePrefix = "["
             lcb.QuoteSuffix = "]"
-            ' Update errors are discarded. The table is then cleared and disposed either way, so
-            ' the reference EditTable returned cannot be used again.
+            ' Update errors are recorded as the last error. The table is then cleared and disposed
+            ' either way, so the reference EditTable returned cannot be used again.
             mEditAdapter.Update(mEditTable)
         Catch ex As System.Exception
+            mlLastErrNumber = Err.Number
+            msLastErrDescription = ex.Message
         Finally
             lcb.Dispose()
             If mOleDbTransaction IsNot Nothing Then
