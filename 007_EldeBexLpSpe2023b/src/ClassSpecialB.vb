@@ -98,6 +98,7 @@ Public Class ClassSpecialB
             bWorkDbOpen = True
         End If
 
+        Try
         ' This must run after the handles above exist, because it reads gclsDbSet and gclsDbCri.
         GetParentInfo()
 
@@ -306,6 +307,7 @@ Public Class ClassSpecialB
 
         End If
 
+        Finally
         If bCriDbOpen Then
             gclsDbCri.ConnectionClose("", True)
             gclsDbCri.ConnectionDispose()
@@ -344,6 +346,7 @@ Public Class ClassSpecialB
 
         ' マウスポインタを元に戻す............
         Cursor.Current = Cursors.Default
+        End Try
 
         ' This clears any Err state left over before returning to the host.
         If Err.Number <> 0 Then Err.Clear()
