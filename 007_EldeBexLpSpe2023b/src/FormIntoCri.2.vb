@@ -501,10 +501,12 @@ NormalExit:
         If cri_rsx2 IsNot Nothing Then cri_rsx2.Dispose()
 
         ' This is reached after success, cancel and error alike. Unless mnFindStop is 2, the label
-        ' is set to the count of shown rows, replacing any message set above, and the controls are
-        ' re-enabled.
+        ' is set to the count of shown rows, except when the not-found message is showing, and the
+        ' controls are re-enabled.
         If mnFindStop <> 2 Then     ' //No.273:追加
-            lblHelp.Text = "検索結果: " & nFindCount & " 件"
+            If lblHelp.Text <> "見つかりませんでした。" Then
+                lblHelp.Text = "検索結果: " & nFindCount & " 件"
+            End If
             lblHelp.Refresh()
 
             cboFind0.Enabled = True
