@@ -412,6 +412,7 @@ ErrorHandler:
 		End With
 		
 		If bExit = False Then
+			mbLoadingNotShowCri = False
 			Exit Sub
 		End If
 		
