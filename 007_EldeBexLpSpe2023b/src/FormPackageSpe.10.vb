@@ -573,8 +573,8 @@ Partial Public Class FormPackageSpe
         Dim bResult As Boolean = False
 
         Select Case KeyAscii
-            ' Codes 0 to 10 include backspace (8).
-            Case 0 To 10
+            ' Codes 0 to 31 include backspace (8) and Enter (13).
+            Case 0 To 31
                 '制御コードは有効
                 bResult = True
             Case 48 To 57

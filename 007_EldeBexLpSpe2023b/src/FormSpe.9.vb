@@ -222,10 +222,10 @@ Partial Friend Class FormSpe
 
     Private Function TenKeyOnly(ByRef KeyAscii As Integer, ByRef cTextBox As System.Windows.Forms.Control) As Integer
         Dim bAns As Boolean
-        ' Keys outside the accepting cases return 0. Codes 0 to 10 cover control keys such as
-        ' backspace (8).
+        ' Keys outside the accepting cases return 0. Codes 0 to 31 cover control keys such as
+        ' backspace (8) and Enter (13).
         Select Case KeyAscii
-            Case 0 To 10 : bAns = True    '改行
+            Case 0 To 31 : bAns = True    '改行
             Case 48 To 57 : bAns = True
             Case Asc("-")
             Case Asc(".") : bAns = True
