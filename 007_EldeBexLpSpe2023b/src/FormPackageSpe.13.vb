@@ -157,7 +157,7 @@ Partial Public Class FormPackageSpe
 				Exit For
 			End If
 		Next
-		If j = -1 Then Exit Sub
+		If j >= mnObjectCount Then Exit Sub
 
 		bClear = True
 		' Assigned from Object under Option Strict Off, so objSelf must hold a C1FlexGrid for this
