@@ -406,7 +406,7 @@ Partial Public Class FormPackageSpe
         ' applies, Cancel if not), or accept a lone one-item combo at once.
         If bOneCombo = False Then
             If sBookCondition.StartsWith(msOldCondition) = False Then
-                Me.ShowDialog(gfrmParent)
+                Me.ShowDialog(frmParent)
             Else
                 If SetBeforeCondition(sBookCondition) = False Then
                     Call ButtonCancel_Click(ButtonCancel, Nothing)
