@@ -25,7 +25,7 @@ Partial Public Class FormPackageSpe
         objNew.Height = (nCriRows + 1) * objNew.Rows(0).HeightDisplay + (objNew.Height - objNew.ClientSize.Height) + 1
         If gbStaffMode Then
             ' Staff mode shows both scroll bars, so extra height is added for the horizontal bar.
-            objNew.Height = objNew.Height + SystemInformation.VerticalScrollBarWidth
+            objNew.Height = objNew.Height + SystemInformation.HorizontalScrollBarHeight
         End If
         objNew.Visible = True
         objNew.StartEditing()
