@@ -29,6 +29,22 @@ Partial Public Class FormPackageSpe
         Dim bCalcCheck As Boolean
 
         '----------------------------------------------------------------
+        ' 入力下限-上限チェック
+        '----------------------------------------------------------------
+        For j = 0 To mnObjectCount - 1
+            If mudObjects(j).eKind = menumObjectKind.eInputBox AndAlso mudObjects(j).nInputNumMin < mudObjects(j).nInputNumMax Then
+                Dim nCheckVal As Decimal = ThatsNullNum(CType(mudObjects(j).objSelf, TextBox).Text, 0D)
+                If mudObjects(j).nInputNumMin > nCheckVal Then
+                    MsgBox("下限値（" & CStr(mudObjects(j).nInputNumMin) & "）を下回っています。" & vbCrLf & mudObjects(j).sLabelText & "に入力した数値を確認してください。", , "確認メッセージ")
+                    Exit Sub
+                ElseIf mudObjects(j).nInputNumMax < nCheckVal Then
+                    MsgBox("上限値（" & CStr(mudObjects(j).nInputNumMax) & "）を上回っています。" & vbCrLf & mudObjects(j).sLabelText & "に入力した数値を確認してください。", , "確認メッセージ")
+                    Exit Sub
+                End If
+            End If
+        Next j
+
+        '----------------------------------------------------------------
         ' 仕様選択の変換
         '----------------------------------------------------------------
         For j = 0 To mnObjectCount - 1
@@ -126,20 +142,6 @@ Partial Public Class FormPackageSpe
                     ' テキストボックス
                     '----------------------------------------------------------------
                     Dim txt As TextBox = CType(mudObjects(j).objSelf, TextBox)
-
-                    '----------------------------------------------------------------
-                    ' 入力下限-上限チェック
-                    '----------------------------------------------------------------
-                    If mudObjects(j).nInputNumMin < mudObjects(j).nInputNumMax Then
-                        Dim val As Decimal = ThatsNullNum(txt.Text, 0D)
-                        If mudObjects(j).nInputNumMin > val Then
-                            MsgBox("下限値（" & CStr(mudObjects(j).nInputNumMin) & "）を下回っています。" & vbCrLf & mudObjects(j).sLabelText & "に入力した数値を確認してください。", , "確認メッセージ")
-                            Exit Sub
-                        ElseIf mudObjects(j).nInputNumMax < val Then
-                            MsgBox("上限値（" & CStr(mudObjects(j).nInputNumMax) & "）を上回っています。" & vbCrLf & mudObjects(j).sLabelText & "に入力した数値を確認してください。", , "確認メッセージ")
-                            Exit Sub
-                        End If
-                    End If
 
                     If ThatsNull(txt.Tag) <> "-" Then
                         sAnswerText = txt.Text & mudObjects(j).sUnitText
@@ -307,6 +309,13 @@ PROC_OK:
                 End If
             End If
         Next rec
+        If rec > rCount Then
+            ' The adjustments and history above are already applied, so the dialog ends as on
+            ' Cancel rather than letting OK run them again.
+            MsgBox("選択した仕様に一致するデータがありません。", , "確認メッセージ")
+            Call ButtonCancel_Click(ButtonCancel, Nothing)
+            Exit Sub
+        End If
 
         '----------------------------------------------------------------
         ' コードの取得
@@ -337,8 +346,8 @@ PROC_OK:
                 Dim sPosEnd As Integer
                 sKmeiHosei = ""
                 sPosStart = sSearch3.IndexOf(sHoseiSearch3)
-                ' A marker found at index 0 is not taken, since the test is > 0.
-                If sPosStart > 0 Then
+                ' A marker found at any index, including 0, is taken.
+                If sPosStart >= 0 Then
                     sPosEnd = sSearch3.IndexOf(sHoseiSearch3End, sPosStart)
                     If sPosEnd > 0 Then
                         sKmeiHosei = sSearch3.Substring(sPosStart + sHoseiSearch3.Length, sPosEnd - sPosStart - sHoseiSearch3.Length)
@@ -645,6 +654,7 @@ PROC_OK:
                                     '
                                     '----------------------------------------------------------------
                                     Dim sFormula As String = ""
+                                    bCalcCheck = False
 
                                     '----------------------------------------------------------------
                                     ' 単価の計算
@@ -694,9 +704,8 @@ PROC_OK:
                                         End If
                                     End If
 
-                                    ' bCalcCheck is declared for the whole method and only ever
-                                    ' set to True. After one formula has run, this check passes
-                                    ' for every later input box as well.
+                                    ' bCalcCheck is reset for each input box, so this check
+                                    ' passes only when one of this box's own formulas has run.
                                     If bCalcCheck = False Then
                                         Continue For
                                     End If

@@ -21,6 +21,27 @@ Public Class PackageTests
     End Sub
 
     <Fact>
+    Public Sub Package_AnswersThatNoRowHas_SaveNothing()
+        Dim sDir As String = MakeDatabases()
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = sVal}
+        db.Execute("INSERT INTO Special_Package (SpecialCode, DataOrder, J1, J2, J5) VALUES (3, 0, '', '', '土工 掘削" & vbTab & "土砂" & vbTab & vbTab & "m3'), (3, 1, '土質', '運搬', ''), (3, 2, 'COMBO', 'COMBO', ''), (3, 3, 'J0', 'J0', '')")
+        db.Execute("INSERT INTO Special_Package (SpecialCode, DataOrder, J1, J2, K1CODE, KPer, K1Per, SPer, StandardPrice) VALUES (3, 101, '土砂', '2t', '10001', 0.3, 1, 0, 520), (3, 102, '岩塊', '4t', '10002', 0.4, 1, 0, 1800)")
+        db.ConnectionDispose()
+        OnForm(Of FormPackageSpe)(Sub(f)
+                                      Dim cbos = FindAll(Of ComboBox)(f).ToList()
+                                      cbos.Single(Function(c) c.Items.Contains("土砂")).SelectedItem = "土砂"
+                                      cbos.Single(Function(c) c.Items.Contains("4t")).SelectedItem = "4t"
+                                      OnForm(Of Form)(Sub(m) m.DialogResult = DialogResult.OK, f)   ' 一致するデータがありません
+                                      Click(f, "ButtonOK")
+                                  End Sub)
+        Using parent As New Form
+            Assert.Equal("-2", NewSpe(sDir).ShowForm("P00003", "15010000004000001", parent, "", "", 0, "", ""))
+        End Using
+        Assert.Empty(Query(sVal, "SELECT Code FROM Val150 WHERE LEN(Code) > 17"))
+    End Sub
+
+    <Fact>
     Public Sub Example_BeforeVal_ShowsRowsNamedFromItsTables()
         Dim sFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "File")   ' the example's databases
         If IO.Directory.Exists(sFile) Then IO.Directory.Delete(sFile, True)
