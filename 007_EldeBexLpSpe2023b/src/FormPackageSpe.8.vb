@@ -249,7 +249,10 @@ Partial Public Class FormPackageSpe
         ' Rows are cleared first, so "-" or an empty text leaves only the fixed rows.
         c1Grid.Rows.Count = c1Grid.Rows.Fixed
 
-        If sCriText = "-" OrElse sCriText = "" Then Exit Sub
+        If sCriText = "-" OrElse sCriText = "" Then
+            c1Grid.Tag = ""
+            Exit Sub
+        End If
 
         If sCriText.Length > 0 Then
 
