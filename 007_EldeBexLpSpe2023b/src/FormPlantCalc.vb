@@ -55,8 +55,8 @@ Friend Class FormPlantCalc
     ''' <returns>植栽データ</returns>
     ''' <remarks></remarks>
     Public Function ShowForm(ByVal frmParent As System.Windows.Forms.Form) As String
-        ' Any runtime error jumps to the label at the end and leaves at once, returning whatever
-        ' ShowForm already holds. That is Nothing unless it was set. Returns are "-1" when no size
+        ' Any runtime error jumps to the label at the end and leaves at once, returning "-2" as on
+        ' Cancel. Returns are "-1" when no size
         ' matches, "" when there are no conditions, "-2" on Cancel, and Nothing after OK, when the
         ' caller reads AutoCalcCondition.
         On Error GoTo ErrorHandler
@@ -492,6 +492,7 @@ Friend Class FormPlantCalc
         End If
 
 ErrorHandler:
+        If Err.Number <> 0 Then ShowForm = "-2"
         Exit Function
 
     End Function
