@@ -54,8 +54,8 @@ Partial Friend Class FormSpe
 
     ''' <summary>
     ''' Non-numeric input returns "". Six integer digits are followed by four fraction digits,
-    ''' the fraction in thousandths with a zero pad. For "12.5": "000012" &amp; Left("500" &amp;
-    ''' "0000", 4) = "0000125000".
+    ''' the fraction in whole thousandths and a "0". For "12.5": "000012" &amp; "500" &amp; "0" =
+    ''' "0000125000"; for "12.05": "000012" &amp; "050" &amp; "0".
     ''' </summary>
     Private Function GetNumToCode(sNum As String) As String
 
@@ -69,9 +69,8 @@ Partial Friend Class FormSpe
             nInt = Int(nNum)
             ' Integer parts longer than six digits keep only their last six digits.
             sInt = VB.Right("000000" & nInt, 6)
-            nNum = nNum - CDec(nInt)
-            sDec = CStr(nNum * 1000) & "0000"
-            sDec = VB.Left(sDec, 4)
+            sDec = VB.Format(Int((CDec(nNum) - nInt) * 1000), "000")
+            sDec = sDec & "0"
             sCode = sInt & sDec
         End If
         GetNumToCode = sCode
@@ -210,6 +209,8 @@ Partial Friend Class FormSpe
             If Not frmSpecials(n) Is Nothing Then
                 ' Each section carries its own leading separator, so Join uses "".
                 sHistory(m) = gsSep & GetHistoryLeft(frmSpecials(n).gsHistory)
+            Else
+                sHistory(m) = ""
             End If
         Next
         GetHistoryChild = Join(sHistory, "")
