@@ -605,6 +605,9 @@ Partial Friend Class FormSpe
                                     ePropertyArray(3) = genmProperty.eCUnit
                                     ePropertyArray(4) = genmProperty.eCPrice
                                     ePropertyArray(5) = ePropertyNow
+                                Else
+                                    nPropertyCnt = 0
+                                    ePropertyArray(0) = ePropertyNow
                                 End If
                             Case Else
                                 nPropertyCnt = 0
