@@ -351,7 +351,7 @@ Partial Friend Class FormSpe
             sCtrType = mcCtr(nCount, genm.genmControl)(0)
 
             '非表示項目はチェックしない
-            If sCtrType = genmControl.eValInfo Or sCtrType = genmControl.eValContent Then
+            If sCtrType = genmControl.eForm Or sCtrType = genmControl.eValInfo Or sCtrType = genmControl.eValContent Then
                 Continue For
             End If
             bNoView = False
@@ -530,7 +530,7 @@ Partial Friend Class FormSpe
         Next nCount
 
         '-- スクロールバーのサイズを決定する
-        For nCount = nControlCnt(genmControl.eFrame) To 1 Step -1
+        For nCount = Frames.Count - 1 To 1 Step -1
             ' Sets the scroll panel height to the bottom of the last visible frame the loop
             ' reached. The height is unchanged when none is visible.
             If Frames(nCount).Visible Then
