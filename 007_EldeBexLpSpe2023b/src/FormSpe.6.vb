@@ -18,7 +18,7 @@ Partial Friend Class FormSpe
 
         fra.Enabled = bEnabled
 
-        For Each ctl In Me.Controls
+        For Each ctl In fra.Controls
             If Not (ctl Is picScrollBase Or ctl Is picScrollData Or ctl Is fra) Then
                 ' Only direct children of fra are changed.
                 If ctl.Parent Is fra Then
@@ -74,14 +74,14 @@ Partial Friend Class FormSpe
             For y = .Rows.Fixed To .Rows.Count - 2
                 idx = y
                 For x = y + 1 To .Rows.Count - 1
-                    If GetCompareRow(gridTarget, y, x) = -1 Then
+                    If GetCompareRow(gridTarget, idx, x) = -1 Then
                         idx = x
                     End If
                 Next
-                ' Row y moves to the last later row x for which GetCompareRow(y, x) is -1, and the
-                ' rows in between shift up one place. Each x is compared with row y, not with the
-                ' row at idx.
-                .Rows(y).Move(idx)
+                ' The row at idx, the first in order among row y and the later rows, moves to
+                ' row y, and the rows in between shift down one place. Each x is compared with
+                ' the row at idx.
+                .Rows(idx).Move(y)
             Next
         End With
 
