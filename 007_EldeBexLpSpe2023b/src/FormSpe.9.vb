@@ -475,9 +475,9 @@ Partial Friend Class FormSpe
             End If
             i = i + 1
         Loop
+        frmSpecials(nSubscript).Close()
+        frmSpecials(nSubscript).Dispose()  '2014/09/18
         frmSpecials(nSubscript) = frmSpecials(gnSpeCount)
-        frmSpecials(gnSpeCount).Close()
-        frmSpecials(gnSpeCount).Dispose()  '2014/09/18
         frmSpecials(gnSpeCount) = Nothing
         gnSpeCount = gnSpeCount - 1
         ReDim Preserve frmSpecials(gnSpeCount)
