@@ -142,9 +142,17 @@ Module ModuleGridConvert
             For j = c1 To c2
                 CR = grid.GetCellRange(i, j)
                 If CR.Style IsNot Nothing Then
-                    ' Only the ForeColor element is cleared. The style keeps its name and its
-                    ' other elements, and cells without a style of their own are left as they are.
-                    CR.Style.Clear(C1FlexGrid.StyleElementFlags.ForeColor)
+                    ' Only the ForeColor element is cleared. The cell moves to the style named by its
+                    ' other tokens, and cells without a style of their own are left as they are.
+                    Dim sName As String = RemoveStyleToken(CR.Style.Name, "RED", "FC:")
+                    If sName = CR.Style.Name Then
+                        CR.Style.Clear(C1FlexGrid.StyleElementFlags.ForeColor)
+                    ElseIf sName = "" Then
+                        CR.Style = Nothing
+                    Else
+                        If grid.Styles(sName) Is Nothing Then MakeGridStyle(grid, sName)
+                        CR.Style = grid.Styles(sName)
+                    End If
                 End If
             Next
         Next
@@ -252,7 +260,15 @@ ErrProc:
             For j = c1 To c2
                 CR = grid.GetCellRange(i, j)
                 If CR.Style IsNot Nothing Then
-                    CR.Style.Clear(C1FlexGrid.StyleElementFlags.BackColor)
+                    Dim sName As String = RemoveStyleToken(CR.Style.Name, "BC:")
+                    If sName = CR.Style.Name Then
+                        CR.Style.Clear(C1FlexGrid.StyleElementFlags.BackColor)
+                    ElseIf sName = "" Then
+                        CR.Style = Nothing
+                    Else
+                        If grid.Styles(sName) Is Nothing Then MakeGridStyle(grid, sName)
+                        CR.Style = grid.Styles(sName)
+                    End If
                 End If
             Next
         Next
@@ -1173,10 +1189,10 @@ Err_GetGridCellBackColor:
             ' pixel column of the cell, so whatever is drawn there appears broken into dots.
             p = New Pen(gridTarget.GetCellRange(e.Row, e.Col).StyleDisplay.BackColor, 1)
             x = e.Bounds.Right - p.Width
-            ' Dash length and gap are each one eighth of the cell height, converted to an integer.
+            ' Dash length and gap are each one eighth of the cell height, converted to an integer of at least 1.
             ' Example: a 24-pixel cell gives yStep 3, with dashes at 3–6, 9–12, 15–18 and 21–24
             ' from the top.
-            yStep = ((e.Bounds.Bottom - e.Bounds.Top) / 8)                  ' 点線の先端までの長さ
+            yStep = Math.Max(1, CInt((e.Bounds.Bottom - e.Bounds.Top) / 8))                  ' 点線の先端までの長さ
             y = e.Bounds.Top + yStep
             Do While (y < e.Bounds.Bottom)
                 e.Graphics.DrawLine(p, x, y, x, y + yStep)
@@ -1338,6 +1354,7 @@ Err_GetGridCellBackColor:
             bNormal = True
             sStyleName = Replace(sStyleName, "NORMAL_", "")
         End If
+        Dim sRequest As String = sStyleName
 
 
         ' Any error, including one raised in MakeGridStyle, ends the whole loop here without a
@@ -1347,6 +1364,7 @@ Err_GetGridCellBackColor:
         For i = r1 To r2
             For j = c1 To c2
                 CR = grid.GetCellRange(i, j)
+                sStyleName = sRequest
                 If bInit = False Then
                     If CR.Style IsNot Nothing Then
                         ' The requested tokens go ahead of the cell's current style name. In
@@ -1415,7 +1433,7 @@ ErrProc:
             For j = c1 To c2
                 CR = grid.GetCellRange(i, j)
                 If CR.Style IsNot Nothing Then
-                    CR.Style.Clear()
+                    CR.Style = Nothing
                 End If
             Next
         Next
@@ -1654,6 +1672,24 @@ ErrProc:
         Else
             Return cs.Name
         End If
+    End Function
+
+    '//**********************************************************************
+    '//関 数 名  : RemoveStyleToken
+    '//機能概要  : スタイル名から指定した項目を除く
+    '//**********************************************************************
+    Private Function RemoveStyleToken(ByVal sStyleName As String, ByVal ParamArray sHeads() As String) As String
+        Dim sRet As String = ""
+        Dim bDrop As Boolean
+        For Each sToken As String In Split(sStyleName, "_")
+            bDrop = (sToken = "")
+            For Each sHead As String In sHeads
+                If sToken.ToUpper = sHead OrElse (sHead.EndsWith(":") AndAlso sToken.ToUpper.StartsWith(sHead)) Then bDrop = True
+            Next
+            If Not bDrop Then sRet += "_" & sToken
+        Next
+        If sRet.Length > 0 Then sRet = sRet.Substring(1)
+        Return sRet
     End Function
 
 End Module
