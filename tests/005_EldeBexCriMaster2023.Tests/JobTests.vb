@@ -161,6 +161,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub TrashKeepsAndRestoresRowWithEmptyPrice()
+        gclsDbCri.Execute("UPDATE Cri SET Price2=NULL WHERE Code='989000000002'")
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridList.Row = Column("Code").IndexOf("989000000002") + 1
+        Answer(DialogResult.OK)
+        main.mnuEditLineDel.PerformClick()
+        Assert.Equal("砂", gclsDbBox.ExecuteScalarStr("SELECT bName FROM Cri WHERE Code='989000000002'"))
+        WhenShown(Of dlgGomi)(Sub(d)
+                                  Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(d, "grid")
+                                  Mouse(g, "Down", g.FindRow("989000000002", g.Rows.Fixed, 1, False), 3)
+                                  Answer(DialogResult.OK)
+                                  Click(d, "cmdUndo")
+                                  Click(d, "cmdClose")
+                              End Sub)
+        main.mnuFileTrash.PerformClick()
+        Assert.Equal("砂", Live("SELECT cName FROM Cri WHERE Code='989000000002'"))
+    End Sub
+
+    <Fact>
     Public Sub UserIndexAdd()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         Dim n As Integer = frmTop.gridGroup3.Rows.Count
