@@ -287,9 +287,8 @@ Public Class classHandleDatabase
             bOpenCon = True
         End If
         ' Up to 10 attempts. Any exception retries, closing and reopening the connection first only
-        ' when this call opened it, and both Catch branches do the same. Setting the count to -1
-        ' ends the loop on success. After the last failed attempt the exception reaches the
-        ' caller.
+        ' when this call opened it. Setting the count to -1 ends the loop on success. After the
+        ' last failed attempt the exception reaches the caller.
         Dim lRetryCount As Integer = 10
         While lRetryCount > 0
             Using cmd As New OleDbCommand()
@@ -304,17 +303,8 @@ Public Class classHandleDatabase
                         dt.Clear()
                         da.Fill(dt)
                         lRetryCount = -1
-                    Catch ex As Exception When ex.Message = "レコードは削除されています。"        ' V21.04対策
-                        lRetryCount -= 1
-                        If lRetryCount = 0 Then
-                            If bOpenCon = True Then con.Close()
-                            Throw
-                        End If
-                        If bOpenCon = True Then
-                            con.Close()
-                            con.Open()
-                        End If
                     Catch ex As Exception
+                        ' A deleted-record error (V21.04対策) is retried like any other.
                         lRetryCount -= 1
                         If lRetryCount = 0 Then
                             If bOpenCon = True Then con.Close()

@@ -439,9 +439,9 @@ Public Class ClassHandleDatabase
             Dim ErrCount As Integer
             ErrCount = 10
             ' Up to 10 attempts. Each failure closes and reopens the connection before retrying, if
-            ' this call opened it. Both catch branches retry the same way. After 10 failures the
-            ' table is returned as filled so far. Unlike the other query methods, errors from
-            ' opening or from the connection string check are not suppressed here.
+            ' this call opened it. After 10 failures the table is returned as filled so far. Unlike
+            ' the other query methods, errors from opening or from the connection string check are
+            ' not suppressed here.
             While ErrCount > 0
                 Using Cmd As OleDbCommand = New OleDbCommand()
                     Using DataAdapter As OleDbDataAdapter = New OleDbDataAdapter()
@@ -459,13 +459,8 @@ Public Class ClassHandleDatabase
                             dt.Clear()
                             DataAdapter.Fill(dt)
                             ErrCount = -1
-                        Catch ex As Exception When ex.Message = "レコードは削除されています。"
-                            ErrCount = ErrCount - 1
-                            If bCloseCon = True Then
-                                con.Close()
-                                Call ConnectionOpenProc()
-                            End If
                         Catch ex As Exception
+                            ' A deleted-record error is retried like any other.
                             ErrCount = ErrCount - 1
                             If bCloseCon = True Then
                                 con.Close()

@@ -295,18 +295,8 @@ Friend Class classHandleDatabase
                         adapter.Fill(dt)
                         ' -1 ends the loop; a count of 0 means all 10 attempts failed.
                         sdRetry = -1
-                    Catch ex As Exception _
-                        When ex.Message = "レコードは削除されています。"
-                        sdRetry -= 1
-                        If sdRetry = 0 Then
-                            If sd Then con.Close()
-                            Throw
-                        End If
-                        If sd Then
-                            con.Close()
-                            con.Open()
-                        End If
                     Catch ex As Exception
+                        ' A deleted-record error is retried like any other.
                         sdRetry -= 1
                         If sdRetry = 0 Then
                             If sd Then con.Close()

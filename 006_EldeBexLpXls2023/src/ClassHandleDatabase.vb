@@ -365,17 +365,11 @@ Public Class ClassHandleDatabase
                     da.Fill(DtTbl)
                     retryCount = -1
                     Continue While
-                Catch ex As Exception When ex.Message = "レコードは削除されています。"
+                Catch ex As Exception
+                    ' A deleted-record error is retried like any other.
                     retryCount -= 1
                     ' Close and reopen before retrying. The connection is open again afterwards,
                     ' so the final close still follows bDisConnect.
-                    If bDisConnect = True Then
-                        con.Close()
-                        con.Open()
-                    End If
-                    Continue While
-                Catch ex As Exception
-                    retryCount -= 1
                     If bDisConnect = True Then
                         con.Close()
                         con.Open()

@@ -360,13 +360,8 @@ Public Class ClassHandleDatabase
                         retDt.Clear()
                         lAdp.Fill(retDt)
                         i = -1
-                    Catch e As System.Exception When e.Message = "レコードは削除されています。"
-                        i -= 1
-                        If lbOpenCon = True Then
-                            con.Close()
-                            Call ConnectionOpenProc()
-                        End If
                     Catch ex As System.Exception
+                        ' A deleted-record error is retried like any other.
                         i -= 1
                         If lbOpenCon = True Then
                             con.Close()
