@@ -144,15 +144,7 @@ Module ModuleGridConvert
                 If CR.Style IsNot Nothing Then
                     ' Only the ForeColor element is cleared. The cell moves to the style named by its
                     ' other tokens, and cells without a style of their own are left as they are.
-                    Dim sName As String = RemoveStyleToken(CR.Style.Name, "RED", "FC:")
-                    If sName = CR.Style.Name Then
-                        CR.Style.Clear(C1FlexGrid.StyleElementFlags.ForeColor)
-                    ElseIf sName = "" Then
-                        CR.Style = Nothing
-                    Else
-                        If grid.Styles(sName) Is Nothing Then MakeGridStyle(grid, sName)
-                        CR.Style = grid.Styles(sName)
-                    End If
+                    Call ClearGridStyleToken(grid, CR, C1FlexGrid.StyleElementFlags.ForeColor, "RED", "FC:")
                 End If
             Next
         Next
@@ -260,15 +252,7 @@ ErrProc:
             For j = c1 To c2
                 CR = grid.GetCellRange(i, j)
                 If CR.Style IsNot Nothing Then
-                    Dim sName As String = RemoveStyleToken(CR.Style.Name, "BC:")
-                    If sName = CR.Style.Name Then
-                        CR.Style.Clear(C1FlexGrid.StyleElementFlags.BackColor)
-                    ElseIf sName = "" Then
-                        CR.Style = Nothing
-                    Else
-                        If grid.Styles(sName) Is Nothing Then MakeGridStyle(grid, sName)
-                        CR.Style = grid.Styles(sName)
-                    End If
+                    Call ClearGridStyleToken(grid, CR, C1FlexGrid.StyleElementFlags.BackColor, "BC:")
                 End If
             Next
         Next
@@ -1675,21 +1659,29 @@ ErrProc:
     End Function
 
     '//**********************************************************************
-    '//関 数 名  : RemoveStyleToken
-    '//機能概要  : スタイル名から指定した項目を除く
+    '//関 数 名  : ClearGridStyleToken
+    '//機能概要  : セルのスタイル名から指定した項目を除いたスタイルに移す
+    '//            （名前に項目がなければ、その要素だけを消す）
     '//**********************************************************************
-    Private Function RemoveStyleToken(ByVal sStyleName As String, ByVal ParamArray sHeads() As String) As String
-        Dim sRet As String = ""
+    Private Sub ClearGridStyleToken(ByVal grid As C1FlexGrid.C1FlexGrid, ByVal CR As C1FlexGrid.CellRange, ByVal eElement As C1FlexGrid.StyleElementFlags, ByVal ParamArray sHeads() As String)
+        Dim sName As String = ""
         Dim bDrop As Boolean
-        For Each sToken As String In Split(sStyleName, "_")
+        For Each sToken As String In Split(CR.Style.Name, "_")
             bDrop = (sToken = "")
             For Each sHead As String In sHeads
                 If sToken.ToUpper = sHead OrElse (sHead.EndsWith(":") AndAlso sToken.ToUpper.StartsWith(sHead)) Then bDrop = True
             Next
-            If Not bDrop Then sRet += "_" & sToken
+            If Not bDrop Then sName += "_" & sToken
         Next
-        If sRet.Length > 0 Then sRet = sRet.Substring(1)
-        Return sRet
-    End Function
+        If sName.Length > 0 Then sName = sName.Substring(1)
+        If sName = CR.Style.Name Then
+            CR.Style.Clear(eElement)
+        ElseIf sName = "" Then
+            CR.Style = Nothing
+        Else
+            If grid.Styles(sName) Is Nothing Then MakeGridStyle(grid, sName)
+            CR.Style = grid.Styles(sName)
+        End If
+    End Sub
 
 End Module
