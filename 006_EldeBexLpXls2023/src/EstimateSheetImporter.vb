@@ -137,9 +137,7 @@ Public Class EstimateSheetImporter
             ' The expense sheet is found by its name. Other sheets are classified by the title in
             ' column 9 of row 1 or row 2, and a sheet matching none returns 0.
             ImportWorkbook = XlsToMdbKeihi(xlsBook, "経費計算書を読込中...", "3/4", Num, NumEnd)
-        ElseIf Replace(xlsBook.Sheets(sSheetName).Item(1, 9).Text, " ", "") = "内訳書" Then
-            ImportWorkbook = XlsToMdbUtiwake(xlsBook, sSheetName, "内訳書を読込中...", "3/4", Num, NumEnd)
-        ElseIf Replace(xlsBook.Sheets(sSheetName).Item(2, 9).Text, " ", "") = "内訳書" Then
+        ElseIf Replace(xlsBook.Sheets(sSheetName).Item(1, 9).Text, " ", "") = "内訳書" OrElse Replace(xlsBook.Sheets(sSheetName).Item(2, 9).Text, " ", "") = "内訳書" Then
             ImportWorkbook = XlsToMdbUtiwake(xlsBook, sSheetName, "内訳書を読込中...", "3/4", Num, NumEnd)
         ElseIf Replace(xlsBook.Sheets(sSheetName).Item(1, 9).Text, " ", "") = "代価表" Then
             ImportWorkbook = XlsToMdbDaika(xlsBook, sSheetName, "代価表を読込中...", "3/4", Num, NumEnd)
@@ -242,22 +240,8 @@ Public Class EstimateSheetImporter
                 ElseIf strTmp Like "第*号代価表参照" Then
                     ' Same 1000-per-segment encoding as the breakdown and analysis sheets, so the
                     ' reference matches the key of the analysis head record.
-                    Dim strArray() As String
-                    Dim lIdx As Integer
-                    Dim lDaitankaNo10 As Integer
                     strTmp = Mid(strTmp, 2, InStr(strTmp, "号") - 2)
-                    strArray = Split(strTmp, "-")
-
-                    lDaitankaNo10 = 0
-                    For lIdx = UBound(strArray) To 0 Step -1
-                        If IsNumeric(strArray(lIdx)) Then
-                            lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        Else
-                            lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        End If
-                    Next
-
-                    alValues(Detail.DNum) = lDaitankaNo10
+                    alValues(Detail.DNum) = GetDaikaNo(strTmp)
                     alValues(Detail.DType) = genumReport.eDaika2
                 End If
 
@@ -323,9 +307,6 @@ Public Class EstimateSheetImporter
         Dim lGantoushoNo_Old As String
         Dim strTmp As String
         Dim str As String = ""
-        Dim strArray() As String
-        Dim lIdx As Integer
-        Dim lDaitankaNo10 As Integer
 
         xlsSheet = xlsBook.Sheets(sSheetName)
 
@@ -445,25 +426,7 @@ Public Class EstimateSheetImporter
                     ' Drops the first character and everything from "号" on. For example,
                     ' "第1-2号代価表参照" becomes "1-2". The text must contain "号".
                     strTmp = Mid(strTmp, 2, InStr(strTmp, "号") - 2)
-                    strArray = Split(strTmp, "-")
-
-                    lDaitankaNo10 = 0
-                    For lIdx = UBound(strArray) To 0 Step -1
-                        If IsNumeric(strArray(lIdx)) Then
-                            lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        Else
-                            ' Each hyphen-separated segment gets the weight 1000^(distance from
-                            ' the last segment). A numeric segment adds its value. Any other
-                            ' segment adds the code of its first character, upper-cased, minus
-                            ' Asc("A") plus 100, so "A" adds 100 and "U…" adds 120. For example,
-                            ' "1-00-UOP-001" gives 1*1000^3 + 0 + 120*1000 + 1 = 1,000,120,001.
-                            ' Four segments already use most of the Integer range.
-                            lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        End If
-
-                    Next
-
-                    alValues(Detail.DNum) = lDaitankaNo10
+                    alValues(Detail.DNum) = GetDaikaNo(strTmp)
                     alValues(Detail.DType) = genumReport.eDaika2
                 End If
                 alValues(Detail.DBikou) = .Item(lRow, 20).Text
@@ -516,9 +479,6 @@ Public Class EstimateSheetImporter
         Dim lGantoushoNo_Old As String
         Dim strTmp As String
         Dim str As String = ""
-        Dim strArray() As String
-        Dim lIdx As Integer
-        Dim lDaitankaNo10 As Integer
         Dim blnNextPageInit As Boolean
 
 
@@ -594,22 +554,9 @@ Public Class EstimateSheetImporter
                     '分割配列：英⇒数、 1-00-UOP-001
                     '                → 1　- 00 - UOP　- 001
 
-                    strArray = Split(strTmp, "-")
-
-                    lDaitankaNo10 = 0
-                    For lIdx = UBound(strArray) To 0 Step -1
-                        If IsNumeric(strArray(lIdx)) Then
-                            lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        Else
-                            ' Same encoding as the breakdown sheet, so a key written here matches
-                            ' a reference read there. For example, "1-00-UOP-001" gives
-                            ' 1,000,120,001.
-                            lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        End If
-
-                    Next
-
-                    alValues(Detail.DNum) = lDaitankaNo10
+                    ' Same encoding as the breakdown sheet, so a key written here matches a
+                    ' reference read there.
+                    alValues(Detail.DNum) = GetDaikaNo(strTmp)
                     ' Continuation pages carry the same title key and must not create a second
                     ' head row.
                     If lGantoushoNo_Old = alValues(Detail.DNum) Then
@@ -669,21 +616,9 @@ Public Class EstimateSheetImporter
                 ElseIf ThatsNull(.Item(lRow + 1, 20).Text).Replace(" ", "").IndexOf("代価表") > -1 Then '代価表だったときの処理
                     ' Same trimming as in the breakdown sheet: "第1-2号代価表参照" becomes "1-2".
                     strTmp = Mid(strTmp, 2, InStr(strTmp, "号") - 2)
-                    strArray = Split(strTmp, "-")
-
-                    lDaitankaNo10 = 0
-                    For lIdx = UBound(strArray) To 0 Step -1
-                        If IsNumeric(strArray(lIdx)) Then
-                            lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        Else
-                            ' Same per-segment encoding as the title key above, so this reference
-                            ' points at that analysis sheet's head record.
-                            lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
-                        End If
-
-                    Next
-
-                    alValues(Detail.DNum) = lDaitankaNo10
+                    ' Same per-segment encoding as the title key above, so this reference points
+                    ' at that analysis sheet's head record.
+                    alValues(Detail.DNum) = GetDaikaNo(strTmp)
                     alValues(Detail.DType) = genumReport.eDaika2
                 End If
 
@@ -715,6 +650,26 @@ Public Class EstimateSheetImporter
         If Err.Number Then Err.Clear()
     End Function
 
+
+    ''' <summary>
+    ''' Encodes a 代価表 number such as "1-00-UOP-001". Each hyphen-separated segment gets the
+    ''' weight 1000^(distance from the last segment). A numeric segment adds its value. Any other
+    ''' segment adds the code of its first character, upper-cased, minus Asc("A") plus 100, so "A"
+    ''' adds 100 and "U…" adds 120: "1-00-UOP-001" gives 1*1000^3 + 0 + 120*1000 + 1 =
+    ''' 1,000,120,001. Four segments already use most of the Integer range.
+    ''' </summary>
+    Private Function GetDaikaNo(ByVal sNo As String) As Integer
+        Dim strArray() As String = Split(sNo, "-")
+        Dim lDaitankaNo10 As Integer = 0
+        For lIdx As Integer = UBound(strArray) To 0 Step -1
+            If IsNumeric(strArray(lIdx)) Then
+                lDaitankaNo10 = lDaitankaNo10 + ThatsNullInt(strArray(lIdx)) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
+            Else
+                lDaitankaNo10 = lDaitankaNo10 + (Asc(UCase(strArray(lIdx))) - Asc("A") + 100) * CInt(1000 ^ (Math.Abs(lIdx - UBound(strArray))))
+            End If
+        Next
+        Return lDaitankaNo10
+    End Function
 
     ''' <summary>
     ''' The counter is reset only here. Progress slices are correct only if each instance reads one
