@@ -522,8 +522,8 @@ Friend Class dlgGomi
                                                   "Price6,Price7,Price8,Price9,Price10,[Index],ChangeCode,PriceDay) VALUES(" &
                                                   AddSingleQuote(sTab) & "," &
                                                   AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &
-                                                  ToNullString(ThatsNull(.Item(nRow, 6))) & "," & ToNullString(ThatsNull(.Item(nRow, 7))) & "," & ToNullString(ThatsNull(.Item(nRow, 8))) & "," & ToNullString(ThatsNull(.Item(nRow, 9))) & "," & ToNullString(ThatsNull(.Item(nRow, 10))) & "," &
-                                                  ToNullString(ThatsNull(.Item(nRow, 11))) & "," & ToNullString(ThatsNull(.Item(nRow, 12))) & "," & ToNullString(ThatsNull(.Item(nRow, 13))) & "," & ToNullString(ThatsNull(.Item(nRow, 14))) & "," & ToNullString(ThatsNull(.Item(nRow, 15))) & "," &
+                                                  ToNullString(.Item(nRow, 6)) & "," & ToNullString(.Item(nRow, 7)) & "," & ToNullString(.Item(nRow, 8)) & "," & ToNullString(.Item(nRow, 9)) & "," & ToNullString(.Item(nRow, 10)) & "," &
+                                                  ToNullString(.Item(nRow, 11)) & "," & ToNullString(.Item(nRow, 12)) & "," & ToNullString(.Item(nRow, 13)) & "," & ToNullString(.Item(nRow, 14)) & "," & ToNullString(.Item(nRow, 15)) & "," &
                                                   ToNullString(sChangeCode) & "," & AddSingleQuote(.Item(nRow, 20)) & "," & AddSingleQuote(.Item(nRow, 21)) & ");")
                                 ' The delete uses the original code in column 1, not sTab. When no
                                 ' code could be found, the row stays in the bin.
