@@ -114,7 +114,7 @@ Partial Class FormBeforeVal
         Me.GridMakeVal.KeyActionEnter = C1.Win.C1FlexGrid.KeyActionEnum.None
         Me.GridMakeVal.Location = New System.Drawing.Point(12, 74)
         Me.GridMakeVal.Name = "GridMakeVal"
-        Me.GridMakeVal.Rows.Count = 40
+        Me.GridMakeVal.Rows.Count = 41
         Me.GridMakeVal.Rows.DefaultSize = 18
         Me.GridMakeVal.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.GridMakeVal.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Cell

@@ -37,11 +37,11 @@ Public Class FormBeforeVal
         LabelMakeValStand.Text = sStand
         LabelMakeValUnit.Text = sUnit
 
-        ' Data rows 0 to 38 map to grid rows 1 to 39, because grid row 0 is the header.
-        ReDim Preserve sContents(38, 3)
+        ' Data rows 0 to 39 map to grid rows 1 to 40, because grid row 0 is the header.
+        ReDim Preserve sContents(39, 3)
 
         Dim r As Integer
-        For r = 0 To 38
+        For r = 0 To 39
             Dim c As Integer
             For c = 0 To 3
                 ' The cell is cleared first, so under On Error Resume Next a failing cell
@@ -80,10 +80,10 @@ Public Class FormBeforeVal
     Private Sub InitControl()
         With GridMakeVal
             .Cols.Count = 4
-            ' Dropping to the header row and regrowing to 40 discards earlier data rows, leaving
-            ' 39 empty data rows.
+            ' Dropping to the header row and regrowing to 41 discards earlier data rows, leaving
+            ' 40 empty data rows.
             .Rows.Count = 1
-            .Rows.Count = 40
+            .Rows.Count = 41
 
             ' Resize fires before Load runs, so the resize handler checks this name to skip layout
             ' until InitControl has run.

@@ -546,12 +546,12 @@ Module ModuleSpe
     Public Sub CloseSpeForm()
         On Error Resume Next
         mnUsePrice = 0
-        gnSpeCount = 0
         Do While gnSpeCount >= 1
             frmSpecials(gnSpeCount).Close()
             frmSpecials(gnSpeCount).Dispose()
             gnSpeCount -= 1
         Loop
+        gnSpeCount = 0
         'gnSpeCountをガベージコレクトする
         ReDim frmSpecials(0)
         If Err.Number Then Err.Clear()
@@ -688,7 +688,7 @@ Module ModuleSpe
         Dim sName As String = ""
         Dim sClassA As String = ""
         Dim sClassB As String = ""
-        Dim cHC As Decimal, nPos As Integer, nPos2 As Integer
+        Dim cHC As Decimal, nPos As Integer, nPos2 As Integer, nZappi As Integer
         Dim sWork As String, sp2 As String
         Dim vHC(5) As Decimal
         Dim nOption As Integer, nMain As Integer, nBit As Integer
@@ -803,7 +803,7 @@ Module ModuleSpe
                         If 0 < Len(ThatsNull(rs1.Rows(i)("Code"))) Then
                             Select Case ThatsNull(rs1.Rows(i)("Code"))
                                 Case "5"
-                                    nPos = 1
+                                    nZappi = 1
                                     ' For Col 0 to 49, Code "5" rows do not add a detail row. They
                                     ' change the Zappi item given in the third Number field and
                                     ' mark it in b() so that a rate row is inserted later.
@@ -816,7 +816,7 @@ Module ModuleSpe
                                     b(nPos2) = True
                                     For n = 1 To Len(Pt.Zappi)
                                         If Mid$(Pt.Zappi, n, 1) = "," Then
-                                            If nPos = nPos2 Then
+                                            If nZappi = nPos2 Then
                                                 If Val(sName) Then
                                                     ' An existing rate in the targeted Zappi item is
                                                     ' compounded with the new rate: (old + 100) × (new +
@@ -831,7 +831,7 @@ Module ModuleSpe
                                             Else
                                                 s = s & sName & ","
                                             End If
-                                            nPos = nPos + 1
+                                            nZappi = nZappi + 1
                                             sName = ""
                                         Else
                                             sName = sName & Mid$(Pt.Zappi, n, 1)
@@ -2668,7 +2668,7 @@ L0:
         Dim sName As String
         Dim sStand As String
         Dim sQuite As String
-        Dim sProg(38, 3) As String  '項目単位の存在をも含めた項目配列
+        Dim sProg(39, 3) As String  '項目単位の存在をも含めた項目配列
         On Error Resume Next
 
         sName = "" : sStand = "" : sQuite = ""

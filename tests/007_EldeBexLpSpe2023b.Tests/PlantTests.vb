@@ -15,6 +15,21 @@ Public Class PlantTests
         Assert.Equal({"8101000001 0.6", "9700000001 0.1"}, Query(IO.Path.Combine(sDir, "2023年度", "LpVal.mdb"), "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code > '1' ORDER BY ID"))
     End Sub
 
+    <Fact>
+    Public Sub Planting_RateRowAmongBaseRows_KeepsEveryBaseRow()
+        Dim sDir As String = MakeDatabases()
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = sVal}
+        db.Execute("INSERT INTO PlantTable (Kind, HC, Col, Code, [Number], Disp, Zappi) VALUES ('0100', 3.0, 2, '8100000002', '0.2', '', ''), ('0100', 3.0, 3, '8100000003', '0.3', '', ''), ('0100', 3.0, 4, '5', '10;;2', '', ''), ('0100', 3.0, 5, '9700000002', '0.4', '', '')")
+        db.ConnectionDispose()
+        OnForm(Of FormPlantCalc)(Sub(f) Click(f, "ButtonOK"))
+        Dim sCode As String
+        Using parent As New Form
+            sCode = NewSpe(sDir).ShowForm("000000090100", "15010000030000001", parent, "", "", 0, "", "")
+        End Using
+        Assert.Equal({"8100000001 0.5", "9700000001 0.1", "8100000002 0.2", "8100000003 0.3", "9700000002 0.4"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code > '1' ORDER BY ID"))
+    End Sub
+
 End Class
 
 Public Class ErrorPathTests
