@@ -36,11 +36,11 @@ Partial Public Class FormPackageSpe
         ken = GetKenId()
 
         Dim nLoop As Integer
-        ' The first character that is neither a digit nor a space becomes the range separator and
+        ' The first non-digit character of the trimmed code becomes the range separator and
         ' switches to a range search, e.g. "0101-0105" splits on "-".
-        For nLoop = 1 To Len(sCode)
-            sWTmp = Mid(sCode, nLoop, 1)
-            If ((sWTmp >= "0" And sWTmp <= "9") Or sWTmp = " ") Then
+        For nLoop = 1 To Len(Trim(sCode))
+            sWTmp = Mid(Trim(sCode), nLoop, 1)
+            If (sWTmp >= "0" And sWTmp <= "9") Then
             Else
                 bWild = True
                 Exit For
@@ -279,9 +279,9 @@ Partial Public Class FormPackageSpe
         Dim sFP As String
         Dim sFPInd As String
         Dim nLoop As Integer
-        For nLoop = 1 To Len(sCode)
-            sWTmp = Mid(sCode, nLoop, 1)
-            If ((sWTmp >= "0" And sWTmp <= "9") Or sWTmp = " ") Then
+        For nLoop = 1 To Len(Trim(sCode))
+            sWTmp = Mid(Trim(sCode), nLoop, 1)
+            If (sWTmp >= "0" And sWTmp <= "9") Then
             Else
                 bWild = True
                 Exit For
@@ -478,7 +478,7 @@ Partial Public Class FormPackageSpe
                 If nType > 1 Then
                     rtn = "単価コードの区切り文字が複数あります。"
                 End If
-                If Len(sWildPhase(0)) < 4 Or sWildPhase(1) < 4 Then
+                If Len(sWildPhase(0)) < 4 Or Len(sWildPhase(1)) < 4 Then
                     rtn = "単価コードの範囲が不正な値です。"
                 End If
             End If

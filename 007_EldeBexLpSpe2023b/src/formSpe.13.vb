@@ -355,9 +355,9 @@ Partial Friend Class FormSpe
 
         Dim bEnc As Boolean
         Dim j As Integer
-        For i = 1 To Len(sCode)
-            h2 = Mid(sCode, i, 1)
-            If (h2 >= "0" And h2 <= "9") Or h2 = CStr(" ") Then
+        For i = 1 To Len(Trim(sCode))
+            h2 = Mid(Trim(sCode), i, 1)
+            If (h2 >= "0" And h2 <= "9") Then
             Else
                 bEnc = True
                 Exit For
