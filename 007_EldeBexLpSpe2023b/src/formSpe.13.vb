@@ -301,7 +301,7 @@ Partial Friend Class FormSpe
                     End If
                 Next i
                 If n > 1 Then s = "単価コードの区切り文字が複数あります。"
-                If Len(sCri(0)) < 4 Or sCri(1) < 4 Then s = "単価コードの範囲が不正な値です。"
+                If Len(sCri(0)) < 4 Or Len(sCri(1)) < 4 Then s = "単価コードの範囲が不正な値です。"
             End If
         End If
 
