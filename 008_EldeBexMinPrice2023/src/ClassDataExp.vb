@@ -359,7 +359,6 @@ Public Class ClassDataExp
             Dim nKind As Integer = 0
             If CheckCurrentPosition() Then
                 nKind = mtExp(mlCurrentPos).Kind
-                bNeedSort = False
             End If
             Return nKind
             If Err.Number <> 0 Then Err.Clear()
@@ -676,7 +675,7 @@ Public Class ClassDataExp
 
         Clear()
 
-        Using dt As DataTable = gclsDbWork.DataTable("SELECT * FROM " & sTableName)
+        Using dt As DataTable = clsDb.DataTable("SELECT * FROM " & sTableName)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 For i As Integer = 0 To dt.Rows.Count - 1
                     ' Add with no keys always appends. The setters then fill that new item because

@@ -145,7 +145,7 @@ Partial Public Class classDataHead
 
     ''' <summary>
     ''' Replaces this header's rows with every row of the work table sTableName, then empties that
-    ''' table. Rows are read through gclsDbWork, while the delete runs through clsDb.
+    ''' table. Both the read and the delete run through clsDb.
     ''' </summary>
     Friend Sub LoadWorkDB(ByVal clsDb As classHandleDatabase, ByVal sTableName As String)
 
@@ -154,7 +154,7 @@ Partial Public Class classDataHead
         Clear()
 
         ' sTableName is placed into the SQL text as is, so it must be a bare table name.
-        Using dtClipboard As DataTable = gclsDbWork.DataTable("SELECT * FROM " & sTableName)
+        Using dtClipboard As DataTable = clsDb.DataTable("SELECT * FROM " & sTableName)
 
             ' With Nothing or zero rows, the header stays empty after Clear, and the delete below
             ' still runs.

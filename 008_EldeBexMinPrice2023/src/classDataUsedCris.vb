@@ -1934,7 +1934,7 @@ Public Class classDataUsedCris
 		' Existing records are discarded even if the read below fails.
 		Clear()
 		
-		dt = gclsDbWork.DataTable("SELECT * FROM " & sTableName)
+		dt = clsDb.DataTable("SELECT * FROM " & sTableName)
 		If Not (dt Is Nothing) Then
 			If dt.Rows.Count > 0 Then
 				For i = 0 To dt.Rows.Count - 1
