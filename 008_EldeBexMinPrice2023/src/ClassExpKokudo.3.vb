@@ -49,7 +49,7 @@ Partial Friend Class ClassExpKokudo
                 With 経費範囲.ImageUp
                     Select Case geExp
                         Case mdlMe.GEnumExpCalcMode.eCompositType_A To mdlMe.GEnumExpCalcMode.eCompositType_E ' 複合型
-                            mtExpPer(nMit).現場管理費.工種区分 = .Field4
+                            mtExpPer(nMit).ImageUp.基本率 = .Field4
                         Case mdlMe.GEnumExpCalcMode.eKouwan ' 港湾
                             ' For 港湾, 事業損失防止費 is added to the base for choosing the rate only; the
                             ' stored target price does not include it.
@@ -72,6 +72,8 @@ Partial Friend Class ClassExpKokudo
                                 ' non-positive number to a power.
                                 Case Is <= 0
                                     mtExpPer(nMit).ImageUp.基本率 = 0
+                                Case Is <= .Field5
+                                    mtExpPer(nMit).ImageUp.基本率 = .Field1
                                 Case Is <= .Field6
                                     mtExpPer(nMit).ImageUp.基本率 = Round((dblNOSHGEN ^ CDbl(.Field3) * .Field2), 2)
                                 Case Else
@@ -92,7 +94,7 @@ Partial Friend Class ClassExpKokudo
                 mtTargetPrice(nMit).ImageUp = mtTargetPriceGassan(nMit).ImageUp
 
                 ' 全体率の計算
-                If mnExp.ImageUp.基本率.Value = 1 And mtTargetPrice(nMit).直接工事費 > 0 Then
+                If mnExp.ImageUp.基本率.Value = 1 And mtTargetPrice(nMit).直接工事費 > 0 And mtTargetPrice(nMit).ImageUp <> 0 Then
                     mtExpPer(nMit).ImageUp.全体率 = RoundUp((mtExpPrice(nMit).ImageUp) / mtTargetPrice(nMit).ImageUp * 100, 2)
                 Else
                     mtExpPer(nMit).ImageUp.全体率 = 0
