@@ -101,7 +101,7 @@ Partial Class ClassExpKokudo
                     Select Case GW_RoundDown(mtTargetPrice(nMit).純工事費, 0)
                         Case Is > 0
                             If mtTargetPrice(nMit).機器単体費 <> 0 Then
-                                .機器管理費基本 = RoundUp((mtExpPrice(nMit).機器間接費 / mtTargetPrice(nMit).機器単体費) * 100, 2)
+                                .機器管理費基本 = RoundUp((mtExpPrice(nMit).機器管理費 / mtTargetPrice(nMit).機器単体費) * 100, 2)
                             Else
                                 .機器管理費基本 = 0
                             End If
