@@ -92,7 +92,7 @@ Partial Friend Class ClassExpKokudo
 					mtTargetPriceGassan(nMit).直接工事費 = mtTargetPriceGassan(nMit).直接工事費 - (.直工内処分費 + .共仮内処分費)
 					mtTargetPrice(nMit).直接工事費 = mtTargetPrice(nMit).直接工事費 - (.直工内処分費 + .共仮内処分費)
 					
-					curHi = .直工内処分費 - .処分費額
+					curHi = .直工内処分費 + .共仮内処分費
 					
 				End With
 				
