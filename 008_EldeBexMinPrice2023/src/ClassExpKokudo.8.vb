@@ -26,7 +26,7 @@ Partial Friend Class ClassExpKokudo
 			typWK = CDec(gclsDataExp.Result)
 			
 			With gclsDataExp
-				For k = 0 To 3 Step 2
+				For k = 0 To 3
 					Select Case .Mdl
 						Case 80
 							With m補正(k).共通仮設費
