@@ -134,7 +134,7 @@ Partial Friend Class ClassExpKokudo
                                 Case Else
                                     .計算式 = TenChaun(mtTargetPrice(i2).直接工事費) & " × ( " & TenChaun(mtExpPer(i2).共通仮設費.工種区分 * 0.01) & " ＋ " & TenChaun(mtExpPer(i2).共通仮設費.工事場所区分 * 0.01) & " ) ＝ " & TenChaun(mtExpPrice(i2).共通仮設費)
                                     .説明 = GetExpFormulaKeihiPer(mnExp.共通仮設費.工種区分.Name, mtExpPer(i2).共通仮設費.工種区分) & ", "
-                                    .説明 = .説明 & GetExpFormulaKeihiPer(mnExp.共通仮設費.工事場所区分.Name, mtExpPer(i2).共通仮設費.工事場所区分) & ", "
+                                    .説明 = .説明 & GetExpFormulaKeihiPer(mnExp.共通仮設費.工事場所区分.Name, mtExpPer(i2).共通仮設費.工事場所区分)
                             End Select
                         End If
                     Case Else
