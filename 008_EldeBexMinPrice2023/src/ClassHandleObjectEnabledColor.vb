@@ -134,7 +134,7 @@ Friend Class ClassHandleObjectEnabledColor
                     If declaredCtrTarget.Parent Is ctrParent Then
                         Select Case GetObjectType(declaredCtrTarget)
                             Case menumObjectType.eFrame
-                                SetEnabledChildFindControls(declaredCtrTarget, ctrParent, bEnabled)
+                                SetEnabledChildFindControls(declaredCtrTarget, declaredCtrTarget, bEnabled)
                                 declaredCtrTarget.Enabled = bEnabled
                                 bResult = True
 
@@ -202,10 +202,15 @@ Friend Class ClassHandleObjectEnabledColor
             End Select
 
             ' Types with no saved entry, and types not listed above such as NumericUpDown, get
-            ' Control/ControlText. Their background then matches the disabled background, so only
-            ' the text colour shows the change.
+            ' Control/ControlText, except that text boxes, list boxes and NumericUpDown get the
+            ' Window background.
             If bResult = True Then
-                objApp.BackColor = System.Drawing.SystemColors.Control 'SystemColorConstants.vbWindowBackground
+                Select Case GetObjectType(objTarget)
+                    Case menumObjectType.eText, menumObjectType.eListBox, menumObjectType.eNumericUpDown
+                        objApp.BackColor = System.Drawing.SystemColors.Window 'SystemColorConstants.vbWindowBackground
+                    Case Else
+                        objApp.BackColor = System.Drawing.SystemColors.Control 'SystemColorConstants.vbWindowBackground
+                End Select
                 objApp.ForeColor = System.Drawing.SystemColors.ControlText     'SystemColorConstants.vbWindowText
             End If
 
