@@ -39,7 +39,7 @@ Friend Class ClassHandleTextBoxNumeric
         On Error Resume Next
 
         txt.SelectAll()
-        bEnter = True
+        bEnter = (Control.MouseButtons <> MouseButtons.None)
 
         If Err.Number Then Err.Clear()
 
