@@ -680,7 +680,7 @@ Friend Class ClassMinPrice
                 End If
                 .cCalcPrice = GetVariableData("答え")
 
-                Dim bRet As Boolean
+                Dim bRet As Boolean = False
                 Select Case .sCompareFormula
                     Case ">="
                         bRet = (.cCheckPrice >= .cCalcPrice)
@@ -738,6 +738,8 @@ Friend Class ClassMinPrice
         ' below also works on this form.
         sFormula = Replace(sFormula, "×", "*")
         sFormula = Replace(sFormula, "÷", "/")
+        sFormula = Replace(sFormula, "工事価格（税抜）", "工事価格")
+        sFormula = Replace(sFormula, "工事費計（税込）", "工事費計")
         sFormula = Replace(StrConv(sFormula, VbStrConv.Uppercase + VbStrConv.Narrow), " ", "")
         ' Equal lengths after removing each bracket kind mean equal counts of '(' and ')'. A
         ' mismatch only marks the formula as failed; it is still evaluated.
@@ -1460,6 +1462,7 @@ Friend Class ClassMinPrice
 
         ReDim mcHoseiIppanBelowTumiageT(3)
         ReDim mcHoseiIppanBelowTumiageI(3)
+        ReDim mcHoseiFukuriPrice(3)
 
         For lCount = 0 To CInt(muHeadData.Length) - 1
             Select Case muHeadData(lCount).sRecode

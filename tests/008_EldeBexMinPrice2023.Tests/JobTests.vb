@@ -53,6 +53,21 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub MinPriceFormulaTakesTheFullNameOfAnItem()
+        Dim f As FormHead = Start()
+        Try
+            Exec(AppDir & "File/2023年度/LpExp.mdb", "UPDATE MinPrice SET Text1='答え=工事価格（税抜）*0.9' WHERE Big=1 AND Sml=100")
+            ConstInfo(f, "10000000")
+            ExpMain(f)
+            MinPrice(f, 1)
+            ' 9,999,554 × 0.9, the name written as the list of items shows it.
+            Assert.Contains("工事価格（税抜） = 8,999,598.6", ExplainText(f))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MinPriceListAddsCopiesMovesAndDeletesStandards()
         Dim f As FormHead = StartWithJob()
         Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
