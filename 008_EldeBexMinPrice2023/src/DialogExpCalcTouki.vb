@@ -359,7 +359,7 @@ ErrorHandler:
 		Me.DataPickWinterKikanB.Value = Today
 		
 		Me.LabelWinterTiku.Left = Me.ComboWinterTiku.Left - Me.LabelWinterTiku.Width
-		Me.LabelWinterKikan.Left = Me.DataPickWinterKikanA.Left - Me.LabelWinterTiku.Width
+		Me.LabelWinterKikan.Left = Me.DataPickWinterKikanA.Left - Me.LabelWinterKikan.Width
 		Me.LabelWinterKubun.Left = Me.ComboWinterKubun.Left - Me.LabelWinterKubun.Width
 		
 		Call GetSummerFactor()
