@@ -601,7 +601,7 @@ Friend Class DialogExpItiran
 			Case GridExpFormula.Cols.Item("経費名").Index
 				If e.Row >= GridExpFormula.Rows.Fixed Then
 					' The upper bound keeps Item(e.Row + 1) inside the grid.
-					If e.Row < GridExpFormula.Rows.Count - 2 Then
+					If e.Row < GridExpFormula.Rows.Count - 1 Then
 						If GridExpFormula.Item(e.Row, "経費名") = GridExpFormula.Item(e.Row + 1, "経費名") Then
 							Call DrawGridLine(GridExpFormula, e, System.Drawing.SystemColors.ControlText, 0, 0, 1, 0)
 						End If
