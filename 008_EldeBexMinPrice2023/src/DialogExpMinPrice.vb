@@ -89,7 +89,7 @@ Friend Class DialogExpMinPrice
             Next lRowIndex
 
             'クラスに設定
-            mclsMinPrice.MitIndex(lMitIndex) = oMit.SelectedIndex
+            mclsMinPrice.MitIndex(lMitIndex) = oMit.Items(oMit.SelectedIndex).ItemData
 
             '再計算
             mclsMinPrice.Calc()
@@ -252,7 +252,7 @@ Friend Class DialogExpMinPrice
 
                     ' Only five-character codes starting with "5", other than "50001", become
                     ' visible grid rows.
-                    If Len(sCode) = 5 And sCode.StartsWith("5") And sCode <> "50001" Then
+                    If Len(sCode) = 5 AndAlso sCode.StartsWith("5") AndAlso sCode <> "50001" Then
 
                         grid.Rows.Count = grid.Rows.Count + 1
 
