@@ -12,6 +12,7 @@ Friend Class DialogExpMinPriceEdit
     Dim mclsHandleGridInput As New ClassHandleGrid
     Dim mbHoseiIppanBelowTumiage As Boolean
     Dim mbHoseiKikiSeparate As Boolean
+    Dim mbSaveFailed As Boolean
 
     Public Function ShowForm(ByVal lBigIndex As Integer) As String
         On Error Resume Next
@@ -75,6 +76,7 @@ Friend Class DialogExpMinPriceEdit
             If .Row >= .Rows.Fixed Then
                 ' The new Mdl is taken before the row is added, so it is one above every existing
                 ' rule.
+                SaveSub()
                 lMaxMdl = GetMaxMdlIndex()
                 sText = mdlProc.CarefulLeftB(GridList.Item(.Row, .Cols.Item("SubName").Index) & "のコピー", 255)
                 iMsg = MsgBox(sText & "を作成します。よろしいですか？", MsgBoxStyle.YesNo, "確認メッセージ")
@@ -135,6 +137,10 @@ Friend Class DialogExpMinPriceEdit
         On Error Resume Next
 
         SaveDB()
+        If mbSaveFailed Then
+            MsgBox("保存に失敗しました。", MsgBoxStyle.OkOnly, "確認メッセージ")
+            Exit Sub
+        End If
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         If Err.Number <> 0 Then Err.Clear()
@@ -735,6 +741,8 @@ Friend Class DialogExpMinPriceEdit
         Dim lCol As Integer
 
         Call SaveSub()
+        Err.Clear()
+        MdlDatabase.gclsDbExp.ClearErr()
         ' Every row of this Big except the main-name row is deleted and written again below. This
         ' includes the Mdl=-1 settings rows, so anything not held in GridList or the two flags is
         ' gone after saving.
@@ -804,6 +812,8 @@ Friend Class DialogExpMinPriceEdit
         MdlDatabase.gclsDbExp.Execute("INSERT INTO MinPrice (Big,Mdl,Sml,Text1) VALUES (" & mlBigIndex & ",-1,1,'" & If(mbHoseiIppanBelowTumiage, "1", "0") & "')") '補正設定
         MdlDatabase.gclsDbExp.Execute("INSERT INTO MinPrice (Big,Mdl,Sml,Text1) VALUES (" & mlBigIndex & ",-1,2,'" & If(mbHoseiKikiSeparate, "1", "0") & "')") '補正設定
 
+        ' Execute keeps a failed statement's error for GetLastErrNumber and leaves Err clear.
+        mbSaveFailed = (Err.Number <> 0 OrElse MdlDatabase.gclsDbExp.GetLastErrNumber <> 0)
         If Err.Number <> 0 Then Err.Clear()
     End Sub
 

@@ -112,6 +112,31 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CopiedRuleTakesItsUnsavedEdits()
+        Dim f As FormHead = StartWithJob()
+        Try
+            MinPrice(f, 1, Sub(d)
+                               Ctl(Of C1FlexGrid)(d, "grid").Row = 1
+                               WhenShown(Of DialogExpMinPriceEdit)(Sub(x)
+                                                                       Dim g As C1FlexGrid = Ctl(Of C1FlexGrid)(x, "GridFormula")
+                                                                       g.Select(0, 0)
+                                                                       g.StartEditing()
+                                                                       g.Editor.Text = "答え=直接工事費計"
+                                                                       g.FinishEditing()
+                                                                       Answer(DialogResult.Yes)
+                                                                       Click(x, "ButtonCopy")
+                                                                       Click(x, "ButtonOK")
+                                                                   End Sub)
+                               Click(d, "cmdEdit")
+                           End Sub)
+            ' The copy (rule 2) has the formula as just edited, not as it was before.
+            Assert.Equal("答え=直接工事費計", Scalar(AppDir & "File/2023年度/LpExp.mdb", "SELECT Text1 FROM MinPrice WHERE Big=1 AND Mdl=2 AND Sml=100"))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CorrectionSettingIsSavedWithTheStandard()
         Dim f As FormHead = StartWithJob()
         Dim okShown As Boolean
