@@ -50,10 +50,17 @@ Friend Class DialogExpMinPriceList
             .Row = .Rows.Count - 1
         End With
 
+        gclsDbExp.ClearErr()
         gclsDbExp.Execute("INSERT INTO MinPrice" & _
                         " (Big, Mdl, Sml, Text1, SortOrder)" & _
                         " VALUES" & _
-                        " (" & lBigIndex & ", 0, 0, '" & strBigTitle & "', 1)")
+                        " (" & lBigIndex & ", 0, 0, '" & strBigTitle & "', " & CStr(grid.Rows.Count - 1) & ")")
+
+        ' Execute keeps a failed statement's error for GetLastErrNumber and leaves Err clear.
+        If Err.Number <> 0 OrElse gclsDbExp.GetLastErrNumber <> 0 Then
+            Err.Clear()
+            grid.RemoveItem(grid.Rows.Count - 1)
+        End If
 
 
     End Sub

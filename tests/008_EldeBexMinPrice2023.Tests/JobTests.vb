@@ -91,6 +91,19 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub AddedStandardIsSavedLastInTheList()
+        Dim f As FormHead = StartWithJob()
+        Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
+        Try
+            MinPrice(f, 1, Sub(d) Click(d, "CmdAdd"))
+            ' Shown below 基準（例）, it is stored after it, so the list reopens in the same order.
+            Assert.True(CLng(Scalar(exp, "SELECT SortOrder FROM MinPrice WHERE Big=2 AND Mdl=0 AND Sml=0")) > CLng(Scalar(exp, "SELECT SortOrder FROM MinPrice WHERE Big=1 AND Mdl=0 AND Sml=0")))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EditedFormulaIsSavedAndRecalculated()
         Dim f As FormHead = StartWithJob()
         Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
