@@ -539,7 +539,7 @@ Partial Class DialogExpRate
         Me._tlb_Button2.ImageIndex = 1
         Me._tlb_Button2.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me._tlb_Button2.Name = "_tlb_Button2"
-        Me._tlb_Button2.Size = New System.Drawing.Size(1000, 24)
+        Me._tlb_Button2.Size = New System.Drawing.Size(92, 24)
         Me._tlb_Button2.Text = "率　詳細　"
         '
         '_tlb_Button3
@@ -549,7 +549,7 @@ Partial Class DialogExpRate
         Me._tlb_Button3.ImageIndex = 2
         Me._tlb_Button3.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me._tlb_Button3.Name = "_tlb_Button3"
-        Me._tlb_Button3.Size = New System.Drawing.Size(1500, 24)
+        Me._tlb_Button3.Size = New System.Drawing.Size(92, 24)
         Me._tlb_Button3.Text = "合算経費　"
         '
         '_tlb_Button4
