@@ -132,10 +132,10 @@ Friend Class DialogExpRateSelect
                     Next
             End Select
 
-            ' Fallback when nothing is selected. With Rows.Fixed = 0 this needs at least two rows;
-            ' for example, Count 2 gives 1 > 0.
+            ' Fallback when nothing is selected. With Rows.Fixed = 0 this needs at least one row;
+            ' for example, Count 1 gives 1 > 0.
             If .Row < .Rows.Fixed Then
-                If .Rows.Count - 1 > .Rows.Fixed Then
+                If .Rows.Count > .Rows.Fixed Then
                     .Row = .Rows.Fixed
                 End If
             End If
@@ -275,7 +275,6 @@ L0:
                     ' A price selection is returned directly without opening the calculation form.
                     mExpSelect = GEnumExpCalcMode.ePrice
                 Case Else
-                    Me.DialogResult = Windows.Forms.DialogResult.OK
                     ' dlgExpCalc lives outside this class. It is reused while alive and created
                     ' again once it is missing or disposed.
                     If dlgExpCalc Is Nothing OrElse dlgExpCalc.IsDisposed = True Then
