@@ -150,11 +150,22 @@ Partial Friend Class FormExpCalc
                                                   iLoop, GridBasyo.Cols.Count - 1, TextEffectEnum.Inset)
                                 SetGridForeColor(GridBasyo, iLoop, 0,
                                                  iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
-                                ' This keeps the cursor off a greyed row by stepping one row down.
+                                ' This keeps the cursor off a greyed row by stepping one row down,
+                                ' or, on the last row, back up to the nearest usable row.
                                 ' ChangeGridOpt runs once after the loop, so it sees the row left
                                 ' after all the steps.
                                 If GridBasyo.Row = iLoop Then
-                                    GridBasyo.Row = iLoop + 1
+                                    If iLoop < GridBasyo.Rows.Count - 1 Then
+                                        GridBasyo.Row = iLoop + 1
+                                    Else
+                                        For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
+                                            Dim nSmlUp As Integer = ThatsNullInt(GridBasyo.Item(jLoop, "Sml"))
+                                            If nSmlUp < 5 OrElse nSmlUp > 8 OrElse bMissTaisyou(If(nSmlUp = 5, 3, nSmlUp - 6)) Then
+                                                GridBasyo.Row = jLoop
+                                                Exit For
+                                            End If
+                                        Next jLoop
+                                    End If
                                 End If
                             End If
                         Next iLoop
@@ -265,7 +276,13 @@ Partial Friend Class FormExpCalc
                             SetGridForeColor(GridBasyo, iLoop, 0,
                                              iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
                             If GridBasyo.Row = iLoop Then
-                                GridBasyo.Row = iLoop + 1
+                                If iLoop < GridBasyo.Rows.Count - 1 Then
+                                    GridBasyo.Row = iLoop + 1
+                                Else
+                                    For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
+                                        If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
+                                    Next jLoop
+                                End If
                             End If
                         End If
                     Next iLoop
@@ -407,7 +424,13 @@ Partial Friend Class FormExpCalc
                                 SetGridForeColor(GridBasyo, iLoop, 0,
                                                  iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
                                 If GridBasyo.Row = iLoop Then
-                                    GridBasyo.Row = iLoop + 1
+                                    If iLoop < GridBasyo.Rows.Count - 1 Then
+                                        GridBasyo.Row = iLoop + 1
+                                    Else
+                                        For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
+                                            If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
+                                        Next jLoop
+                                    End If
                                 End If
                             End If
                         Next iLoop
@@ -493,7 +516,13 @@ Partial Friend Class FormExpCalc
                             SetGridForeColor(GridBasyo, iLoop, 0,
                                              iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
                             If GridBasyo.Row = iLoop Then
-                                GridBasyo.Row = iLoop + 1
+                                If iLoop < GridBasyo.Rows.Count - 1 Then
+                                    GridBasyo.Row = iLoop + 1
+                                Else
+                                    For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
+                                        If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
+                                    Next jLoop
+                                End If
                             End If
                         End If
                     Next iLoop
