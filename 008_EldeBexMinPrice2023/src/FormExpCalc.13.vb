@@ -179,7 +179,7 @@ ErrorHandler:
             'データが1行以上ある場合(固定行数より大きい場合)
             If .Rows.Count > .Rows.Fixed Then
                 'Opt欄にCheckBoxを表示する
-                SetGridImageAlign(GridBasyo, .Rows.Fixed, .Cols("Value").Index, .Rows.Count - 1, .Cols("Value").Index, ImageAlignEnum.CenterCenter)
+                SetGridImageAlign(GridBasyo, .Rows.Fixed, .Cols("Opt").Index, .Rows.Count - 1, .Cols("Opt").Index, ImageAlignEnum.CenterCenter)
                 SetGridOpt(GridBasyo, 0)
             End If
 
@@ -264,7 +264,7 @@ ErrorHandler:
             'データが1行以上ある場合(固定行数より大きい場合)
             If .Rows.Count > .Rows.Fixed Then
                 'Opt欄にCheckBoxを表示する
-                SetGridImageAlign(GridMaebarai, .Rows.Fixed, .Cols("Value").Index, .Rows.Count - 1, .Cols("Value").Index, ImageAlignEnum.CenterCenter)
+                SetGridImageAlign(GridMaebarai, .Rows.Fixed, .Cols("Opt").Index, .Rows.Count - 1, .Cols("Opt").Index, ImageAlignEnum.CenterCenter)
                 SetGridOpt(GridMaebarai, 0)
             End If
 
@@ -349,7 +349,7 @@ ErrorHandler:
             'データが1行以上ある場合(固定行数より大きい場合)
             If .Rows.Count > .Rows.Fixed Then
                 'Opt欄にCheckBoxを表示する
-                SetGridImageAlign(GridKeiyaku, .Rows.Fixed, .Cols("Value").Index, .Rows.Count - 1, .Cols("Value").Index, ImageAlignEnum.CenterCenter)
+                SetGridImageAlign(GridKeiyaku, .Rows.Fixed, .Cols("Opt").Index, .Rows.Count - 1, .Cols("Opt").Index, ImageAlignEnum.CenterCenter)
                 SetGridOpt(GridKeiyaku, 0)
             End If
 
