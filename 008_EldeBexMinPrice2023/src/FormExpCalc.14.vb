@@ -66,10 +66,10 @@ Partial Class FormExpCalc
 
         End If
 
-        ' With Rows.Fixed = 0 this needs Rows.Count >= 2, so image alignment and SetGridOpt run
-        ' only when at least two items were added.
-        If GridAnything.Rows.Count - 1 > GridAnything.Rows.Fixed Then
-            SetGridImageAlign(GridAnything, GridAnything.Rows.Fixed, GridAnything.Cols("Value").Index, GridAnything.Rows.Count - 1, GridAnything.Cols("Value").Index, C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter)
+        ' With Rows.Fixed = 0 this needs Rows.Count >= 1, so image alignment and SetGridOpt run
+        ' whenever at least one item was added.
+        If GridAnything.Rows.Count > GridAnything.Rows.Fixed Then
+            SetGridImageAlign(GridAnything, GridAnything.Rows.Fixed, GridAnything.Cols("Opt").Index, GridAnything.Rows.Count - 1, GridAnything.Cols("Opt").Index, C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter)
             SetGridOpt(GridAnything, 0)
         End If
 
@@ -228,8 +228,8 @@ ErrorHandle:
 
                 Case 99
                     SetGridBackColorOLE(GridRitu0, i, GridRitu0.Cols("Name1").Index, i, GridRitu0.Cols("Total1").Index, gtColorValue.Kousyumei.Level4)
-                    ' A Result1 of 99 also paints Total2 in the same row with the header colour.
-                    SetGridBackColor(GridRitu0, i, GridRitu0.Cols("Total2").Index, i, GridRitu0.Cols("Total2").Index, GridRitu0.Styles.Fixed.BackColor)
+                    ' A Result1 of 99 also paints Total1 in the same row with the header colour.
+                    SetGridBackColor(GridRitu0, i, GridRitu0.Cols("Total1").Index, i, GridRitu0.Cols("Total1").Index, GridRitu0.Styles.Fixed.BackColor)
 
             End Select
 
