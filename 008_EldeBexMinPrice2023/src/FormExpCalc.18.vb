@@ -69,7 +69,7 @@ Partial Friend Class FormExpCalc
             ' The height must be set before the position below, because the top is computed from
             ' it.
             ButtonKeiyaku.Height = 21                               '高さ指定  v4.5.0
-            GroupKeiyaku.Height = GroupKeiyaku.Height + 4           'ボタン1個分拡張
+            GroupKeiyaku.Height = GroupKeiyaku.Height + ButtonKeiyaku.Height + 4   'ボタン1個分拡張
             ' Only the location changes, so the button keeps its width and sits 4px inside the
             ' group's bottom-right corner.
             ButtonKeiyaku.SetBounds(GroupKeiyaku.ClientSize.Width - ButtonKeiyaku.Width - 4, GroupKeiyaku.ClientSize.Height - ButtonKeiyaku.Height - 4, 0, 0, BoundsSpecified.Location)   '位置指定のみ

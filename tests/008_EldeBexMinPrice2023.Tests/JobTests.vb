@@ -468,6 +468,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ContractButtonLeavesTheGuaranteeRowsFree()
+        Dim f As FormHead = Start()
+        Try
+            ConstInfo(f, "10000000")
+            Dim grid, button As Drawing.Rectangle
+            ExpMain(f, Sub(x)
+                           grid = Ctl(Of C1FlexGrid)(x, "GridKeiyaku").Bounds
+                           button = Ctl(Of Button)(x, "ButtonKeiyaku").Bounds
+                       End Sub)
+            ' The group grows by the button's height, so the button sits below the grid, not over its last row.
+            Assert.False(grid.IntersectsWith(button))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CorrectionChecksChangeTheRatesTheyFeed()
         Dim f As FormHead = Start()
         Try
