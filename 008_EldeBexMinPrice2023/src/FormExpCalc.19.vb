@@ -412,10 +412,10 @@ Partial Friend Class FormExpCalc
 
         On Error Resume Next
 
-        ' The 2020 layout is chosen when Field1 at Mdl=27, Sml=-1 comes back as an empty string.
+        ' The 2020 layout is chosen when a row exists at Mdl=27, Sml=-1 and its Field1 is empty.
         ' This test runs before the 2017 marker test, and unlike the land-improvement branch it is
         ' not limited to one mode.
-        If gclsDbExp.ExecuteScalarString("SELECT Field1 FROM Expenses WHERE Big=" & ThatsNullNum(meExpTemp, 0D).ToString & " AND Mdl=27 AND Sml=-1") = "" Then		'林道維持基本単価2020
+        If gclsDbExp.ExecuteScalarInteger("SELECT COUNT(Mdl) FROM Expenses WHERE Big=" & ThatsNullNum(meExpTemp, 0D).ToString & " AND Mdl=27 AND Sml=-1 AND (Field1 Is Null OR Field1='')") > 0 Then		'林道維持基本単価2020
             mnPlaceHoseiType = 2020
             Call ReSizeRindou2020()
         ElseIf gclsDbExp.ExecuteScalarString("SELECT Field1 FROM Expenses WHERE Big=" & ThatsNullNum(meExpTemp, 0D).ToString & " AND Mdl=5 AND Sml=-1") = "補正係数" Then
