@@ -294,7 +294,7 @@ Partial Friend Class FormExpCalc
 		If ThatsNull(CheckHoseiHoliday.Tag) = "1" Then
 			' Vertically centres the checkbox on ButtonTouki, so ButtonTouki must be placed first.
 			rctPos.X = GroupKousyu.Left : rctPos.Y = ButtonTouki.Top + (ButtonTouki.Height - CheckHoseiHoliday.Height) / 2
-			CheckHoseiHoliday.SetBounds(rctPos.X, rctPos.Y, rctPos.Width, rctPos.Height)
+			CheckHoseiHoliday.SetBounds(rctPos.X, rctPos.Y, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
 		End If
 		If ThatsNull(ComboHoseiHoliday.Tag) = "1" Then
 			If ThatsNull(ComboHoseiHolidayType.Tag) = "1" Then
