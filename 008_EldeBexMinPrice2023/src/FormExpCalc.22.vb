@@ -214,7 +214,7 @@ Partial Friend Class FormExpCalc
             gclsDataExp.FindFirst(meExpTemp, -999999, -999999, -999999, 0)
 
             Do Until gclsDataExp.NoMatch
-                If CInt(gclsDataExp.Mdl) >= 21 And CInt(gclsDataExp.Mdl) <= 24 Then
+                If CInt(gclsDataExp.Mdl) >= 21 And CInt(gclsDataExp.Mdl) <= 26 Then
                     Select Case CInt(gclsDataExp.Mdl)
                         Case 21
                             .HoseiIndex = gclsDataExp.Sml
