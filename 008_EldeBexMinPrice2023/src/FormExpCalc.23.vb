@@ -97,7 +97,7 @@ Partial Friend Class FormExpCalc
             nKind = ComboTyokuRoundKind0.SelectedIndex
 
             '新規・当初・変更・今回出力分　共通合計を合計（直接工事費）
-            If nKind < -1 Then nKind = 0
+            If nKind < 0 Then nKind = 0
 
             ' Kinds 0 to 3 are tried, and a Kind without a 99 row leaves decKei at 0.
             For i = 0 To 3
