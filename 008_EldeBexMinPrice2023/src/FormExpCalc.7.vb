@@ -450,7 +450,7 @@ Partial Friend Class FormExpCalc
 
             If ThatsNull(GetCheckTotalRoundAddObject(nts).Tag) = "1" Then
                 gclsDataExp.Add(CInt(meExpTemp), 204, -1, ci)
-                If CheckTotalRoundAdd0.Checked Then
+                If GetCheckTotalRoundAddObject(nts).Checked Then
                     gclsDataExp.Result = -1
                 Else
                     gclsDataExp.Result = 0
