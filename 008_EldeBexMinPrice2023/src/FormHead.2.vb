@@ -227,6 +227,8 @@ Partial Class FormHead
                 ' The chosen file is only copied. From here on, all reads go to the work copy in
                 ' gsDbPathWork.
                 System.IO.File.Copy(sFolder & msFileName, gsDbPathWork & "LpWorkMinPrice.mdb")
+            Else
+                Throw New System.IO.IOException("作業ファイルを削除できません。")
             End If
 
             gclsDbWork.ConnectionPath = gsDbPathWork & "LpWorkMinPrice.mdb"
@@ -302,8 +304,8 @@ Partial Class FormHead
                    Err.Description)
             Err.Clear()
 
-            ' On any failure, the work file is reset to an empty copy. Fields already read from
-            ' the file keep their values.
+            ' On any failure, the work file is reset to an empty copy, and the fields read from
+            ' the file are cleared as well.
             If gclsDbWork.ConnectionPath.Length > 0 Then
                 gclsDbWork.ConnectionClose("", True)
                 gclsDbWork.ConnectionDispose()
@@ -320,6 +322,7 @@ Partial Class FormHead
 
             gclsDbWork.ConnectionPath = gsDbPathWork & "LpWorkMinPrice.mdb"
             gclsDbWork.ConnectionOpen("FirstTime", False)
+            Call InitData()
         End Try
 
         ' This runs after both a successful load and a failed one.
@@ -359,13 +362,13 @@ Partial Class FormHead
                     End If
                 End If
             Else
-                ' This is the file's last access time, not its creation time.
-                sMessage = "　作成日：" & System.IO.File.GetLastAccessTime(sFileFullPath)
+                ' This is the file's last write time, which a copy keeps.
+                sMessage = "　作成日：" & System.IO.File.GetLastWriteTime(sFileFullPath)
                 bChangeKeihiNendo = True
             End If
         Else
             'ユーザーにきく
-            sMessage = "　作成日：" & System.IO.File.GetLastAccessTime(sFileFullPath).ToLongDateString
+            sMessage = "　作成日：" & System.IO.File.GetLastWriteTime(sFileFullPath).ToLongDateString
             bChangeKeihiNendo = True
         End If
 
