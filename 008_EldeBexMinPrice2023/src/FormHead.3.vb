@@ -586,6 +586,7 @@ Partial Friend Class FormHead
         Dim sFolder As String
         Dim Index As Integer
         Dim bCurrentDir As Boolean
+        Dim bCopied As Boolean
 
         sFile = ThatsNull(msFileName)
         sFolder = GetDBSettingStrValue(1, "制限価格sFolder", bCurrentDir, gsAppPath & "Data")
@@ -598,11 +599,10 @@ Partial Friend Class FormHead
                 '② 無題で年度内のフォルダがある場合
                 If sFolder.Length > 0 AndAlso System.IO.Directory.Exists(sFolder) = True Then
                     ' Picks the first unused 無題N name up to 10000. If all exist, 無題10000 is
-                    ' proposed and the overwrite prompt decides. The path is joined without a
-                    ' separator, so sFolder must end with one.
+                    ' proposed and the overwrite prompt decides.
                     For Index = 1 To 10000
                         sFile = "無題" & Index.ToString & ".MLMP"
-                        If System.IO.File.Exists(sFolder & sFile) = False Then
+                        If System.IO.File.Exists(System.IO.Path.Combine(sFolder, sFile)) = False Then
                             Exit For
                         End If
                     Next
@@ -685,14 +685,15 @@ Partial Friend Class FormHead
             End If
             If System.IO.File.Exists(sFolder & msFileName) = False Then
                 System.IO.File.Copy(gsDbPathWork & "LpWorkMinPrice.mdb", sFolder & msFileName)
+                bCopied = True
             Else
-                MsgBox("エラーが発生しました。" & vbCrLf & Err.Number & vbCrLf & Err.Description)
+                MsgBox("エラーが発生しました。" & vbCrLf & "ファイルを上書きできませんでした。" & vbCrLf & sFolder & msFileName)
             End If
 
             gclsDbWork.ConnectionPath = gsDbPathWork & "LpWorkMinPrice.mdb"
             Call gclsDbWork.ConnectionOpen("FirstTime", False)
             ' The edited flag is cleared only after a successful copy and reopen.
-            mbEdited = False
+            If bCopied Then mbEdited = False
             Call SetTitleText()
         End If
         Exit Sub
