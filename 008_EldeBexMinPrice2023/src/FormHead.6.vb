@@ -231,13 +231,13 @@ Partial Friend Class FormHead
 
         '選択が見出し範囲なら操作範囲になり、何故か小計行まで選択してしまう（解らないバグ@C1GridだろうがVB6と違う)
         With GridHead1
-            ' The selection is restored only when GridHead1 has rows below its fixed rows. Row and
-            ' column come from the resize event on GridFixed; the extents are GridHead1's own,
+            ' The selection is restored only when GridHead1 has rows below its fixed rows. Row,
+            ' column and extents are GridHead1's own,
             ' read before any assignment.
             If .Rows.Count - 1 >= .Rows.Fixed Then
-                nRowFrom = e.Row
+                nRowFrom = .Row
                 nRowTo = .RowSel
-                nColSel = e.Col
+                nColSel = .Col
                 nColTo = .ColSel
                 .Row = nRowFrom
                 .RowSel = nRowTo
@@ -327,6 +327,7 @@ Partial Friend Class FormHead
             ' The colour is reset to black first, so a row turns red only while both its price and
             ' its S price are zero or null. Null counts as zero through the default of 0.
             Call SetGridForeColor(vsgTarget, lRowUpper, 2, Color.Black)
+            Call SetGridForeColor(vsgTarget, a, 2, Color.Black)
             If ThatsNullNum(.Item(lRowUpper, b), 0) = 0 Then
                 If ThatsNullNum(.Item(lRowUpper, GetColHead1(GEnumColHead1Index.eSPrice1, gnCboItem(0) - 1)), 0) = 0 Then
                     Call SetGridForeColor(vsgTarget, lRowUpper, 2, Color.Red)
