@@ -29,11 +29,11 @@ Partial Friend Class FormHead
 
     ''' <summary>
     ''' Replaces all stored records for nHeadNo with one record per GridHead0 row, from just after
-    ''' the -1 marker row up to gSetPos(1) inclusive. A failing statement is skipped and the loop
-    ''' carries on, so a record can be added with some fields unset, and no message is shown.
+    ''' the -1 marker row up to gSetPos(1) inclusive. The first error stops the loop and shows a
+    ''' message, and records already added stay added.
     ''' </summary>
     Public Sub gSave_工種内訳書(ByVal nHeadNo As Integer)
-        On Error Resume Next
+        On Error GoTo L1
         ' Existing records for this heading are deleted first so the Add calls below do not
         ' duplicate them.
         gclsDataHead.DeleteHeadNo(nHeadNo, -999999)
@@ -122,7 +122,9 @@ Partial Friend Class FormHead
 
         Next
 
+L1:
         If Err.Number <> 0 Then
+            MsgBox("データの保存に失敗しました" & vbCrLf & vbCrLf & Err.Number & " " & Err.Description, MsgBoxStyle.OkOnly, "エラーメッセージ")
             Err.Clear()
 
         End If
