@@ -122,14 +122,14 @@ Friend Class FormPrint
             '初期化
             msUserHeader = ""
 
-            doc.Style.Font = New Font(doc.Style.Font, mtOption(634).Result)
+            doc.Style.Font = New Font(doc.Style.Font.FontFamily, CSng(mtOption(634).Result), doc.Style.Font.Style)
             ' The font size from option 634 is set just above because GetTextHeightPrinter
             ' measures doc.Style.Font. The margin is option 643 times 56.7, divided by the
             ' document size of one unit of type 7, plus one line height of "あ". With a divisor of
             ' 1 and an option of 10 that is 567 plus the line height.
             mwMarginTop = mtOption(643).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)) + GetTextHeightPrinter("あ")
 
-            doc.Style.Font = New Font(doc.Style.Font, mtOption(634).Result)
+            doc.Style.Font = New Font(doc.Style.Font.FontFamily, CSng(mtOption(634).Result), doc.Style.Font.Style)
             mwMarginBottom = mtOption(644).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)) + GetTextHeightPrinter("あ")
 
 
@@ -491,7 +491,7 @@ Friend Class FormPrint
             objTable3.Style.Font = New Font(prev.PreviewPane.Font.Name, 10)
         End If
         objTable3.CellStyle.Padding.All = "1mm"
-        objTable3.SplitVertBehavior = CType(1, C1.C1Preview.SplitBehaviorEnum)
+        objTable3.RowsSplitBehavior = CType(1, C1.C1Preview.SplitBehaviorEnum)
 
         'サイズ設定
         objTable3.Rows.Count = 0
