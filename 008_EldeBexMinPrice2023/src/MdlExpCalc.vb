@@ -159,13 +159,13 @@ Module MdlExpCalc
             Case Else
                 ExpCalc_その他()
 
-                '***** トランザクション処理終了（成功） *****
-                gclsDbWork.ConnectionClose(sFUNC, False)
-
                 LineNumber_Draw()
 
                 If Err.Number <> 0 Then Err.Clear()
         End Select
+
+        '***** トランザクション処理終了（成功） *****
+        gclsDbWork.ConnectionClose(sFUNC, False)
 
     End Sub
 
@@ -731,8 +731,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.小計1, gtCriCodeRange.通常単価.小計2
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(i, k) = RoundHeadTotal(RedooTotl(i, k), i)
-                                            RedooUUTotl(i, k) = RoundHeadTotal(RedooUUTotl(i, k), i)
+                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
+                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -740,8 +740,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.計1, gtCriCodeRange.通常単価.計2
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(i, k) = RoundHeadTotal(RedooTotl(i, k), i)
-                                            RedooUUTotl(i, k) = RoundHeadTotal(RedooUUTotl(i, k), i)
+                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
+                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -749,8 +749,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.合計, gtCriCodeRange.通常単価.総計
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(i, k) = RoundHeadTotal(RedooTotl(i, k), i)
-                                            RedooUUTotl(i, k) = RoundHeadTotal(RedooUUTotl(i, k), i)
+                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
+                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
