@@ -673,22 +673,30 @@ Public Class classDataPublic
             sData = ""
             sData &= mtPublic(n).Id & ","
             sData &= mtPublic(n).Result & ","
-            sData &= mtPublic(n).LclStr1 & ","
-            sData &= mtPublic(n).LclStr2 & ","
-            sData &= mtPublic(n).LclStr3 & ","
-            sData &= mtPublic(n).LclStr4 & ","
-            sData &= mtPublic(n).LclStr5 & ","
-            sData &= mtPublic(n).LclStr6 & ","
-            sData &= mtPublic(n).LclStr7 & ","
-            sData &= mtPublic(n).LclStr8 & ","
-            sData &= mtPublic(n).LclStr9 & ","
-            sData &= mtPublic(n).LclStr10 & ","
+            sData &= CsvField(mtPublic(n).LclStr1) & ","
+            sData &= CsvField(mtPublic(n).LclStr2) & ","
+            sData &= CsvField(mtPublic(n).LclStr3) & ","
+            sData &= CsvField(mtPublic(n).LclStr4) & ","
+            sData &= CsvField(mtPublic(n).LclStr5) & ","
+            sData &= CsvField(mtPublic(n).LclStr6) & ","
+            sData &= CsvField(mtPublic(n).LclStr7) & ","
+            sData &= CsvField(mtPublic(n).LclStr8) & ","
+            sData &= CsvField(mtPublic(n).LclStr9) & ","
+            sData &= CsvField(mtPublic(n).LclStr10) & ","
             sData &= vbCrLf
 
             My.Computer.FileSystem.WriteAllText(sPath, sData, True)
         Next
 
     End Sub
+
+    Private Function CsvField(sValue As String) As String
+        If sValue Is Nothing Then Return ""
+        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & sValue.Replace("""", """""") & """"
+        End If
+        Return sValue
+    End Function
 
 End Class
 ' clsPublic
