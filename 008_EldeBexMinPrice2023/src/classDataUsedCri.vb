@@ -183,8 +183,8 @@ Public Class classDataUsedCri
         On Error Resume Next
 
         Select Case sFieldName
-            ' Only the string fields from Code to ChangeCode pass through ThatsNull. AreaName1–4,
-            ' NewNowCode, NewCriCode1–2 and RoumuHosei take oValue directly.
+            ' All string fields, including AreaName1–4, NewNowCode, NewCriCode1–2 and RoumuHosei,
+            ' pass through ThatsNull.
             Case "Code" : Me.Code = ThatsNull(oValue)
             ' HC and the price fields take oValue as given. Text such as "1200" is parsed by VB
             ' conversion rules. A value that cannot be converted leaves the field unchanged, as
@@ -230,21 +230,19 @@ Public Class classDataUsedCri
             ' The conversion to Integer can overflow or fail. In either case CriKind keeps its
             ' previous value.
             Case "CriKind" : Me.CriKind = oValue
-            ' oValue is assigned without ThatsNull. A DBNull here cannot be converted to String,
-            ' so the field keeps its previous value. Nothing is stored as Nothing, and GetData
-            ' then returns Nothing for it.
-            Case "AreaName1" : Me.AreaName1 = oValue
-            Case "AreaName2" : Me.AreaName2 = oValue
-            Case "AreaName3" : Me.AreaName3 = oValue
-            Case "AreaName4" : Me.AreaName4 = oValue
-            Case "NewNowCode" : Me.NewNowCode = oValue
-            Case "NewCriCode1" : Me.NewCriCode1 = oValue
-            Case "NewCriCode2" : Me.NewCriCode2 = oValue
+            ' These string fields pass through ThatsNull like the other string fields.
+            Case "AreaName1" : Me.AreaName1 = ThatsNull(oValue)
+            Case "AreaName2" : Me.AreaName2 = ThatsNull(oValue)
+            Case "AreaName3" : Me.AreaName3 = ThatsNull(oValue)
+            Case "AreaName4" : Me.AreaName4 = ThatsNull(oValue)
+            Case "NewNowCode" : Me.NewNowCode = ThatsNull(oValue)
+            Case "NewCriCode1" : Me.NewCriCode1 = ThatsNull(oValue)
+            Case "NewCriCode2" : Me.NewCriCode2 = ThatsNull(oValue)
             Case "KUsedPrice1" : Me.KUsedPrice1 = oValue
             Case "KUsedPrice2" : Me.KUsedPrice2 = oValue
             Case "KUsedPrice3" : Me.KUsedPrice3 = oValue
             Case "KUsedPrice4" : Me.KUsedPrice4 = oValue
-            Case "RoumuHosei" : Me.RoumuHosei = oValue
+            Case "RoumuHosei" : Me.RoumuHosei = ThatsNull(oValue)
             ' These flags use VB Boolean conversion, so a number is True when it is non-zero. A
             ' value that cannot be converted leaves the flag unchanged.
             Case "CheckFactory" : Me.CheckFactory = oValue
