@@ -1697,6 +1697,10 @@ Public Class classDataUsedCris
             mclsUsedCris(i - 1).CheckGijyutu = mclsUsedCris(i).CheckGijyutu
             mclsUsedCris(i - 1).CheckScrap = mclsUsedCris(i).CheckScrap
             mclsUsedCris(i - 1).CheckKanzai = mclsUsedCris(i).CheckKanzai
+
+            mclsUsedCris(i - 1).NewNowCode = mclsUsedCris(i).NewNowCode
+            mclsUsedCris(i - 1).NewCriCode1 = mclsUsedCris(i).NewCriCode1
+            mclsUsedCris(i - 1).NewCriCode2 = mclsUsedCris(i).NewCriCode2
         Next i
 
         ' A position at or beyond Count removes nothing and leaves Count unchanged. Example: with
@@ -1707,9 +1711,10 @@ Public Class classDataUsedCris
                 ReDim Preserve mclsUsedCris(mlUsedCriCount - 1)
             Else
                 mlUsedCriCount = 0
-                ' When the last record goes, the array is reset to a single element that holds no
-                ' object, unlike the one Clear leaves.
+                ' When the last record goes, the array is reset to a single new element, like the
+                ' one Clear leaves.
                 ReDim mclsUsedCris(0)
+                mclsUsedCris(0) = New classDataUsedCri
             End If
         End If
     End Sub
@@ -2075,8 +2080,8 @@ Public Class classDataUsedCris
             clsDb.AddData("KUsedPrice1", mclsUsedCris(i).KUsedPrice1)
             clsDb.AddData("KUsedPrice2", mclsUsedCris(i).KUsedPrice2)
             clsDb.AddData("KUsedPrice3", mclsUsedCris(i).KUsedPrice3)
+            clsDb.AddData("KUsedPrice4", mclsUsedCris(i).KUsedPrice4)
 
-            clsDb.AddData("Outline1", mclsUsedCris(i).Outline1)
             clsDb.AddData("Outline1", mclsUsedCris(i).Outline1)
             clsDb.AddData("Outline2", mclsUsedCris(i).Outline2)
             clsDb.AddData("Outline3", mclsUsedCris(i).Outline3)
@@ -2516,10 +2521,9 @@ Public Class classDataUsedCris
             Next i
         Else
             For i = 1 To (mlUsedCriCount - dt.Rows.Count)
-                ' Each Delete removes the record at the current position, and that position stays
-                ' put. Removals stop once the position reaches the end, so only records from the
-                ' current position onward can be removed here.
-                Me.Delete()
+                ' Each Delete removes the last record, so the list shrinks to the row count
+                ' wherever the current position is.
+                Me.Delete(mlUsedCriCount - 1)
             Next i
         End If
 

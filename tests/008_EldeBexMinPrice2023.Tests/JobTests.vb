@@ -530,6 +530,22 @@ Public Class JobTests
         End Try
     End Sub
     <Fact>
+    Public Sub SavedJobKeepsTheFourthConstructionBasedPrice()
+        Dim f As FormHead = Start()
+        Dim d As String = TempDir()   ' a folder of its own: Mono's file dialog lists it
+        Try
+            IO.File.Copy(AppDir & "File/LpEmptyMinPrice.mdb", d & "used.MLMP")
+            Exec(d & "used.MLMP", "INSERT INTO Setting VALUES (2, '制限価格MakeYear', '', 2023), (2, '制限価格MakeKeihi', '2023年度', 0); INSERT INTO UsedEntry (Code, KUsedPrice3, KUsedPrice4) VALUES ('A0001', 300, 400);")
+            AnswerFileDialog(d & "used.MLMP")
+            Click(f, "ButtonLoad")
+            AnswerFileDialog(d & "saved.MLMP")
+            Click(f, "ButtonSave")
+            Assert.Equal(400D, CDec(Scalar(d & "saved.MLMP", "SELECT KUsedPrice4 FROM UsedEntry WHERE Code='A0001'")))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+    <Fact>
     Public Sub ExpenseConditionListsShowTheirNames()
         Dim f As FormHead = Start()
         Try
