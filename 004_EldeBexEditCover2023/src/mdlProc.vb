@@ -960,15 +960,12 @@ ErrLine:
                     retKeyAscii = 0
                 End If
             ' Keys.D0 to Keys.D9 are 48 to 57, the codes of "0" to "9". lnPos ends one past the
-            ' integer part (the point position, or length plus 1), less one when the text starts
-            ' with "-".
+            ' integer part (the point position, or length plus 1); a leading "-" is taken off only
+            ' for the count of integer digits.
             Case Keys.D0 To Keys.D9
                 lnPos = InStr(1, strString, ".")
                 If lnPos <= 0 Then
                     lnPos = Len(strString) + 1
-                End If
-                If strString.Length > 0 Then
-                    If strString.Substring(0, 1) = "-" Then lnPos = lnPos - 1
                 End If
                 If TargetKind = 0 Then
                     If txtTarget.SelectionStart < lnPos Then
@@ -979,7 +976,7 @@ ErrLine:
                             ' only while the result keeps at most nSeisuKeta integer digits. With
                             ' 3, "12" gives lnPos 3 and the digit is accepted; "123" gives lnPos 4
                             ' and it is refused.
-                            If nSeisuKeta >= lnPos Then
+                            If nSeisuKeta >= lnPos - If(Left(strString, 1) = "-", 1, 0) Then
                                 retKeyAscii = KeyAscii
                             Else
                                 retKeyAscii = 0
@@ -1000,7 +997,7 @@ ErrLine:
                         If nSeisuKeta = 0 Then
                             retKeyAscii = KeyAscii
                         Else
-                            If nSeisuKeta >= lnPos Then
+                            If nSeisuKeta >= lnPos - If(Left(strString, 1) = "-", 1, 0) Then
                                 retKeyAscii = KeyAscii
                             Else
                                 retKeyAscii = 0

@@ -611,9 +611,9 @@ L0:
         Else
             sNumV = gclsDbSet.ExecuteScalarString("SELECT NumValue FROM Setting WHERE [Type]=" & eSettingType & " AND [Name]='" & Replace(sName, "'", "''") & "'")
         End If
-        ' ThatsNullNum is called here with its default of 0. A database value that cannot be read
-        ' as a number therefore gives 0, not cInitValue.
-        Return ThatsNullNum(sNumV)
+        ' ThatsNullNum is called here with cInitValue. A database value that is missing or cannot
+        ' be read as a number therefore gives cInitValue.
+        Return ThatsNullNum(sNumV, cInitValue)
         If Err.Number <> 0 Then Err.Clear()
     End Function
 
@@ -972,11 +972,6 @@ L0:
                     If Index <= 0 Then
                         Index = Len(strBuff) + 1 '小数点なしなので、最後の文字の右にある。
                     End If
-                    If strBuff.Length > 0 AndAlso strBuff.Substring(0, 1) = "-" Then
-                        ' A leading "-" is not counted as a digit. For "12" Index is 3, so with
-                        ' nSeisuKeta 2 the test 2 >= 3 fails and a third integer digit is refused.
-                        Index = Index - 1 'マイナス記号が先頭にある場合は１ずらす
-                    End If
                     If nTargetType = 0 Then
                         cKosu = (objTxtTarget.SelectionStart < Index)
                     Else
@@ -986,6 +981,11 @@ L0:
                         If nSeisuKeta = 0 Then
                             TenKeyOnly = KeyAscii
                         Else
+                            If strBuff.Length > 0 AndAlso strBuff.Substring(0, 1) = "-" Then
+                                ' A leading "-" is not counted as a digit. For "12" Index is 3, so with
+                                ' nSeisuKeta 2 the test 2 >= 3 fails and a third integer digit is refused.
+                                Index = Index - 1 'マイナス記号が先頭にある場合は１ずらす
+                            End If
                             If nSeisuKeta >= Index Then
                                 TenKeyOnly = KeyAscii
                             Else
