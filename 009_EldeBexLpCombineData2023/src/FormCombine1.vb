@@ -53,8 +53,8 @@ Public Class FormCombine1
 
         Dim bFlag_Arrey As Boolean '２８．１１．２７（ＵＰＤ）
         For nRow = 0 To gridUsedName.Rows.Count - 1
-            ' The entered text is compared as typed, before GetZenkakuFileName converts it below.
-            If txtName.Text = ThatsNull(gridUsedName(nRow, 0)) Then
+            ' The entered text is compared both as typed and as GetZenkakuFileName converts it below.
+            If txtName.Text = ThatsNull(gridUsedName(nRow, 0)) OrElse GetZenkakuFileName(ThatsNull(txtName.Text)) = ThatsNull(gridUsedName(nRow, 0)) Then
                 bFlag_Arrey = True
                 Exit For
             End If

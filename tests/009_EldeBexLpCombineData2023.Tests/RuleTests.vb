@@ -17,6 +17,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub Name_WhoseFullWidthFormExistsIsRefused()
+        Start("新：1")   ' a set named 新:1 made earlier
+        Try
+            Dim said As List(Of String) = Answer(DialogResult.OK)
+            ToStep2("新:1")
+            Assert.Single(said)
+            Assert.False(frmCombine2.Visible)
+        Finally
+            Quit()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Choose_Rows1And6AreLocked()
         Start()
         Try

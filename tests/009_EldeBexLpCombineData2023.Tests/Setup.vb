@@ -7,13 +7,14 @@
 Friend Module Setup
 
     ''' <summary>Makes the install's File\ folder, links it beside the program and starts it as My.Application does
-    ''' (the Startup wiring, then the main form shown); returns the File folder, ending with /.</summary>
-    Friend Function Start() As String
+    ''' (the Startup wiring, then the main form shown); returns the File folder, ending with /. sMade: the folder of a set made before.</summary>
+    Friend Function Start(Optional sMade As String = Nothing) As String
         Dim dst As String = TempDir() & "File/"
         For Each sSet As String In {"2023年度", "2023年度旧版"}
             Dim src As String = If(sSet = "2023年度", Path.Combine(RepoRoot, "File", sSet), Path.Combine(RepoRoot, "tests", "009_EldeBexLpCombineData2023.Tests", "data", sSet))
             Install(src, dst & sSet)
         Next
+        If sMade IsNot Nothing Then Directory.CreateDirectory(dst & sMade)
         ' My.Application (one per thread) describes the program, not the test host
         GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
             SetValue(Global.EldeBex.LpCombineData2023.My.MyProject.Application, New ApplicationServices.AssemblyInfo(GetType(FormCombine1).Assembly))
