@@ -137,10 +137,10 @@ Public Class FormCombine3
         If Not sFiles Is Nothing Then
             For lp1 = 0 To sFiles.GetUpperBound(0)
                 If sFiles(lp1) <> "." And sFiles(lp1) <> ".." Then
-                    If Directory.Exists(sSakiFileFullDir & sFiles(lp1)) Then
+                    If Directory.Exists(sFiles(lp1)) Then
                         ' サブフォルダは何もしない
                     Else
-                        File.Delete(sSakiFileFullDir & sFiles(lp1))
+                        File.Delete(sFiles(lp1))
                     End If
                 End If
             Next
@@ -432,8 +432,7 @@ Public Class FormCombine3
 
             Dim sCopyTable() = {"Special_Package",
                 "Val770", "Val770_Ind", "Val770s",
-                "Val870", "Val870_Ind", "Val870s",
-                Nothing}
+                "Val870", "Val870_Ind", "Val870s"}
             For lp1 = 0 To sCopyTable.Length - 1
                 Call SetLabelText("歩掛データ　施工パッケージデータ( " & (lp1 + 1).ToString & " / " & sCopyTable.Length.ToString & " )")
                 CopyTable(csTao, csTat, sCopyTable(lp1), "", "")
