@@ -323,10 +323,10 @@ Module mdlProc
         If Not nUpperFile Is Nothing Then
             For i = 0 To nUpperFile.GetUpperBound(0)
                 If nUpperFile(i) <> "." And nUpperFile(i) <> ".." Then
-                    If Directory.Exists(sSakiFileFullDir & nUpperFile(i)) Then
+                    If Directory.Exists(nUpperFile(i)) Then
 
                     Else
-                        File.Delete(sSakiFileFullDir & nUpperFile(i))
+                        File.Delete(nUpperFile(i))
                     End If
                 End If
             Next i
@@ -483,8 +483,8 @@ MULTIRMDIR_EXIT1:
             kakikae_sakihead = Left(s1dummy, loc - 1)
             kakikaeato = Right(s1dummy, Len(s1dummy) - loc - Len(s2) + 1)
             s1dummy = kakikae_sakihead & s3 & kakikaeato
-            ' Searching resumes at the start of the inserted text, not after it.
-            loc = InStr(loc, s1dummy, s2)
+            ' Searching resumes after the inserted text, not at its start.
+            loc = InStr(loc + Len(s3), s1dummy, s2)
         Loop
         GS_Tikan = s1dummy
     End Function
@@ -902,9 +902,11 @@ MS_WHERENORMALIZE_ERROR1:
                 If sKey.IndexOf(",") = -1 Then
                     'keyが単一の場合
                     Dim sWhereDelete As String = ""
-                    sWhereDelete = sWhere & " [" & sTables(1) & "].[" & sKey & "] IN " & "(SELECT [" & sKey & "] FROM LinkHikitugi)"
+                    sWhereDelete = " [" & sTables(1) & "].[" & sKey & "] IN " & "(SELECT [" & sKey & "] FROM LinkHikitugi)"
                     If Len(Trim(sWhere)) = 0 Then
                         sWhereDelete = "WHERE " & sWhereDelete
+                    Else
+                        sWhereDelete = sWhere & " AND" & sWhereDelete
                     End If
 
                     clsDbTarget.Execute("DELETE [" & sTables(1) & "].* FROM [" & sTables(1) & "] " & sWhereDelete & ";")
@@ -1498,7 +1500,7 @@ GETFIELDLIST_ERROR1:
         nUpperFolder = Directory.GetDirectories(sCheckPath)
         For i = 0 To nUpperFolder.GetUpperBound(0)
             If nUpperFolder(i) <> "." And nUpperFolder(i) <> ".." Then
-                If Directory.Exists(sCheckPath & nUpperFolder(i) & nUpperFolder(i)) Then
+                If Directory.Exists(nUpperFolder(i)) Then
                     nCounter = nCounter + 1
                     ReDim Preserve sFolders(nCounter)
                     sFolders(nCounter) = nUpperFolder(i)
@@ -1916,7 +1918,7 @@ GETFIELDLIST_ERROR1:
 
             nLoc = InStr(sDummy, "$")
             If nLoc Then
-                Mid(sDummy, nLoc, 1) = "＆"
+                Mid(sDummy, nLoc, 1) = "＄"
             End If
 
             nLoc = InStr(sDummy, "%")
