@@ -25,7 +25,7 @@ Partial Friend Class ClassCmap
             ReDim mlCidToUnicodeCharIndex(0, 0), msCidToUnicodeChar(0)
             lNumCidToUnicodeChar = 0
         Else
-            lNumCidToUnicodeChar = mlCidToUnicodeCharIndex.GetUpperBound(0) + 1
+            lNumCidToUnicodeChar = mlCidToUnicodeCharIndex.GetUpperBound(1) + 1
         End If
 
         ' *** 格納数カウント ***
@@ -316,7 +316,7 @@ Partial Friend Class ClassCmap
                         ReDim Preserve msCidToUnicodeChar(lNumCidToUnicodeChar - 1)
 
                         ' *** データの設定 ***
-                        mlCidToUnicodeCharIndex(0, lNumCidToUnicodeChar - 1) = lNumCidToUnicodeChar
+                        mlCidToUnicodeCharIndex(0, lNumCidToUnicodeChar - 1) = lCid
                         ' The text after "/uni" is padded and cut to its last four characters. For
                         ' example, "/uni20AC" gives "20AC", "/uni41" gives "0041", and anything
                         ' longer than four characters keeps only its final four.

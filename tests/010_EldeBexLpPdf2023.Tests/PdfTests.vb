@@ -76,8 +76,9 @@ Public Class PdfTests
     <InlineData("rc4")>
     <InlineData("aes")>
     <InlineData("tounicode")>
+    <InlineData("differences")>
     Public Sub PdfToMdb_ReadsTheTableRowsByTheRules(kind As String)
-        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "rc4" Or kind = "aes", kind, ""), toUnicode:=kind = "tounicode"))
+        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "rc4" Or kind = "aes", kind, ""), toUnicode:=kind = "tounicode", differences:=kind = "differences"))
         Assert.Equal({"コンクリート", "型枠"}, Col(cls, "hName"))
         Assert.Equal({"18-8-40", "普通"}, Col(cls, "hStand"))
         Assert.Equal({12.5D, 30D}, cls.DataHead.Select("LineNo>0", "LineNo").Select(Function(r) CDec(r("Quantity1"))).ToArray())

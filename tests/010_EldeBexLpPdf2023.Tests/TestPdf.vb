@@ -28,7 +28,8 @@ Friend Class TestPdf
     End Function
 
     Friend Shared Function Build(pages As IList(Of List(Of Tuple(Of String, Integer, Integer))), Optional flate As Boolean = False,
-                                 Optional crypt As String = "", Optional userPass As String = "", Optional toUnicode As Boolean = False) As Byte()
+                                 Optional crypt As String = "", Optional userPass As String = "", Optional toUnicode As Boolean = False,
+                                 Optional differences As Boolean = False) As Byte()
         Dim objs As New List(Of Byte()) From {Nothing, Nothing, Nothing}
         Dim w As String = "[231 [" & String.Join(" ", Enumerable.Repeat("500", 95)) & "]]"
         ' ToUnicode codes: ASCII as itself, the other characters numbered from 0100
@@ -46,7 +47,7 @@ Friend Class TestPdf
                     c.AddRange(B("<" & String.Concat(t.Item1.Select(Function(ch) If(AscW(ch) > 126, 256 + other.IndexOf(ch), AscW(ch)).ToString("X4"))) & ">"))
                 Else
                     c.Add(&H28)
-                    For Each ch As Byte In Sjis.GetBytes(t.Item1)
+                    For Each ch As Byte In If(differences, t.Item1.Select(Function(ch2) CByte(If(AscW(ch2) > 126, 128 + other.IndexOf(ch2), AscW(ch2)))).ToArray(), Sjis.GetBytes(t.Item1))
                         If ch = &H5C OrElse ch = &H28 OrElse ch = &H29 Then c.Add(&H5C)
                         c.Add(ch)
                     Next
@@ -73,6 +74,10 @@ Friend Class TestPdf
             sUni = " /ToUnicode " & objs.Count & " 0 R"
         End If
         objs(2) = B("<< /Type /Font /Subtype /Type0 /BaseFont /MS-Gothic /Encoding /" & If(toUnicode, "Identity-H", "90ms-RKSJ-H") & " /DescendantFonts [4 0 R]" & sUni & " >>")
+        If differences Then   ' a simple font whose codes are named /uniXXXX: ASCII as itself, the other characters from 128
+            objs(2) = B("<< /Type /Font /Subtype /TrueType /BaseFont /MS-Gothic /Encoding << /Differences [32 " & String.Concat(Enumerable.Range(32, 95).Select(Function(n) "/uni" & n.ToString("X4") & " ")) &
+                        "128 " & String.Concat(other.Select(Function(ch) "/uni" & AscW(ch).ToString("X4") & " ")) & "] >> >>")
+        End If
         objs(0) = B("<< /Type /Catalog /Pages 2 0 R >>")
         objs(1) = B("<< /Type /Pages /Kids [" & String.Join(" ", kids) & "] /Count " & kids.Count & " >>")
         Dim out As New List(Of Byte)(B("%PDF-1.4" & vbLf))
