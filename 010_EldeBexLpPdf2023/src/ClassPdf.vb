@@ -53,6 +53,7 @@ Public Class ClassPdf
 
 		gclsPdf = Me
 		gclsDecrypt = New ClassDecrypt
+		msErrorMessage = ""
 
 		If mbInitialized = False Then
 			ModuleDataBase.InitWorkDataSet()
@@ -93,7 +94,10 @@ Public Class ClassPdf
 			Dim b As Boolean
 			If gbDebugAnlizePageAutoSelect Then
 				Dim sXmlFile As String = Left$(sPdfFileNameOriginal, Len(sPdfFileNameOriginal) - 4) + ".xml"
-				If Not IO.File.Exists(sXmlFile) Then ConvertIniToXml(sXmlFile)
+				If Not IO.File.Exists(sXmlFile) Then
+					Dim sIniFile As String = Left$(sXmlFile, sXmlFile.Length - 4) + ".ini"
+					If IO.File.Exists(sIniFile) Then ConvertIniToXml(sXmlFile)
+				End If
 
 				'AutoStart	False
 				'AnalyzePageBegin	1
@@ -577,10 +581,10 @@ eXit_For_1:
 				End If
 
 				If gbInitValueCheckRangePaintWhite Then
-					CheckRangePaintWhite(i)
+					CheckRangePaintWhite(i + lStartPage)
 				End If
 				If gcInitValueIntensiveRoundY > 0 Then
-					CheckIntensiveRoundY(i)
+					CheckIntensiveRoundY(i + lStartPage)
 				End If
 
 				' Example: page 3 of a 10-page file reports 30.
@@ -2203,7 +2207,7 @@ eXit_For_1:
 							wk(k - 1) = "NG"
 						End If
 					Else
-						wk(k - 1) = Mid$(kk(jj), spos)
+						wk(k - 1) = Mid$(sOrginalFileName, spos)
 					End If
 				ElseIf kk(jj) = "*" Then
 					If jj + 1 <= UBound(kk) Then
@@ -2225,7 +2229,7 @@ eXit_For_1:
 
 				For j = 0 To k - 1
 					sPdfFileNames(iFoundCount - 1) = _
-					  Replace(sPdfFileNames(jj), m(j), wk(j))
+					  Replace(sPdfFileNames(iFoundCount - 1), m(j), wk(j))
 				Next
 
 				'JX020 20130502 Add ========================================
@@ -2440,7 +2444,7 @@ eXit_For_1:
 				Case "<"
 					rc = Mid$(s, 2, Len(s) - 2)
 				Case "("
-					For i = 2 To Len(s) - 2
+					For i = 2 To Len(s) - 1
 						rc = rc & Right$("00" & Hex(Asc(Mid$(s, i, 1))), 2)
 					Next
 			End Select

@@ -12,14 +12,13 @@ Public Class PdfTests
 
     Private Function Convert(pdf() As Byte, Optional defEdit As Func(Of String, String) = Nothing, Optional flag As Integer = 0,
                              Optional answer As Action(Of Form) = Nothing, Optional setup As Action(Of ClassPdf) = Nothing,
-                             Optional host As Form = Nothing) As ClassPdf
+                             Optional host As Form = Nothing, Optional cls As ClassPdf = Nothing) As ClassPdf
         Directory.CreateDirectory(mDir)
         Dim sPdf As String = Path.Combine(mDir, "doc.pdf"), sDef As String = Path.Combine(mDir, "doc.def")
         File.WriteAllBytes(sPdf, pdf)
         Dim sRule As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "Pdf", "Utiwake.def"))
         File.WriteAllText(sDef, If(defEdit Is Nothing, sRule, defEdit(sRule)))
-        Dim cls As New ClassPdf
-        cls.ProcInitialize()
+        If cls Is Nothing Then cls = New ClassPdf : cls.ProcInitialize()
         cls.MLAppPath = AppContext.BaseDirectory.TrimEnd("/"c) & "/"
         If setup IsNot Nothing Then setup(cls)
         Using t As New Timer With {.Interval = 100}
@@ -77,8 +76,10 @@ Public Class PdfTests
     <InlineData("aes")>
     <InlineData("tounicode")>
     <InlineData("differences")>
+    <InlineData("rc4 literal id")>
     Public Sub PdfToMdb_ReadsTheTableRowsByTheRules(kind As String)
-        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "rc4" Or kind = "aes", kind, ""), toUnicode:=kind = "tounicode", differences:=kind = "differences"))
+        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, kind = "flate", If(kind = "rc4" Or kind = "aes", kind, If(kind = "rc4 literal id", "rc4", "")), toUnicode:=kind = "tounicode",
+                                        differences:=kind = "differences", idLiteral:=kind = "rc4 literal id"))
         Assert.Equal({"コンクリート", "型枠"}, Col(cls, "hName"))
         Assert.Equal({"18-8-40", "普通"}, Col(cls, "hStand"))
         Assert.Equal({12.5D, 30D}, cls.DataHead.Select("LineNo>0", "LineNo").Select(Function(r) CDec(r("Quantity1"))).ToArray())
@@ -204,6 +205,9 @@ Public Class PdfTests
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}), Function(s) s.Replace("'内訳書'", "'明細書'"))
         Assert.Equal({"書式ファイルで定義されている情報と一致しなかったため、" & vbNewLine & "変換できませんでした。"}, mMessages)
         Assert.Equal(0, cls.DataHead.Select("LineNo>0").Length)
+        Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}), cls:=cls)   ' the host's next document, read well, shows no message
+        Assert.Single(mMessages)
+        Assert.Equal({"コンクリート", "型枠"}, Col(cls, "hName"))
     End Sub
 
     Protected Overrides Sub Finalize()

@@ -29,13 +29,13 @@ Friend Class TestPdf
 
     Friend Shared Function Build(pages As IList(Of List(Of Tuple(Of String, Integer, Integer))), Optional flate As Boolean = False,
                                  Optional crypt As String = "", Optional userPass As String = "", Optional toUnicode As Boolean = False,
-                                 Optional differences As Boolean = False) As Byte()
+                                 Optional differences As Boolean = False, Optional idLiteral As Boolean = False) As Byte()
         Dim objs As New List(Of Byte()) From {Nothing, Nothing, Nothing}
         Dim w As String = "[231 [" & String.Join(" ", Enumerable.Repeat("500", 95)) & "]]"
         ' ToUnicode codes: ASCII as itself, the other characters numbered from 0100
         Dim other As List(Of Char) = pages.SelectMany(Function(p) p.SelectMany(Function(t) t.Item1)).Where(Function(ch) AscW(ch) > 126).Distinct().ToList()
         objs.Add(B("<< /Type /Font /Subtype /CIDFontType0 /BaseFont /MS-Gothic /DW 1000 /W " & w & " >>"))
-        Dim id(15) As Byte
+        Dim id() As Byte = If(idLiteral, Latin.GetBytes("EldeBexTestFile1"), New Byte(15) {})
         Dim o() As Byte = Nothing, key() As Byte = Nothing
         If crypt <> "" Then MakeKeys(userPass, id, o, key, objs, crypt)
         Dim kids As New List(Of String)
@@ -92,7 +92,7 @@ Friend Class TestPdf
             sb.Append(off.ToString("0000000000") & " 00000 n " & vbLf)
         Next
         sb.Append("trailer" & vbLf & "<< /Size " & objs.Count + 1 & " /Root 1 0 R")
-        If crypt <> "" Then sb.Append(" /Encrypt 5 0 R /ID [<" & Hex(id) & "> <" & Hex(id) & ">]")
+        If crypt <> "" Then sb.Append(" /Encrypt 5 0 R /ID [" & If(idLiteral, "(" & Latin.GetString(id) & ") (" & Latin.GetString(id) & ")", "<" & Hex(id) & "> <" & Hex(id) & ">") & "]")
         sb.Append(" >>" & vbLf & "startxref" & vbLf & x & vbLf & "%%EOF" & vbLf)
         out.AddRange(B(sb.ToString()))
         Return out.ToArray()
