@@ -438,7 +438,7 @@ NoUserCode:
                 ' row is deleted and its Temp2 text goes onto the row before it in sort order.
                 If nPage <> nPageOld Then
                     If ThatsNull((drsHead(nIdx).Item("hUnit"))).Length = 0 Then
-                        If ThatsNull((drsHead(nIdx).Item("Temp2"))).Length > 0 Then
+                        If ThatsNull((drsHead(nIdx).Item("Temp2"))).Length > 0 AndAlso nIdx > 0 Then
                             '数量を削除
                             Call ThatsNull((drsHead(nIdx).Item("Temp1")))
                             sTemp = ThatsNull((drsHead(nIdx).Item("Temp2")))
@@ -538,10 +538,10 @@ NoUserCode:
                     ' and from the end. Only a separated trailing unit is removed, not the same
                     ' letters inside a word.
                     Call FindStrRev(sList, " " & sList2, lHit1, lHit2)
-                    If lHit1 = 0 And lHit2 = 0 Then
+                    If lHit2 <> Len(sList) + 1 Then
                         Call FindStrRev(sList, vbCrLf & sList2, lHit1, lHit2)
                     End If
-                    If lHit1 > 0 And lHit2 > 0 Then
+                    If lHit1 > 0 And lHit2 = Len(sList) + 1 Then
                         ' With lHit1 = 3 and lHit2 = 6 on "ABC m", this keeps "ABC " and an empty
                         ' tail, so the unit and its separator are dropped.
                         sList = Left(sList, lHit1) & " " & Right(sList, Len(sList) - lHit2 + 1)
