@@ -171,7 +171,7 @@ Partial Friend Class ClassPdfDef
                                 Select Case pNextS
                                     Case "0" To "9", ".", ","
                                         pTmpMusi = pNextS & pTmpMusi
-                                    Case "一" : pTmpMusi = 1 : Exit Do
+                                    Case "一" : pTmpMusi = 1 : p6 = p6 - 1 : Exit Do
                                     Case " " : If Len(pTmpMusi) <> 0 Then Exit Do
 
                                     Case Else : p5 = "　" : pTmpMusi = "0" : p6 = Len(astr(p4)) : Exit Do
