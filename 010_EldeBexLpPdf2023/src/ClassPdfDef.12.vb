@@ -74,7 +74,8 @@ Partial Friend Class ClassPdfDef
                     ' MakeVal moves lRow past this row and every row it consumed, so this branch
                     ' advances the loop without its own increment. Each top-level calculation
                     ' block gets its own page number.
-                    SetMdbStreamHeadSpecialYamanasiNoumuMakeVal(targetRow, lRow, lPageNo, maxRow, lPackageNo, EnumReport.erepDaika1)
+                    SetMdbStreamHeadSpecialYamanasiNoumuMakeVal(targetRow, lRow, maxRow, lPageNo, lPackageNo, EnumReport.erepDaika1)
+                    maxRow = maxRow + 1
                 End If
             Loop
         End If
