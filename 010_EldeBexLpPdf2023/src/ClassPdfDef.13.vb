@@ -108,7 +108,7 @@ Partial Friend Class ClassPdfDef
     ''' </summary>
     Private Sub SetMdbStreamHeadSpecialOsakafu(ByVal eTargetReport As EnumReport)
         On Error Resume Next
-        Dim lReportNo As Integer
+        Dim lReportNo As Integer = -1
         Dim dblQuantity As Double
         Dim sHeadUnit As String = ""
 
