@@ -242,7 +242,7 @@ Partial Friend Class ClassPdfDef
                     '期待したシート設定内容のとき
                     If drs(lCtGyo)("LineNo") = 0 Then
                         '行指定
-                        If drs(lCtGyo)("Temp2") <> "" Then
+                        If ThatsNull(drs(lCtGyo)("Temp2")) <> "" Then
                             '休日名称でのセット
                             drs(lCtGyo)("hStand") = (ThatsNull(drs(lCtGyo)("hStand")) & " " & ThatsNull(drs(lCtGyo)("Temp2"))).Trim
                             ' Cleared so that running again does not append the name twice.

@@ -130,7 +130,7 @@ Partial Friend Class ClassPdfDef
                         bDeleteRowStart = False
                         ' The cover's own Temp2 moves into hStand and is cleared, so the condition
                         ' lines merged below start from an empty Temp2.
-                        If drTarget(i)("Temp2") <> "" Then
+                        If ThatsNull(drTarget(i)("Temp2")) <> "" Then
                             drTarget(i)("hStand") = (ThatsNull(drTarget(i)("hStand")) & " " & ThatsNull(drTarget(i)("Temp2"))).Trim
                             drTarget(i)("Temp2") = ""
                         End If
