@@ -39,8 +39,9 @@ Partial Friend Class ClassPdfDef
                 For k = EnumCol.ecolReportColNone To 54
 
                     For m = EnumStackType.esttJoken To 6
-                        ' Every cell starts from this same two-by-one array instead of being left
+                        ' Every cell starts from its own two-by-one array instead of being left
                         ' as Nothing.
+                        ReDim v(1, 0)
                         tJokenValue(i, j, k, m) = v
                     Next m
                 Next k
@@ -101,6 +102,10 @@ Partial Friend Class ClassPdfDef
 
         lFile = FreeFile()
         FileOpen(lFile, sDefFileName, OpenMode.Input)
+        If Err.Number <> 0 Then
+            Err.Clear()
+            Exit Sub
+        End If
 
         '定義ファイルのEOFまで処理
         Do Until EOF(lFile)
