@@ -47,7 +47,6 @@ Partial Friend Class ClassPdfDef
                             Else
                                 vStack(lStackPoint) = CalcStackSub(sSubs(i), sConText, vConValue, cXMin, cYMin, cX1S, cY1S, sText, cX1, cY1, cTfs, "", cRowHeight, cBaseY1, sConTextLine, cConTextLineY, lCurrentPage, clsMatrix, sConTextLineWithY)
                             End If
-                            vStack(lStackPoint) = ThatsNullNum(sSubs(i))
                             lStackPoint = lStackPoint + 1
                         Next
                         sSubs = Nothing
