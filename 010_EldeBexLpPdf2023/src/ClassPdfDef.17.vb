@@ -233,21 +233,18 @@ Partial Friend Class ClassPdfDef
                                 For j = j To Len(sText)
                                     c = Mid(sText, j, 1)
                                     If c = " " Or c = "　" Or c = vbTab Then
-                                        sRetArr(i) = sRetArr(i) & c
-                                    Else
                                         Exit For
+                                    Else
+                                        sRetArr(i) = sRetArr(i) & c
                                     End If
                                 Next
                             Case "\d*", "\d+"
                                 For j = j To Len(sText)
                                     c = Mid(sText, j, 1)
                                     If (c >= "0" And c <= "9") OrElse (c >= "０" And c <= "９") Then
-                                        sRetArr(i) = sRetArr(i) & ThatsNullNum(c)
-                                    ElseIf c = "." OrElse c = "．" Then
-                                        sRetArr(i) = sRetArr(i) & c
-                                    ElseIf c = "," OrElse c = "，" Then
-                                    Else
                                         Exit For
+                                    Else
+                                        sRetArr(i) = sRetArr(i) & c
                                     End If
                                 Next
                             Case Else
