@@ -157,7 +157,7 @@ Partial Friend Class ClassPdfDef
 
                 ' Quantity1 of the row after nCurrentRow supplies the value; when the bounds test
                 ' fails the outline is returned unchanged.
-                If targetRow.Length - 1 > nCurrentRow + 1 Then
+                If targetRow.Length - 1 >= nCurrentRow + 1 Then
                     With targetRow(nCurrentRow + 1)
                         vR = .Item("Quantity1")
                         sR = ThatsNull(vR)
@@ -222,7 +222,7 @@ Partial Friend Class ClassPdfDef
                         End If
 
                         drNewHead(ii)("Outline1") = sParentHead
-                    ElseIf lParentLineCount > 0 Then
+                    ElseIf lParentLineCount >= 0 Then
                         Select Case ThatsNull(drNewHead(ii)("Outline1"))
                             ' Only these sixteen keys are merged; a detail "R1" with Quantity1 3
                             ' appends "R1:3," to the header.
@@ -232,7 +232,7 @@ Partial Friend Class ClassPdfDef
 
                         ' Musi must equal the JYOKEN flag exactly; a row with other bits also set
                         ' is not copied.
-                        If ThatsNullInt(drNewHead(ii)("Musi"), 0) = mlMUSI_ON_THIS_JYOKEN AndAlso lParentLineCount > 0 Then
+                        If ThatsNullInt(drNewHead(ii)("Musi"), 0) = mlMUSI_ON_THIS_JYOKEN AndAlso lParentLineCount >= 0 Then
                             Dim sTemp As String
                             sTemp = ThatsNull(drNewHead(ii)("TEMP2"))
                             If sTemp.Length > 0 Then
@@ -312,13 +312,13 @@ Partial Friend Class ClassPdfDef
                         End If
 
                         drNewHead(ii)("Outline1") = sParentHead
-                    ElseIf lParentLineCount > 0 Then
+                    ElseIf lParentLineCount >= 0 Then
                         Select Case ThatsNull(drNewHead(ii)("Outline1"))
                             Case "K1", "K2", "K3", "K4", "R1", "R2", "R3", "R4", "Z1", "Z2", "Z3", "Z4", "S1", "S2", "S3", "S4"
                                 drNewHead(lParentLineCount)("Outline1") &= ThatsNull(drNewHead(ii)("Outline1")) & ":" & ThatsNull(drNewHead(ii)("Quantity1")) & ","
                         End Select
 
-                        If ThatsNullInt(drNewHead(ii)("Musi"), 0) = mlMUSI_ON_THIS_JYOKEN AndAlso lParentLineCount > 0 Then
+                        If ThatsNullInt(drNewHead(ii)("Musi"), 0) = mlMUSI_ON_THIS_JYOKEN AndAlso lParentLineCount >= 0 Then
                             Dim sTemp As String()
                             Dim sDisplay As String()
                             Dim sTemp2 As String()
@@ -370,9 +370,9 @@ Partial Friend Class ClassPdfDef
                                 Next
 
                                 If sResult.Length > 0 Then
-                                    ' Substring(2) removes the first two characters, which are the
-                                    ' vbCrLf when the result begins with a section keyword.
-                                    drNewHead(lParentLineCount)("TEMP2") = sResult.Substring(2)
+                                    ' Substring(2) removes the leading vbCrLf when the result
+                                    ' begins with a section keyword.
+                                    drNewHead(lParentLineCount)("TEMP2") = If(sResult.StartsWith(vbCrLf), sResult.Substring(2), sResult)
                                 Else
                                     drNewHead(lParentLineCount)("TEMP2") = ""
                                 End If
