@@ -78,15 +78,14 @@ Partial Friend Class ClassPdfDef
 								' NỘI DUNG NÀY MÀ MUỐN TIẾP TỤC SỬ DỤNG THÌ KHAI BÁO HẰNG Ở ĐẦU CLASS
 								If ThatsNullInt(wdr(i)("Musi"), 0) = mlMUSI_ON_THIS_JYOKEN Then
 									If PackageIndex > -1 Then
-                                        ' The leading empty element shifts TEMP1 by one, so q1(i1)
-                                        ' is TEMP1 line i1-1 while q2 and q3 give line i1. The
-                                        ' loop count follows q2.
-                                        Dim q1() As String = Split("" & vbCrLf & ThatsNull(wdr(i)("TEMP1")), vbCrLf)
+                                        ' q1(i1), q2(i1) and q3(i1) all give line i1 of TEMP1,
+                                        ' TEMP2 and TEMP3. The loop count follows q2.
+                                        Dim q1() As String = Split(ThatsNull(wdr(i)("TEMP1")), vbCrLf)
                                         Dim q2() As String = Split(ThatsNull(wdr(i)("TEMP2")), vbCrLf)
                                         Dim q3() As String = Split(ThatsNull(wdr(i)("TEMP3")), vbCrLf)
-										If q1.Length > 1 Then
+										If q1.Length > 0 Then
 											Dim Temp_1 As String = ""
-											For i1 As Integer = 1 To q2.Length - 1
+											For i1 As Integer = 0 To q2.Length - 1
 												Temp_1 &= vbCrLf & q1(i1) & ":" & q2(i1) & " = " & q3(i1)
 											Next i1
 											If Temp_1.Length > 0 Then
