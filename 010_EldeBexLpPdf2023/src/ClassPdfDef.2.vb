@@ -468,7 +468,6 @@ Partial Friend Class ClassPdfDef
             End If
 
             '残っているものを保存する(最終頁でさっきの処理にかからなかった場合)
-            If dBasePageBottom <> -999 Then
                 If (gbSaveBasePoint(0) = True Or gbSaveBasePoint(2) = True) Then
                     If dSaveBasePointLine(1) > dBasePageBottom And dBasePageBottom <> -999 Then
                         dSaveBasePointLine(1) = dBasePageBottom
@@ -498,7 +497,6 @@ Partial Friend Class ClassPdfDef
                                                             drHead, _
                                                             TjObj)
                 End If
-            End If
 
             ' The full share of a finished report is added here, whatever the last page-change
             ' event showed.

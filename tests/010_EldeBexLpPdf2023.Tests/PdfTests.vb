@@ -88,6 +88,14 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub PdfToMdb_ReadsALastPageWithoutTheTotalLineToItsEnd()
+        Dim page2 = TestPdf.UtiwakePage(RowsA(1))
+        page2.RemoveAt(page2.Count - 1)   ' no 合計 on the last page
+        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA(0)), page2}))
+        Assert.Equal({"コンクリート", "型枠"}, Col(cls, "hName"))
+    End Sub
+
+    <Fact>
     Public Sub AskAnalyzePage_RefusesABeginPageBelowOneThenReadsOnlyTheRangeAsked()
         Dim n As Integer = 0
         Dim okShown As Boolean
