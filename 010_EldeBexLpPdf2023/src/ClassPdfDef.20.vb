@@ -25,7 +25,7 @@ Partial Class ClassPdfDef
 			For i = 0 To rowh.Length - 1
 				If rowh(i)("ReportNo") > 0 Then
 					Dim nIndexInPackage As Integer
-					Dim nCount As Integer
+					Dim nCount As Double
 					If rowh(i)("LineNo") = 0 Then
 						nLine0 = i
 						bIsPackage = True
@@ -47,9 +47,9 @@ Partial Class ClassPdfDef
 						End If
 						If nCount <> 1 Then
 							rowh(i)("hUnit") = hUnit
-							' This select has no ReportId filter, so rows with the same user code
-							' in every report get scaled.
-							Dim rowa() As DataRow = ModuleDataBase.gdtHead.Select("UserCode=" & ThatsNull(rowh(i)("UserCode")) & " AND UserCodeType=" & ThatsNull(rowh(i)("UserCodeType")) & " AND LineNo>0", "")
+							' The rows of any report that point to this header by UserCode and UserCodeType get
+							' scaled; a header without a code (0) points to none.
+							Dim rowa() As DataRow = ModuleDataBase.gdtHead.Select("UserCode=" & ThatsNull(rowh(i)("UserCode")) & " AND UserCode>0 AND UserCodeType=" & ThatsNull(rowh(i)("UserCodeType")) & " AND LineNo>0", "")
 							For j = 0 To rowa.Length - 1
 								rowa(j)("Quantity1") = ThatsNullNum(rowa(j)("Quantity1")) * nCount
 								rowa(j)("hUnit") = hUnit
@@ -188,14 +188,14 @@ Partial Class ClassPdfDef
 						rowh(i)("Outline1") = sOutline
 					Else
 						If nLine0 > -1 Then
-							' The match uses the narrowed text, but the raw Outline1 is what gets
+							' The narrowed text is used both for the match and for what gets
 							' appended.
 							Select Case StrConv(ThatsNull(rowh(i)("Outline1")), VbStrConv.Narrow)
 								Case "K1", "K2", "K3", "K4", _
 									 "R1", "R2", "R3", "R4", _
 									 "Z1", "Z2", "Z3", "Z4", _
 									 "S1", "S2", "S3", "S4"
-									rowh(nLine0)("Outline1") &= ThatsNull(rowh(i)("Outline1")) & ":" & ThatsNull(rowh(i)("Quantity1")) & ","
+									rowh(nLine0)("Outline1") &= StrConv(ThatsNull(rowh(i)("Outline1")), VbStrConv.Narrow) & ":" & ThatsNull(rowh(i)("Quantity1")) & ","
 								Case ""
 									Dim level0(), level1(), level2(), level3() As String
 									level0 = Split(ThatsNull(rowh(i)("Level0")), Chr(13) & Chr(10))   '機械
@@ -217,9 +217,9 @@ Partial Class ClassPdfDef
 											For j As Integer = 0 To level0.Length - 1
 												' Lines pair by index: level0 with level1, and
 												' level2 with level3.
-												sAdd &= Chr(13) & Chr(10) & level0(j) & " " & level1(j)
+												sAdd &= Chr(13) & Chr(10) & level0(j) & " " & If(level1.Length > j, level1(j), "")
 												If level2.Length > j AndAlso level2(j).Length > 0 Then
-													sAdd &= Chr(13) & Chr(10) & level2(j) & " " & level3(j)
+													sAdd &= Chr(13) & Chr(10) & level2(j) & " " & If(level3.Length > j, level3(j), "")
 												End If
 											Next
 											rowh(nLine0)("TEMP2") &= sAdd
@@ -293,7 +293,7 @@ Partial Class ClassPdfDef
 						nLine0 = i
 						bIsPackage = False
 					Else
-						If nLine0 > 0 Then
+						If nLine0 > -1 Then
 							If ThatsNull(rowh(i)("hName")).IndexOf("積算単価") > -1 Then
 								rowh(i).Delete()
 							Else
