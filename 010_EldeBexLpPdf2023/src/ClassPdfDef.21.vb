@@ -321,9 +321,9 @@ Partial Friend Class ClassPdfDef
                                                 ' a leading CrLf on the title's TEMP2. It is cut off
                                                 ' when the next title row arrives and again after
                                                 ' the loop.
-                                                sLine &= vbCrLf & saLevel0(s) & " " & saLevel1(s)
+                                                sLine &= vbCrLf & saLevel0(s) & " " & If(saLevel1.Length > s, saLevel1(s), "")
                                                 If saLevel2.Length > s AndAlso saLevel2(s).Length > 0 Then
-                                                    sLine &= vbCrLf & saLevel2(s) & " " & saLevel3(s)
+                                                    sLine &= vbCrLf & saLevel2(s) & " " & If(saLevel3.Length > s, saLevel3(s), "")
                                                 End If
                                             Next s
                                             drs(kIdx).Item("TEMP2") &= sLine
