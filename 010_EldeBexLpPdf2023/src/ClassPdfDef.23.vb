@@ -394,8 +394,8 @@ Partial Friend Class ClassPdfDef
                             wDrTarget(ii).Item("Temp2") = ""
                         Else
                             bMusi = True
-                            Dim tmpHikaku() As String = ThatsNull(wDrTarget(ii).Item("Temp1")).Split(vbCrLf)
-                            Dim tmpHantei() As String = ThatsNull(wDrTarget(ii).Item("Temp2")).Split(vbCrLf)
+                            Dim tmpHikaku() As String = ThatsNull(wDrTarget(ii).Item("Temp1")).Split(New String() {vbCrLf}, StringSplitOptions.None)
+                            Dim tmpHantei() As String = ThatsNull(wDrTarget(ii).Item("Temp2")).Split(New String() {vbCrLf}, StringSplitOptions.None)
                             Dim tmpLevelNames() As String = {"Level0", "Level1", "Level2"}
                             Dim tmpJoken As String = ""
                             For jj = 0 To 2

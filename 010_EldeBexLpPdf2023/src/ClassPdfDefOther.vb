@@ -343,8 +343,8 @@ Continue_2:
 
                                     Dim strTemp() As String
                                     Dim strTemp3() As String
-                                    strTemp = ThatsNull(dr(i).Item("Temp1")).Split(vbCr)
-                                    strTemp3 = ThatsNull(dr(i).Item("Temp2")).Split(vbCr)
+                                    strTemp = ThatsNull(dr(i).Item("Temp1")).Split(New String() {vbCrLf}, StringSplitOptions.None)
+                                    strTemp3 = ThatsNull(dr(i).Item("Temp2")).Split(New String() {vbCrLf}, StringSplitOptions.None)
                                     Dim strLevel() As String = {"Level0", "Level1", "Level2", "Level3"}
                                     Dim strLevel2Add As String = ""
                                     Dim strTemp2 As String
