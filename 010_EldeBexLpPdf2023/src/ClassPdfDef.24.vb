@@ -234,7 +234,7 @@ _SELECT_:
                         bIsDeleteRow = False
                     Else
                         ' Detail rows before any cover are left as they are.
-                        If nIndexCover <= 0 Then Continue For
+                        If nIndexCover < 0 Then Continue For
                         Dim sTemp As String = ThatsNull(drTarget(i)("TEMP2")).Trim
                         Select Case sTemp
                             Case "積算単価"
@@ -287,7 +287,7 @@ _SELECT_:
                         nIndexCover = i
                         bIsDeleteRow = False
                     Else
-                        If nIndexCover <= 0 Then Continue For
+                        If nIndexCover < 0 Then Continue For
                         Dim s As String = ThatsNull(drTarget(i)("TEMP2")).Trim
                         Select Case s
                             ' Same block rule as the package variant, opened by "小計" or "計".
