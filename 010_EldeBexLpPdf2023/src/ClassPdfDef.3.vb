@@ -173,7 +173,7 @@ Partial Class ClassPdfDef
                                     lLineNo = 0
                                 Case EnumSection.esecBodyCol
                                     If cRowHeight > 0 Then
-                                        If lPointY <> 0 Then lLineNo = Int(lPointY / cRowHeight)
+                                        lLineNo = Int(lPointY / cRowHeight)
                                         lPointY = lPointY - (lLineNo * cRowHeight)
                                         lLineNo = lLineNo + 1
                                     ElseIf cRowHeight = -1 Then '水平線
@@ -449,9 +449,9 @@ nx:
                                                             Select Case eCol
                                                                 Case EnumCol.ecolName, EnumCol.ecolUnit
                                                                     If eSection = EnumSection.esecHeadCol Then
-                                                                        dr(lColIdx) = "　"
-                                                                    Else
                                                                         sCols(eCol) = "　"
+                                                                    Else
+                                                                        dr(lColIdx) = "　"
                                                                     End If
                                                             End Select
                                                         End If
