@@ -267,7 +267,7 @@ Public Class ClassXls
                                 ReDim Preserve TFirst(1)
                                 TLast = Split(TDelDocument2(2), ".")
                                 ReDim Preserve TLast(1)
-                                gclsDbWork.Execute("DELETE FROM PdfStreamHead WHERE ReportId=4 AND (PageNo>=" & ThatsNullNum((TFirst(0))) & " AND PageNo <=" & ThatsNullNum(TLast(0)) & ") AND (LineNo>=" & ThatsNullNum(TFirst(1)) & " AND LineNo <=" & ThatsNullNum(TLast(1)) & ");")
+                                gclsDbWork.Execute("DELETE FROM PdfStreamHead WHERE ReportId=4 AND (PageNo>" & ThatsNullNum((TFirst(0))) & " OR (PageNo=" & ThatsNullNum((TFirst(0))) & " AND LineNo>=" & ThatsNullNum(TFirst(1)) & ")) AND (PageNo<" & ThatsNullNum(TLast(0)) & " OR (PageNo=" & ThatsNullNum(TLast(0)) & " AND LineNo <=" & ThatsNullNum(TLast(1)) & "));")
                             ' For reports above 4, the fields are report ID, user code and page.
                             ' The ReportNo from the header row selects which copy to delete. IDs
                             ' below 4 are ignored.

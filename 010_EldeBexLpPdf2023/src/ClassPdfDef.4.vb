@@ -286,7 +286,7 @@ NextReport:
                     stEnd = Split(lStartEnd(2), ".")
                     ReDim Preserve stEnd(1)
 
-                    stWhere = "ReportId=4 AND (PageNo>=" & ThatsNullNum(stStart(0)) & " AND PageNo <=" & ThatsNullNum(stEnd(0)) & ") AND (LineNo>=" & ThatsNullNum(stStart(1)) & " AND LineNo <=" & ThatsNullNum(stEnd(1)) & ")"
+                    stWhere = "ReportId=4 AND (PageNo>" & ThatsNullNum(stStart(0)) & " OR (PageNo=" & ThatsNullNum(stStart(0)) & " AND LineNo>=" & ThatsNullNum(stStart(1)) & ")) AND (PageNo<" & ThatsNullNum(stEnd(0)) & " OR (PageNo=" & ThatsNullNum(stEnd(0)) & " AND LineNo <=" & ThatsNullNum(stEnd(1)) & "))"
                     drFindHead = gdtHead.Select(stWhere)
                     For lCnt2 As Integer = drFindHead.Length - 1 To 0 Step -1
                         drFindHead(lCnt2).Delete()
@@ -398,7 +398,8 @@ NextReport:
                 If blFoundSeparat Then
                     '削除する印刷レコードを探し出す
                     For lCnt As Integer = gdtHead.Rows.Count - 1 To 0 Step -1
-                        If gdtHead.Rows(lCnt).Item("ReportId") = drFindHead(lCntFr).Item("ReportId") _
+                        If gdtHead.Rows(lCnt).RowState <> DataRowState.Deleted _
+                                AndAlso gdtHead.Rows(lCnt).Item("ReportId") = drFindHead(lCntFr).Item("ReportId") _
                                 AndAlso gdtHead.Rows(lCnt).Item("LineNo") = drFindHead(lCntFr).Item("LineNo") _
                                 AndAlso gdtHead.Rows(lCnt).Item("ReportNo") = drFindHead(lCntFr).Item("ReportNo") Then
                             gdtHead.Rows(lCnt).Delete()
