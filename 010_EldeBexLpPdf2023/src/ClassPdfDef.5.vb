@@ -111,10 +111,12 @@ Partial Friend Class ClassPdfDef
                             ' The current row sits above the text already collected, so it goes
                             ' first to keep the merged lines in top-to-bottom order.
                             strFukuHead(j) = instr1(0) & vbCrLf & instr2(0)
-                            If instr2(1) <> "" Then
+                            If instr2(1) <> "" AndAlso instr1(1) <> "" Then
                                 '末部分改行
                                 instr1(1) = instr1(1).Substring(0, instr1(1).LastIndexOf(vbCr))
                                 strFukuHead(j) &= strSep & instr1(1).Replace(",", "," & iTabFlg.ToString()) & vbCrLf & instr2(1)
+                            ElseIf instr2(1) <> "" Then
+                                strFukuHead(j) &= strSep & instr2(1)
                             End If
                         End If
                     Next
@@ -124,7 +126,7 @@ Partial Friend Class ClassPdfDef
                     iTabFlg = iTabFlg - 1
                 Else
                     '統合するデータがなければ何もしない
-                    If ThatsNull(strFukuHead(0)) = "" AndAlso ThatsNull(strFukuHead(1)) = "" Then
+                    If ThatsNull(strFukuHead(0)) = "" AndAlso ThatsNull(strFukuHead(1)) = "" AndAlso ThatsNull(strFukuHead(2)) = "" AndAlso ThatsNull(strFukuHead(3)) = "" Then
                         Continue For
                     End If
 
@@ -329,14 +331,16 @@ Partial Friend Class ClassPdfDef
                                             Next
                                             strWork2(jk) = CStr(iGyou)
                                         ElseIf strHinmei(jm).StartsWith("　") OrElse iKikakuGyouBetu(jm) <> iMin Then
-                                            '前の行の規格に移動
-                                            strKikaku(jm - 1) = strHinmei(jm).TrimStart() & strKikaku(jm)
-                                            For iIdx = jm + 1 To strHinmei.Length - 1
-                                                strHinmei(iIdx - 1) = strHinmei(iIdx)
-                                                strKikaku(iIdx - 1) = strKikaku(iIdx)
-                                            Next
-                                            ReDim Preserve strHinmei(strHinmei.Length - 2)
-                                            ReDim Preserve strKikaku(strKikaku.Length - 2)
+                                            If jm > istHinmei Then
+                                                '前の行の規格に移動
+                                                strKikaku(jm - 1) = strHinmei(jm).TrimStart() & strKikaku(jm)
+                                                For iIdx = jm + 1 To strHinmei.Length - 1
+                                                    strHinmei(iIdx - 1) = strHinmei(iIdx)
+                                                    strKikaku(iIdx - 1) = strKikaku(iIdx)
+                                                Next
+                                                ReDim Preserve strHinmei(strHinmei.Length - 2)
+                                                ReDim Preserve strKikaku(strKikaku.Length - 2)
+                                            End If
                                         ElseIf jm < strHinmei.Length - 1 Then
                                             '次の行の名称に結合
                                             strHinmei(jm + 1) = strHinmei(jm) & strHinmei(jm + 1)
