@@ -44,7 +44,7 @@ Partial Friend Class ClassPdfDef
         Dim intWidth As Integer
 
         'エラートラップ設定
-        On Error Resume Next
+        On Error GoTo 0
 
         'ヘッダー情報取得
         adrHead = gdtHead.Select("ReportId=" & eTargetReport & " AND ReportNo>-1", "ReportNo,LineNo")
@@ -69,7 +69,7 @@ Partial Friend Class ClassPdfDef
                     intWidth = intWidth + strHStand.Length
                     ' A row is dropped only when all six text columns are empty and both Musi and
                     ' BodyDelimiter are 0, so flagged rows survive even with no text.
-                    If intWidth = 0 AndAlso (adrHead(introw).Item("Musi") = 0 AndAlso adrHead(introw).Item("BodyDelimiter") = 0) Then
+                    If intWidth = 0 AndAlso (ThatsNullNum(adrHead(introw).Item("Musi")) = 0 AndAlso ThatsNullNum(adrHead(introw).Item("BodyDelimiter")) = 0) Then
                         '行削除
                         adrHead(introw).Delete()
                     End If
@@ -77,8 +77,7 @@ Partial Friend Class ClassPdfDef
             Next
         End If
 
-        ' Errors are discarded, so a failure on one row leaves the remaining rows still processed
-        ' and the caller unaware.
+        ' A failure on any row stops the pass and is passed on to the caller.
         If Err.Number <> 0 Then Err.Clear()
     End Sub
     ''' <summary>
