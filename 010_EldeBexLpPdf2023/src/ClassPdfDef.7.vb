@@ -18,10 +18,10 @@ Partial Friend Class ClassPdfDef
                             If ThatsNull(drWk(intI)("Level1")).Length = 0 Then
                                 If ThatsNull(drWk(intI)("Level2")).Length = 0 Then
                                     If ThatsNull(drWk(intI)("hUnit")).Length = 0 Then
-                                        If drWk(intI)("Level3").Length > 0 Then
+                                        If ThatsNull(drWk(intI)("Level3")).Length > 0 Then
                                             strLev0 = ThatsNull(drWk(intI)("Level3"))
                                         Else
-                                            If drWk(intI)("hName").Length > 0 Then
+                                            If ThatsNull(drWk(intI)("hName")).Length > 0 Then
                                                 strLev0 = ThatsNull(drWk(intI)("hName"))
                                             Else
                                                 '名称が無いときは前のブロックを踏襲する
@@ -265,12 +265,12 @@ Partial Friend Class ClassPdfDef
                         ' Level1 is kept only in whichever of name, Level3 or Level2 it equals,
                         ' checked in that order. The other columns are emptied.
                         If Len(ThatsNull(drWk(intI)("Level2"))) > 0 Then
-                            strFind = drWk(intI)("Level1")
-                            If strFind = drWk(intI)("hName") Then
+                            strFind = ThatsNull(drWk(intI)("Level1"))
+                            If strFind = ThatsNull(drWk(intI)("hName")) Then
                                 drWk(intI)("Level1") = ""
                                 drWk(intI)("Level2") = ""
                                 drWk(intI)("Level3") = ""
-                            ElseIf strFind = drWk(intI)("Level3") Then
+                            ElseIf strFind = ThatsNull(drWk(intI)("Level3")) Then
                                 drWk(intI)("Level1") = ""
                                 drWk(intI)("Level2") = ""
                                 drWk(intI)("hName") = ""
