@@ -73,7 +73,7 @@ Partial Friend Class ClassPdfDef
             For j = 0 To dr.Length - 1
                 If dr(j)("ReportNo") > 0 Then
                     If (i <> dr(j)("ReportNo")) Then
-                        If (bCheck = True) Then
+                        If (bCheck = True) AndAlso i > 0 Then
                             drStream = gdtHead.Select("ReportId=" & eTargetReport & " AND ReportNo=" & i & " AND LineNo>0")
                             If (Not drStream Is Nothing) AndAlso drStream.Length > 0 Then
                                 For k As Integer = 0 To drStream.Length - 1
@@ -98,7 +98,7 @@ Partial Friend Class ClassPdfDef
         End If
 
         ' 更新を行ったFlagがTrueだった場合にはFor以下の更新を行う
-        If (bCheck) Then
+        If (bCheck) AndAlso i > 0 Then
             drStream = gdtHead.Select("ReportId=" & eTargetReport & " AND ReportNo=" & i & " AND LineNo>0")
             If Not drStream Is Nothing AndAlso drStream.Length > 0 Then
                 For j = 0 To drStream.Length - 1
@@ -196,8 +196,10 @@ Partial Friend Class ClassPdfDef
         Dim i As Integer
         Dim recount As Integer
         Dim sStand As String
+        Dim nSub As Integer
 
         sStand = ""
+        nSub = -1
         dr = gdtHead.Select("ReportId=" & eTargetReport & " AND ReportNo>-1", "ReportNo,LineNo")
         If Not dr Is Nothing AndAlso dr.Length > 0 Then
             For i = dr.Length - 1 To 0 Step -1
@@ -217,17 +219,18 @@ Partial Friend Class ClassPdfDef
                         ' A subtitle row higher up overwrites the held text, so only the one
                         ' nearest the item row is appended.
                         sStand = ThatsNull(dr(i)("hName")) & ThatsNull(dr(i)("hStand"))
+                        nSub = i
                     End If
                 ElseIf sStand.Length > 0 Then
                     ' Held text is only non-empty after a higher index in the same report was
-                    ' visited, so i + 1 is always in range. Example: row 5 hStand "S", row 6
+                    ' visited, so the held row index is always in range. Example: row 5 hStand "S", row 6
                     ' hName "N", hStand "T": row 5 gets "SNT" and row 6 is emptied.
                     dr(i)("hStand") = dr(i)("hStand") & sStand
                     sStand = ""
 
                     ' サブタイトル行がある場合に仕様規格をクリア
-                    dr(i + 1)("hName") = ""
-                    dr(i + 1)("hStand") = ""
+                    dr(nSub)("hName") = ""
+                    dr(nSub)("hStand") = ""
                 End If
             Next i
         End If
