@@ -40,7 +40,7 @@ Partial Friend Class ClassPdfDef
 								strSText = strSText.Substring(4, strSText.Length - 4)
 								strTabaSu = CStr(GetNumInText(strSText))
 								' 符丁の場所、内容を取り出し
-								If strSText.IndexOf(".") <> 0 Then
+								If strSText.IndexOf(".") >= 0 Then
 									strTabaItem = strSText.Substring(strSText.IndexOf(".") + 4, strSText.Length - (strSText.IndexOf(".") + 4))
 								Else
 									strTabaItem = RegFind(strSText, "\d+" & vbTab & ".*", 2) 'タブがある場合 (.タブ)
@@ -312,7 +312,7 @@ Partial Friend Class ClassPdfDef
 									If blnIsDigit Then
 										pos_Digit = strKa.IndexOf(strBuf.Substring(0, 1), pos_Digit + 1)
 									Else
-										drResults(nLD).Item("Quantity1") = ThatsNullNum(new_Digit)
+										If new_Digit.Length > 0 Then drResults(nLD).Item("Quantity1") = ThatsNullNum(new_Digit)
 										pos_Digit = -1
 									End If
 								Loop 
