@@ -26,6 +26,7 @@ Partial Friend Class ClassStream
         Dim bStream() As Byte
         Dim lPosB As Integer
         Dim bBT As Boolean
+        Dim lObjID As Integer
     End Structure
     Private Enum GEnumPara
         epNone = 0
@@ -555,7 +556,8 @@ Partial Friend Class ClassStream
                                             Next
                                             sW = sW & "]"
                                         Else
-                                            sW = sW & "[" & v(j + 1) & "]"
+                                            sW = sW & " " & v(j + 1) & " " & v(j + 2) & " "
+                                            j += 1
                                         End If
                                     Next
                                     v = sW & "]"
@@ -606,16 +608,16 @@ Partial Friend Class ClassStream
                         gtTf(lObjectSourceIndex).lWIndex = lWIndex    'Only type3 font check column Widths()
                     End If
                     '
-                    If lObjectSourceIndex > -1 Then
-                        For i = 0 To lTfAdded - 1
-                            If mlTfIndexInPage(i) = lObjectSourceIndex Then Exit For
-                        Next i
-                        If i > lTfAdded - 1 Then
-                            ReDim Preserve mlTfIndexInPage(lTfAdded)
-                            mlTfIndexInPage(lTfAdded) = lObjectSourceIndex
-                            lTfAdded = lTfAdded + 1
-                        End If
-                        '
+                End If
+                '
+                If lObjectSourceIndex > -1 Then
+                    For i = 0 To lTfAdded - 1
+                        If mlTfIndexInPage(i) = lObjectSourceIndex Then Exit For
+                    Next i
+                    If i > lTfAdded - 1 Then
+                        ReDim Preserve mlTfIndexInPage(lTfAdded)
+                        mlTfIndexInPage(lTfAdded) = lObjectSourceIndex
+                        lTfAdded = lTfAdded + 1
                     End If
                     '
                 End If
@@ -916,7 +918,7 @@ Partial Friend Class ClassStream
         '
         If mlXObjectCurrentLevel = 0 Then
             '
-            If mlStreamPosB > mbStream.Length - 1 Then GoTo ExitErr
+            If mlStreamPosB > mbStream.Length - 1 Then msStreamOpe = "" : GoTo ExitErr
             SetNextStreamLine(mbStream, mlStreamPosB, lNextPosB, msStreamOpe, sPara, bPara)
             '
         ElseIf mlStreamPosB <= mbStream.Length - 1 Then
@@ -927,6 +929,7 @@ Partial Friend Class ClassStream
             mbStream = mtStreamBefore(mlXObjectCurrentLevel).bStream
             mlStreamPosB = mtStreamBefore(mlXObjectCurrentLevel).lPosB
             mbStreamBT = mtStreamBefore(mlXObjectCurrentLevel).bBT
+            mlXObjectCurrentObjID = mtStreamBefore(mlXObjectCurrentLevel).lObjID
             SetNextStreamLine(mbStream, mlStreamPosB, lNextPosB, msStreamOpe, sPara, bPara)
             '
         End If
@@ -992,6 +995,7 @@ Partial Friend Class ClassStream
                 mtStreamBefore(mlXObjectCurrentLevel).bStream = mbStream
                 mtStreamBefore(mlXObjectCurrentLevel).lPosB = lNextPosB
                 mtStreamBefore(mlXObjectCurrentLevel).bBT = mbStreamBT
+                mtStreamBefore(mlXObjectCurrentLevel).lObjID = mlXObjectCurrentObjID
                 '
                 mbStream = gtXObject(lObjIdIndex).byStream
                 mlStreamPosB = 0
@@ -1348,6 +1352,7 @@ EndErr:
                 mbStream = mtStreamBefore(mlXObjectCurrentLevel).bStream
                 mlStreamPosB = mtStreamBefore(mlXObjectCurrentLevel).lPosB
                 mbStreamBT = mtStreamBefore(mlXObjectCurrentLevel).bBT
+                mlXObjectCurrentObjID = mtStreamBefore(mlXObjectCurrentLevel).lObjID
             End If
         End If
         '
@@ -1507,8 +1512,12 @@ ExitErr:
         Else
             lLastStartIndex = 0
         End If
+        If lIndex < 0 Then Exit Sub
         If mcParaLine(0, lIndex) <> mcParaLine(0, lLastStartIndex) Or mcParaLine(1, lIndex) <> mcParaLine(1, lLastStartIndex) Then
             mlParaLineIndex += 1  '増やす
+            If mlParaLineIndex > mcParaLine.GetUpperBound(1) Then
+                ReDim Preserve mcParaLine(1, mlParaLineIndex + 100)
+            End If
             mcParaLine(0, mlParaLineIndex) = mcParaLine(0, lLastStartIndex)
             mcParaLine(1, mlParaLineIndex) = mcParaLine(1, lLastStartIndex)
         End If
@@ -1881,7 +1890,10 @@ ExitErr:
                         i = i + 1
                     End If
                     '
-                    If Len(tmpCode) = 0 Then Exit Select
+                    If Len(tmpCode) = 0 Then
+                        sTjWordMoji = sTjWordMoji + "?"                             'add ? when nothing word
+                        Continue For
+                    End If
                     sTjWordCode = sTjWordCode + tmpCode
                     iChar = 4
                     sTjWordCID = sTjWordCID & KetaSoroe(cid, iChar)
@@ -2051,6 +2063,13 @@ ExitErr:
             ReDim Preserve iLineChars(lLineCharCount - 1)
             iLineChars(lLineCharCount - 1) = bStream(i)
         Next
+        If lParaCharCount > 0 AndAlso iCheckCR = 0 Then
+            Select Case iParaChars(0)
+                Case Asc("("), Asc("/"), Asc("<"), Asc("[")
+                Case Else
+                    If Not IsNumeric(System.Text.Encoding.GetEncoding("Shift_JIS").GetString(iParaChars)) Then bNotName = True
+            End Select
+        End If
 ExitF:
         If bNotName = False Then
             sOpe = ""
@@ -2111,7 +2130,7 @@ ExitF:
 
     Friend ReadOnly Property EndOfStream() As Boolean
         Get
-            EndOfStream = (mbStream.Length - 1 < mlStreamPosB)
+            EndOfStream = (mbStream.Length - 1 < mlStreamPosB) AndAlso msStreamOpe = ""
         End Get
     End Property
     Friend Sub CalcRotate(ByRef cX As Decimal, ByRef cY As Decimal)

@@ -202,6 +202,14 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub ContentEndingRightAfterItsLastOperator_KeepsThatOperator()
+        Dim s As String = Encoding.GetEncoding(28591).GetString(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}))
+        s = s.Replace("l S" & vbLf & vbLf & "endstream", "l  S" & vbLf & "endstream")   ' the same length, nothing after S
+        Dim cls = Convert(Encoding.GetEncoding(28591).GetBytes(s), setup:=Sub(c) c.OutputLine = True)
+        Assert.Single(cls.DataTj.Select("Operator='S'"))
+    End Sub
+
+    <Fact>
     Public Sub EncryptedWithAUserPassword_IsRefusedWithAMessage()
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, crypt:="rc4", userPass:="pw"))
         Assert.Equal({"このPDF文書は暗号化されているため解析できません。"}, mMessages)
