@@ -191,6 +191,10 @@ Friend Class ClassW
         Dim regions() As Region = g.MeasureCharacterRanges(sUniCodeChar & "一", f, rectf, format)
         buffer = CDec(regions(0).GetBounds(g).Width)
         denomi = CDec(regions(1).GetBounds(g).Width)
+        regions(0).Dispose()
+        regions(1).Dispose()
+        format.Dispose()
+        f.Dispose()
         ' Int truncates, so a ratio of 0.4999 gives 499.
         GetFontWidthInImage = CInt(Int((buffer / denomi) * 1000))
     End Function
@@ -334,7 +338,7 @@ Friend Class ClassW
         ' Equal first and last chars treat vWidth as one scalar width in column 0; otherwise it is
         ' indexed per char.
         If lLastChar - lFirstChar Then
-            For lNo = 0 To lLastChar - lFirstChar + 1
+            For lNo = 0 To lLastChar - lFirstChar
                 mlW(0, lNo) = lFirstChar + lNo
                 mlW(1, lNo) = lFirstChar + lNo
                 mlW(2, lNo) = CInt(ThatsNullNum(vWidth(lNo), 0))
