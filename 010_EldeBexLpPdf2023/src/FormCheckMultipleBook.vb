@@ -72,7 +72,8 @@ Friend Class FormCheckMultipleBook
                 For i = 0 To drPages.Length - 1
                     lPdfStartNo = drPages(i)("PageNo")
                     If lDPageNoLastYusenl > 0 AndAlso (lDPageNoLastYusenl <> drPages(i)("PageNo")) Then
-                        bNewBook = True
+                        bDelimiter = True
+                        lDPageNoLastYusenl = 0
                     End If
 
                     ' A BodyDelimiter of 2 on the previous row makes this row start a new book.
@@ -127,7 +128,7 @@ Friend Class FormCheckMultipleBook
                                     ' only "P.3".
                                     .Item(lHeadReportId, 1) = "P." & lPdfEndNo & IIf(lPdfEndNo = lPDFStartPage, "", " ～ P." & lPDFStartPage)
                                 Else
-                                    .Item(lHeadReportId, 1) = "P." & lPdfEndNo - 1000 & IIf(lPdfEndNo = lPDFStartPage - 1000, "", " ～ P." & lPDFStartPage - 1000)
+                                    .Item(lHeadReportId, 1) = "P." & lPdfEndNo - 1000 & IIf(lPdfEndNo = lPDFStartPage, "", " ～ P." & lPDFStartPage - 1000)
                                 End If
                                 ' lReportNo counts books per ReportId, so the second book of a
                                 ' type is labelled "… - 2つ目". ReportId must not exceed the second

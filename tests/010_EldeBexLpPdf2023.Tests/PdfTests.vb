@@ -160,6 +160,17 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub CheckMultipleBook_AHeadEndNextRowEndsTheBookWithItsPage()
+        Dim cls = Convert(TwoPages(), Function(s) Books(s).Replace("HEADTOP", "HEADENDNEXT"),
+                          answer:=Sub(f)
+                                      Dim m = DirectCast(f, FormCheckMultipleBook)
+                                      m.vsgHead.Select(m.vsgHead.Rows.Count - 1, 0) : m.vsgHead.StartEditing()
+                                      f.BeginInvoke(Sub() m.cmdOK.PerformClick())
+                                  End Sub)
+        Assert.Equal({"型枠"}, Col(cls, "hName"))   ' the marked rows themselves go
+    End Sub
+
+    <Fact>
     Public Sub FormSpecial_TakesNumbersOnlyAndSpreadsThePriceByRatio()
         Dim bRefused As Boolean
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}),
