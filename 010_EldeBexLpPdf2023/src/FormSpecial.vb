@@ -221,8 +221,8 @@ Friend Class FormSpecial
 					nTemp9 = ThatsNullNum(.Item(nRow, .Cols("Temp1").Index), 0)
 					' Each other row's price is the entered price scaled by the ratio of that row
 					' to the edited row, floored by Int. For example, entering 5000 on a row with
-					' ratio 100 gives Int(5000 / 100 * 80) = 4000 on a row with ratio 80.
-					nTemp = Int(nTemp1 / nTemp2 * nTemp9)
+					' ratio 100 gives Int(5000 * 80 / 100) = 4000 on a row with ratio 80.
+					nTemp = Int(nTemp1 * nTemp9 / nTemp2)
 					.Item(nRow, .Cols("Price1").Index) = TenChaun(nTemp)
 				End If
 			Next
