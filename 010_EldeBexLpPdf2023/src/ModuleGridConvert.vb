@@ -73,7 +73,10 @@ Public Module ModuleGridConvert
             For r = r1 To r2
                 For c = c1 To c2
                     crColor = grid.GetCellRange(r, c)
-                    If crColor.Style IsNot Nothing Then crColor.Style.Clear(StyleElementFlags.ForeColor)
+                    If crColor.Style IsNot Nothing Then
+                        crColor.Style.Clear(StyleElementFlags.ForeColor)
+                        RemoveGridStyle(grid, crColor.Style)
+                    End If
                 Next
             Next
         Catch
@@ -119,7 +122,10 @@ Public Module ModuleGridConvert
             For r = r1 To r2
                 For c = c1 To c2
                     crBack = grid.GetCellRange(r, c)
-                    If crBack.Style IsNot Nothing Then crBack.Style.Clear(StyleElementFlags.BackColor)
+                    If crBack.Style IsNot Nothing Then
+                        crBack.Style.Clear(StyleElementFlags.BackColor)
+                        RemoveGridStyle(grid, crBack.Style)
+                    End If
                 Next
             Next
         Catch
@@ -659,7 +665,7 @@ Public Module ModuleGridConvert
             ' dashes at top+3..6, 9..12, 15..18 and 21..24.
             Dim h As Integer = ThatsNullInt(((e.Bounds.Bottom - e.Bounds.Top) / 8), 0)
             Dim i As Integer = e.Bounds.Top + h
-            Do While i < e.Bounds.Bottom
+            Do While h > 0 AndAlso i < e.Bounds.Bottom
                 e.Graphics.DrawLine(penColor, vLine, i, vLine, i + h)
                 i += h * 2
             Loop
@@ -810,9 +816,9 @@ Public Module ModuleGridConvert
             For r = r1 To r2
                 For c = c1 To c2
                     crStyle = grid.GetCellRange(r, c)
-                    ' Clear() empties the shared named style, which affects every cell using that
-                    ' style name.
-                    If crStyle.Style IsNot Nothing Then crStyle.Style.Clear()
+                    ' Only this cell's style reference is removed; the shared named style is left
+                    ' intact for the other cells using that style name.
+                    If crStyle.Style IsNot Nothing Then crStyle.Style = Nothing
                 Next
             Next
         Catch
@@ -1072,5 +1078,17 @@ Public Module ModuleGridConvert
         End If
         Return sStyleName
     End Function
+    ''' <summary>
+    ''' Takes a style whose contents no longer match its name out of grid.Styles, so the next
+    ''' request for that name builds a fresh style.
+    ''' </summary>
+    Private Sub RemoveGridStyle(ByRef grid As C1FlexGrid, ByVal cs As CellStyle)
+        For i As Integer = 0 To grid.Styles.Count - 1
+            If grid.Styles(i) Is cs Then
+                grid.Styles.Remove(i)
+                Exit For
+            End If
+        Next
+    End Sub
 #End Region
 End Module
