@@ -327,8 +327,9 @@ Module ModulePdfProc
 		On Error Resume Next
 		
 		' Each product is rounded to 4 decimal places before the translation from row 2 is added.
-		cX = System.Math.Round(cX * matA(0, 0), 4) + System.Math.Round(cX * matA(1, 0), 4) + matA(2, 0)
-		cY = System.Math.Round(cY * matA(0, 1), 4) + System.Math.Round(cY * matA(1, 1), 4) + matA(2, 1)
+		Dim cOrgX As Decimal = cX
+		cX = System.Math.Round(cX * matA(0, 0), 4) + System.Math.Round(cY * matA(1, 0), 4) + matA(2, 0)
+		cY = System.Math.Round(cOrgX * matA(0, 1), 4) + System.Math.Round(cY * matA(1, 1), 4) + matA(2, 1)
 		
 		If Err.Number Then Call ShowError()
 		If Err.Number Then Err.Clear()
@@ -624,7 +625,7 @@ Module ModulePdfProc
 				End Select
 			Next 
 			
-			If MidB(bValue, e, l2) = sKakko2B Then e = e - l2
+			If MidB(bValue, e - l2 + 2, l2) = sKakko2B Then e = e - l2
 			
 			For i = e To 0 Step -1
 				' Select Case

@@ -221,6 +221,15 @@ Public Class PdfTests
     End Sub
 
     <Fact>
+    Public Sub OutputLine_TurnsALineDrawnUnderARotatedMatrix()
+        ' the page turned a quarter: user (700,545)-(700,95) is page (50,700)-(500,700)
+        Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, lines:="q 0 1 -1 0 595 0 cm 700 545 m 700 95 l S Q" & vbLf),
+                          setup:=Sub(c) c.OutputLine = True)
+        Dim line = cls.DataTj.Select("Operator='S' AND Y1<>105").Single()
+        Assert.Equal({50D, 142D, 500D, 142D}, {line("X1"), line("Y1"), line("X2"), line("Y2")}.Select(Function(v) CDec(v)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub EncryptedWithAUserPassword_IsRefusedWithAMessage()
         Dim cls = Convert(TestPdf.Build({TestPdf.UtiwakePage(RowsA)}, crypt:="rc4", userPass:="pw"))
         Assert.Equal({"このPDF文書は暗号化されているため解析できません。"}, mMessages)

@@ -29,7 +29,8 @@ Friend Class TestPdf
 
     Friend Shared Function Build(pages As IList(Of List(Of Tuple(Of String, Integer, Integer))), Optional flate As Boolean = False,
                                  Optional crypt As String = "", Optional userPass As String = "", Optional toUnicode As Boolean = False,
-                                 Optional differences As Boolean = False, Optional idLiteral As Boolean = False) As Byte()
+                                 Optional differences As Boolean = False, Optional idLiteral As Boolean = False,
+                                 Optional lines As String = "") As Byte()
         Dim objs As New List(Of Byte()) From {Nothing, Nothing, Nothing}
         Dim w As String = "[231 [" & String.Join(" ", Enumerable.Repeat("500", 95)) & "]]"
         ' ToUnicode codes: ASCII as itself, the other characters numbered from 0100
@@ -55,7 +56,7 @@ Friend Class TestPdf
                 End If
                 c.AddRange(B(" Tj ET" & vbLf))
             Next
-            c.AddRange(B("0.5 w 50 737 m 500 737 l S" & vbLf))
+            c.AddRange(B("0.5 w 50 737 m 500 737 l S" & vbLf & lines))
             Dim data() As Byte = c.ToArray()
             If flate Then data = Deflate(data)
             Dim lContent As Integer = objs.Count + 2
