@@ -571,10 +571,11 @@ Friend Module ModuleStreamTf
                         sTjWordCharCodeLoop = Mid(sTjWordLoop, lStep, 2)
                         l = CInt("&h" & sTjWordCharCodeLoop)
                         sTjWordMojiLoop = Chr(CInt("&h" & sTjWordCharCodeLoop))
+                        lPitch = 2
                     Case ClassStream.GEnumTjItem.etjiMoji
                         sTjWordMojiLoop = Mid(sTjWordLoop, lStep, 1)
                         l = Asc(sTjWordMojiLoop)
-                        sTjWordCharCodeLoop = Asc(sTjWordMojiLoop)
+                        sTjWordCharCodeLoop = Hex(l)
                         sTjWordCharCodeLoop = KetaSoroe(sTjWordCharCodeLoop, 2)
                         lPitch = 1
                 End Select
@@ -589,6 +590,10 @@ Friend Module ModuleStreamTf
                 sTjChar(5, lTjCharCnt) = "0"
                 sTjChar(6, lTjCharCnt) = "0"
                 lTjCharCnt += 1
+                If lTjCharCnt > UBound(sTjChar, 2) Then
+                    lTjCharCnt -= 1
+                    Exit Sub
+                End If
                 lStep += lPitch
             Loop
         Next
@@ -672,6 +677,10 @@ Friend Module ModuleStreamTf
                 sTjChar(5, lTjCharCnt) = "0"
                 sTjChar(6, lTjCharCnt) = "0"
                 lTjCharCnt += 1
+                If lTjCharCnt > UBound(sTjChar, 2) Then
+                    lTjCharCnt -= 1
+                    Exit Sub
+                End If
                 lStep += lPitch
             Loop
         Next
