@@ -147,8 +147,8 @@ Friend Module ModuleZip
     'decompress buffer into the dest array
     Dim rVal As Integer = uncompress(tmpBuffer, bufferSize, TheData, UBound(TheData) + 1)
 
-    ' The copy runs whatever the status is, so callers must check the returned value.
-    If bufferSize > 0 Then
+    ' The copy runs only when the status is Z_OK, so callers must check the returned value.
+    If rVal = Z_OK AndAlso bufferSize > 0 Then
       ' resize the original array and copy back the bytes
       ReDim Preserve TheData(bufferSize - 1)
       System.Array.Copy(tmpBuffer, TheData, bufferSize)
