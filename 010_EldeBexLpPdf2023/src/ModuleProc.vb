@@ -342,7 +342,7 @@ Module ModuleProc
             sReturn = ThatsNull(ThatsNullNum(o))
             ' Strips trailing zeros only after a decimal point, so "12.500" becomes "12.5" and
             ' "3.00" becomes "3", while "100" is left alone.
-            If sReturn.IndexOf(".") > -1 Then
+            If sReturn.IndexOf(".") > -1 AndAlso sReturn.IndexOf("E") = -1 Then
                 '少数点以下の0削除
                 Do While sReturn.EndsWith("0")
                     sReturn = sReturn.Substring(0, sReturn.Length - 1)
