@@ -275,15 +275,7 @@ Partial Friend Class FormExpCalc
                                               iLoop, GridBasyo.Cols.Count - 1, TextEffectEnum.Inset)
                             SetGridForeColor(GridBasyo, iLoop, 0,
                                              iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
-                            If GridBasyo.Row = iLoop Then
-                                If iLoop < GridBasyo.Rows.Count - 1 Then
-                                    GridBasyo.Row = iLoop + 1
-                                Else
-                                    For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
-                                        If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
-                                    Next jLoop
-                                End If
-                            End If
+                            If GridBasyo.Row = iLoop Then MoveGridBasyoRowOffGreyed(iLoop)
                         End If
                     Next iLoop
                     ChangeGridOpt(GridBasyo)
@@ -423,15 +415,7 @@ Partial Friend Class FormExpCalc
                                                   iLoop, GridBasyo.Cols.Count - 1, TextEffectEnum.Inset)
                                 SetGridForeColor(GridBasyo, iLoop, 0,
                                                  iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
-                                If GridBasyo.Row = iLoop Then
-                                    If iLoop < GridBasyo.Rows.Count - 1 Then
-                                        GridBasyo.Row = iLoop + 1
-                                    Else
-                                        For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
-                                            If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
-                                        Next jLoop
-                                    End If
-                                End If
+                                If GridBasyo.Row = iLoop Then MoveGridBasyoRowOffGreyed(iLoop)
                             End If
                         Next iLoop
                         ChangeGridOpt(GridBasyo)
@@ -515,15 +499,7 @@ Partial Friend Class FormExpCalc
                                               iLoop, GridBasyo.Cols.Count - 1, TextEffectEnum.Inset)
                             SetGridForeColor(GridBasyo, iLoop, 0,
                                              iLoop, GridBasyo.Cols.Count - 1, SystemColors.ControlDark)
-                            If GridBasyo.Row = iLoop Then
-                                If iLoop < GridBasyo.Rows.Count - 1 Then
-                                    GridBasyo.Row = iLoop + 1
-                                Else
-                                    For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
-                                        If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
-                                    Next jLoop
-                                End If
-                            End If
+                            If GridBasyo.Row = iLoop Then MoveGridBasyoRowOffGreyed(iLoop)
                         End If
                     Next iLoop
                     ChangeGridOpt(GridBasyo)
@@ -535,6 +511,20 @@ Partial Friend Class FormExpCalc
         ' Any error swallowed above is cleared here, so the caller never sees it.
         If Err.Number Then
             Err.Clear()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Moves GridBasyo's cursor off the greyed row iLoop: one row down, or, on the last row, back up
+    ''' to the nearest row that is not greyed.
+    ''' </summary>
+    Private Sub MoveGridBasyoRowOffGreyed(ByVal iLoop As Integer)
+        If iLoop < GridBasyo.Rows.Count - 1 Then
+            GridBasyo.Row = iLoop + 1
+        Else
+            For jLoop As Integer = iLoop - 1 To GridBasyo.Rows.Fixed Step -1
+                If GetGridCellForeColor(GridBasyo, jLoop) <> SystemColors.ControlDark Then GridBasyo.Row = jLoop : Exit For
+            Next jLoop
         End If
     End Sub
 
