@@ -1,4 +1,4 @@
-' EldeBex.define: the parent-application kinds that frmMain.4.vb/frmMain.5.vb compare with geOyaType
+' EldeBex.define: the parent-application kinds that frmMain.ReadIndex.vb/frmMain.ReadValList.vb compare with geOyaType
 ' (the same values as mdlMain.genmOyaType: 0 reads Val_Ind, 1 reads Val_IndD).
 Namespace Global.EldeBex.define
     Friend Enum eOyaType
