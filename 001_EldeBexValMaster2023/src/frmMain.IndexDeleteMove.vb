@@ -13,12 +13,12 @@ Partial Friend Class frmMain
         On Error Resume Next
 
         Dim intRow, intId, intWork, intIdx, intGrid, intResetFrom, intResetTo, intDelFrom, intDelTo As Integer
-        Dim lngIndexSave(1) As String, lngReply As Integer, lngCnt As Integer
+        Dim strIndexSave(1) As String, lngReply As Integer, lngCnt As Integer
         Dim blnCancel As Boolean
-        Dim strStr As String = ""
-        Dim strTle As String = ""
+        Dim strStartCode As String = ""
+        Dim strEndCode As String = ""
         Dim gTopRow(2), gRow(2) As Integer
-        Dim gTle(3) As C1FlexGrid
+        Dim gGrid(3) As C1FlexGrid
         Dim strSQL As String
 
         Select Case sender.GetHashCode
@@ -32,11 +32,11 @@ Partial Friend Class frmMain
                 intGrid = 2 : lngCnt = 3
         End Select
 
-        gTle(0) = gridBigValIndex
-        gTle(1) = gridMdlValIndex
-        gTle(2) = gridSmlValIndex
+        gGrid(0) = gridBigValIndex
+        gGrid(1) = gridMdlValIndex
+        gGrid(2) = gridSmlValIndex
 
-        With gTle(intGrid)
+        With gGrid(intGrid)
             If .Row >= .Rows.Fixed Then
 
                 lngReply = MsgBox("目次「" + ThatsNull(.Item(.Row, lngCnt)) + "」を削除してよろしいですか？", _
@@ -72,15 +72,15 @@ Partial Friend Class frmMain
                                         Exit For
                                     End If
                                     If Len(ThatsNull(dt.Rows(intRow)("BigIndex"))) > 0 Then
-                                        lngIndexSave(0) = ThatsNull(dt.Rows(intRow)("BigIndex"))
+                                        strIndexSave(0) = ThatsNull(dt.Rows(intRow)("BigIndex"))
                                     End If
                                 Next
                                 ' intRow is below Count only when Exit For hit a row of the next
                                 ' middle block. If the loop ran to the end, there is no following
                                 ' row to receive the heading.
                                 If intRow <= dt.Rows.Count - 1 Then
-                                    If Len(lngIndexSave(0)) > 0 And Len(ThatsNull(dt.Rows(intRow)("BigIndex"))) = 0 Then
-                                        strSQL = "UPDATE Val160_Ind SET BigIndex='" & lngIndexSave(0).Replace("'", "''") & "' "
+                                    If Len(strIndexSave(0)) > 0 And Len(ThatsNull(dt.Rows(intRow)("BigIndex"))) = 0 Then
+                                        strSQL = "UPDATE Val160_Ind SET BigIndex='" & strIndexSave(0).Replace("'", "''") & "' "
                                         strSQL = strSQL & "WHERE [ID]=" & ThatsNull(dt.Rows(intRow)("ID"))
                                         gclsDbVal.Execute(strSQL)
                                     End If
@@ -97,16 +97,16 @@ Partial Friend Class frmMain
                         strSQL = "SELECT [ID],BigIndex,MdlIndex FROM Val160_Ind WHERE [ID] BETWEEN " & intId & " AND " & intId + 100 & " ORDER BY [ID];"
                         Using dt As DataTable = gclsDbVal.DataTable(strSQL)
                             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
-                                lngIndexSave(0) = ThatsNull(dt.Rows(0)("BigIndex"))
-                                lngIndexSave(1) = ThatsNull(dt.Rows(0)("MdlIndex"))
+                                strIndexSave(0) = ThatsNull(dt.Rows(0)("BigIndex"))
+                                strIndexSave(1) = ThatsNull(dt.Rows(0)("MdlIndex"))
                                 If dt.Rows.Count > 1 Then
-                                    If Len(lngIndexSave(0)) > 0 And Len(ThatsNull(dt.Rows(1)("BigIndex"))) = 0 Then
-                                        strSQL = "UPDATE Val160_Ind SET BigIndex='" & lngIndexSave(0).Replace("'", "''") & "' "
+                                    If Len(strIndexSave(0)) > 0 And Len(ThatsNull(dt.Rows(1)("BigIndex"))) = 0 Then
+                                        strSQL = "UPDATE Val160_Ind SET BigIndex='" & strIndexSave(0).Replace("'", "''") & "' "
                                         strSQL = strSQL & "WHERE [ID]=" & ThatsNull(dt.Rows(1)("ID"))
                                         gclsDbVal.Execute(strSQL)
                                     End If
-                                    If Len(lngIndexSave(1)) > 0 And Len(ThatsNull(dt.Rows(1)("MdlIndex"))) = 0 Then
-                                        strSQL = "UPDATE Val160_Ind SET MdlIndex='" & lngIndexSave(1).Replace("'", "''") & "' "
+                                    If Len(strIndexSave(1)) > 0 And Len(ThatsNull(dt.Rows(1)("MdlIndex"))) = 0 Then
+                                        strSQL = "UPDATE Val160_Ind SET MdlIndex='" & strIndexSave(1).Replace("'", "''") & "' "
                                         strSQL = strSQL & "WHERE [ID]=" & ThatsNull(dt.Rows(1)("ID"))
                                         gclsDbVal.Execute(strSQL)
                                     End If
@@ -226,15 +226,15 @@ Partial Friend Class frmMain
                         Else
                             ' No keeps the parent by inserting one placeholder row at the deleted
                             ' ID with a fresh code range. Saved headings are reused, or "-" when
-                            ' none was kept. lngIndexSave(1) is set only when a minor is deleted.
-                            GetNewUserCodeRange(strStr, strTle)
+                            ' none was kept. strIndexSave(1) is set only when a minor is deleted.
+                            GetNewUserCodeRange(strStartCode, strEndCode)
                             gclsDbVal.AddUpdate()
                             gclsDbVal.AddNew("Val160_Ind")
                             gclsDbVal.AddData("ID", intDelFrom)
-                            gclsDbVal.AddData("StrtCode", strStr)
-                            gclsDbVal.AddData("EndCode", strTle)
-                            gclsDbVal.AddData("BigIndex", IIf(Len(lngIndexSave(0)) > 0, lngIndexSave(0), "-"))
-                            gclsDbVal.AddData("MdlIndex", IIf(Len(lngIndexSave(1)) > 0, lngIndexSave(1), "-"))
+                            gclsDbVal.AddData("StrtCode", strStartCode)
+                            gclsDbVal.AddData("EndCode", strEndCode)
+                            gclsDbVal.AddData("BigIndex", IIf(Len(strIndexSave(0)) > 0, strIndexSave(0), "-"))
+                            gclsDbVal.AddData("MdlIndex", IIf(Len(strIndexSave(1)) > 0, strIndexSave(1), "-"))
                             gclsDbVal.AddData("SmlIndex", "-")
                             gclsDbVal.AddUpdate()
                         End If
@@ -248,14 +248,14 @@ ReProc:
                     ' They are restored only for grids up to the deleted level, and only if that
                     ' row still exists.
                     For intWork = 0 To 2
-                        gRow(intWork) = gTle(intWork).Row : gTopRow(intWork) = gTle(intWork).TopRow
+                        gRow(intWork) = gGrid(intWork).Row : gTopRow(intWork) = gGrid(intWork).TopRow
                     Next
 
                     cboTopValIndex_SelectedIndexChanged(cboTopValIndex, Nothing)
 
                     For intWork = 0 To intGrid
-                        If gTle(intWork).Rows.Count > gRow(intWork) Then
-                            gTle(intWork).Row = gRow(intWork) : gTle(intWork).TopRow = gTopRow(intWork)
+                        If gGrid(intWork).Rows.Count > gRow(intWork) Then
+                            gGrid(intWork).Row = gRow(intWork) : gGrid(intWork).TopRow = gTopRow(intWork)
                         End If
                     Next
                 End If
@@ -280,10 +280,10 @@ ReProc:
 
         Dim intGrid, intId, intFrom, intIdx As Integer
         Dim strIndex(1) As String
-        Dim strStr As String = ""
-        Dim strTle As String = ""
+        Dim strStartCode As String = ""
+        Dim strEndCode As String = ""
         Dim gTopRow(2), gRow(2) As Integer
-        Dim gTle(2) As C1FlexGrid
+        Dim gGrid(2) As C1FlexGrid
         Dim blnUp As Boolean, Base As Integer
         Dim rBigIndex As String
         Dim rMdlIndex As String
@@ -304,12 +304,12 @@ ReProc:
                 intGrid = 2 : blnUp = False
         End Select
 
-        gTle(0) = gridBigValIndex
-        gTle(1) = gridMdlValIndex
-        gTle(2) = gridSmlValIndex
+        gGrid(0) = gridBigValIndex
+        gGrid(1) = gridMdlValIndex
+        gGrid(2) = gridSmlValIndex
 
 
-        With gTle(intGrid)
+        With gGrid(intGrid)
             If blnUp Then
                 ' The first data row cannot move up.
                 If .Row <= .Rows.Fixed Then Exit Sub
@@ -319,7 +319,7 @@ ReProc:
             End If
         End With
 
-        intId = gTle(intGrid).Item(gTle(intGrid).Row, 0)
+        intId = gGrid(intGrid).Item(gGrid(intGrid).Row, 0)
 
         Select Case intGrid
             Case 0
@@ -379,7 +379,7 @@ ReProc:
         End If
 
         For intIdx = 0 To 2
-            gRow(intIdx) = gTle(intIdx).Row : gTopRow(intIdx) = gTle(intIdx).TopRow
+            gRow(intIdx) = gGrid(intIdx).Row : gTopRow(intIdx) = gGrid(intIdx).TopRow
         Next
 
         ' The selection follows the moved row.
@@ -401,8 +401,8 @@ ReProc:
         ' Only the moved grid and the grids below it get their position restored. The row-count
         ' check skips rows that no longer exist.
         For intIdx = intGrid To 2
-            If gTle(intIdx).Rows.Count > gRow(intIdx) Then
-                gTle(intIdx).Row = gRow(intIdx) : gTle(intIdx).TopRow = gTopRow(intIdx)
+            If gGrid(intIdx).Rows.Count > gRow(intIdx) Then
+                gGrid(intIdx).Row = gRow(intIdx) : gGrid(intIdx).TopRow = gTopRow(intIdx)
             End If
         Next
 

@@ -26,16 +26,16 @@ Partial Friend Class frmMain
     Private Sub ShowTip()
         On Error Resume Next
 
-        Dim msTip As String
+        Dim sTip As String
         With gridValList
-            msTip = "参考文献で次のキーワードを設定した場合、" & vbCrLf
+            sTip = "参考文献で次のキーワードを設定した場合、" & vbCrLf
             If geOyaType = genmOyaType.geMit Then
-                msTip = msTip & "見積ランド"
+                sTip = sTip & "見積ランド"
             Else
-                msTip = msTip & "ランド" & gnOyaYear.ToString()
+                sTip = sTip & "ランド" & gnOyaYear.ToString()
             End If
-            msTip = msTip & "本体の組込画面では変換したデータが表示されます。" & vbCrLf & "　[IndB] → 大分類" & vbCrLf & "　[IndM] → 中分類" & vbCrLf & "　[IndS] → 小分類"
-            If Len(msTip) > 0 Then
+            sTip = sTip & "本体の組込画面では変換したデータが表示されます。" & vbCrLf & "　[IndB] → 大分類" & vbCrLf & "　[IndM] → 中分類" & vbCrLf & "　[IndS] → 小分類"
+            If Len(sTip) > 0 Then
                 Dim lTipTop As Integer
                 Dim lTipLeft As Integer
                 ' Grid offsets are added because the panel is positioned in the grid's container,
@@ -43,7 +43,7 @@ Partial Friend Class frmMain
                 lTipTop = .Top + .Rows(1).Top + .Rows(1).Height
                 lTipLeft = .Left + .Cols(mlTipCol).Left
 
-                LabelTip.Text = msTip
+                LabelTip.Text = sTip
                 ' Only the position is set, so the size read below is whatever the label has after
                 ' taking the new text.
                 LabelTip.SetBounds(4, 4, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)

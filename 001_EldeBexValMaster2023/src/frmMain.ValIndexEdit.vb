@@ -85,10 +85,10 @@ ErrorHandler:
     Private Sub tlb_ButtonClick(eventSender As Object, e As EventArgs) Handles _tlb_Button9.Click,
             _tlb_Button8.Click, _tlb_Button6.Click, _tlb_Button5.Click, _tlb_Button4.Click,
             _tlb_Button3.Click, _tlb_Button2.Click
-        Dim str As ToolStripItem = CType(eventSender, ToolStripItem)
+        Dim btn As ToolStripItem = CType(eventSender, ToolStripItem)
         On Error Resume Next
         ' Buttons whose Tag matches none of these cases do nothing.
-        Select Case mdlProc.ThatsNull(str.Tag)
+        Select Case mdlProc.ThatsNull(btn.Tag)
             Case "FSAVE"
                 mnuFileSave_Click(mnuFileSave, New System.EventArgs())
             Case "FIND"
@@ -110,7 +110,7 @@ ErrorHandler:
     '大項目指標の編集
     '------------------------------------------------------------
     Private Sub gridBigValIndex_AfterEdit(eventSender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles gridBigValIndex.AfterEdit
-        Dim wTopIndex As Integer
+        Dim wNewID As Integer
         Dim wCurRow As Integer
         Dim strID As String
         Dim strSQL As String
@@ -134,19 +134,19 @@ ErrorHandler:
                     If (RetDtRows Is Nothing OrElse RetDtRows.Length = 0) Then
                         '新規項目の追加指標を最大のものにする
                         strID = "16020"
-                        wTopIndex = 1
+                        wNewID = 1
                         ' A new row takes its ID and code prefix from the row above it; the first
                         ' row, or a row whose neighbour is not in the table, starts from the fixed
                         ' defaults.
                         If (gridBigValIndex.Row > 1) Then
                             RetDtRows = RetDtTbl.Select("[ID]=" & mdlProc.ThatsNull(gridBigValIndex.Item(e.Row - 1, 0)))
                             If (RetDtRows IsNot Nothing AndAlso RetDtRows.Length > 0) Then
-                                wTopIndex = mdlProc.ThatsNullInt(RetDtRows(0)("id"))
+                                wNewID = mdlProc.ThatsNullInt(RetDtRows(0)("id"))
                                 strID = Strings.Left(mdlProc.ThatsNull(RetDtRows(0)("StrtCode")), 5)
                             End If
                         End If
                         '大指標を追加する
-                        wTopIndex = wTopIndex + 10000
+                        wNewID = wNewID + 10000
                         ' Example with no previous row: ID 1 + 10000 = 10001 and prefix 16020 + 1
                         ' = 16021, giving StrtCode 1602100000100000 and EndCode 1602100000200000,
                         ' both 16 characters.
@@ -154,7 +154,7 @@ ErrorHandler:
                         strSQL = "INSERT INTO Val160_Ind "
                         strSQL = strSQL & "([ID],StrtCode,EndCode,BigIndex,MdlIndex,SmlIndex)"
                         strSQL = strSQL & " VALUES"
-                        strSQL = strSQL & "(" & wTopIndex & ","
+                        strSQL = strSQL & "(" & wNewID & ","
                         strSQL = strSQL & " '" & strID & "00000100000',"
                         strSQL = strSQL & " '" & strID & "00000200000',"
                         ' Single quotes are doubled so the name can sit inside the SQL string
@@ -237,7 +237,7 @@ ErrorHandler:
     '中項目指標の編集
     '------------------------------------------------------------
     Private Sub gridMdlValIndex_AfterEdit(eventSender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles gridMdlValIndex.AfterEdit
-        Dim wTopIndex As Integer
+        Dim wNewID As Integer
         Dim wCurRow As Integer
         Dim wCurBigRow As Integer
         Dim strID As String
@@ -257,23 +257,23 @@ ErrorHandler:
                     If (RetDtRows Is Nothing OrElse RetDtRows.Length = 0) Then
                         '新規項目の追加指標を最大のものにする
                         strID = "16021001"
-                        wTopIndex = 1
+                        wNewID = 1
                         If (gridMdlValIndex.Row > 1) Then
                             RetDtRows = RetDtTbl.Select("[ID]=" & mdlProc.ThatsNull(gridMdlValIndex.Item(e.Row - 1, 0)))
                             If (RetDtRows IsNot Nothing AndAlso RetDtRows.Length > 0) Then
-                                wTopIndex = RetDtRows(0)("id")
+                                wNewID = RetDtRows(0)("id")
                                 strID = Strings.Left(mdlProc.ThatsNull(RetDtRows(0)("StrtCode")), 8)
                             End If
                         End If
                         '中指標を追加する
-                        wTopIndex = wTopIndex + 100
+                        wNewID = wNewID + 100
                         strID = CInt(strID) + 1
                         strSQL = "INSERT INTO Val160_Ind "
                         ' This insert sets only the medium and small names; BigIndex is left to
                         ' the database default.
                         strSQL = strSQL & "([ID],StrtCode,EndCode,MdlIndex,SmlIndex)"
                         strSQL = strSQL & " VALUES"
-                        strSQL = strSQL & "(" & wTopIndex & ","
+                        strSQL = strSQL & "(" & wNewID & ","
                         strSQL = strSQL & " '" & strID & "00100000',"
                         strSQL = strSQL & " '" & strID & "00200000',"
                         strSQL = strSQL & " '" & Replace(mdlProc.ThatsNull(gridMdlValIndex.Item(e.Row, e.Col)), "'", "''") & "',"
@@ -319,13 +319,13 @@ ErrorHandler:
 
     Private Sub gridMdlValIndex_AfterRowColChange(eventSender As Object, e As C1.Win.C1FlexGrid.RangeEventArgs) Handles gridMdlValIndex.AfterRowColChange
         Dim wTopIndex As Integer
-        Dim wBigIndex As Integer
+        Dim wMdlIndex As Integer
         On Error GoTo ErrorHandler
         If e.NewRange.r1 > 0 Then
             Me.Cursor = Cursors.WaitCursor
             wTopIndex = CInt(cboTopValIndex.Tag)
-            wBigIndex = gridMdlValIndex.Item(e.NewRange.r1, 0)
-            Call ReadSmlIndex(wTopIndex, wBigIndex)
+            wMdlIndex = gridMdlValIndex.Item(e.NewRange.r1, 0)
+            Call ReadSmlIndex(wTopIndex, wMdlIndex)
             Me.Cursor = Cursors.Default
             gridSmlValIndex.BeginUpdate()
             gridSmlValIndex.Row = 0
@@ -355,7 +355,7 @@ ErrorHandler:
     '小項目指標の編集
     '------------------------------------------------------------
     Private Sub gridSmlValIndex_AfterEdit(eventSender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles gridSmlValIndex.AfterEdit
-        Dim wTopIndex As Integer
+        Dim wNewID As Integer
         Dim wCurRow As Integer
         Dim wCurMdlRow As Integer
         Dim strID As String
@@ -376,23 +376,23 @@ ErrorHandler:
                     If (RetDtRows Is Nothing OrElse RetDtRows.Length = 0) Then
                         '新規項目の追加指標を最大のものにする
                         strID = "16021000001"
-                        wTopIndex = 1
+                        wNewID = 1
                         If (gridSmlValIndex.Row > 1) Then
                             RetDtRows = RetDtTbl.Select("[ID]=" & mdlProc.ThatsNull(gridSmlValIndex.Item(e.Row - 1, 0)))
                             If (RetDtRows IsNot Nothing AndAlso RetDtRows.Length > 0) Then
-                                wTopIndex = CInt(RetDtRows(0)("id"))
+                                wNewID = CInt(RetDtRows(0)("id"))
                                 strID = CStr(Strings.Left(mdlProc.ThatsNull(RetDtRows(0)("StrtCode")), 11))
                             End If
                         End If
                         'すでに存在するケースチェック
-                        wTopIndex = wTopIndex + 1
-                        RetDtRows = RetDtTbl.Select("[ID]=" & wTopIndex)
+                        wNewID = wNewID + 1
+                        RetDtRows = RetDtTbl.Select("[ID]=" & wNewID)
                         If (RetDtRows Is Nothing OrElse RetDtRows.Length = 0) Then
                             '小指標を追加する
                             strSQL = "INSERT INTO Val160_Ind "
                             strSQL = strSQL & "([ID],StrtCode,EndCode,SmlIndex)"
                             strSQL = strSQL & " VALUES"
-                            strSQL = strSQL & "(" & wTopIndex & ","
+                            strSQL = strSQL & "(" & wNewID & ","
                             ' CDec is used because an 11-digit prefix exceeds Integer's
                             ' 2,147,483,647; e.g. 16021000001 gives StrtCode 1602100000200000 and
                             ' EndCode 1602100000300000.
@@ -441,14 +441,14 @@ ErrorHandler:
 
     Private Sub gridSmlValIndex_AfterRowColChange(eventSender As Object, e As C1.Win.C1FlexGrid.RangeEventArgs) Handles gridSmlValIndex.AfterRowColChange
         Dim wTopIndex As Integer
-        Dim wBigIndex As Integer
+        Dim wSmlIndex As Integer
         On Error GoTo ErrorHandler
         Me.Cursor = Cursors.WaitCursor
         ' A header row selection loads nothing and leaves the price list as it was.
         If e.NewRange.r1 > 0 Then
             wTopIndex = CInt(cboTopValIndex.Tag)
-            wBigIndex = gridSmlValIndex.Item(e.NewRange.r1, 0)
-            Call ReadValList(wTopIndex, wBigIndex)
+            wSmlIndex = gridSmlValIndex.Item(e.NewRange.r1, 0)
+            Call ReadValList(wTopIndex, wSmlIndex)
         End If
         Me.Cursor = Cursors.Default
         Exit Sub
@@ -464,11 +464,11 @@ ErrorHandler:
     Friend Sub RefreshValList()
         ' Reloads the price list for the small row currently selected, so other forms can show
         ' updated unit prices.
-        Dim wTopIndex, wBigIndex As Integer
+        Dim wTopIndex, wSmlIndex As Integer
         On Error GoTo ErrorHandler
         wTopIndex = CInt(cboTopValIndex.Tag)
-        wBigIndex = gridSmlValIndex.Item(gridSmlValIndex.Row, 0)
-        Call ReadValList(wTopIndex, wBigIndex)
+        wSmlIndex = gridSmlValIndex.Item(gridSmlValIndex.Row, 0)
+        Call ReadValList(wTopIndex, wSmlIndex)
         Exit Sub
 
 ErrorHandler:
