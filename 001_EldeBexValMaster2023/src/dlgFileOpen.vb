@@ -104,14 +104,14 @@ HANDLER:
 
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		On Error Resume Next
-		Dim msDir_Renamed As String
+		Dim sDir As String
 		
 		If lst.Items.Count < 1 Then Exit Sub
 		
 		' MDBがVer5以降であるかをチェックする
-		msDir_Renamed = gsAppPath & "File\" & lst.Text & "\"
+		sDir = gsAppPath & "File\" & lst.Text & "\"
 		' A nonzero result keeps the dialog open and leaves MdbDir and Cancel unchanged.
-		If mdlMain.CheckMdbVersion(msDir_Renamed) <> 0 Then
+		If mdlMain.CheckMdbVersion(sDir) <> 0 Then
 			Exit Sub
 		End If
 		
@@ -128,13 +128,13 @@ HANDLER:
 		On Error Resume Next
 		Dim sDir As String
 		Dim lCount As Integer
-		Dim saDir_Renamed() As String
+		Dim saDir() As String
 		Dim i As Integer
 		
 		lblPath.Text = gsAppPath & "File\"
 		
 		'フォルダのサーチ
-		ReDim saDir_Renamed(0)
+		ReDim saDir(0)
 		' Dir with the Directory attribute also returns plain files, so GetAttr filters them out
 		' below.
 		sDir = Dir(gsAppPath & "File\*", Microsoft.VisualBasic.FileAttribute.Directory)
@@ -145,8 +145,8 @@ HANDLER:
 			
 			'親ディレクトリは、無視します
 			If (GetAttr(gsAppPath & "File\" & sDir) And Microsoft.VisualBasic.FileAttribute.Directory) = Microsoft.VisualBasic.FileAttribute.Directory Then
-				ReDim Preserve saDir_Renamed(lCount)
-				saDir_Renamed(lCount) = sDir
+				ReDim Preserve saDir(lCount)
+				saDir(lCount) = sDir
 				lCount = lCount + 1
 			End If
 			
@@ -156,15 +156,15 @@ NEXTDIR:
 		End While
 		
 		'フォルダをリストボックスに追加
-		For i = LBound(saDir_Renamed) To UBound(saDir_Renamed)
+		For i = LBound(saDir) To UBound(saDir)
 			' Only folders that contain LpVal.mdb are listed. The list box is sorted, so the order
 			' Dir returns does not matter.
-			If File.Exists(gsAppPath & "File\" & saDir_Renamed(i) & "\LpVal.mdb") Then
-				lst.Items.Add(saDir_Renamed(i))
+			If File.Exists(gsAppPath & "File\" & saDir(i) & "\LpVal.mdb") Then
+				lst.Items.Add(saDir(i))
 			End If
 		Next 
 		
-		Erase saDir_Renamed
+		Erase saDir
 		
 		With lst
 			For i = 0 To .Items.Count - 1

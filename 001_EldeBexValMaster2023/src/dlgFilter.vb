@@ -48,7 +48,7 @@ Friend Class dlgFilter
 		
 		Dim lYES As Boolean
 		Dim lIdx, llGCount As Integer
-		Dim lShostColor As Integer
+		Dim lTotalCount As Integer
 		Dim lHitCount, lNextRow As Integer
 		Dim lRow, lGrp, lTable, lItem As Integer
 		Dim iForeColor As Integer
@@ -156,11 +156,11 @@ Friend Class dlgFilter
 								lHitCount = lHitCount + 1 '合計
 								lYES = True
 								
-								lShostColor = lShostColor + 1
-								' lShostColor counts hits across all categories; the label is
+								lTotalCount = lTotalCount + 1
+								' lTotalCount counts hits across all categories; the label is
 								' refreshed only every 10th hit to limit repaint cost.
-								If (lShostColor Mod 10) = 0 Then
-									lblCount.Text = CStr(lShostColor) & "件"
+								If (lTotalCount Mod 10) = 0 Then
+									lblCount.Text = CStr(lTotalCount) & "件"
 									lblCount.Refresh()
 								End If
 							End If
@@ -206,11 +206,11 @@ Friend Class dlgFilter
 			dtIdx.Dispose()
 			'中止されたときにlblCount.Textは-1を表示してしまう
 			'件数を表示させる
-			lblCount.Text = CStr(lShostColor) & "件"
+			lblCount.Text = CStr(lTotalCount) & "件"
 			lblCount.Refresh()
 			
 			' Only when something was found; row 1 is then the first category header.
-			If lShostColor Then
+			If lTotalCount Then
 				.Row = 1
 				.TopRow = 1
 			End If
@@ -230,7 +230,7 @@ Friend Class dlgFilter
 	Private Sub FindValOld()
 		On Error Resume Next
 		
-		Dim llGCount, lIdx, lRow, lShostColor, lHitCount, lNextRow As Integer
+		Dim llGCount, lIdx, lRow, lTotalCount, lHitCount, lNextRow As Integer
 		Dim lYES As Boolean
 		Dim sSql As String
 		Dim iForeColor As Integer
@@ -315,9 +315,9 @@ Friend Class dlgFilter
 									lHitCount = lHitCount + 1
 									lYES = True
 									
-									lShostColor = lShostColor + 1
-									If (lShostColor Mod 10) = 0 Then
-										lblCount.Text = CStr(lShostColor) & "件"
+									lTotalCount = lTotalCount + 1
+									If (lTotalCount Mod 10) = 0 Then
+										lblCount.Text = CStr(lTotalCount) & "件"
 										lblCount.Refresh()
 									End If
 								End If
@@ -359,10 +359,10 @@ Friend Class dlgFilter
 			
 			dtIdx.Dispose()
 			'件数を表示させる
-			lblCount.Text = CStr(lShostColor) & "件"
+			lblCount.Text = CStr(lTotalCount) & "件"
 			lblCount.Refresh()
 			
-			If lShostColor Then
+			If lTotalCount Then
 				.Row = 1
 				.TopRow = 1
 			End If
@@ -454,7 +454,7 @@ Friend Class dlgFilter
 		Dim Index As Short
 		Dim arrFind(1) As String
 		
-		On Error GoTo ERR_Renamed
+		On Error GoTo PROC_ERR
 		
 		If RTrim(_cbo_0.Text) = "" And RTrim(_cbo_1.Text) = "" Then
 			Exit Sub
@@ -535,7 +535,7 @@ Friend Class dlgFilter
 		
 		Exit Sub
 		
-ERR_Renamed: 
+PROC_ERR: 
 		
 		Select Case Err.Number
 			' Error 94 is "Invalid use of Null"; execution continues with the next statement

@@ -416,18 +416,18 @@ Friend Class dlgPrintSet
 
         'ノードを順にチェックし, 有効なノードを見つかるまで続ける
         Dim Row As Integer
-        Dim Temp As Boolean
+        Dim bFind As Boolean
 
         With grid
             ' A single checked row is enough. With no data rows this returns False.
             For Row = .Rows.Fixed To .Rows.Count - 1
                 If .GetCellCheck(Row, 3) = C1.Win.C1FlexGrid.CheckEnum.Checked Then
-                    Temp = True
+                    bFind = True
                     Exit For
                 End If
             Next
         End With
-        MB_HaveTarget = Temp
+        MB_HaveTarget = bFind
 
         If Err.Number <> 0 Then
             If (gbStaffMode = True) Then
@@ -454,7 +454,7 @@ Friend Class dlgPrintSet
         Dim bFind As Boolean
         Dim myID As Integer
         Dim level As Short
-        Dim CurID As Integer
+        Dim CurRow As Integer
         Dim tlvl As Integer
         Dim CR As C1.Win.C1FlexGrid.CellRange
 
@@ -535,9 +535,9 @@ Friend Class dlgPrintSet
         CR = grid.GetCellRange(grid.Rows.Fixed, 3, grid.Rows.Count - 1, 3)
         ' Clears every check before only the current row is checked below.
         CR.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Unchecked
-        CurID = 0
+        CurRow = 0
         ' Starts below the root row, so the root is never collapsed. Rows sharing the major,
-        ' middle or exact ID of myID are expanded. Because rows follow ID order, CurID ends on the
+        ' middle or exact ID of myID are expanded. Because rows follow ID order, CurRow ends on the
         ' most specific matching row.
         For wRow = grid.Rows.Fixed + 1 To grid.Rows.Count - 1
             bFind = False
@@ -546,20 +546,20 @@ Friend Class dlgPrintSet
                 Case 1
                     If Int(ThatsNullNum(grid.Item(wRow, 0), 0) / 10000) = Int(CDbl(myID) / 10000) Then
                         bFind = True
-                        CurID = wRow
+                        CurRow = wRow
                     End If
 
                 Case 2
                     If Int(ThatsNullNum(grid.Item(wRow, 0), 0) / 100) = Int(CDbl(myID) / 100) Then
                         bFind = True
-                        CurID = wRow
+                        CurRow = wRow
                     End If
 
                 Case Else
 
                     If ThatsNullInt(grid.Item(wRow, 0)) = myID Then
                         bFind = True
-                        CurID = wRow
+                        CurRow = wRow
                     Else
                         If Int(ThatsNullNum(grid.Item(wRow, 0), 0) / 100) = Int(CDbl(myID) / 100) Then bFind = True
                     End If
@@ -583,12 +583,12 @@ Friend Class dlgPrintSet
         grid.EndUpdate()
         ' Only the row nearest the current selection starts checked. If nothing matched, every row
         ' stays unchecked and both print buttons stay disabled.
-        If CurID <> 0 Then
-            CR = grid.GetCellRange(CurID, 3)
+        If CurRow <> 0 Then
+            CR = grid.GetCellRange(CurRow, 3)
             CR.Checkbox = C1.Win.C1FlexGrid.CheckEnum.Checked
 
-            If Not ((CurID >= grid.TopRow) And (CurID <= grid.BottomRow)) Then
-                grid.TopRow = CurID
+            If Not ((CurRow >= grid.TopRow) And (CurRow <= grid.BottomRow)) Then
+                grid.TopRow = CurRow
             End If
         End If
 
