@@ -226,7 +226,7 @@ Friend Class frmPrint
         '用紙の初期化
         InitializeForm(dlgPrintSetTemp)
 
-        Dim dr As DataTable = Nothing
+        Dim dt As DataTable = Nothing
         Dim r As Integer
         Dim Row As Integer
         Dim sTemp As String
@@ -276,13 +276,13 @@ Friend Class frmPrint
                     Wait.ShowText = sTemp & vbNewLine & "を印刷中..."
 
                     '現在の見出しレベルの代価をすべて表示
-                    Call LoadVal(dr, ThatsNull(.Item(Row, 1)), ThatsNull(.Item(Row, 2)))
+                    Call LoadVal(dt, ThatsNull(.Item(Row, 1)), ThatsNull(.Item(Row, 2)))
 
-                    If dr.Rows.Count > 0 Then
+                    If dt.Rows.Count > 0 Then
                         ' Each group starts with a title unit: one Height2 row spanning all
                         ' columns plus a hidden 0pt row. Titles and data records therefore both
                         ' take two rows and one row unit.
-                        rtChild.Rows.Count = rtChild.Rows.Count + (dr.Rows.Count * 2)
+                        rtChild.Rows.Count = rtChild.Rows.Count + (dt.Rows.Count * 2)
 
                         'ここでは最初行タイトル分
                         rtChild.Cells(r, 0).Text = sTemp
@@ -298,35 +298,35 @@ Friend Class frmPrint
                         ' Column 3 holds the standard price over the actual price, column 5 the
                         ' user code over the reference, and column 6 search key 1 over key 2,
                         ' matching the header.
-                        For l = 0 To dr.Rows.Count - 1
+                        For l = 0 To dt.Rows.Count - 1
                             '工種等をセット
-                            rtChild.Cells(r, 0).Text = "    " & ThatsNull(dr.Rows(l).Item(0))
+                            rtChild.Cells(r, 0).Text = "    " & ThatsNull(dt.Rows(l).Item(0))
                             rtChild.Cells(r, 0).SpanRows = 2
 
-                            rtChild.Cells(r, 1).Text = ThatsNull(dr.Rows(l).Item(1)) & vbNewLine & ThatsNull(dr.Rows(l).Item(2))
+                            rtChild.Cells(r, 1).Text = ThatsNull(dt.Rows(l).Item(1)) & vbNewLine & ThatsNull(dt.Rows(l).Item(2))
                             rtChild.Cells(r, 1).SpanRows = 2
 
-                            rtChild.Cells(r, 2).Text = ThatsNull(dr.Rows(l).Item(3))
+                            rtChild.Cells(r, 2).Text = ThatsNull(dt.Rows(l).Item(3))
                             rtChild.Cells(r, 2).SpanRows = 2
 
                             ' A price is set only when its field is not empty. The "#,###" format
                             ' prints 0 as an empty cell and 12345 as "12,345".
-                            If ThatsNull(dr.Rows(l).Item(4)).Length > 0 Then
-                                rtChild.Cells(r, 3).Text = Format(ThatsNullNum(dr.Rows(l).Item(4), 0), "#,###")
+                            If ThatsNull(dt.Rows(l).Item(4)).Length > 0 Then
+                                rtChild.Cells(r, 3).Text = Format(ThatsNullNum(dt.Rows(l).Item(4), 0), "#,###")
                             End If
-                            If ThatsNull(dr.Rows(l).Item(5)).Length > 0 Then
-                                rtChild.Cells(r + 1, 3).Text = Format(ThatsNullNum(dr.Rows(l).Item(5), 0), "#,###")
+                            If ThatsNull(dt.Rows(l).Item(5)).Length > 0 Then
+                                rtChild.Cells(r + 1, 3).Text = Format(ThatsNullNum(dt.Rows(l).Item(5), 0), "#,###")
                             End If
 
-                            rtChild.Cells(r, 4).Text = ThatsNull(dr.Rows(l).Item(6))
+                            rtChild.Cells(r, 4).Text = ThatsNull(dt.Rows(l).Item(6))
                             rtChild.Cells(r, 4).SpanRows = 2
 
                             'Trim()でStringのトリムを行う
-                            rtChild.Cells(r, 5).Text = ThatsNull(dr.Rows(l).Item(7)).Trim()
-                            rtChild.Cells(r + 1, 5).Text = ThatsNull(dr.Rows(l).Item(10)).Trim()
+                            rtChild.Cells(r, 5).Text = ThatsNull(dt.Rows(l).Item(7)).Trim()
+                            rtChild.Cells(r + 1, 5).Text = ThatsNull(dt.Rows(l).Item(10)).Trim()
 
-                            rtChild.Cells(r, 6).Text = ThatsNull(dr.Rows(l).Item(8)).Trim()
-                            rtChild.Cells(r + 1, 6).Text = ThatsNull(dr.Rows(l).Item(9)).Trim()
+                            rtChild.Cells(r, 6).Text = ThatsNull(dt.Rows(l).Item(8)).Trim()
+                            rtChild.Cells(r + 1, 6).Text = ThatsNull(dt.Rows(l).Item(9)).Trim()
 
                             rtChild.Rows(r).Height = CType(Height1, C1.C1Preview.Unit)
                             rtChild.Rows(r + 1).Height = CType(Height1, C1.C1Preview.Unit)
@@ -385,7 +385,7 @@ Friend Class frmPrint
 
         Dim lh As Double
         Dim lf As Integer
-        Dim xx As Integer
+        Dim lDmax As Integer
         Dim dlh As Double
         Dim dlr As Double
         Dim y As Integer
@@ -421,13 +421,12 @@ Retrial_Dmax:
         lh -= rtChild.Rows(0).Height.ConvertUnit(C1.C1Preview.UnitTypeEnum.Mm)
         lh -= rtChild.Rows(1).Height.ConvertUnit(C1.C1Preview.UnitTypeEnum.Mm)
 
-        ' xx is the number of row units (dlr plus dlh) that fit in lh. If more than half a unit is
+        ' lDmax is the number of row units (dlr plus dlh) that fit in lh. If more than half a unit is
         ' left over, the bottom margin grows by 1mm and the page is measured again, so the last
         ' unit on each page ends near the bottom. Example: lh 250.6mm, unit 10.23 + 0.33 =
-        ' 10.56mm, xx 23, leftover 7.7mm; three retries bring it to 4.7mm, under the 5.1mm limit.
-        xx = CType(Int(lh / (dlr + dlh)), Integer)
-        'xxはDmax
-        If (lh - (xx * (dlr + dlh))) > (dlr / 2) Then
+        ' 10.56mm, lDmax 23, leftover 7.7mm; three retries bring it to 4.7mm, under the 5.1mm limit.
+        lDmax = CType(Int(lh / (dlr + dlh)), Integer)
+        If (lh - (lDmax * (dlr + dlh))) > (dlr / 2) Then
             ' lf starts as the bottom margin rounded to whole mm, so the first retry can move the
             ' margin by more or less than 1mm. With page numbers on, 9.71mm becomes 11mm.
             lf += 1
@@ -437,12 +436,12 @@ Retrial_Dmax:
 
         ' Pads the last page with blank Height2 rows, each one row unit, so the ruled grid reaches
         ' the page bottom. Rows 0 and 1 are the page header, so the body holds Int(count/2) - 1
-        ' units. Example: 22 rows and xx 23 give 11 pairs and 10 body units, so 23 - 10 = 13 rows
+        ' units. Example: 22 rows and lDmax 23 give 11 pairs and 10 body units, so 23 - 10 = 13 rows
         ' are added and the page holds 23 units. Nothing is added when the body unit count is a
-        ' multiple of xx.
-        If (Int(rtChild.Rows.Count / 2) - 1) Mod xx <> 0 Then
+        ' multiple of lDmax.
+        If (Int(rtChild.Rows.Count / 2) - 1) Mod lDmax <> 0 Then
             y = rtChild.Rows.Count
-            rtChild.Rows.Count = rtChild.Rows.Count + xx - ((CType(Int(rtChild.Rows.Count / 2), Integer) - 1) Mod xx)
+            rtChild.Rows.Count = rtChild.Rows.Count + lDmax - ((CType(Int(rtChild.Rows.Count / 2), Integer) - 1) Mod lDmax)
 
             For Row = y To rtChild.Rows.Count - 1
                 rtChild.Cells(Row, 1).Text = "　"
