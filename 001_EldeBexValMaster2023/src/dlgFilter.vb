@@ -475,10 +475,7 @@ Friend Class dlgFilter
 		
 		mbStop = False
 		
-		Dim MsgFind As String
-		
-		MsgFind = "検索中です。しばらくお待ちください..."
-		lblHelp.Text = MsgFind
+		lblHelp.Text = "検索中です。しばらくお待ちください..."
 		lblHelp.Refresh()
 		
 		FindVal()

@@ -120,8 +120,7 @@ Partial Friend Class frmMain
         Dim decWkStartCode As Decimal
         Dim decWkEndCode As Decimal
 
-        Dim sqlstr As String = "SELECT MAX(EndCode) FROM Val160_Ind"
-        Using ds As DataTable = gclsDbVal.DataTable(sqlstr)
+        Using ds As DataTable = gclsDbVal.DataTable("SELECT MAX(EndCode) FROM Val160_Ind")
             If ds IsNot Nothing AndAlso ds.Rows.Count > 0 Then
                 decWkStartCode = ThatsNullNum(ds.Rows(0).Item(0), 0)
             Else

@@ -381,7 +381,7 @@ ErrorHandler:
                             RetDtRows = RetDtTbl.Select("[ID]=" & mdlProc.ThatsNull(gridSmlValIndex.Item(e.Row - 1, 0)))
                             If (RetDtRows IsNot Nothing AndAlso RetDtRows.Length > 0) Then
                                 wNewID = CInt(RetDtRows(0)("id"))
-                                strID = CStr(Strings.Left(mdlProc.ThatsNull(RetDtRows(0)("StrtCode")), 11))
+                                strID = Strings.Left(mdlProc.ThatsNull(RetDtRows(0)("StrtCode")), 11)
                             End If
                         End If
                         'すでに存在するケースチェック

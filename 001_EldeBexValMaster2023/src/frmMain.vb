@@ -164,7 +164,7 @@ PROC_ERR:
                        Me.ClientRectangle.Width - 6, Me.ClientRectangle.Height - (lblBorder.Top + lblBorder.Height) - 3)
             ' For example, a 1006-pixel grid with a 17-pixel scroll bar gives 983, so column 2
             ' becomes 197 pixels.
-            nColWidth = CInt((.Width - SystemInformation.VerticalScrollBarWidth) - 6)
+            nColWidth = (.Width - SystemInformation.VerticalScrollBarWidth) - 6
             .Cols(0).Width = CInt(nColWidth * 0.02)
             .Cols(2).Width = CInt(nColWidth * 0.2) '名称
             .Cols(3).Width = CInt(nColWidth * 0.2) '規格
@@ -275,12 +275,10 @@ PROC_ERR:
 
     Private Sub lblBorder_MouseUp(eventSender As Object, e As MouseEventArgs) Handles lblBorder.MouseUp
         On Error Resume Next
-        Dim newTop As Integer
         '置き換える
         lblBorder.Top = picSplitter.Top
         ' The value list starts just below the moved border and fills the rest of the client area.
-        newTop = picSplitter.Top + lblBorder.Height
-        gridValList.Top = newTop
+        gridValList.Top = picSplitter.Top + lblBorder.Height
         gridValList.Height = Me.ClientRectangle.Height - (picSplitter.Top + lblBorder.Height) - lblBorder.Height
 
         'スプリッターを消去
