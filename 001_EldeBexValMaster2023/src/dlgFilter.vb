@@ -30,7 +30,7 @@ Friend Class dlgFilter
 		Dim sSql As String
 		
 		' A nonzero geOyaType reads its categories from Val_IndD instead of Val_Ind.
-		If geOyaType <> 0 Then
+		If geOyaType <> genmOyaType.geMit Then
 			sSql = "SELECT [Code],[Index] FROM Val_IndD ORDER BY ID;"
 		Else
 			sSql = "SELECT [Code],[Index] FROM Val_Ind ORDER BY ID;"

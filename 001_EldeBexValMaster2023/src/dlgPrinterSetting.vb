@@ -111,10 +111,10 @@ Friend Class dlgPrinterSetting
             Dim pDevMode As IntPtr = GlobalLock(pHdevmode)
             Dim pNewDevMode As IntPtr = Marshal.AllocHGlobal(sizeNeeded)
             Try
-                ' Flags 2 Or 4 Or 8 are DM_OUT_BUFFER, DM_IN_PROMPT and DM_IN_BUFFER: show the
+                ' The flags DM_OUT_BUFFER, DM_IN_PROMPT and DM_IN_BUFFER (2 Or 4 Or 8): show the
                 ' driver's sheet seeded from pDevMode and write the result to pNewDevMode. A
                 ' return of 1 means the user pressed OK.
-                iRet = DocumentProperties(Me.Handle, hPrinter, goPreviewPane.PrinterSettings.PrinterName, pNewDevMode, pDevMode, (2 Or 4 Or 8))
+                iRet = DocumentProperties(Me.Handle, hPrinter, goPreviewPane.PrinterSettings.PrinterName, pNewDevMode, pDevMode, (DM_OUT_BUFFER Or DM_IN_PROMPT Or DM_IN_BUFFER))
                 If iRet = 1 Then
                     ' Both the printer settings and the default page settings take the new
                     ' DEVMODE, so paper and orientation changes reach the preview.

@@ -15,10 +15,10 @@ Partial Friend Class dlgVersion
         ' For any other geOyaType value, _lbl_1 keeps its designer text.
         Select Case geOyaType
             Case genmOyaType.geMit
-                _lbl_1.Text = "for 見積ランド" & 2023
+                _lbl_1.Text = "for 見積ランド" & gnYear
 
             Case genmOyaType.geDob
-                _lbl_1.Text = "for ランド" & 2023
+                _lbl_1.Text = "for ランド" & gnYear
 
         End Select
 

@@ -91,7 +91,7 @@ Partial Friend Class frmMain
                 End If
             Else
                 ' Cells whose displayed fore colour is &HC0C0C0 are read-only for everyone.
-                If ColorTranslator.ToOle(gridValList.GetCellRange(.Row, .Col).StyleDisplay.ForeColor) = &HC0C0C0 Then
+                If ColorTranslator.ToOle(gridValList.GetCellRange(.Row, .Col).StyleDisplay.ForeColor) = glHiddenColor Then
                     .Cancel = True
                 End If
             End If

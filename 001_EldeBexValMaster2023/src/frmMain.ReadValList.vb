@@ -127,23 +127,23 @@ Partial Friend Class frmMain
                     ' cell but cannot be read. Special items grey both prices; other items grey
                     ' column 7 (JPer) when no labour row exists.
                     If ThatsNull(.Item(nRows, 0)) = "特" Then
-                        Call SetGridForeColorOLE(gridValList, nRows, 5, &HC0C0C0)
-                        Call SetGridBackColorOLE(gridValList, nRows, 5, &HC0C0C0)
-                        Call SetGridForeColorOLE(gridValList, nRows, 6, &HC0C0C0)
-                        Call SetGridBackColorOLE(gridValList, nRows, 6, &HC0C0C0)
+                        Call SetGridForeColorOLE(gridValList, nRows, 5, glHiddenColor)
+                        Call SetGridBackColorOLE(gridValList, nRows, 5, glHiddenColor)
+                        Call SetGridForeColorOLE(gridValList, nRows, 6, glHiddenColor)
+                        Call SetGridBackColorOLE(gridValList, nRows, 6, glHiddenColor)
                     Else
                         ' The Tag is passed as a converted expression, so the table number
                         ' MB_ValHaveMan writes into its ByRef parameter goes to a temporary and
                         ' the Tag stays unchanged.
                         If Not MB_ValHaveMan(CShort(cboTopValIndex.Tag), ThatsNull(.Item(nRows, 1))) Then
-                            Call SetGridForeColorOLE(gridValList, nRows, 7, &HC0C0C0)
-                            Call SetGridBackColorOLE(gridValList, nRows, 7, &HC0C0C0)
+                            Call SetGridForeColorOLE(gridValList, nRows, 7, glHiddenColor)
+                            Call SetGridBackColorOLE(gridValList, nRows, 7, glHiddenColor)
                         End If
                     End If
                     ' Package items grey column 7 whether or not they are special.
                     If IsPackageVal(ThatsNull(.Item(nRows, 1))) Then
-                        Call SetGridForeColorOLE(gridValList, nRows, 7, &HC0C0C0)
-                        Call SetGridBackColorOLE(gridValList, nRows, 7, &HC0C0C0)
+                        Call SetGridForeColorOLE(gridValList, nRows, 7, glHiddenColor)
+                        Call SetGridBackColorOLE(gridValList, nRows, 7, glHiddenColor)
                     End If
                 Next
             End If

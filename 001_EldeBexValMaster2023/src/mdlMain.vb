@@ -273,9 +273,9 @@ PROC_ERR:
                     sMdbName = ThatsNull(dt.Rows(lCh).Item("MdbName")).ToString.ToUpper
                     Select Case sMdbName
                         Case "LPSET"
-                            sArea(0) = ThatsNull(dt.Rows(lCh).Item("Version"))
+                            sArea(genmMdb.geMdbSet) = ThatsNull(dt.Rows(lCh).Item("Version"))
                         Case "LPVAL"
-                            sArea(1) = ThatsNull(dt.Rows(lCh).Item("Version"))
+                            sArea(genmMdb.geMdbVal) = ThatsNull(dt.Rows(lCh).Item("Version"))
                     End Select
                 Next
             End If
