@@ -119,7 +119,7 @@ Partial Friend Class frmMain
                 ' lngReply now counts the price records that the deleted index rows cover.
                 lngReply = 0
 
-                '2017/05/11 PA-01-004 Start
+                '2017/05/11 Start
                 '削除する大分類・中分類に纏まっている代価を削除する
                 strSQL = "SELECT StrtCode,EndCode FROM Val160_Ind WHERE [ID] BETWEEN " & intDelFrom & " AND " & intDelTo & ";"
                 Using dt As DataTable = gclsDbVal.DataTable(strSQL)
@@ -149,13 +149,13 @@ Partial Friend Class frmMain
                                         MsgBoxStyle.OkCancel, "確認メッセージ")
                     If lngReply = vbCancel Then Exit Sub
                 End If
-                '2017/05/11 PA-01-004 End
+                '2017/05/11 End
 
                 '代価の削除
                 If intResetFrom > 0 Then
                     '代価の削除時、１行のみの繰り返しとしていた処理を、書き方を変更し複数行を対象とした処理にする
 
-                    '2017/05/11 PA-01-004 Start
+                    '2017/05/11 Start
                     strSQL = "SELECT StrtCode,EndCode FROM Val160_Ind WHERE [ID] BETWEEN " & intDelFrom & " AND " & intDelTo & ";"
                     Using dt As DataTable = gclsDbVal.DataTable(strSQL)
                         If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
@@ -186,7 +186,7 @@ Partial Friend Class frmMain
                     gclsDbVal.Execute("DELETE FROM Val160_Ind " _
                                     & "WHERE [ID] BETWEEN " & intDelFrom & " AND " & intDelTo & ";")
 
-                    '2017/05/11 PA-01-004 End
+                    '2017/05/11 End
 
                     If intGrid > 0 Then
                         ' -1 means no parent became empty, so no question was asked.
