@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' All members share one connection. Most methods open it when closed and close it again only if
-''' they opened it, tracked by sd.
+''' they opened it, tracked by bOpened.
 ''' </summary>
 Friend Class classHandleDatabase
     Private WithEvents con As OleDbConnection
@@ -216,11 +216,11 @@ Friend Class classHandleDatabase
     End Sub
 
     Friend Sub Execute(ByVal sQuery As String, ByVal ParamArray vValues() As Object)
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Try
             Using command As New OleDbCommand(sQuery, con)
@@ -234,7 +234,7 @@ Friend Class classHandleDatabase
                 Dim result As Integer = command.ExecuteNonQuery()
             End Using
         Finally
-            If sd Then
+            If bOpened Then
                 con.Close()
             End If
         End Try
@@ -247,10 +247,10 @@ Friend Class classHandleDatabase
     Friend Function DataAdapter(ByVal sQuery As String, ByRef newCon As OleDbConnection) As OleDbDataAdapter
         Dim adapter As New OleDbDataAdapter
 
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Dim command As New OleDbCommand
         command.Connection = con
@@ -266,14 +266,14 @@ Friend Class classHandleDatabase
 
     Friend Function DataTable(ByVal sQuery As String) As DataTable
         Dim dt As New DataTable
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         'コネクションがセットされていない場合、無効なコンテキストになるので抜ける。（システム展開時に出るメッセージ対処）
         If con.ConnectionString.Length = 0 Then Return Nothing
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         ' Up to 10 attempts. Each failure closes and reopens the connection first only when this
         ' call opened it, so a pending transaction is kept. After the tenth failure the exception
@@ -299,10 +299,10 @@ Friend Class classHandleDatabase
                         ' A deleted-record error is retried like any other.
                         sdRetry -= 1
                         If sdRetry = 0 Then
-                            If sd Then con.Close()
+                            If bOpened Then con.Close()
                             Throw
                         End If
-                        If sd Then
+                        If bOpened Then
                             con.Close()
                             con.Open()
                         End If
@@ -310,7 +310,7 @@ Friend Class classHandleDatabase
                 End Using
             End Using
         End While
-        If sd Then
+        If bOpened Then
             con.Close()
         End If
         Return dt
@@ -318,11 +318,11 @@ Friend Class classHandleDatabase
 
     Friend Function DataSet(ByVal sQuery As String) As DataSet
         Dim dst As New DataSet
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using command As New OleDbCommand
             Using adapter As New OleDbDataAdapter
@@ -335,7 +335,7 @@ Friend Class classHandleDatabase
                 adapter.Fill(dst)
             End Using
         End Using
-        If sd Then
+        If bOpened Then
             con.Close()
         End If
         Return dst
@@ -343,11 +343,11 @@ Friend Class classHandleDatabase
 
     Friend Function ExecuteReader(ByVal sQuery As String) As OleDbDataReader
         Dim reader As OleDbDataReader = Nothing
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using command As New OleDbCommand
             command.Connection = con
@@ -369,11 +369,11 @@ Friend Class classHandleDatabase
         ' returned instead of an error.
         On Error Resume Next
         Dim dblRet As Decimal = 0
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using command As New OleDbCommand
             command.Connection = con
@@ -384,7 +384,7 @@ Friend Class classHandleDatabase
             End If
             dblRet = ThatsNullNum(command.ExecuteScalar)
         End Using
-        If sd Then
+        If bOpened Then
             con.Close()
         End If
         If Err.Number Then Err.Clear()
@@ -394,11 +394,11 @@ Friend Class classHandleDatabase
     Friend Function ExecuteScalarInt(ByVal sQuery As String) As Integer
         On Error Resume Next
         Dim lRet As Integer = 0
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using command As New OleDbCommand
             command.Connection = con
@@ -409,7 +409,7 @@ Friend Class classHandleDatabase
             End If
             lRet = ThatsNullInt(command.ExecuteScalar)
         End Using
-        If sd Then
+        If bOpened Then
             con.Close()
         End If
         If Err.Number Then Err.Clear()
@@ -420,11 +420,11 @@ Friend Class classHandleDatabase
         ' On failure the result is an empty string.
         On Error Resume Next
         Dim sRet As String = ""
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using command As New OleDbCommand
             command.Connection = con
@@ -435,7 +435,7 @@ Friend Class classHandleDatabase
             End If
             sRet = ThatsNull(command.ExecuteScalar)
         End Using
-        If sd Then
+        If bOpened Then
             con.Close()
         End If
         If Err.Number Then Err.Clear()
@@ -445,13 +445,13 @@ Friend Class classHandleDatabase
     Friend Function IsExistTable(ByVal sTableName As String) As Boolean
         On Error Resume Next
         Dim bRet As Boolean = False
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         ' An empty name returns False without opening the connection.
         If Len(sTableName) > 0 Then
             If con.State <> ConnectionState.Open Then
                 con.Open()
-                sd = True
+                bOpened = True
             End If
             ' Restriction order for Tables is catalog, schema, table name, table type; only the
             ' name is restricted. The loop still compares ignoring case.
@@ -463,7 +463,7 @@ Friend Class classHandleDatabase
                     End If
                 Next
             End Using
-            If sd Then con.Close()
+            If bOpened Then con.Close()
         End If
         If Err.Number Then Err.Clear()
         Return bRet
@@ -472,13 +472,13 @@ Friend Class classHandleDatabase
     Friend Function IsExistDbField(ByVal sTableName As String, ByVal sFieldName As String) As Boolean
         On Error Resume Next
         Dim bRet As Boolean = False
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         ' Columns are checked only when the table exists; both lookups ignore case.
         If IsExistTable(sTableName) Then
             If con.State <> ConnectionState.Open Then
                 con.Open()
-                sd = True
+                bOpened = True
             End If
             Dim rest() As String = {Nothing, Nothing, sTableName, Nothing}
             Using dt As DataTable = con.GetSchema("Columns", rest)
@@ -490,7 +490,7 @@ Friend Class classHandleDatabase
                     End If
                 Next
             End Using
-            If sd Then con.Close()
+            If bOpened Then con.Close()
         End If
         If Err.Number Then Err.Clear()
         Return bRet
@@ -499,11 +499,11 @@ Friend Class classHandleDatabase
     Friend Function GetDbTableNames() As String()
         On Error Resume Next
         Dim Ret() As String
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         ' No table type restriction, so every entry the provider lists is returned, whatever its
         ' TABLE_TYPE.
@@ -520,7 +520,7 @@ Friend Class classHandleDatabase
                 Ret(0) = ""
             End If
         End Using
-        If sd Then con.Close()
+        If bOpened Then con.Close()
         If Err.Number Then Err.Clear()
         Return Ret
     End Function
@@ -528,16 +528,16 @@ Friend Class classHandleDatabase
     Friend Function GetDbTableCount() As Integer
         On Error Resume Next
         Dim Ret As Integer
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using dt As DataTable = con.GetSchema("Tables")
             Ret = dt.Rows.Count
         End Using
-        If sd Then con.Close()
+        If bOpened Then con.Close()
         If Err.Number Then Err.Clear()
         Return Ret
     End Function
@@ -545,13 +545,13 @@ Friend Class classHandleDatabase
     Friend Function GetDbFieldNames(ByVal sTableName As String) As String()
         On Error Resume Next
         Dim Ret() As String
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         ' Opening first keeps the connection open across the DataTable call, so it is not opened
         ' and closed inside; this method closes it afterwards.
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         ' Columns come from the result set; TOP 1 keeps the read small. sTableName is inserted as
         ' is, so a name needing brackets must already have them.
@@ -569,7 +569,7 @@ Friend Class classHandleDatabase
                 Ret(0) = ""
             End If
         End Using
-        If sd Then con.Close()
+        If bOpened Then con.Close()
         If Err.Number Then Err.Clear()
         Return Ret
     End Function
@@ -577,12 +577,12 @@ Friend Class classHandleDatabase
     Friend Function GetDbFieldName(ByVal sTableName As String, ByVal nIndex As Integer) As String
         On Error Resume Next
         Dim Ret As String = ""
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If IsExistTable(sTableName) Then
             If con.State <> ConnectionState.Open Then
                 con.Open()
-                sd = True
+                bOpened = True
             End If
             ' WHERE FALSE returns the columns without any rows.
             Using dt As DataTable = DataTable("SELECT * FROM " & sTableName & " WHERE FALSE")
@@ -592,7 +592,7 @@ Friend Class classHandleDatabase
                     Ret = ThatsNull(dt.Columns(nIndex).Caption)
                 End If
             End Using
-            If sd Then con.Close()
+            If bOpened Then con.Close()
         End If
         If Err.Number Then Err.Clear()
         Return Ret
@@ -601,16 +601,16 @@ Friend Class classHandleDatabase
     Friend Function GetDbFieldCount(ByVal sTableName As String) As Integer
         On Error Resume Next
         Dim Ret As Integer = 0
-        Dim sd As Boolean = False
+        Dim bOpened As Boolean = False
 
         If con.State <> ConnectionState.Open Then
             con.Open()
-            sd = True
+            bOpened = True
         End If
         Using dt As DataTable = DataTable("SELECT Top 1 * FROM " & sTableName)
             Ret = dt.Columns.Count
         End Using
-        If sd Then con.Close()
+        If bOpened Then con.Close()
         If Err.Number Then Err.Clear()
         Return Ret
     End Function

@@ -28,8 +28,8 @@ Friend Class dlgFind
 		Dim lMinId As Integer
 		Dim lMaxId As Integer
 		Dim sTemp() As String
-		Dim bekitai As CellRange
-		bekitai = Nothing 'add 2018/06/18
+		Dim rngCell As CellRange
+		rngCell = Nothing 'add 2018/06/18
 		' Any error jumps to L0, so EndUpdate still runs and the grid is not left frozen.
 		On Error GoTo L0
 
@@ -76,9 +76,9 @@ Friend Class dlgFind
 							grid.Rows.Count = m + 1
 							grid.Item(m, 0) = lCode_4
 							grid.Item(m, 1) = rs.Rows(i)("Code")
-							bekitai = grid.GetCellRange(m, 2, m, 4)
-							bekitai.Data = sTemp(lCode_4)
-							bekitai.StyleNew.Font = oFont
+							rngCell = grid.GetCellRange(m, 2, m, 4)
+							rngCell.Data = sTemp(lCode_4)
+							rngCell.StyleNew.Font = oFont
 							grid.Rows(m).IsNode = True
 							grid.Rows(m).Node.Level = 1
 						End If
@@ -119,8 +119,8 @@ L0:
 		Dim rs_Src As DataTable
 		Dim rs_Dst As DataTable
 		Dim ar() As DataRow
-		Dim bekitai As CellRange
-		bekitai = Nothing 'add 2018/06/18
+		Dim rngCell As CellRange
+		rngCell = Nothing 'add 2018/06/18
         Dim CriInd As String = ""
         ' Any error jumps to L0, where the grid is unfrozen and the work tables disposed.
         On Error GoTo L0
@@ -248,10 +248,10 @@ L0:
 						grid.Rows.Count = m + 1
 						grid.Item(m, 0) = ar(pro).Item("ID")
 						grid.Item(m, 1) = ar(pro).Item("Code")
-						bekitai = grid.GetCellRange(m, 2, m, 4)
-						bekitai.Data = sItem(0) & " / " & sItem(1) & " / " & sItem(2)
-						bekitai.StyleNew.Font = oFont
-						grid.MergedRanges.Add(bekitai)
+						rngCell = grid.GetCellRange(m, 2, m, 4)
+						rngCell.Data = sItem(0) & " / " & sItem(1) & " / " & sItem(2)
+						rngCell.StyleNew.Font = oFont
+						grid.MergedRanges.Add(rngCell)
 						grid.Rows(m).IsNode = True
 						grid.Rows(m).Node.Level = 1
 					End If
@@ -286,8 +286,8 @@ L0:
 	Private Sub RowColor(ByRef lRow As Integer)
 		On Error Resume Next
 		Dim lColor As Integer
-		Dim bekitai As CellRange
-		bekitai = Nothing 'add 2018/06/18
+		Dim rngCell As CellRange
+		rngCell = Nothing 'add 2018/06/18
 		Dim vbStyle As CellStyle
 		vbStyle = Nothing 'add 2018/06/18
 		With grid
@@ -313,8 +313,8 @@ L0:
 			' Zero means keep the default colour, so black can never be applied here.
 			If lColor <> 0 Then
 				' Colours every column from Code onwards; the ID column keeps its default colour.
-				bekitai = .GetCellRange(lRow, 1, lRow, .Cols.Count - 1)
-				bekitai.StyleNew.ForeColor = System.Drawing.ColorTranslator.FromOle(lColor)
+				rngCell = .GetCellRange(lRow, 1, lRow, .Cols.Count - 1)
+				rngCell.StyleNew.ForeColor = System.Drawing.ColorTranslator.FromOle(lColor)
 			End If
 		End With
 		If Err.Number Then
@@ -337,8 +337,8 @@ L0:
 		Dim lFirstRow As Integer
 		Dim lRow As Integer
 		Dim iLast As Integer
-		Dim bekitai As CellRange
-		bekitai = Nothing 'add 2018/06/18
+		Dim rngCell As CellRange
+		rngCell = Nothing 'add 2018/06/18
 		Dim objBekitai As CellStyle
 		objBekitai = Nothing 'add 2018/06/18
 		' Nothing to search when both boxes are empty; GetFindSql would return an empty string.
@@ -437,9 +437,9 @@ L0:
                     .AddItem("", lFirstRow)
                     .Item(lFirstRow, 0) = iKind(i)
                     .Item(lFirstRow, 1) = iKind(i)
-                    bekitai = .GetCellRange(lFirstRow, 2, lFirstRow, 4)
-                    bekitai.Data = GetCriKindName(iKind(i))
-                    bekitai.StyleNew.Font = New Font(bekitai.Style.Font.Name, bekitai.Style.Font.Size, System.Drawing.FontStyle.Bold)
+                    rngCell = .GetCellRange(lFirstRow, 2, lFirstRow, 4)
+                    rngCell.Data = GetCriKindName(iKind(i))
+                    rngCell.StyleNew.Font = New Font(rngCell.Style.Font.Name, rngCell.Style.Font.Size, System.Drawing.FontStyle.Bold)
                     .Rows(lFirstRow).IsNode = True
                     .Rows(lFirstRow).Node.Level = 0
                     Select Case iKind(i)
@@ -456,8 +456,8 @@ L0:
             ' each node row, category or group, spans columns 2 to 5 at its final row index.
             For lRow = 1 To .Rows.Count - 1
                 If .Rows(lRow).IsNode Then
-                    bekitai = .GetCellRange(lRow, 2, lRow, 5)
-                    .MergedRanges.Add(bekitai)
+                    rngCell = .GetCellRange(lRow, 2, lRow, 5)
+                    .MergedRanges.Add(rngCell)
                 End If
             Next lRow
             iLast = 0
@@ -736,28 +736,28 @@ L0:
 		cmdCancel.SetBounds(cmdFind.Left, cmdFind.Top, 0, 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y)
 		lblHelp.SetBounds(8, Me.ClientRectangle.Height - lblHelp.Height, 0, 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y)
 		grid.SetBounds(8, cmdFind.Top + cmdFind.Height + 8, Me.ClientRectangle.Width - 16, Me.ClientRectangle.Height - cmdFind.Top - cmdFind.Height - lblHelp.Height - 12)
-		Dim sng As Integer
+		Dim lWidth As Integer
 		With grid
             ' Name and spec columns share the remaining width equally. A width of -1 means column
             ' 5 still has its default width, so 33 is assumed. For example, 441 − 33 − 17 = 391;
             ' halved that is 195.5, which the Integer assignment rounds to 196.
             If .Cols(5).Width = -1 Then
-                sng = grid.ClientSize.Width - 33 - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
+                lWidth = grid.ClientSize.Width - 33 - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
             Else
                 If gbStaffMode Then
-                    sng = grid.ClientSize.Width - .Cols(0).WidthDisplay - .Cols(1).WidthDisplay - .Cols(5).WidthDisplay - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
+                    lWidth = grid.ClientSize.Width - .Cols(0).WidthDisplay - .Cols(1).WidthDisplay - .Cols(5).WidthDisplay - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
                 Else
-                    sng = grid.ClientSize.Width - .Cols(5).WidthDisplay - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
+                    lWidth = grid.ClientSize.Width - .Cols(5).WidthDisplay - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
                 End If
             End If
-            If sng > 0 Then
-                sng = sng / 2
+            If lWidth > 0 Then
+                lWidth = lWidth / 2
             Else
                 ' A non-positive remainder falls back to 100 per column.
-                sng = 100
+                lWidth = 100
             End If
-            .Cols(2).Width = sng
-            .Cols(4).Width = sng
+            .Cols(2).Width = lWidth
+            .Cols(4).Width = lWidth
         End With
 		If Err.Number <> 0 Then
 			Err.Clear()
@@ -822,8 +822,8 @@ L0:
         Dim vItem(2) As String
         Dim sItem(2) As String
         Dim sBase As String
-        Dim bekitai As CellRange
-        bekitai = Nothing 'add 2018/06/18
+        Dim rngCell As CellRange
+        rngCell = Nothing 'add 2018/06/18
         Dim sSql As String = ""
         ' Any error jumps to L0, so EndUpdate still runs.
         On Error GoTo L0
@@ -869,9 +869,9 @@ L0:
 	                        ' at the semicolon.
 	                        grid.Item(m, 0) = ThatsNull(rs.Rows(i).Item("県ID")) & ";" & ThatsNull(rs.Rows(i).Item("種別ID"))
 	                        grid.Item(m, 1) = ""
-	                        bekitai = grid.GetCellRange(m, 2, m, 4)
-	                        bekitai.Data = sBase
-	                        bekitai.StyleNew.Font = oFont
+	                        rngCell = grid.GetCellRange(m, 2, m, 4)
+	                        rngCell.Data = sBase
+	                        rngCell.StyleNew.Font = oFont
 	                        grid.Rows(m).IsNode = True
 	                        grid.Rows(m).Node.Level = 1
 	                        sItem(0) = ThatsNull(rs.Rows(i).Item("IND1"))

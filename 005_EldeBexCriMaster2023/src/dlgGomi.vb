@@ -431,7 +431,7 @@ Friend Class dlgGomi
 
         Dim nRow As Integer, nKind As Integer, sSQL As String
         Dim sCou As String
-        Dim STB As String
+        Dim sTable As String
         Dim sTab As String
         Dim lngIDX As String, sCode As String
         Dim sStrt As String, sEND As String
@@ -459,11 +459,11 @@ Friend Class dlgGomi
                             '木造・上   なら、Woodyへ戻す,ダブりなら新しいコード 2020.06.02
 
                             If sCou.Length = 15 Then
-                                STB = "Woody_KB"
+                                sTable = "Woody_KB"
                             Else
-                                STB = "Woody"
+                                sTable = "Woody"
                             End If
-                            sSQL = "SELECT Code FROM " & STB & " WHERE Code='" & Replace(sCou, "'", "''") & "';"
+                            sSQL = "SELECT Code FROM " & sTable & " WHERE Code='" & Replace(sCou, "'", "''") & "';"
                             Using cou = gclsDbCri.DataTable(sSQL)
                                 If cou IsNot Nothing AndAlso cou.Rows.Count > 0 Then
                                     ' CriMasterにすでに同一Codeが存在したら、新しいコードにする
@@ -476,7 +476,7 @@ Friend Class dlgGomi
                             If Len(sTab) > 0 Then
                                 ' とにかく追加してから
                                 Err.Clear()
-                                gclsDbCri.Execute("INSERT INTO " & STB & "(Code,HC,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
+                                gclsDbCri.Execute("INSERT INTO " & sTable & "(Code,HC,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
                                                   "Price6,Price7,Price8,Price9,Price10,Extra1,Extra2,PriceDay) VALUES(" &
                                                   AddSingleQuote(sTab) & "," & ToNullString(.Item(nRow, 2)) & "," & AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &
                                                   ToNullString(.Item(nRow, 6)) & "," & ToNullString(.Item(nRow, 7)) & "," & ToNullString(.Item(nRow, 8)) & "," & ToNullString(.Item(nRow, 9)) & "," & ToNullString(.Item(nRow, 10)) & "," &
@@ -494,12 +494,12 @@ Friend Class dlgGomi
                             ' Millのデータの場合 戻すが、ここも新しいコードが必要 2020.06.02
                             Dim sChangeCode As String
                             If sCou.Length = 15 Then
-                                STB = "Cri_KB"
+                                sTable = "Cri_KB"
                             Else
-                                STB = "Cri"
+                                sTable = "Cri"
                             End If
 
-                            sSQL = "SELECT Code FROM " & STB & " WHERE Code='" & Replace(sCou, "'", "''") & "';"
+                            sSQL = "SELECT Code FROM " & sTable & " WHERE Code='" & Replace(sCou, "'", "''") & "';"
                             Using cou = gclsDbCri.DataTable(sSQL)
                                 If cou IsNot Nothing AndAlso cou.Rows.Count > 0 Then
                                     ' CriMasterにすでに同一Codeが存在したら、新しいコードにする
@@ -518,7 +518,7 @@ Friend Class dlgGomi
                                 ' to ChangeCode.
                                 sChangeCode = ThatsNull(.Item(nRow, 18))
                                 Err.Clear()
-                                gclsDbCri.Execute("INSERT INTO " & STB & "(Code,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
+                                gclsDbCri.Execute("INSERT INTO " & sTable & "(Code,cName,cStand,cUnit,Price1,Price2,Price3,Price4,Price5," &
                                                   "Price6,Price7,Price8,Price9,Price10,[Index],ChangeCode,PriceDay) VALUES(" &
                                                   AddSingleQuote(sTab) & "," &
                                                   AddSingleQuote(.Item(nRow, 3)) & "," & AddSingleQuote(.Item(nRow, 4)) & "," & AddSingleQuote(.Item(nRow, 5)) & "," &

@@ -66,7 +66,7 @@ Partial Friend Class formTop
         End If
 
     End Sub
-    Private Sub gridGroup0_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles gridGroup0.DragEnter, gridGroup1.DragEnter, gridGroup2.DragEnter, gridGroup3.DragEnter
+    Private Sub gridGroup_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles gridGroup0.DragEnter, gridGroup1.DragEnter, gridGroup2.DragEnter, gridGroup3.DragEnter
         On Error Resume Next
 
         Dim lngGridIndex As Integer
@@ -249,7 +249,7 @@ Partial Friend Class formTop
 
     End Sub
 
-    Private Sub gridGroup1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles gridGroup1.MouseMove, gridGroup2.MouseMove, gridGroup3.MouseMove
+    Private Sub gridGroup_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles gridGroup1.MouseMove, gridGroup2.MouseMove, gridGroup3.MouseMove
         On Error Resume Next
 
         Dim lngGridIndex As Integer

@@ -22,7 +22,7 @@ Partial Friend Class formTop
         Dim gridGroup(3) As C1.Win.C1FlexGrid.C1FlexGrid
 
         Dim intCnt As Integer
-        Dim t As String
+        Dim strSQL As String
 
         'コードの割り当て
         Select Case sender.GetHashCode
@@ -75,8 +75,8 @@ Partial Friend Class formTop
                 ' This is the default when the query returns no rows, because the loop then never
                 ' runs and intCnt stays 0.
                 intParentID = intStrIndex + intCnt * 10000
-                t = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & " AND ([ID] MOD 10000=1);"
-                Using rs As DataTable = gclsDbCri.DataTable(t)
+                strSQL = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & " AND ([ID] MOD 10000=1);"
+                Using rs As DataTable = gclsDbCri.DataTable(strSQL)
                     If Not rs Is Nothing AndAlso rs.Rows.Count > 0 Then
                         For intCnt = 0 To 999
                             Dim aryRows() As DataRow = rs.Select("ID=" & intStrIndex + intCnt * 10000)
@@ -103,8 +103,8 @@ Partial Friend Class formTop
                 strOrderCode(1) = "-"
                 strOrderCode(2) = "-"
 
-                t = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & " AND ([ID] MOD 100=1);"
-                Using rs As DataTable = gclsDbCri.DataTable(t)
+                strSQL = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & " AND ([ID] MOD 100=1);"
+                Using rs As DataTable = gclsDbCri.DataTable(strSQL)
                     If Not rs Is Nothing AndAlso rs.Rows.Count > 0 Then
                         For intCnt = 0 To 99
                             Dim aryRows() As DataRow = rs.Select("ID=" & intStrIndex + intCnt * 100)
@@ -120,17 +120,17 @@ Partial Friend Class formTop
                     Exit Sub
                 End If
 
-                t = "SELECT [ID],BigIndex FROM Cri_Ind WHERE [ID] = " & intParentOldID & ";"
-                Using rs As DataTable = gclsDbCri.DataTable(t)
+                strSQL = "SELECT [ID],BigIndex FROM Cri_Ind WHERE [ID] = " & intParentOldID & ";"
+                Using rs As DataTable = gclsDbCri.DataTable(strSQL)
                     If Not rs Is Nothing AndAlso rs.Rows.Count > 0 Then
                         ' The major heading label moves from the selected entry to the new one.
                         ' The selected entry's label is cleared before the new row is written.
                         If Len(ThatsNull(rs.Rows(0)("BigIndex"))) > 0 Then
                             '大目次クリア
                             strOrderCode(0) = ThatsNull(rs.Rows(0)("BigIndex"))
-                            t = "UPDATE Cri_Ind SET BigIndex='' "
-                            t = t & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
-                            gclsDbCri.Execute(t)
+                            strSQL = "UPDATE Cri_Ind SET BigIndex='' "
+                            strSQL = strSQL & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
+                            gclsDbCri.Execute(strSQL)
                         End If
                     End If
                 End Using
@@ -144,8 +144,8 @@ Partial Friend Class formTop
                 strOrderCode(1) = ""
                 strOrderCode(2) = "-"
 
-                t = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & ";"
-                Using rs As DataTable = gclsDbCri.DataTable(t)
+                strSQL = "SELECT [ID] FROM Cri_Ind WHERE [ID] BETWEEN " & intStrIndex & " AND " & intEndIndex & ";"
+                Using rs As DataTable = gclsDbCri.DataTable(strSQL)
                     If Not rs Is Nothing AndAlso rs.Rows.Count > 0 Then
                         For intCnt = 0 To 98
                             Dim aryRows() As DataRow = rs.Select("ID=" & intStrIndex + intCnt)
@@ -161,24 +161,24 @@ Partial Friend Class formTop
                     Exit Sub
                 End If
 
-                t = "SELECT [ID],BigIndex,MdlIndex FROM Cri_Ind WHERE [ID] = " & intParentOldID & ";"
-                Using rs As DataTable = gclsDbCri.DataTable(t)
+                strSQL = "SELECT [ID],BigIndex,MdlIndex FROM Cri_Ind WHERE [ID] = " & intParentOldID & ";"
+                Using rs As DataTable = gclsDbCri.DataTable(strSQL)
                     If Not rs Is Nothing AndAlso rs.Rows.Count > 0 Then
                         ' Both ancestor labels move to the new entry, and the selected entry keeps
                         ' neither.
                         If Len(ThatsNull(rs.Rows(0)("BigIndex"))) > 0 Then
                             '大目次クリア
                             strOrderCode(0) = ThatsNull(rs.Rows(0)("BigIndex"))
-                            t = "UPDATE Cri_Ind SET BigIndex='' "
-                            t = t & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
-                            gclsDbCri.Execute(t)
+                            strSQL = "UPDATE Cri_Ind SET BigIndex='' "
+                            strSQL = strSQL & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
+                            gclsDbCri.Execute(strSQL)
                         End If
                         If Len(ThatsNull(rs.Rows(0)("MdlIndex"))) > 0 Then
                             '中目次クリア
                             strOrderCode(1) = ThatsNull(rs.Rows(0)("MdlIndex"))
-                            t = "UPDATE Cri_Ind SET MdlIndex='' "
-                            t = t & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
-                            gclsDbCri.Execute(t)
+                            strSQL = "UPDATE Cri_Ind SET MdlIndex='' "
+                            strSQL = strSQL & "WHERE [ID]=" & ThatsNull(rs.Rows(0)("ID"))
+                            gclsDbCri.Execute(strSQL)
                         End If
                     End If
                 End Using

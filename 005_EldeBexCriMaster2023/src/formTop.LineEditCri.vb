@@ -29,14 +29,14 @@ Partial Friend Class formTop
                     Next i
                 Case genumCriKind.ePack
                     dlg.CriKind = 3
-                    Dim A As String = ""
+                    Dim sTikuName As String = ""
                     For i = 1 To 3
                         dlg.Item(i - 1) = ThatsNull(gridList.Item(Row, "Price" & i))
                         ' Row 0 holds the Price column headers, so TikuName gets the three
                         ' captions joined with a trailing ";" each, e.g. "A;B;C;".
-                        A = A & ThatsNull(gridList.Item(0, "Price" & i)) & ";"
+                        sTikuName = sTikuName & ThatsNull(gridList.Item(0, "Price" & i)) & ";"
                     Next
-                    dlg.TikuName = A
+                    dlg.TikuName = sTikuName
                 Case genumCriKind.eSizaiKensetu
                     dlg.CriKind = 4
                     For i = 1 To 10

@@ -4,7 +4,7 @@ Imports LpHandleDao
 Partial Friend Class formTop
     Inherits System.Windows.Forms.Form
 
-    Private f As Integer
+    Private mlImeGridIndex As Integer
 
     Private Sub gridList_ValidateEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.ValidateEditEventArgs) Handles gridList.ValidateEdit
         ' A runtime error skips only the failing statement. It is shown at the end in staff mode
@@ -269,14 +269,14 @@ Partial Friend Class formTop
 
         Me.Cursor = Cursors.WaitCursor
 
-        ' f holds the lowest group index above 0 that raised this event since it was last set to
-        ' 3; 0 means not yet set. Events from grids 2 then 1 leave f = 1.
-        If f = 0 Then
-            f = 3
+        ' mlImeGridIndex holds the lowest group index above 0 that raised this event since it was
+        ' last set to 3; 0 means not yet set. Events from grids 2 then 1 leave mlImeGridIndex = 1.
+        If mlImeGridIndex = 0 Then
+            mlImeGridIndex = 3
         End If
 
-        If f > iSender And iSender > 0 Then
-            f = iSender
+        If mlImeGridIndex > iSender And iSender > 0 Then
+            mlImeGridIndex = iSender
         End If
 
         '-----------------------------------------------------------------------------------------------
@@ -402,8 +402,8 @@ Partial Friend Class formTop
                 End Select
                 If geCriKind = genumCriKind.eUser Then
                     '2012/1/12 カーソルのらく方向による日本語入力制御を使いたいので処理追加）
-                    gridGroups(f).ImeMode = ImeMode.On
-                    f = 3
+                    gridGroups(mlImeGridIndex).ImeMode = ImeMode.On
+                    mlImeGridIndex = 3
                 End If
         End Select
 
