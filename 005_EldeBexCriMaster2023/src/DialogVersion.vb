@@ -21,7 +21,7 @@ Friend Class DialogVersion
 
         End Select
 
-        LabelName3.Text = "Copyright (C) 1994-" & 2023 & " ㈱サンプル企画"
+        LabelName3.Text = "Copyright (C) 1994-" & gnYear & " ㈱サンプル企画"
 
         ' Load errors never stop the dialog; staff mode shows one.
         If Err.Number Then

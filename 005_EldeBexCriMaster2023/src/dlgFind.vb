@@ -299,14 +299,14 @@ L0:
 					lColor = 0
 				Case 11
 					If InStr(ThatsNull(.Item(lRow, 4)), "⇒") > 0 Then
-						lColor = &H808080
+						lColor = glColorArrow
 					Else
-						lColor = &H800000
+						lColor = glColorLand
 					End If
 				Case 12
 					lColor = glColorUser
 				Case 14
-					lColor = &H6000
+					lColor = glColorKen
 				Case Else
 					lColor = &H808080
 			End Select

@@ -187,14 +187,14 @@ Friend Class dlgGomi
                                         lColor = 0 ' 色はそのままに
                                     Case 11
                                         If InStr(ThatsNull(.Item(nRow, 4)), "⇒") > 0 Then
-                                            lColor = 8421504 ' 変更・・・単価表に登録されたCodeを規格に含む
+                                            lColor = glColorArrow ' 変更・・・単価表に登録されたCodeを規格に含む
                                         Else
-                                            lColor = 8388608 ' 単価表に登録された
+                                            lColor = glColorLand ' 単価表に登録された
                                         End If
                                     Case 12
                                         lColor = glColorUser ' 空色・・・自分で作った単価
                                     Case 14
-                                        lColor = 24576 ' 寸法計算可能な単価
+                                        lColor = glColorKen ' 寸法計算可能な単価
                                     Case Else
                                         lColor = 8421504  ' 灰色・・・単価表の単価
                                 End Select

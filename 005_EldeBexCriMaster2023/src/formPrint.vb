@@ -555,14 +555,14 @@ Friend Class formPrint
                                     Case 11
                                         '⇒があるかないか
                                         If InStr(ThatsNull(dt.Rows(j).Item(3)), "⇒") > 0 Then
-                                            txtColor = Drawing.ColorTranslator.FromOle(&H808080)
+                                            txtColor = Drawing.ColorTranslator.FromOle(glColorArrow)
                                         Else
-                                            txtColor = Drawing.ColorTranslator.FromOle(&H800000)
+                                            txtColor = Drawing.ColorTranslator.FromOle(glColorLand)
                                         End If
                                     Case 12
                                         txtColor = Drawing.ColorTranslator.FromOle(glColorUser)
                                     Case 14
-                                        txtColor = Drawing.ColorTranslator.FromOle(24576)
+                                        txtColor = Drawing.ColorTranslator.FromOle(glColorKen)
                                 End Select
                                 For c = 0 To rt.Cols.Count - 1
                                     rt.Cells(k, c).Style.TextColor = txtColor
@@ -869,14 +869,14 @@ Friend Class formPrint
                                         Case 11
                                             '⇒があるかないか
                                             If InStr(ThatsNull(dt.Rows(j).Item(3)), "⇒") > 0 Then
-                                                txtColor = Drawing.ColorTranslator.FromOle(&H808080)
+                                                txtColor = Drawing.ColorTranslator.FromOle(glColorArrow)
                                             Else
-                                                txtColor = Drawing.ColorTranslator.FromOle(&H800000)
+                                                txtColor = Drawing.ColorTranslator.FromOle(glColorLand)
                                             End If
                                         Case 12
                                             txtColor = Drawing.ColorTranslator.FromOle(glColorUser)
                                         Case 14
-                                            txtColor = Drawing.ColorTranslator.FromOle(24576)
+                                            txtColor = Drawing.ColorTranslator.FromOle(glColorKen)
                                     End Select
                                     For c = 0 To rt.Cols.Count - 1
                                         rt.Cells(k, c).Style.TextColor = txtColor

@@ -337,7 +337,7 @@ FindCode_ERR:
             With gridGroup0
                 For rRow = .Rows.Fixed To .Rows.Count - 1
                     ' Only the gridGroup0 row whose UserData is 128 is accepted.
-                    If ThatsNullInt(.Rows(rRow).UserData) = 128 Then
+                    If ThatsNullInt(.Rows(rRow).UserData) = genumCriKind.ePref Then
                         gridGroup_AfterRowColChange(gridGroup0, _
                                 New C1.Win.C1FlexGrid.RangeEventArgs(gridGroup0.GetCellRange(0, 0), gridGroup0.GetCellRange(rRow, 1)))
                         gridGroup0.ShowCell(rRow, 1)
@@ -439,20 +439,20 @@ FindCode_ERR:
                             sCode = ThatsNull(.Item(i, "Code"))
                             If Len(sCode) <> 14 Then
                                 If nRow Mod 2 = 0 Then
-                                    SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, &HF8E4D8)
+                                    SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, glGridColorAltenate)
                                 Else
                                     SetGridBackColor(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, .Styles.Normal.BackColor)
                                 End If
                             Else
                                 If nRow Mod 2 = 0 Then
-                                    SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, &HF8E4D8)
+                                    SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, glGridColorAltenate)
                                 Else
                                     SetGridBackColor(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, .Styles.Normal.BackColor)
                                 End If
                                 ' Only 14-character codes accepted by IsWood get the HC cell
                                 ' highlight.
                                 If IsWood(sCode) Then
-                                    SetGridBackColorOLE(gridList, i, .Cols("HC").Index, &HC0FFFF)
+                                    SetGridBackColorOLE(gridList, i, .Cols("HC").Index, glGridColorNotEditable)
                                 End If
                             End If
                         End If
@@ -462,7 +462,7 @@ FindCode_ERR:
                         If .Rows(i).Visible Then
                             nRow = nRow + 1
                             If nRow Mod 2 = 0 Then
-                                SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, &HF8E4D8)
+                                SetGridBackColorOLE(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, glGridColorAltenate)
                             Else
                                 SetGridBackColor(gridList, i, .Cols.Fixed, i, .Cols.Count - 1, .Styles.Normal.BackColor)
                             End If
@@ -506,16 +506,16 @@ GridRowNumber_ERR:
                 Case 11
                     If InStr(ThatsNull(.Item(lRow, "cStand")), "⇒") > 0 Then
                         '使用中
-                        SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, &H808080)
+                        SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, glColorArrow)
                     Else
                         '普通の色に戻す
-                        SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, &H800000)
+                        SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, glColorLand)
                     End If
                 Case 12
                     SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, glColorUser)
                 Case 14
                     '14は特別
-                    SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, &H6000) '濃緑
+                    SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, glColorKen) '濃緑
                 Case Else
                     SetGridForeColorOLE(gridList, lRow, .Cols.Fixed, lRow, .Cols.Count - 1, &H808080)
             End Select

@@ -105,7 +105,7 @@ Partial Friend Class formTop
                 ' Hidden or zero-height rows are never editable.
                 If Not .Rows(e.NewRange.r1).Visible Or .Rows(e.NewRange.r1).Height = 0 Then
                     .AllowEditing = False
-                ElseIf System.Drawing.ColorTranslator.ToOle(.GetCellRange(e.NewRange.r1, e.NewRange.c1).StyleDisplay.BackColor) = &HC0FFFF Then
+                ElseIf System.Drawing.ColorTranslator.ToOle(.GetCellRange(e.NewRange.r1, e.NewRange.c1).StyleDisplay.BackColor) = glGridColorNotEditable Then
                     .AllowEditing = False
                 Else
                     .AllowEditing = True
