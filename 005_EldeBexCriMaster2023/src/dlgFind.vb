@@ -288,8 +288,6 @@ L0:
 		Dim lColor As Integer
 		Dim rngCell As CellRange
 		rngCell = Nothing 'add 2018/06/18
-		Dim vbStyle As CellStyle
-		vbStyle = Nothing 'add 2018/06/18
 		With grid
 			' Colour depends on code length. Values are OLE colours in BGR order: &H800000 is dark
 			' blue, &H6000 dark green, &H808080 grey. Codes of length 10 or 15 keep the default,

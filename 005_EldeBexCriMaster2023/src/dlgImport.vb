@@ -31,8 +31,8 @@ Partial Friend Class dlgImport
         On Error Resume Next
 
         hlp.HelpNamespace = gsAppPath & "Help\EditCri.chm"
-        hlp.SetHelpNavigator(CType(Me, Control), HelpNavigator.TopicId)
-        hlp.SetHelpKeyword(CType(Me, Control), ThatsNullNum(genumHelpId.eImport).ToString)
+        hlp.SetHelpNavigator(Me, HelpNavigator.TopicId)
+        hlp.SetHelpKeyword(Me, ThatsNullNum(genumHelpId.eImport).ToString)
 
         lblInfo.Text = ""
         lblInfo.Refresh()
@@ -49,13 +49,13 @@ Partial Friend Class dlgImport
         End If
 
         lblPathSource.Text = msPathSource
-        ToolTip1.SetToolTip(CType(lblPathSource, Control), msPathSource)
+        ToolTip1.SetToolTip(lblPathSource, msPathSource)
         GetTikuName(msPathSource)
 
         SetComboListCriKind()
 
         lblPathTarget.Text = gclsDbCri.ConnectionPath
-        ToolTip1.SetToolTip(CType(lblPathTarget, Control), gclsDbCri.ConnectionPath)
+        ToolTip1.SetToolTip(lblPathTarget, gclsDbCri.ConnectionPath)
 
         If Err.Number Then Err.Clear()
     End Sub
@@ -79,7 +79,7 @@ Partial Friend Class dlgImport
             If .ShowDialog() = DialogResult.OK Then
                 msPathSource = .FileName
                 lblPathSource.Text = msPathSource
-                ToolTip1.SetToolTip(CType(lblPathSource, Control), msPathSource)
+                ToolTip1.SetToolTip(lblPathSource, msPathSource)
                 GetTikuName(msPathSource)
                 SetComboListCriKind()
             End If

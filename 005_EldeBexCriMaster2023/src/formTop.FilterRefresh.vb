@@ -272,7 +272,6 @@ NextLine:
         Dim ii As Integer
         With gridList
             Dim k As Integer
-            Dim arz As Integer
             Dim ri As Integer
             Dim sql As String
 
@@ -338,7 +337,6 @@ NextLine:
 
                 Using dt As DataTable = gclsDbCri.DataTable(sql)
                     If dt IsNot Nothing AndAlso 0 < dt.Rows.Count Then
-                        arz = 0
                         ' One extra empty row follows the data. Loops that stop at Rows.Count - 2
                         ' skip it.
                         .Rows.Count = .Rows.Fixed + dt.Rows.Count + 1

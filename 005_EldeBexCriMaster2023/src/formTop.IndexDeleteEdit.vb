@@ -259,44 +259,44 @@ Partial Friend Class formTop
             ' The selected row and scroll position of each grid are saved, because rebuilding from
             ' gridGroup0 resets them.
             For I As Integer = 1 To 3
-                nRow_(I - 1) = CType(C1F(I), C1.Win.C1FlexGrid.C1FlexGrid).Row
-                nTopRow_(I - 1) = CType(C1F(I), C1.Win.C1FlexGrid.C1FlexGrid).TopRow
+                nRow_(I - 1) = C1F(I).Row
+                nTopRow_(I - 1) = C1F(I).TopRow
             Next
 
             gridGroup_AfterRowColChange(C1F(0), New C1.Win.C1FlexGrid.RangeEventArgs(C1F(0).GetCellRange(0, 0), C1F(0).GetCellRange(gridGroup0.Row, 1)))
 
             For I As Integer = 1 To 3
                 ' A saved row is restored only if it still exists after the delete.
-                If CType(C1F(I), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count > nRow_(I - 1) Then
-                    CType(C1F(I), C1.Win.C1FlexGrid.C1FlexGrid).Row = nRow_(I - 1)
+                If C1F(I).Rows.Count > nRow_(I - 1) Then
+                    C1F(I).Row = nRow_(I - 1)
                 End If
             Next
 
             If bMsgDispd = False Then
                 ' Reloading the parent level refills the grid the entry was deleted from.
-                If CType(C1F(nLevel - 1), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count > CType(C1F(nLevel - 1), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Fixed Then
-                    gridGroup_AfterRowColChange(C1F(nLevel - 1), New C1.Win.C1FlexGrid.RangeEventArgs(C1F(nLevel - 1).GetCellRange(0, 0), C1F(nLevel - 1).GetCellRange(CType(C1F(nLevel - 1), C1.Win.C1FlexGrid.C1FlexGrid).Row, 1)))
+                If C1F(nLevel - 1).Rows.Count > C1F(nLevel - 1).Rows.Fixed Then
+                    gridGroup_AfterRowColChange(C1F(nLevel - 1), New C1.Win.C1FlexGrid.RangeEventArgs(C1F(nLevel - 1).GetCellRange(0, 0), C1F(nLevel - 1).GetCellRange(C1F(nLevel - 1).Row, 1)))
                 End If
 
-                If CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count > CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Fixed Then
+                If C1F(nLevel).Rows.Count > C1F(nLevel).Rows.Fixed Then
                     ' The selection stays at the deleted row's position, or moves to the last row
                     ' when that position is now past the end.
-                    If CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count - 1 >= nRow Then
-                        CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Row = nRow
+                    If C1F(nLevel).Rows.Count - 1 >= nRow Then
+                        C1F(nLevel).Row = nRow
                     Else
-                        CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Row = CType(C1F(nLevel), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count - 1
+                        C1F(nLevel).Row = C1F(nLevel).Rows.Count - 1
                     End If
                 End If
             Else
                 ' The parent category was removed too, so the refresh starts from the grandparent
                 ' grid.
-                gridGroup_AfterRowColChange(C1F(nLevel - 2), New C1.Win.C1FlexGrid.RangeEventArgs(C1F(nLevel - 2).GetCellRange(0, 0), C1F(nLevel - 2).GetCellRange(CType(C1F(nLevel - 2), C1.Win.C1FlexGrid.C1FlexGrid).Row, 1)))
+                gridGroup_AfterRowColChange(C1F(nLevel - 2), New C1.Win.C1FlexGrid.RangeEventArgs(C1F(nLevel - 2).GetCellRange(0, 0), C1F(nLevel - 2).GetCellRange(C1F(nLevel - 2).Row, 1)))
             End If
 
             For I As Integer = 1 To 3
                 ' Scroll positions are restored last, after the row changes that may have scrolled
                 ' the grids.
-                CType(C1F(I), C1.Win.C1FlexGrid.C1FlexGrid).TopRow = nTopRow_(I - 1)
+                C1F(I).TopRow = nTopRow_(I - 1)
             Next
         End If
 

@@ -610,9 +610,9 @@ exit_Sub:
         If lIndex = 3 Then
             ' The path comes from the current row of gridGroup3, not from e.Row. An empty UserData
             ' opens no dialog.
-            If Len(CType(gridGroup3.Rows(gridGroup3.Row), C1.Win.C1FlexGrid.Row).UserData) > 0 Then
+            If Len(gridGroup3.Rows(gridGroup3.Row).UserData) > 0 Then
                 Using dlgInfoKen As New dlgInfoKen
-                    dlgInfoKen.SetPath(ThatsNull(CType(gridGroup3.Rows(gridGroup3.Row), C1.Win.C1FlexGrid.Row).UserData))
+                    dlgInfoKen.SetPath(ThatsNull(gridGroup3.Rows(gridGroup3.Row).UserData))
                     dlgInfoKen.ShowDialog()
                     dlgInfoKen.Dispose()
                 End Using
