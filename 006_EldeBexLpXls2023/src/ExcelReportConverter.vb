@@ -331,7 +331,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(.Item(lHPos + 2, 1).Text) '数量
 
                 'B 預備項目
-                sItemArr(35) = Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                sItemArr(35) = Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sMoji = ThatsNull(.Item(lHPos + 2, 5).Text)
@@ -525,7 +525,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(Trim(.Item(lHPos + 2, 1).Text)) '数量
 
                 sItemArr(35) =
-                    Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                    Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sBuff = ThatsNull(.Item(lHPos + 2, 5).Text)
@@ -698,7 +698,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(Trim(.Item(lHPos + 2, 1).Text)) '数量
 
                 sItemArr(35) =
-                    Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                    Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sBuff = ThatsNull(.Item(lHPos + 2, 5).Text)

@@ -658,7 +658,7 @@ Public Class XlsToMdbConverter2
                             sData(34) = ThatsNull(CInt(eReport))
                             sData(33) = ThatsNull(nUserCode)
                             Call SaveDBLineData(eReport, nReportNo, 0, nPage, sData)
-                            sLastUserCode = CStr(sData(33))
+                            sLastUserCode = sData(33)
                         End If
                     End If
                     i = i + 1

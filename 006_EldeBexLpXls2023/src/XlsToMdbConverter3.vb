@@ -43,8 +43,8 @@ Public Class XlsToMdbConverter3
         On Error Resume Next
 
         'ブック名
-        ReDim sFileNames(CInt(0))
-        sFileNames(CInt(0)) = ""
+        ReDim sFileNames(0)
+        sFileNames(0) = ""
 
         If Err.Number <> 0 Then Call Err.Clear()
     End Sub
@@ -63,8 +63,8 @@ Public Class XlsToMdbConverter3
         On Error Resume Next
 
         'シート名
-        ReDim sSheetNames(CInt(0))
-        sSheetNames(CInt(0)) = "*"
+        ReDim sSheetNames(0)
+        sSheetNames(0) = "*"
 
         If Err.Number <> 0 Then Call Err.Clear()
     End Sub
@@ -180,11 +180,11 @@ Public Class XlsToMdbConverter3
 
         ' The progress range is one equal slice per call, taken in call order. With 3 sheets the
         ' slice is Int(100 / 3) = 33, so the calls cover 0-33, 33-66 and 66-100.
-        lMsgStart = Int(100 / xlsBook.Sheets.Count) * CInt(mlCalcSheetCount)
+        lMsgStart = Int(100 / xlsBook.Sheets.Count) * mlCalcSheetCount
         If mlCalcSheetCount + 1 = xlsBook.Sheets.Count Then
             lMsgEnd = 100
         Else
-            lMsgEnd = Int(100 / xlsBook.Sheets.Count) * CInt(mlCalcSheetCount + 1)
+            lMsgEnd = Int(100 / xlsBook.Sheets.Count) * (mlCalcSheetCount + 1)
         End If
         ' The counter is only reset by the constructor, so it carries over if the same instance
         ' reads a second book.
@@ -267,7 +267,7 @@ Public Class XlsToMdbConverter3
                 If InStr(.Item(lRowPos + 3, 1).Text, "直接工事費計") > 0 Then Exit Do
 
                 'マルチデータ初期化
-                Call Array.Clear(vData, CInt(0), vData.Length)
+                Call Array.Clear(vData, 0, vData.Length)
 
                 vData(18) = "0"
                 vData(19) = "0"
@@ -488,7 +488,7 @@ Public Class XlsToMdbConverter3
                     Call gclsXls.RaiseEventProgress(sMsg1, sMsg2, Int(lRowPos / lRowCount * (lMsgEnd - lMsgStart)) + lMsgStart)
 
                     'マルチデータ初期化
-                    Call Array.Clear(vData, CInt(0), vData.Length)
+                    Call Array.Clear(vData, 0, vData.Length)
 
                     ' Array.Clear leaves every slot Nothing, which VB compares equal to "". The
                     ' numeric slots are reset to "0" so they never go out empty.
@@ -541,7 +541,7 @@ Public Class XlsToMdbConverter3
                 End If
 
                 'マルチデータ初期化
-                Call Array.Clear(vData, CInt(0), vData.Length)
+                Call Array.Clear(vData, 0, vData.Length)
 
                 vData(18) = "0"
                 vData(19) = "0"
@@ -707,7 +707,7 @@ Public Class XlsToMdbConverter3
                     Call gclsXls.RaiseEventProgress(sMsg1, sMsg2, Int(lRowPos / lRowCount * (lMsgEnd - lMsgStart)) + lMsgStart)
 
                     'マルチデータ初期化
-                    Call Array.Clear(vData, CInt(0), vData.Length)
+                    Call Array.Clear(vData, 0, vData.Length)
 
                     vData(18) = "0"
                     vData(19) = "0"
@@ -755,7 +755,7 @@ Public Class XlsToMdbConverter3
                 End If
 
                 'マルチデータ初期化
-                Call Array.Clear(vData, CInt(0), vData.Length)
+                Call Array.Clear(vData, 0, vData.Length)
 
                 vData(18) = "0"
                 vData(19) = "0"
