@@ -111,10 +111,10 @@ Public Class EstimateSheetImporter
         On Error Resume Next
 
 
-        '----- きっかけNo.148 特殊文字制御対応(㎡):Start -----
+        '----- 特殊文字制御対応(㎡):Start -----
         ReplaceNotReadUnicode(xlsBook.Sheets(sSheetName), 13221, "m3")
         ReplaceNotReadUnicode(xlsBook.Sheets(sSheetName), 8467, "L")
-        '----- きっかけNo.148 特殊文字制御対応(㎡):  End  -----
+        '----- 特殊文字制御対応(㎡):  End  -----
 
 
         Dim Num As Integer = Int(100 / xlsBook.Sheets.Count) * mlCalcSheetCount

@@ -499,7 +499,7 @@ Public Class PdfStreamExporter
                         sCols(25) = sCols(25) & vbCrLf & .Item(lSheetRow + 2, 2).Text
                     End If
                 End If
-                '471全桁入力に対応
+                '全桁入力に対応
                 sCols(26) = ModuleProc.DeleteDoubleSpace(.Item(lSheetRow + 3, 28).Text)
                 If Len(sCols(26)) = 0 Then
                     sCols(26) = "　"
@@ -714,7 +714,7 @@ Public Class PdfStreamExporter
                         End If
                     End If
 
-                    '471全桁入力に対応
+                    '全桁入力に対応
                     sCols(26) = ModuleProc.DeleteDoubleSpace(.Item(lSheetRow + 1, 25).Text)
                     If Len(sCols(26)) = 0 Then
                         sCols(26) = "　"

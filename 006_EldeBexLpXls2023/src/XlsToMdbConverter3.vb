@@ -455,7 +455,7 @@ Public Class XlsToMdbConverter3
             ' -1 is taken as no numbered breakdown yet, so the first header gets number 1.
             If lSameYakouCount = -1 Then lSameYakouCount = 0
 
-            '2010.09.17 該当シートにおいて内訳書出力がない 場合 ※No.779：1本目
+            '2010.09.17 該当シートにおいて内訳書出力がない 場合
             Do While lRowPos < lRowCount - 1
                 '計行判定
                 If Replace(.Item(lRowPos + 3, 0).Text, " ", "") = "計" Then
@@ -679,7 +679,7 @@ Public Class XlsToMdbConverter3
 
             Do While lRowPos < lRowCount - 1
                 '計行判定
-                '2010.09.17 該当シートにおいて単価表出力がない 場合 ※No.779：1本目
+                '2010.09.17 該当シートにおいて単価表出力がない 場合
                 If Replace(.Item(lRowPos + 3, 0).Text, " ", "") = "計" Or Replace(.Item(lRowPos + 3, 0).Text, " ", "") = "諸雑費" Then
 
                     '単価表判定
