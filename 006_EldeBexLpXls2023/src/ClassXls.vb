@@ -194,7 +194,7 @@ Public Class ClassXls
                 ctlXls = New MainCostSheetConverter
             Case Else
                 Call ShowError()
-                lRet = 999
+                lRet = glUNDEFINEERRNO
                 ctlXls = Nothing
         End Select
         If lRet = 0 Then
@@ -494,7 +494,7 @@ Public Class ClassXls
                 ctlXls = New Class1010013Csv
             Case Else
                 Call ShowError()
-                lRet = 999
+                lRet = glUNDEFINEERRNO
                 ctlXls = Nothing
         End Select
         If lRet = 0 Then

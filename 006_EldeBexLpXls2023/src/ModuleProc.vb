@@ -297,7 +297,7 @@ Friend Module ModuleProc
         If xlsBook Is Nothing Then
             MsgBox("エクセル変換の初期化に失敗しました。" & vbCrLf & vbCrLf _
                    & Err.Number & vbTab & Err.Description, , "確認メッセージ")
-            If Err.Number = 0 Then Return 999
+            If Err.Number = 0 Then Return glUNDEFINEERRNO
         End If
 
         ' The return value is 0 on success, or the error number after the message is shown.

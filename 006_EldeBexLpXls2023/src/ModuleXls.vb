@@ -352,9 +352,9 @@ Module ModuleXls
         Dim sCommand As String
         ' Report ids run from 11 (eOther) down to 1 (eInfo), and each UPDATE overwrites the
         ' previous one. A match in a lower ReportId therefore wins, and eInfo has the final say.
-        ' Report types added after eOther are not searched unless 11 is raised. The target report
+        ' Report types added after eOther are not searched unless the loop starts higher. The target report
         ' can also supply its own values when its id is in this range.
-        For lReportId As Integer = 11 To 1 Step -1
+        For lReportId As Integer = genumReport.eOther To genumReport.eInfo Step -1
             sCommand = "UPDATE PdfStreamHead AS PdfTarget " & _
                        "INNER JOIN PdfStreamHead AS PdfSource ON " & _
                        "(PdfTarget.UserCode     = PdfSource.UserCode) AND    " & _
