@@ -751,13 +751,13 @@ Public Class ExcelReportConverter
     ''' (1-1000 and 2-0 both give 2000).
     ''' </summary>
     Private Function GetValNumber(ByVal s As String) As String
-        Dim sVW() As String = Split(s, "-")
+        Dim sParts() As String = Split(s, "-")
         ' Pads to two elements so a reference without "-" still has an index 1 to read.
-        ReDim Preserve sVW(1)
-        Dim Ai1 As Integer = Convert.ToInt32(GetNumInText(sVW(0)))
-        Dim Ai2 As Integer = Convert.ToInt32(GetNumInText(sVW(1)))
+        ReDim Preserve sParts(1)
+        Dim lFirst As Integer = Convert.ToInt32(GetNumInText(sParts(0)))
+        Dim lSecond As Integer = Convert.ToInt32(GetNumInText(sParts(1)))
 
-        Return CStr(Ai1 * 1000 + Ai2)
+        Return CStr(lFirst * 1000 + lSecond)
     End Function
 
 End Class
