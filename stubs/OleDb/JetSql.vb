@@ -395,8 +395,7 @@ Namespace Global.System.Data.OleDb
             Dim j As Integer = NextSolid(t, i)
             If j < 0 Then Return -1
             If t(j).IsOp("-") OrElse t(j).IsOp("+") Then
-                Dim e As Integer = OperandEnd(t, j)
-                Return e
+                Return OperandEnd(t, j)
             End If
             If t(j).IsOp("(") Then Return MatchParen(t, j)
             If t(j).Kind = TK.Word AndAlso IsKeyword(t(j)) Then Return -1
