@@ -379,7 +379,7 @@ Public Class ExcelReportConverter
                 Next
                 ' BodyDelimiter marks the first row written from this sheet only.
                 If bFirst = True Then
-                    gclsDbWork.AddData("BodyDelimiter", 1)
+                    gclsDbWork.AddData("BodyDelimiter", glBODYDELIMITER_HEADTOP)
                     bFirst = False
                 End If
                 gclsDbWork.AddUpdate()

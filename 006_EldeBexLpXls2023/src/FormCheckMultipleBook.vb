@@ -69,7 +69,7 @@ Friend Class FormCheckMultipleBook
                         End If
 
                         Select Case ThatsNullNum(dt.Rows(i).Item("BodyDelimiter"))
-                            Case 1
+                            Case glBODYDELIMITER_HEADTOP
                                 bSetSubItem = True
                                 If ignorePageNo(0) = 0 Then
                                     ignorePageNo(0) = iPageNo
@@ -77,7 +77,7 @@ Friend Class FormCheckMultipleBook
                                     iCount = iCount + 1
                                     ignorePageNo(iCount) = iPageNo
                                 End If
-                            Case 2
+                            Case glBODYDELIMITER_HEADEND
                                 iBodyDelimiterOld = True
                         End Select
 

@@ -165,12 +165,12 @@ Friend Class FormDefOpen
 			' List columns used here: 1 folder ID, 3 file ID, 4 issuer, 5 content, 6 conversion
 			' flag.
 			For lR = 0 To gsDefList.GetUpperBound(0)
-				If gsDefList(lR, 1) = sFolderId Then
+				If gsDefList(lR, genumDefListCol.eFolderId) = sFolderId Then
 					.Rows.Count = nR + 1
-					.Item(nR, "FileId") = gsDefList(lR, 3)
-					.Item(nR, "FileName") = gsDefList(lR, 4)
-					.Item(nR, "FileNaiyou") = gsDefList(lR, 5)
-					.Item(nR, "ConvertBook") = gsDefList(lR, 6)
+					.Item(nR, "FileId") = gsDefList(lR, genumDefListCol.eFileId)
+					.Item(nR, "FileName") = gsDefList(lR, genumDefListCol.eFileName)
+					.Item(nR, "FileNaiyou") = gsDefList(lR, genumDefListCol.eFileNaiyou)
+					.Item(nR, "ConvertBook") = gsDefList(lR, genumDefListCol.eConvertBook)
 					nR = nR + 1
 				End If
 			Next
@@ -205,10 +205,10 @@ Friend Class FormDefOpen
 			For lR = 0 To gsDefList.GetUpperBound(0)
 				' Folders are deduplicated by a case-sensitive whole-cell match on FolderId, so
 				' the name comes from the first list entry of each folder.
-				If .FindRow(gsDefList(lR, 1), 0, .Cols("FolderId").Index, True, True, False) = -1 Then
+				If .FindRow(gsDefList(lR, genumDefListCol.eFolderId), 0, .Cols("FolderId").Index, True, True, False) = -1 Then
 					.Rows.Count = .Rows.Count + 1
-					.Item(.Rows.Count - 1, "FolderId") = gsDefList(lR, 1)
-					.Item(.Rows.Count - 1, "FolderName") = gsDefList(lR, 2)
+					.Item(.Rows.Count - 1, "FolderId") = gsDefList(lR, genumDefListCol.eFolderId)
+					.Item(.Rows.Count - 1, "FolderName") = gsDefList(lR, genumDefListCol.eFolderName)
 					.SetCellImage(.Rows.Count - 1, 1, ils.Images("CloseFolder"))
 				End If
 			Next
@@ -351,7 +351,7 @@ Friend Class FormDefOpen
 		For lR = 0 To UBound(gsDefList, 1)
 			' The key is folder ID and file ID run together, then "_" + issuer, then "_" +
 			' content.
-			sTmp = gsDefList(lR, 1) & gsDefList(lR, 3) & "_" & gsDefList(lR, 4) & "_" & gsDefList(lR, 5)
+			sTmp = gsDefList(lR, genumDefListCol.eFolderId) & gsDefList(lR, genumDefListCol.eFileId) & "_" & gsDefList(lR, genumDefListCol.eFileName) & "_" & gsDefList(lR, genumDefListCol.eFileNaiyou)
 			If sTmp = sDefPath Then
 				Exit For
 			End If
@@ -359,7 +359,7 @@ Friend Class FormDefOpen
 		' A full loop without a match leaves lR at UBound + 1, so this test is true only after
 		' Exit For.
 		If lR <= UBound(gsDefList, 1) Then
-			GetDefID = gsDefList(lR, 1) & gsDefList(lR, 3)
+			GetDefID = gsDefList(lR, genumDefListCol.eFolderId) & gsDefList(lR, genumDefListCol.eFileId)
 		Else
 			GetDefID = ""
 		End If
