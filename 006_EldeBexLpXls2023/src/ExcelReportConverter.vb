@@ -331,7 +331,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(.Item(lHPos + 2, 1).Text) '数量
 
                 'B 預備項目
-                sItemArr(35) = Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                sItemArr(35) = Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sMoji = ThatsNull(.Item(lHPos + 2, 5).Text)
@@ -379,7 +379,7 @@ Public Class ExcelReportConverter
                 Next
                 ' BodyDelimiter marks the first row written from this sheet only.
                 If bFirst = True Then
-                    gclsDbWork.AddData("BodyDelimiter", 1)
+                    gclsDbWork.AddData("BodyDelimiter", glBODYDELIMITER_HEADTOP)
                     bFirst = False
                 End If
                 gclsDbWork.AddUpdate()
@@ -525,7 +525,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(Trim(.Item(lHPos + 2, 1).Text)) '数量
 
                 sItemArr(35) =
-                    Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                    Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sBuff = ThatsNull(.Item(lHPos + 2, 5).Text)
@@ -698,7 +698,7 @@ Public Class ExcelReportConverter
                 sItemArr(27) = ThatsNullNum(Trim(.Item(lHPos + 2, 1).Text)) '数量
 
                 sItemArr(35) =
-                    Trim(CStr(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text)) '備考
+                    Trim(.Item(lHPos, 6).Text & " " & .Item(lHPos + 1, 6).Text & " " & .Item(lHPos + 2, 6).Text) '備考
 
                 '注文請書区分／発行番号Ａ,Ｂ,Ｃを置き換える
                 sBuff = ThatsNull(.Item(lHPos + 2, 5).Text)
@@ -751,13 +751,13 @@ Public Class ExcelReportConverter
     ''' (1-1000 and 2-0 both give 2000).
     ''' </summary>
     Private Function GetValNumber(ByVal s As String) As String
-        Dim sVW() As String = Split(s, "-")
+        Dim sParts() As String = Split(s, "-")
         ' Pads to two elements so a reference without "-" still has an index 1 to read.
-        ReDim Preserve sVW(1)
-        Dim Ai1 As Integer = Convert.ToInt32(GetNumInText(sVW(0)))
-        Dim Ai2 As Integer = Convert.ToInt32(GetNumInText(sVW(1)))
+        ReDim Preserve sParts(1)
+        Dim lFirst As Integer = Convert.ToInt32(GetNumInText(sParts(0)))
+        Dim lSecond As Integer = Convert.ToInt32(GetNumInText(sParts(1)))
 
-        Return CStr(Ai1 * 1000 + Ai2)
+        Return CStr(lFirst * 1000 + lSecond)
     End Function
 
 End Class
