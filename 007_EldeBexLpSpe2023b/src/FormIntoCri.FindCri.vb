@@ -19,10 +19,10 @@ Partial Friend Class FormIntoCri
 
         Me.Cursor = Cursors.WaitCursor
 
-        Dim cri_rsx1 As DataTable = Nothing      '--- No.2
+        Dim cri_rsx1 As DataTable = Nothing
         Dim cri_base_rsx1 As DataTable = Nothing
-        Dim cri_rsx2 As DataTable = Nothing      '--- No.1+No.2
-        Dim pRecordCount As Integer     '--- No.2 + No.1
+        Dim cri_rsx2 As DataTable = Nothing
+        Dim pRecordCount As Integer
 
         Dim col As Integer
 
@@ -369,7 +369,7 @@ Partial Friend Class FormIntoCri
                                                     ' leaves no one past the last row, and the added
                                                     ' heading row stays empty.
                                                     If no <= dtIndex.Rows.Count - 1 Then
-                                                        .Item(cri_base_cnt + nCriLevel2, "NAME") = sKindName & " / " & strBig & " / " & strMdl & " / " & ThatsNull(dtIndex.Rows(no)("SmlIndex")) 'No.96 ADD
+                                                        .Item(cri_base_cnt + nCriLevel2, "NAME") = sKindName & " / " & strBig & " / " & strMdl & " / " & ThatsNull(dtIndex.Rows(no)("SmlIndex"))
                                                         Call SetGridBackColorOLE(gridFind, cri_base_cnt + nCriLevel2, 1, cri_base_cnt + nCriLevel2, .Cols.Count - 1, glColorCellTitleBackColor)
                                                     End If
                                                 Else
@@ -432,12 +432,12 @@ Partial Friend Class FormIntoCri
                                             Select Case Len(rsx.Rows(I).Item("Code"))
                                                 Case 10, 15
                                                     ForeColor = glColorCri
-                                                Case 11     'ADD START 2018/10/18 No.847 関連(No.742)
+                                                Case 11     'ADD START 2018/10/18
                                                     If InStr(ThatsNull(rsx.Rows(I).Item("cStand")), "⇒") Then
                                                         ForeColor = glColorArrow
                                                     Else
                                                         ForeColor = glColorLand
-                                                    End If      'ADD END   2018/10/18 No.847 関連(No.742)
+                                                    End If      'ADD END   2018/10/18
                                                 Case 12 : ForeColor = glColorUser
                                                 Case 9, 13 : ForeColor = glColorAuto
                                                 Case 14 : ForeColor = glColorKen
@@ -462,7 +462,7 @@ Partial Friend Class FormIntoCri
                                             End If
                                         End If
                                         I = I + 1
-                                        iDbCount = iDbCount + 1   'No.93 下限チェック
+                                        iDbCount = iDbCount + 1   '下限チェック
                                     Loop
                                     ' Once a category is filled, the view returns to the first
                                     ' result.
@@ -503,7 +503,7 @@ NormalExit:
         ' This is reached after success, cancel and error alike. Unless mnFindStop is 2, the label
         ' is set to the count of shown rows, except when the not-found message is showing, and the
         ' controls are re-enabled.
-        If mnFindStop <> 2 Then     ' //No.273:追加
+        If mnFindStop <> 2 Then
             If lblHelp.Text <> "見つかりませんでした。" Then
                 lblHelp.Text = "検索結果: " & nFindCount & " 件"
             End If

@@ -103,7 +103,7 @@ Partial Friend Class FormSpe
 
                 Case genmProperty.eHead
                     '** ヘッダー **'
-                    '*****         文字があるとき、ヘッダーコントロール表示 *****   ###228
+                    '*****         文字があるとき、ヘッダーコントロール表示 *****
                     .Text = vValue
                     ' The header shows only when its text is not empty and the flag in column 11
                     ' of mcCtr is true.
@@ -242,10 +242,10 @@ Partial Friend Class FormSpe
                                 If aData(L + 1).ToUpper.StartsWith("NEWCODE;") = False Then
                                     ' Only codes of length 10, 11, 12 or 14 become rows. Other
                                     ' codes are dropped without notice.
-                                    Select Case Len(aData(L + 1))       '###154
-                                        Case 10, 11, 12, 14             '###154
+                                    Select Case Len(aData(L + 1))
+                                        Case 10, 11, 12, 14
                                             ' An empty number field is stored as "0".
-                                            If Len(aData(L)) = 0 Then aData(L) = "0"       '###253
+                                            If Len(aData(L)) = 0 Then aData(L) = "0"
                                             obj2.AddItem(sTmp & vbTab & aData(L) & vbTab & aData(L + 1) & vbTab & aData(L + 2) & vbTab & aData(L + 3) & vbTab & aData(L + 4) & vbTab & GetNumFormat(aData(L + 5)))
 
                                     End Select
