@@ -34,7 +34,7 @@ Partial Friend Class FormIntoCri
                 objgrid = gridCriList
         End Select
 
-        mnFindStop = VbMsgBoxResult.Cancel
+        mnFindStop = MsgBoxResult.Cancel
         blnOK = True
 
         With objgrid
@@ -106,7 +106,7 @@ Err_Renamed:
         ' ButtonOK_Click stored.
         If e.CloseReason = Windows.Forms.CloseReason.UserClosing AndAlso DialogResult <> DialogResult.OK Then
             msCriDetail = ""
-            mnFindStop = VbMsgBoxResult.Cancel
+            mnFindStop = MsgBoxResult.Cancel
         End If
 
         If Err.Number <> 0 Then Err.Clear()
@@ -137,7 +137,7 @@ Err_Renamed:
         ' before ButtonOK_Click can keep the dialog open). Enter in the search boxes can then run
         ' a search instead of closing.
         If iType = 0 Or iType = 1 Then
-            mnFindStop = VbMsgBoxResult.Ok
+            mnFindStop = MsgBoxResult.Ok
         Else
             ButtonOK.DialogResult = System.Windows.Forms.DialogResult.None
             cboFind0.Focus()

@@ -99,10 +99,6 @@ Module ModuleSpeProc
         eSpe = geOyaApp.eOyaZouen
     End Enum
 
-    Friend Enum VbMsgBoxResult
-        Ok = MsgBoxResult.Ok
-        Cancel = MsgBoxResult.Cancel
-    End Enum
 #End Region
 
 #Region "Null 変換"
