@@ -503,7 +503,7 @@ NormalExit:
         ' This is reached after success, cancel and error alike. Unless mnFindStop is 2, the label
         ' is set to the count of shown rows, except when the not-found message is showing, and the
         ' controls are re-enabled.
-        If mnFindStop <> 2 Then
+        If mnFindStop <> MsgBoxResult.Cancel Then
             If lblHelp.Text <> "見つかりませんでした。" Then
                 lblHelp.Text = "検索結果: " & nFindCount & " 件"
             End If

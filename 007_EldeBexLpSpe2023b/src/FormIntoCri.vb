@@ -71,7 +71,7 @@ Partial Friend Class FormIntoCri
     Private Sub ButtonCancel_Click(ByVal eventSender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         msCriDetail = ""
         ' 2 marks a cancel, distinct from the 1 that the stop button sets.
-        mnFindStop = 2
+        mnFindStop = MsgBoxResult.Cancel
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
     End Sub
 
