@@ -113,7 +113,7 @@ Err_Renamed:
 
     End Sub
 
-    Private Sub mst_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal e As System.EventArgs) Handles tabPage.SelectedIndexChanged
+    Private Sub tabPage_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal e As System.EventArgs) Handles tabPage.SelectedIndexChanged
 
         Dim iType As Integer
 
@@ -164,7 +164,7 @@ Err_Renamed:
 
     Private Sub optMade_CheckedChanged(ByVal eventSender As System.Object, ByVal e As System.EventArgs) Handles optMade4.CheckedChanged, optMade3.CheckedChanged, optMade2.CheckedChanged, optMade1.CheckedChanged, optMade0.CheckedChanged
         Dim i As Integer
-        Dim Hprinsi As String
+        Dim sRowCode As String
         Dim Disp As Boolean
         Dim objRadio As RadioButton
 
@@ -179,21 +179,21 @@ Err_Renamed:
             ' Codes are compared as strings, not numbers, and the bounds are strict. For example,
             ' "81234567" falls between "810000" and "820000", but "810000" itself is excluded.
             For i = .Rows.Fixed To .Rows.Count - 1
-                Hprinsi = ModuleSpeProc.ThatsNull(.Item(i, "CODE"))
+                sRowCode = ModuleSpeProc.ThatsNull(.Item(i, "CODE"))
 
                 Select Case True
                     Case objRadio Is optMade0
-                        Disp = (Len(Hprinsi) <= 12 And Hprinsi > "810000" And Hprinsi < "820000")
+                        Disp = (Len(sRowCode) <= 12 And sRowCode > "810000" And sRowCode < "820000")
                     Case objRadio Is optMade1
-                        Disp = (Len(Hprinsi) <= 12 And (Hprinsi > "800000" And Hprinsi < "810000" Or Hprinsi > "820000" And Hprinsi < "830000"))
+                        Disp = (Len(sRowCode) <= 12 And (sRowCode > "800000" And sRowCode < "810000" Or sRowCode > "820000" And sRowCode < "830000"))
                     Case objRadio Is optMade2
-                        Disp = (Len(Hprinsi) <= 12 And Hprinsi > "000001" And Not (Hprinsi > "800000" And Hprinsi < "830000") And Not (Hprinsi > "960300" And Hprinsi < "970000"))
+                        Disp = (Len(sRowCode) <= 12 And sRowCode > "000001" And Not (sRowCode > "800000" And sRowCode < "830000") And Not (sRowCode > "960300" And sRowCode < "970000"))
                     Case objRadio Is optMade3
-                        Disp = (Len(Hprinsi) <= 12 And Hprinsi > "960300" And Hprinsi < "970000")
+                        Disp = (Len(sRowCode) <= 12 And sRowCode > "960300" And sRowCode < "970000")
                     Case objRadio Is optMade4
                         ' This option ignores the prefix ranges and selects by code length only:
                         ' exactly 9, or 14 and longer.
-                        Disp = (Len(Hprinsi) = 9 Or Len(Hprinsi) >= 14)
+                        Disp = (Len(sRowCode) = 9 Or Len(sRowCode) >= 14)
                 End Select
 
                 .Rows(i).Visible = Disp
@@ -219,7 +219,7 @@ Err_Renamed:
 
     Private Sub gridCriList_AfterRowColChange(ByVal eventSender As Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs) Handles gridCriList.AfterRowColChange
         Dim sKenCode As String
-        Dim Hprinsi As String
+        Dim sRowCode As String
 
         sKenCode = ""
 
@@ -227,8 +227,8 @@ Err_Renamed:
 
         With gridCriList
             If e.NewRange.r1 >= .Rows.Fixed And e.NewRange.r1 <= .Rows.Count - 1 Then
-                Hprinsi = ModuleSpeProc.ThatsNull(.Item(e.NewRange.r1, "CODE"))
-                sKenCode = GetCodeToKenCode(Hprinsi)
+                sRowCode = ModuleSpeProc.ThatsNull(.Item(e.NewRange.r1, "CODE"))
+                sKenCode = GetCodeToKenCode(sRowCode)
             End If
         End With
 
@@ -289,7 +289,7 @@ ErrorHandler:
 
     Private Sub gridFind_AfterRowColChange(ByVal eventSender As System.Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs) Handles gridFind.AfterRowColChange
         Dim sKenCode As String
-        Dim Hprinsi As String
+        Dim sRowCode As String
 
         sKenCode = ""
 
@@ -299,8 +299,8 @@ ErrorHandler:
 
         With gridFind
             If e.NewRange.r1 >= .Rows.Fixed And e.NewRange.r1 <= .Rows.Count - 1 Then
-                Hprinsi = ModuleSpeProc.ThatsNull(.Item(e.NewRange.r1, "CODE"))
-                sKenCode = GetCodeToKenCode(Hprinsi)
+                sRowCode = ModuleSpeProc.ThatsNull(.Item(e.NewRange.r1, "CODE"))
+                sKenCode = GetCodeToKenCode(sRowCode)
             End If
         End With
 
