@@ -227,7 +227,7 @@ Partial Public Class FormPackageSpe
                                     ' The appended comma guarantees a second element. "1,10" sets
                                     ' min 1 and max 10, while "5" gives max 0 and fails the check.
                                     ' Equal or reversed bounds leave the range unchanged.
-                                    asTmp = CType(sValue & ",", String).Split(CType(",", Char))
+                                    asTmp = (sValue & ",").Split(CType(",", Char))
                                     sRange(0) = ThatsNullNum(asTmp(0), 0)
                                     sRange(1) = ThatsNullNum(asTmp(1), 0)
                                     If sRange(0) < sRange(1) Then

@@ -315,18 +315,18 @@ Partial Friend Class FormSpe
 			If Len(vResult) = 0 Then
 				Select Case propData
 					Case ModuleSpe.genmProperty.eListIndex, ModuleSpe.genmProperty.eValue, ModuleSpe.genmProperty.eNo, ModuleSpe.genmProperty.eCPrice
-						vResult = CInt(0)
+						vResult = 0
 					Case ModuleSpe.genmProperty.eVisible, ModuleSpe.genmProperty.eEnabled, ModuleSpe.genmProperty.eNumOnly
 						vResult = True
 					Case ModuleSpe.genmProperty.eLines
-						vResult = CInt(1)
+						vResult = 1
 					Case ModuleSpe.genmProperty.eTitleBold
 						vResult = False
 					Case ModuleSpe.genmProperty.eOther
 						' Other defaults to 0 only for grids, matching the numeric grid segment
 						' used in the value code.
 						If mcCtr(nNumber, ModuleSpe.genmProperty.eType)(0) = ModuleSpe.genmControl.eGrid Then
-							vResult = CInt(0)
+							vResult = 0
 						End If
 				End Select
 			End If

@@ -81,7 +81,7 @@ Partial Friend Class FormSpe
 
                                 ' The grid's Tag holds its control number, the first index into
                                 ' mcCtr.
-                                nCtrNo = CInt(CType(GridCris(i), Control).Tag)
+                                nCtrNo = CInt(GridCris(i).Tag)
 
                                 '登録されれば、新しい単価が作成
                                 If (ThatsNullInt(.Item(j, "EDIT")) And 2) <> 0 Then
@@ -141,7 +141,7 @@ Partial Friend Class FormSpe
 
             If (.MouseRow >= .Rows.Fixed) Then
 
-                nCtrNo = CInt(CType(GridCri, Control).Tag)
+                nCtrNo = CInt(GridCri.Tag)
                 nCriNo = ThatsNullInt(mcCtr(nCtrNo, CInt(genmProperty.ethisGridLine)).TrueValue)
                 ' The detail dialog opens only for lines flagged eCheckLand or eCheckKen.
                 If CBool(nCriNo And genumGridCriLine.eCheckLand) OrElse CBool(nCriNo And genumGridCriLine.eCheckKen) Then
@@ -300,7 +300,7 @@ Partial Friend Class FormSpe
         Dim nGridCriEdit As Boolean
         Dim sCol As String
 
-        nCtrNo = CInt(CType(gridTarget, Control).Tag)
+        nCtrNo = CInt(gridTarget.Tag)
         nGridCriNo = ThatsNullInt(mcCtr(nCtrNo, CInt(genmProperty.ethisGridLine)).TrueValue)
 
         With gridTarget
@@ -328,9 +328,9 @@ Partial Friend Class FormSpe
         End Select
 
         If (nGridCriEdit) Then
-            CType(gridTarget, Control).ImeMode = ImeMode.Hiragana
+            gridTarget.ImeMode = ImeMode.Hiragana
         Else
-            CType(gridTarget, Control).ImeMode = ImeMode.Off
+            gridTarget.ImeMode = ImeMode.Off
         End If
 
         If (Err.Number) Then Err.Clear()
