@@ -94,9 +94,9 @@ Partial Friend Class FormSpe
                 Dim nTop As Integer = picScrollData.Top + oObj.Top
             End If
             If gbStaffMode Then
-                MsgBox(gsSpeCode & vbCrLf & vbCrLf & mcCtr(nIssue, 15).TrueValue & "が未確定か入力値に誤りがあります。", MsgBoxStyle.Critical, "特殊代価")
+                MsgBox(gsSpeCode & vbCrLf & vbCrLf & mcCtr(nIssue, genmProperty.eTitle).TrueValue & "が未確定か入力値に誤りがあります。", MsgBoxStyle.Critical, "特殊代価")
             Else
-                MsgBox(mcCtr(nIssue, 15).TrueValue & "が未確定か入力値に誤りがあります。", MsgBoxStyle.Critical, "特殊代価")
+                MsgBox(mcCtr(nIssue, genmProperty.eTitle).TrueValue & "が未確定か入力値に誤りがあります。", MsgBoxStyle.Critical, "特殊代価")
             End If
             ' A control that cannot take focus must not stop the handler.
             On Error Resume Next
@@ -107,7 +107,7 @@ Partial Friend Class FormSpe
         Else
             '共通則の内部データを取っておく(コントロールは使わない)
             For i = 0 To mnAlready
-                If mcCtr(i, 1)(0) = CStr(11) Then
+                If mcCtr(i, 1)(0) = CStr(genmControl.eCommandButton) Then
                     '有効
                     If GetBool(mcCtr(i, 43).TrueValue) = True Then
                         '通常動作
@@ -267,10 +267,10 @@ Partial Friend Class FormSpe
                     ' For a code taken from another control, name, standard, unit and price come
                     ' from its columns 26 to 29; explicit expressions below override them.
                     If nCtrlItem >= 0 And npCode = genmProperty.ecCode Then
-                        stmp2(4) = CStr(mcCtr(nCtrlItem, 26).TrueValue)
-                        stmp2(5) = CStr(mcCtr(nCtrlItem, 27).TrueValue)
-                        stmp2(6) = CStr(mcCtr(nCtrlItem, 28).TrueValue)
-                        stmp2(8) = CStr(mcCtr(nCtrlItem, 29).TrueValue)
+                        stmp2(4) = CStr(mcCtr(nCtrlItem, genmProperty.eCName).TrueValue)
+                        stmp2(5) = CStr(mcCtr(nCtrlItem, genmProperty.ecStand).TrueValue)
+                        stmp2(6) = CStr(mcCtr(nCtrlItem, genmProperty.eCUnit).TrueValue)
+                        stmp2(8) = CStr(mcCtr(nCtrlItem, genmProperty.eCPrice).TrueValue)
                     End If
                     If Len(stmp(4)) Then stmp2(4) = CStr(ProcCalc(stmp(4)))
                     If Len(stmp(5)) Then stmp2(5) = CStr(ProcCalc(stmp(5)))

@@ -208,11 +208,11 @@ Partial Friend Class FormSpe
         nCtr = txtSender.Tag
         ' Property 8 marks a numeric-only field, and property 7 gives the rounding digits for its
         ' text in property 9.
-        If GetToBln(mcCtr(nCtr, 8).TrueValue) Then
-            sValue = CStr(mcCtr(nCtr, 9).TrueValue)
-            sValue = ProcRoundValue(sValue, mcCtr(nCtr, 7).TrueValue)
-            For i As Integer = 0 To mcCtr(nCtr, 9).Count
-                mcCtr(nCtr, 9).RealValue(i) = sValue
+        If GetToBln(mcCtr(nCtr, genmProperty.eNumOnly).TrueValue) Then
+            sValue = CStr(mcCtr(nCtr, genmProperty.eText).TrueValue)
+            sValue = ProcRoundValue(sValue, mcCtr(nCtr, genmProperty.eRound).TrueValue)
+            For i As Integer = 0 To mcCtr(nCtr, genmProperty.eText).Count
+                mcCtr(nCtr, genmProperty.eText).RealValue(i) = sValue
             Next
             ' Assigning only when the text differs avoids another TextChanged and dependent
             ' refresh for an unchanged value.
@@ -242,7 +242,7 @@ Partial Friend Class FormSpe
         nKey = Asc(e.KeyChar)
         nCtr = txtSender.Tag
         'Text
-        If GetToBln(mcCtr(nCtr, 8).TrueValue) Then
+        If GetToBln(mcCtr(nCtr, genmProperty.eNumOnly).TrueValue) Then
             nKey = TenKeyOnly(nKey, txtSender)
         End If
         e.KeyChar = Chr(nKey)
@@ -257,7 +257,7 @@ Partial Friend Class FormSpe
         nKey = Asc(e.KeyChar)
         nCtr = cboSender.Tag
         'Text
-        If GetToBln(mcCtr(nCtr, 8).TrueValue) Then
+        If GetToBln(mcCtr(nCtr, genmProperty.eNumOnly).TrueValue) Then
             nKey = TenKeyOnly(nKey, cboSender)
         End If
         e.KeyChar = Chr(nKey)
@@ -274,7 +274,7 @@ Partial Friend Class FormSpe
             nCtr = txtSender.Tag
             sText = txtSender.Text
             nSrt = txtSender.SelectionStart
-            If GetToBln(mcCtr(nCtr, 8).TrueValue) Then
+            If GetToBln(mcCtr(nCtr, genmProperty.eNumOnly).TrueValue) Then
                 'Text
                 If sText <> "." And IsNumeric(sText) = False Then
                     For i = Len(sText) To 1 Step -1
@@ -287,7 +287,7 @@ Partial Friend Class FormSpe
                         bFirst = True
                     End If
                 End If
-                nDigit = GetInNum(CStr(mcCtr(nCtr, 7).TrueValue))
+                nDigit = GetInNum(CStr(mcCtr(nCtr, genmProperty.eRound).TrueValue))
                 If nDigit > 0 Then
                     'Text
                     nPosi = InStr(sText, ".")
@@ -325,8 +325,8 @@ Partial Friend Class FormSpe
             End If
             ' The value goes into every condition set, 0 to Count inclusive, before RefreshCtr
             ' re-evaluates the conditions that read it.
-            For i = 0 To mcCtr(nCtr, 9).Count
-                mcCtr(nCtr, 9).RealValue(i) = sText
+            For i = 0 To mcCtr(nCtr, genmProperty.eText).Count
+                mcCtr(nCtr, genmProperty.eText).RealValue(i) = sText
             Next
             Call RefreshCtr(nCtr, genmProperty.eText)
         End If
@@ -343,15 +343,15 @@ Partial Friend Class FormSpe
             nIndex = cboList.SelectedIndex
             ' Index, ItemData and text are stored as properties 5, 4 and 9 before dependents are
             ' refreshed.
-            For i = 0 To mcCtr(nCtr, 5).Count
-                mcCtr(nCtr, 5).RealValue(i) = nIndex
+            For i = 0 To mcCtr(nCtr, genmProperty.eListIndex).Count
+                mcCtr(nCtr, genmProperty.eListIndex).RealValue(i) = nIndex
             Next
             nItemNo = cboList.Items.Item(nIndex).ItemData
-            For i = 0 To mcCtr(nCtr, 4).Count
-                mcCtr(nCtr, 4).RealValue(i) = nItemNo
+            For i = 0 To mcCtr(nCtr, genmProperty.eNo).Count
+                mcCtr(nCtr, genmProperty.eNo).RealValue(i) = nItemNo
             Next
-            For i = 0 To mcCtr(nCtr, 9).Count
-                mcCtr(nCtr, 9).RealValue(i) = cboList.Text
+            For i = 0 To mcCtr(nCtr, genmProperty.eText).Count
+                mcCtr(nCtr, genmProperty.eText).RealValue(i) = cboList.Text
             Next
             Call RefreshCtr(nCtr, genmProperty.eNo)
         End If
@@ -365,10 +365,10 @@ Partial Friend Class FormSpe
         gsProcName = "formSpe.Check_CheckStateChanged(" & CStr(nIndex) & ")"
         If mbEventPass = False Then
             nCtr = chkBox.Tag
-            For i = 0 To mcCtr(nCtr, 10).Count
+            For i = 0 To mcCtr(nCtr, genmProperty.eValue).Count
                 ' CheckState is stored as its integer value: 0 unchecked, 1 checked, 2
                 ' indeterminate.
-                mcCtr(nCtr, 10).RealValue(i) = chkBox.CheckState
+                mcCtr(nCtr, genmProperty.eValue).RealValue(i) = chkBox.CheckState
             Next
             Call RefreshCtr(nCtr, genmProperty.eValue)
         End If
@@ -378,7 +378,7 @@ Partial Friend Class FormSpe
         Dim i, nCtr, nSpe As Integer, sCapt As String
         Dim v(9) As Object, w As Integer
         For nCtr = 0 To mnAlready
-            If mcCtr(nCtr, 1).Item(0) = CStr(11) Then
+            If mcCtr(nCtr, 1).Item(0) = CStr(genmControl.eCommandButton) Then
                 sCapt = ""
                 ' The first condition set of property 31 whose RealCondition is true names the
                 ' sub-form.
@@ -513,15 +513,15 @@ Partial Friend Class FormSpe
         If mbEventPass = False Then
             nCtr = lstBox.Tag
             nListIndex = lstBox.SelectedIndex
-            For i = 0 To mcCtr(nCtr, 5).Count
-                mcCtr(nCtr, 5).RealValue(i) = nListIndex
+            For i = 0 To mcCtr(nCtr, genmProperty.eListIndex).Count
+                mcCtr(nCtr, genmProperty.eListIndex).RealValue(i) = nListIndex
             Next
             nItemNo = lstBox.Items.Item(nListIndex).ItemData
-            For i = 0 To mcCtr(nCtr, 4).Count
-                mcCtr(nCtr, 4).RealValue(i) = nItemNo
+            For i = 0 To mcCtr(nCtr, genmProperty.eNo).Count
+                mcCtr(nCtr, genmProperty.eNo).RealValue(i) = nItemNo
             Next
-            For i = 0 To mcCtr(nCtr, 9).Count
-                mcCtr(nCtr, 9).RealValue(i) = lstBox.Text
+            For i = 0 To mcCtr(nCtr, genmProperty.eText).Count
+                mcCtr(nCtr, genmProperty.eText).RealValue(i) = lstBox.Text
             Next
             Call RefreshCtr(nCtr, genmProperty.eNo)
         End If
