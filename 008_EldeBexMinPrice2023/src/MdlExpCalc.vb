@@ -656,14 +656,14 @@ ErrHandler:
         On Error Resume Next
 
         Dim lRow As Integer, i As Integer, j As Integer, k As Integer
-        Dim RedooTotl(3, 3) As Decimal
-        Dim RedooUUTotl(3, 3) As Decimal
+        Dim LevelTotl(3, 3) As Decimal
+        Dim LevelUUTotl(3, 3) As Decimal
         Dim TotlTotl(3) As Decimal
         Dim TotlUUTotl(3) As Decimal
         Dim sTempKNo As String
         Dim nTempID As Short
 
-        Array.Clear(RedooTotl, 0, RedooTotl.Length)
+        Array.Clear(LevelTotl, 0, LevelTotl.Length)
 
         With FormHead
 
@@ -683,8 +683,8 @@ ErrHandler:
                             If Left(sTempKNo, 1) = "6" And Len(sTempKNo) = 5 Then
                                 For i = 0 To 3
                                     For k = 0 To 3
-                                        RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
-                                        RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
+                                        LevelTotl(k, i) = RoundHeadTotal(LevelTotl(k, i), i)
+                                        LevelUUTotl(k, i) = RoundHeadTotal(LevelUUTotl(k, i), i)
                                     Next
                                     TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                     TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -696,22 +696,22 @@ ErrHandler:
                                     ' r*2-1 and r*2, so row 5 writes row 9 here.
                                     .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eQuant1, i)) = 1   '	/***** 直接工事費の行は数量 = 1 *****
                                     .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.ePrice1, i)) = ""  ' /***** 直接工事費の行は単価 = 工事価格 *****
-                                    .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = RedooTotl(nTempID, i)
+                                    .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = LevelTotl(nTempID, i)
                                     For j = nTempID To 3
-                                        RedooTotl(j, i) = 0
+                                        LevelTotl(j, i) = 0
                                     Next
 
                                     .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUPrice1, i)) = "" '/***** 直接工事費の行は積上単価 = 積上金額 *****
-                                    .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = RedooUUTotl(nTempID, i)
+                                    .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = LevelUUTotl(nTempID, i)
                                     For j = nTempID To 3
-                                        RedooUUTotl(j, i) = 0
+                                        LevelUUTotl(j, i) = 0
                                     Next
                                 Next
                             Else
                                 For i = 0 To 3
                                     For k = 0 To 3
-                                        RedooTotl(k, i) = RedooTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
-                                        RedooUUTotl(k, i) = RedooUUTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
+                                        LevelTotl(k, i) = LevelTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
+                                        LevelUUTotl(k, i) = LevelUUTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
                                     Next
                                     TotlTotl(i) = TotlTotl(i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
                                     TotlUUTotl(i) = TotlUUTotl(i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
@@ -731,8 +731,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.小計1, gtCriCodeRange.通常単価.小計2
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
-                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
+                                            LevelTotl(k, i) = RoundHeadTotal(LevelTotl(k, i), i)
+                                            LevelUUTotl(k, i) = RoundHeadTotal(LevelUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -740,8 +740,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.計1, gtCriCodeRange.通常単価.計2
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
-                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
+                                            LevelTotl(k, i) = RoundHeadTotal(LevelTotl(k, i), i)
+                                            LevelUUTotl(k, i) = RoundHeadTotal(LevelUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -749,8 +749,8 @@ ErrHandler:
                                 Case gtCriCodeRange.通常単価.合計, gtCriCodeRange.通常単価.総計
                                     For i = 0 To 3
                                         For k = 0 To 3
-                                            RedooTotl(k, i) = RoundHeadTotal(RedooTotl(k, i), i)
-                                            RedooUUTotl(k, i) = RoundHeadTotal(RedooUUTotl(k, i), i)
+                                            LevelTotl(k, i) = RoundHeadTotal(LevelTotl(k, i), i)
+                                            LevelUUTotl(k, i) = RoundHeadTotal(LevelUUTotl(k, i), i)
                                         Next
                                         TotlTotl(i) = RoundHeadTotal(TotlTotl(i), i)
                                         TotlUUTotl(i) = RoundHeadTotal(TotlUUTotl(i), i)
@@ -766,14 +766,14 @@ ErrHandler:
                                     For i = 0 To 3
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eQuant1, i)) = ""
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.ePrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = RedooTotl(3, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = LevelTotl(3, i)
                                         For k = 3 To 3
-                                            RedooTotl(k, i) = 0
+                                            LevelTotl(k, i) = 0
                                         Next
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUPrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = RedooUUTotl(3, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = LevelUUTotl(3, i)
                                         For k = 3 To 3
-                                            RedooUUTotl(k, i) = 0
+                                            LevelUUTotl(k, i) = 0
                                         Next
                                     Next
                                 Case gtCriCodeRange.通常単価.計1, gtCriCodeRange.通常単価.計2
@@ -781,14 +781,14 @@ ErrHandler:
                                     For i = 0 To 3
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eQuant1, i)) = ""
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.ePrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = RedooTotl(2, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = LevelTotl(2, i)
                                         For k = 2 To 3
-                                            RedooTotl(k, i) = 0
+                                            LevelTotl(k, i) = 0
                                         Next
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUPrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = RedooUUTotl(2, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = LevelUUTotl(2, i)
                                         For k = 2 To 3
-                                            RedooUUTotl(k, i) = 0
+                                            LevelUUTotl(k, i) = 0
                                         Next
                                     Next
                                 Case gtCriCodeRange.通常単価.合計
@@ -796,14 +796,14 @@ ErrHandler:
                                     For i = 0 To 3
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eQuant1, i)) = ""
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.ePrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = RedooTotl(1, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = LevelTotl(1, i)
                                         For k = 1 To 3
-                                            RedooTotl(k, i) = 0
+                                            LevelTotl(k, i) = 0
                                         Next
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUPrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = RedooUUTotl(1, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = LevelUUTotl(1, i)
                                         For k = 1 To 3
-                                            RedooUUTotl(k, i) = 0
+                                            LevelUUTotl(k, i) = 0
                                         Next
                                     Next
                                 Case gtCriCodeRange.通常単価.総計
@@ -811,14 +811,14 @@ ErrHandler:
                                     For i = 0 To 3
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eQuant1, i)) = ""
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.ePrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = RedooTotl(0, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)) = LevelTotl(0, i)
                                         For k = 0 To 3
-                                            RedooTotl(k, i) = 0
+                                            LevelTotl(k, i) = 0
                                         Next
                                         .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUPrice1, i)) = ""
-                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = RedooUUTotl(0, i)
+                                        .GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)) = LevelUUTotl(0, i)
                                         For k = 0 To 3
-                                            RedooUUTotl(k, i) = 0
+                                            LevelUUTotl(k, i) = 0
                                         Next
                                     Next
 
@@ -837,8 +837,8 @@ ErrHandler:
                                     Else
                                         For i = 0 To 3
                                             For k = 0 To 3
-                                                RedooTotl(k, i) = RedooTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
-                                                RedooUUTotl(k, i) = RedooUUTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
+                                                LevelTotl(k, i) = LevelTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
+                                                LevelUUTotl(k, i) = LevelUUTotl(k, i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
                                             Next
                                             TotlTotl(i) = TotlTotl(i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eTotal1, i)), 0)
                                             TotlUUTotl(i) = TotlUUTotl(i) + ThatsNullNum(.GridHead1(lRow * 2 - 1, GetColHead1(GEnumColHead1Index.eUUTotal1, i)), 0)
