@@ -239,11 +239,11 @@ Friend Class DialogInfo
         _optMethod_0.CheckedChanged, _optMethod_1.CheckedChanged, _optMethod_2.CheckedChanged
 
         On Error Resume Next
-        Dim wbintMe As RadioButton = TryCast(sender, RadioButton)
+        Dim optSender As RadioButton = TryCast(sender, RadioButton)
 
         ' Switching buttons also raises CheckedChanged on the one being unchecked. Only the newly
         ' checked sender is acted on.
-        If wbintMe.Checked Then
+        If optSender.Checked Then
             ' With direct construction cost only, error adjustment does not apply, so the whole
             ' group and the both-price checkbox are disabled.
             Me.fraAdjustError.Enabled = Not _optMethod_0.Checked

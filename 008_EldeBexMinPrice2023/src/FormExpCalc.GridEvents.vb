@@ -29,20 +29,20 @@ Partial Friend Class FormExpCalc
 
         ' Index 0 selects the rate grid GridRitu0 and 1 the fixed-amount grid GridRitu1, and the
         ' same Index is stored as [Kind].
-        Dim ag As C1.Win.C1FlexGrid.C1FlexGrid = Choose(Index + 1, GridRitu0, GridRitu1)
+        Dim gridTarget As C1.Win.C1FlexGrid.C1FlexGrid = Choose(Index + 1, GridRitu0, GridRitu1)
 
 
         ' FindRow looks up the module number as text in the "Mdl" column from row 0 and returns -1
         ' when no row matches, so an absent module writes nothing.
-        Dim RowNum As Integer = ag.FindRow(ThatsNull(Mdl), 0, ag.Cols("Mdl").Index, True, True, False) '//2015/02/18 True指定（上のみを検索）下も検索するように変更
+        Dim RowNum As Integer = gridTarget.FindRow(ThatsNull(Mdl), 0, gridTarget.Cols("Mdl").Index, True, True, False) '//2015/02/18 True指定（上のみを検索）下も検索するように変更
 
         If RowNum > -1 Then
 
             ' The row is keyed by mode (Big), module and Kind, and Result takes that grid row's
             ' "Per" value.
-            MdlDatabase.gclsDbExp.Execute("UPDATE ExpOption SET Result=" & CStr(ag.Item(RowNum, ag.Cols("Per").Index)) & " WHERE [Big] = " & eExpDisp & " AND [Mdl]=" & Mdl & " And [Kind]=" & Index)
+            MdlDatabase.gclsDbExp.Execute("UPDATE ExpOption SET Result=" & CStr(gridTarget.Item(RowNum, gridTarget.Cols("Per").Index)) & " WHERE [Big] = " & eExpDisp & " AND [Mdl]=" & Mdl & " And [Kind]=" & Index)
         End If
-        ag = Nothing
+        gridTarget = Nothing
         If Err.Number Then
             Err.Clear()
         End If

@@ -20,7 +20,7 @@ Partial Friend Class FormExpCalc
 
         Dim nGridTemp As Integer
         Dim nGrid As Integer 'Mit
-        Dim nuF As Integer
+        Dim nFoundRow As Integer
         Dim myRow As Integer
 
         ' eKenchiku and the rate-comparison modes write nothing in this first pass.
@@ -198,13 +198,13 @@ Partial Friend Class FormExpCalc
                 Case GEnumExpCalcMode.eSuidouSai
                     With myGridB
                         ' Here myRow is the code itself. Mdl codes 51 to 58 map one to one onto
-                        ' data items 51 to 58, and nuF holds the grid row found.
+                        ' data items 51 to 58, and nFoundRow holds the grid row found.
                         For myRow = 51 To 58
-                            nuF = .FindRow(ThatsNull(myRow), 0, .Cols("Mdl").Index, True, True, False)
-                            If nuF > -1 Then
+                            nFoundRow = .FindRow(ThatsNull(myRow), 0, .Cols("Mdl").Index, True, True, False)
+                            If nFoundRow > -1 Then
                                 gclsDataExp.Add(CInt(meExpTemp), myRow, 1, nMit)
                                 gclsDataExp.Move = nGridTemp
-                                gclsDataExp.Result = GW_RoundDown(ThatsNullNum(.Item(nuF, "Per"), 0), 2)
+                                gclsDataExp.Result = GW_RoundDown(ThatsNullNum(.Item(nFoundRow, "Per"), 0), 2)
                             End If
                         Next myRow
                     End With
@@ -212,11 +212,11 @@ Partial Friend Class FormExpCalc
                     With myGridB
                         ' Same mapping, limited to codes 51 to 55.
                         For myRow = 51 To 55
-                            nuF = .FindRow(ThatsNull(myRow), 0, .Cols("Mdl").Index, True, True, False)
-                            If nuF > -1 Then
+                            nFoundRow = .FindRow(ThatsNull(myRow), 0, .Cols("Mdl").Index, True, True, False)
+                            If nFoundRow > -1 Then
                                 gclsDataExp.Add(CInt(meExpTemp), myRow, 1, nMit)
                                 gclsDataExp.Move = nGridTemp
-                                gclsDataExp.Result = GW_RoundDown(ThatsNullNum(.Item(nuF, "Per"), 0), 2)
+                                gclsDataExp.Result = GW_RoundDown(ThatsNullNum(.Item(nFoundRow, "Per"), 0), 2)
                             End If
                         Next myRow
                     End With

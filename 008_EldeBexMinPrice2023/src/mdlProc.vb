@@ -351,7 +351,7 @@ L0:
         Dim nTenNum As Integer
         Dim nIsMinus As Short
         Dim StrBuff As String, StrAns As String, StrBuff2 As String
-        Dim digi As Short
+        Dim nDotPos As Short
         StrAns = ""
         Try
             If vValue Is Nothing Then
@@ -378,19 +378,19 @@ L0:
                     If StrBuff.Substring(0, 1) = "-" Then
                         nIsMinus = 1
                     End If
-                    digi = StrBuff.IndexOf(".")
-                    If digi >= 0 Then
-                        If digi = 0 Then
+                    nDotPos = StrBuff.IndexOf(".")
+                    If nDotPos >= 0 Then
+                        If nDotPos = 0 Then
                             ' A value such as ".5" gets a leading "0" first, so the integer part
                             ' is never empty.
                             StrBuff = "0" & StrBuff
-                            digi = StrBuff.IndexOf(".")
+                            nDotPos = StrBuff.IndexOf(".")
                         End If
                         ' Only the integer part gets thousands separators. The decimal digits are
                         ' kept as typed, minus trailing zeros: "1234.500" gives "1,234.5" and
                         ' "1.000" gives "1,234" style output with no fraction, here "1".
-                        StrBuff2 = Format(ThatsNullNum(StrBuff.Substring(0, digi)), "#,##0")
-                        StrBuff = StrBuff.Substring(digi + 1, StrBuff.Length - (digi + 1))
+                        StrBuff2 = Format(ThatsNullNum(StrBuff.Substring(0, nDotPos)), "#,##0")
+                        StrBuff = StrBuff.Substring(nDotPos + 1, StrBuff.Length - (nDotPos + 1))
                         For nTenNum = StrBuff.Length - 1 To 0 Step -1
                             If StrBuff.Substring(nTenNum, 1) = "0" Then
                                 StrBuff = StrBuff.Substring(0, nTenNum)
