@@ -118,7 +118,7 @@ Friend Class DialogExpOther
                                 ' 600 against 500 is kept with Move 1.
                                 If .Item(nRow, nCol) = .Item(nRow, nMitOriginalColIndex) And mdlProc.ThatsNullNum(.Item(nRow, nCol)) <> 0 Or .Item(nRow, nCol) <> .Item(nRow, nMitOriginalColIndex) Then
 
-                                    Call gclsDataExp.Add(-1, CInt(mdlProc.ThatsNullNum(.Item(nRow, "Mdl"))), CInt(mdlProc.ThatsNullNum(.Item(nRow, "Sml"))), CInt(nCol - .Cols("Mit1").Index))
+                                    Call gclsDataExp.Add(-1, CInt(mdlProc.ThatsNullNum(.Item(nRow, "Mdl"))), CInt(mdlProc.ThatsNullNum(.Item(nRow, "Sml"))), nCol - .Cols("Mit1").Index)
 
                                     gclsDataExp.Result = mdlProc.ThatsNullNum(.Item(nRow, nCol))
                                     gclsDataExp.Total = mdlProc.ThatsNullNum(.Item(nRow, nMitOriginalColIndex))
@@ -950,8 +950,8 @@ gridData_ValidateEdit_Error:
                 ' Makes sure indexes 0 and 1 exist even if an entry has no comma.
                 ReDim Preserve strMitTarget(2)
 
-                nMdlMoveTo = CDec(mdlProc.ThatsNullNum(strMitTarget(0)))
-                nSmlMoveTo = CDec(mdlProc.ThatsNullNum(strMitTarget(1)))
+                nMdlMoveTo = mdlProc.ThatsNullNum(strMitTarget(0))
+                nSmlMoveTo = mdlProc.ThatsNullNum(strMitTarget(1))
 
 
                 ' The edited row itself is skipped.

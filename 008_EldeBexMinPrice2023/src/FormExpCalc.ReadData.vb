@@ -569,19 +569,19 @@ Partial Friend Class FormExpCalc
                                                     ' Result is converted to Decimal here. The cached
                                                     ' path passes gclsDataExp.Result to
                                                     ' ReadData_GridRitu1 directly.
-                                                    cTemp = CDec(ThatsNullNum(dt.Rows(i)("Result"), 0))
+                                                    cTemp = ThatsNullNum(dt.Rows(i)("Result"), 0)
                                                     ReadData_GridRitu1(iCls, cTemp)
                                             End Select
                                         Case mdlMe.GEnumExpCalcMode.eSuidouSai
                                             Select Case iCls
                                                 Case GEnumOptMdl2023.eMdl_Ritu To GEnumOptMdl2023.eMdl_BunruiSyokai
-                                                    cTemp = CDec(ThatsNullNum(dt.Rows(i)("Result"), 0))
+                                                    cTemp = ThatsNullNum(dt.Rows(i)("Result"), 0)
                                                     ReadData_GridRitu1(iCls, cTemp)
                                             End Select
                                         Case Else
                                             Select Case iCls
                                                 Case GEnumOptMdl2023.eMdl_Ritu To GEnumOptMdl2023.eMdl_Ave44
-                                                    cTemp = CDec(ThatsNullNum(dt.Rows(i)("Result"), 0))
+                                                    cTemp = ThatsNullNum(dt.Rows(i)("Result"), 0)
                                                     ReadData_GridRitu1(iCls, cTemp)
                                             End Select
 

@@ -456,7 +456,7 @@ L0:
 
         ' In Shift_JIS, ASCII and half-width kana count 1 byte each, and most full-width
         ' characters count 2.
-        Return Encoding.GetEncoding("Shift_JIS").GetByteCount(CStr(sValue))
+        Return Encoding.GetEncoding("Shift_JIS").GetByteCount(sValue)
         If Err.Number <> 0 Then Err.Clear()
     End Function
 
@@ -1009,7 +1009,7 @@ L0:
                     If Minus = True Then
                         If nTargetType = 0 Then
                             Index = objTxtTarget.SelectionStart
-                            If CType(Left$(strBuff, 1), String) = "-" Then
+                            If Left$(strBuff, 1) = "-" Then
                                 objTxtTarget.Text = Right$(strBuff, Len(strBuff) - 1)
                                 Index = Index - 1
                             Else
@@ -1022,7 +1022,7 @@ L0:
                         Else
 
                             Index = objCboTarget.SelectionStart
-                            If CType(Left$(strBuff, 1), String) = "-" Then
+                            If Left$(strBuff, 1) = "-" Then
                                 objCboTarget.Text = Right$(strBuff, Len(strBuff) - 1)
                                 Index = Index - 1
                             Else
