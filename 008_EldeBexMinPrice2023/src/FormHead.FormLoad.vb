@@ -3,8 +3,6 @@ Imports C1.Win.C1FlexGrid
 Partial Friend Class FormHead
     Inherits System.Windows.Forms.Form
 
-    Dim d As Boolean
-
 #Region "フォーム制御"
     ''' <summary>
     ''' フォームロード時の処理

@@ -317,7 +317,6 @@ Friend Class FormPrint
 
         Dim s As String
         Dim strTemp As String
-        Dim VarTmp As Object
         Dim str As String
         Dim tbl As C1.C1Preview.RenderTable
         Dim i As Integer
@@ -328,7 +327,6 @@ Friend Class FormPrint
         ' w is the page width in unit type 3, less the left and right margin values. The column
         ' widths below are shares of w that add up to 1; a w of 1000 gives 100, 400, 200 and 300.
         w = doc.PageLayout.PageSettings.Width.ConvertUnit(CType(3, C1.C1Preview.UnitTypeEnum)) - doc.PageLayout.PageSettings.LeftMargin.Value - doc.PageLayout.PageSettings.RightMargin.Value
-        VarTmp = 0
 
         s = vbCrLf & "基準額計算の基になる情報："
         ' Setting the font here also replaces the document font that SetOption took from the
