@@ -583,7 +583,7 @@ Partial Friend Class FormExpCalc
         Save実行(1)
 
         '工期
-        gclsDataExp.Add(CInt(meExpTemp), 164, -1, -1)
+        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_KoukiHosei, -1, -1)
         ' Stored under Mdl 164, which MakeExpBook prints as row 2. Non-numeric text saves 0.
         gclsDataExp.Result = ThatsNullNum(TextKouki.Text, 0)
 
@@ -933,7 +933,7 @@ Partial Friend Class FormExpCalc
 
         ' Written whatever value GetExpDetailValue returns.
         mValue.維持補正.Value = GetExpDetailValue(14)
-        gclsDataExp.Add(CInt(meExpTemp), 14, -1, -1)
+        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DouroIji, -1, -1)
         gclsDataExp.Result = mValue.維持補正.Value
         gclsDataExp.LclStr1 = mValue.維持補正.Name1
         gclsDataExp.LclStr2 = mValue.維持補正.Name2
@@ -949,7 +949,7 @@ Partial Friend Class FormExpCalc
         mValue.海上輸送.Value = GetExpDetailValue(11)
         ' A value of -1 or below stores nothing for Mdl 11.
         If mValue.海上輸送.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 11, -1, -1)
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Yusou, -1, -1)
             gclsDataExp.Result = mValue.海上輸送.Value
             gclsDataExp.LclStr1 = mValue.海上輸送.Name1
             gclsDataExp.LclStr2 = mValue.海上輸送.Name2

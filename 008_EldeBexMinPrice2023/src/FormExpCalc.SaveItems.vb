@@ -19,7 +19,7 @@ Partial Friend Class FormExpCalc
         mValue.ImageUp.Value = GetExpDetailValue(17)
         ' The ImageUp entry, and item 8 with it, is written only when the check box Tag is "1".
         If mdlProc.ThatsNull(Me.CheckImageUp.Tag) = "1" Then
-            gclsDataExp.Add(CInt(meExpTemp), 17, -1, -1) ' CheckImageUp
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Image, -1, -1) ' CheckImageUp
             gclsDataExp.Result = mValue.ImageUp.Value
             gclsDataExp.LclStr1 = mValue.ImageUp.Name1
             gclsDataExp.LclStr2 = mValue.ImageUp.Name2
@@ -89,7 +89,7 @@ Partial Friend Class FormExpCalc
         mValue.砂防補正.Value = GetExpDetailValue(13)
         ' -1 means no selection, so no entry is written.
         If mValue.砂防補正.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 13, -1, -1) ' CheckSabou
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_HoseiSabou, -1, -1) ' CheckSabou
             gclsDataExp.Result = mValue.砂防補正.Value
             gclsDataExp.LclStr1 = mValue.砂防補正.Name1
             gclsDataExp.LclStr2 = mValue.砂防補正.Name2
@@ -103,7 +103,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.大都市補正.Value = GetExpDetailValue(27)
         If mValue.大都市補正.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 27, -1, -1) ' 補正区分
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Daitoshi, -1, -1) ' 補正区分
             gclsDataExp.Result = mValue.大都市補正.Value
             gclsDataExp.LclStr1 = mValue.大都市補正.Name1
             gclsDataExp.LclStr2 = mValue.大都市補正.Name2
@@ -123,7 +123,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.被災地労働.Value = GetExpDetailValue(33)
         If mValue.被災地労働.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 33, -1, -1) ' 補正区分
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtHisaiRoumu, -1, -1) ' 補正区分
             gclsDataExp.Result = mValue.被災地労働.Value
             gclsDataExp.LclStr1 = mValue.被災地労働.Name1
             gclsDataExp.LclStr2 = mValue.被災地労働.Name2
@@ -163,7 +163,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.週休２日.Value = GetExpDetailValue(46)
         If mValue.週休２日.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 46, -1, -1) ' 補正区分
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtHosei2019, -1, -1) ' 補正区分
             gclsDataExp.Result = mValue.週休２日.Value
             gclsDataExp.LclStr1 = mValue.週休２日.Name1
             gclsDataExp.LclStr2 = mValue.週休２日.Name2
@@ -178,7 +178,7 @@ Partial Friend Class FormExpCalc
         ' Detail 1101 is saved on its own, even when item 46 was skipped.
         mValue.週休２日種別.Value = GetExpDetailValue(1101)
         If mValue.週休２日種別.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 1101, -1, -1)
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtHoseiHoliday, -1, -1)
             gclsDataExp.Result = mValue.週休２日種別.Value
             gclsDataExp.LclStr1 = mValue.週休２日種別.Name1
             gclsDataExp.LclStr2 = mValue.週休２日種別.Name2
@@ -192,7 +192,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.ICT.Value = GetExpDetailValue(31)
         If mValue.ICT.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 31, -1, -1) ' 補正区分
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtIct, -1, -1) ' 補正区分
             gclsDataExp.Result = mValue.ICT.Value
             gclsDataExp.LclStr1 = mValue.ICT.Name1
             gclsDataExp.LclStr2 = mValue.ICT.Name2
@@ -212,7 +212,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.CheckAnything1.Value = GetExpDetailValue(1103)
         If mValue.CheckAnything1.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 1103, -1, -1)
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Anything1, -1, -1)
             gclsDataExp.Result = mValue.CheckAnything1.Value
             gclsDataExp.LclStr1 = mValue.CheckAnything1.Name1
             gclsDataExp.LclStr2 = mValue.CheckAnything1.Name2
@@ -226,7 +226,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
         mValue.CheckAnything2.Value = GetExpDetailValue(1104)
         If mValue.CheckAnything2.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 1104, -1, -1)
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Anything2, -1, -1)
             gclsDataExp.Result = mValue.CheckAnything2.Value
             gclsDataExp.LclStr1 = mValue.CheckAnything2.Name1
             gclsDataExp.LclStr2 = mValue.CheckAnything2.Name2
@@ -241,18 +241,18 @@ Partial Friend Class FormExpCalc
         mValue.機器間接費.Value = GetExpDetailValue(29)
         ' -1 means nothing is selected. Then neither the rate nor any equipment list is written.
         If mValue.機器間接費.Value > -1 Then
-            gclsDataExp.Add(CInt(meExpTemp), 29, -1, -1) ' 機器間接費
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_KikiKansetu, -1, -1) ' 機器間接費
             gclsDataExp.Result = mValue.機器間接費.Value
             gclsDataExp.LclStr1 = mValue.機器間接費.Name1
             gclsDataExp.LclStr2 = mValue.機器間接費.Name2
 
             ' Sub-index -1 of item 35 holds the selected list index. The code lists use the
             ' negative sub-indexes below it.
-            gclsDataExp.Add(CInt(meExpTemp), 35, -1, -1) ' 機器リスト（国交省・運輸局データ）
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtSetubi, -1, -1) ' 機器リスト（国交省・運輸局データ）
             gclsDataExp.Result = mudtKiki.lSetubiIndex
             ' This header holds the upper bound of sCode, not the number of filled codes, so
             ' readers must allow for gaps.
-            gclsDataExp.Add(CInt(meExpTemp), 35, -2000, -1) ' 機器リスト（国交省・運輸局データ）
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtSetubi, -2000, -1) ' 機器リスト（国交省・運輸局データ）
             gclsDataExp.Result = UBound(mudtKiki.sCode)
             Dim i As Integer
             For i = 0 To UBound(mudtKiki.sCode)
@@ -263,7 +263,7 @@ Partial Friend Class FormExpCalc
                     ' Empty codes are skipped but keep their slot, so a sub-index plus 1999 still
                     ' gives the array index.
                     If Len(mudtKiki.sCode(i)) > 0 Then
-                        gclsDataExp.Add(CInt(meExpTemp), 35, i - 1999, -1)
+                        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtSetubi, i - 1999, -1)
                         gclsDataExp.LclStr1 = mudtKiki.sCode(i)
                         gclsDataExp.Result = mudtKiki.cQuantA(i)
                         gclsDataExp.Total = mudtKiki.cQuantB(i)
@@ -273,14 +273,14 @@ Partial Friend Class FormExpCalc
                 End If
             Next
             ' This header holds the upper bound of sCodeSI, again counting empty slots.
-            gclsDataExp.Add(CInt(meExpTemp), 35, -1000, -1) ' 機器リスト（東直データ）
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtSetubi, -1000, -1) ' 機器リスト（東直データ）
             gclsDataExp.Result = UBound(mudtKiki.sCodeSI)
             For i = 0 To UBound(mudtKiki.sCodeSI)
                 ' Entry i is stored at sub-index i - 999, so i = 0 goes to -999. The loop ends
                 ' before the sub-index reaches 0.
                 If i - 999 < 0 Then
                     If Len(mudtKiki.sCodeSI(i)) > 0 Then
-                        gclsDataExp.Add(CInt(meExpTemp), 35, i - 999, -1)
+                        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtSetubi, i - 999, -1)
                         gclsDataExp.LclStr1 = mudtKiki.sCodeSI(i)
                         gclsDataExp.Result = mudtKiki.cQuantSIA(i)
                         gclsDataExp.Total = mudtKiki.cQuantSIB(i)
@@ -290,9 +290,9 @@ Partial Friend Class FormExpCalc
                 End If
             Next
             ' Item 37 keeps the equipment index at -1 and the surcharge rate at -2.
-            gclsDataExp.Add(CInt(meExpTemp), 37, -1, -1) ' 機器割り増し
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtKiki, -1, -1) ' 機器割り増し
             gclsDataExp.Result = mudtKiki.lKikiIndex
-            gclsDataExp.Add(CInt(meExpTemp), 37, -2, -1) ' 機器割り増し率
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtKiki, -2, -1) ' 機器割り増し率
             gclsDataExp.Result = mudtKiki.cKikiHosei
 
         End If
@@ -329,7 +329,7 @@ Partial Friend Class FormExpCalc
     Private Sub Save契約保証()
         On Error Resume Next
         mValue.契約保証.Value = GetExpDetailValue(10)
-        gclsDataExp.Add(CInt(meExpTemp), 10, -1, -1) ' CheckPercentKeiyaku
+        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Keiyaku, -1, -1) ' CheckPercentKeiyaku
         gclsDataExp.Result = mValue.契約保証.Value
         gclsDataExp.LclStr1 = mValue.契約保証.Name1
         gclsDataExp.LclStr2 = mValue.契約保証.Name2
@@ -338,7 +338,7 @@ Partial Friend Class FormExpCalc
 
         ' Item 40 stores the separate-line flag as 1 or 0, with the rounding position as text in
         ' LclStr1.
-        gclsDataExp.Add(CInt(meExpTemp), 40, -1, -1) ' チェック
+        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_DtHosyo, -1, -1) ' チェック
         If mbHosyoSeparateLine Then
             gclsDataExp.Result = 1
         Else
@@ -354,7 +354,7 @@ Partial Friend Class FormExpCalc
         On Error Resume Next
 
         mValue.前払割合.Value = GetExpDetailValue(7)
-        gclsDataExp.Add(CInt(meExpTemp), 7, -1, -1) ' CheckMaePer
+        gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Maebarai, -1, -1) ' CheckMaePer
         gclsDataExp.Result = mValue.前払割合.Value
         gclsDataExp.LclStr1 = mValue.前払割合.Name1
         gclsDataExp.LclStr2 = mValue.前払割合.Name2
@@ -378,7 +378,7 @@ Partial Friend Class FormExpCalc
         If mdlProc.ThatsNull(Me.GridAnything.Tag) = "1" Then
 
             mValue.GridAnything.Value = GetExpDetailValue(45)
-            gclsDataExp.Add(CInt(meExpTemp), 45, -1, -1) ' 外国人安定指導日数
+            gclsDataExp.Add(CInt(meExpTemp), GEnumOptMdl2023.eMdl_Any, -1, -1) ' 外国人安定指導日数
             gclsDataExp.Result = mValue.GridAnything.Value
             gclsDataExp.LclStr1 = mValue.GridAnything.Name1
             gclsDataExp.LclStr2 = mValue.GridAnything.Name2
