@@ -1744,7 +1744,7 @@ ErrHandler:
 
         If meSumFlg = GEnumExpSumFlg.eMit Then
 
-            If geExp <> 0 Then
+            If geExp <> GEnumExpCalcMode.eMinkan Then
 
                 '網掛け部分を元に戻す
                 drOutArray = gdsWork.Tables("Cover").Select("(ID>=17 And ID<=24) OR (ID=52) OR (ID=55) OR (ID=58) OR (ID=61)")
