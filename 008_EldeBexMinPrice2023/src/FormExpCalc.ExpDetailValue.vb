@@ -256,7 +256,7 @@ Partial Friend Class FormExpCalc
                 UpdateDataSuidouSai()
             ' Modes 11 to 15 share one writer. Any mode not named here, eNone included, goes to
             ' UpdateDataEtc.
-            Case 11 To 15
+            Case GEnumExpCalcMode.eUser1 To GEnumExpCalcMode.eUser5
                 UpdateDataUser()
             Case Else
                 UpdateDataEtc()

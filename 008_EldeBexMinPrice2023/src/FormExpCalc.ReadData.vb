@@ -508,7 +508,7 @@ Partial Friend Class FormExpCalc
                                     ' In the fallback Kind 0 pass, GridRitu0 is written only when
                                     ' meExpTemp is 0.
                                     Select Case meExpTemp
-                                        Case 0
+                                        Case GEnumExpCalcMode.eMinkan
                                             Select Case iCls
                                                 Case GEnumOptMdl2023.eMdl_Ritu
                                                     ' eMdl_Ritu always goes to grid row 1. Other Mdl

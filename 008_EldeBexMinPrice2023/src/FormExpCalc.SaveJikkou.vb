@@ -28,7 +28,7 @@ Partial Friend Class FormExpCalc
             Case GEnumExpCalcMode.eKenchiku
 
                 '経費率比較
-            Case 11 To 15, GEnumExpCalcMode.eMinkan, GEnumExpCalcMode.eDenryoku, GEnumExpCalcMode.eSuidouSai
+            Case GEnumExpCalcMode.eUser1 To GEnumExpCalcMode.eUser5, GEnumExpCalcMode.eMinkan, GEnumExpCalcMode.eDenryoku, GEnumExpCalcMode.eSuidouSai
 
 
             Case Else

@@ -1168,7 +1168,7 @@ ErrHandler:
 
         '***** 補正費を一時的に積上の補正額へ格納します *****
         Select Case geExp
-            Case 0, GEnumExpCalcMode.eHousuidou, GEnumExpCalcMode.eHassuidou, GEnumExpCalcMode.eVigorousWater, GEnumExpCalcMode.eSuidou, GEnumExpCalcMode.eGesui, GEnumExpCalcMode.eDenryoku
+            Case GEnumExpCalcMode.eMinkan, GEnumExpCalcMode.eHousuidou, GEnumExpCalcMode.eHassuidou, GEnumExpCalcMode.eVigorousWater, GEnumExpCalcMode.eSuidou, GEnumExpCalcMode.eGesui, GEnumExpCalcMode.eDenryoku
 
             Case GEnumExpCalcMode.eKenchiku
 
@@ -1222,7 +1222,7 @@ ErrHandler:
                 Select Case nType
                     Case 0
                         Select Case geExp
-                            Case 0, GEnumExpCalcMode.eHousuidou, GEnumExpCalcMode.eHassuidou, GEnumExpCalcMode.eVigorousWater, GEnumExpCalcMode.eSuidou, GEnumExpCalcMode.eGesui
+                            Case GEnumExpCalcMode.eMinkan, GEnumExpCalcMode.eHousuidou, GEnumExpCalcMode.eHassuidou, GEnumExpCalcMode.eVigorousWater, GEnumExpCalcMode.eSuidou, GEnumExpCalcMode.eGesui
 
                             Case GEnumExpCalcMode.eDenryoku
 
