@@ -127,10 +127,10 @@ Friend Class FormPrint
             ' measures doc.Style.Font. The margin is option 643 times 56.7, divided by the
             ' document size of one unit of type 7, plus one line height of "あ". With a divisor of
             ' 1 and an option of 10 that is 567 plus the line height.
-            mwMarginTop = mtOption(643).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)) + GetTextHeightPrinter("あ")
+            mwMarginTop = mtOption(643).Result * 56.7 / doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip) + GetTextHeightPrinter("あ")
 
             doc.Style.Font = New Font(doc.Style.Font.FontFamily, CSng(mtOption(634).Result), doc.Style.Font.Style)
-            mwMarginBottom = mtOption(644).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)) + GetTextHeightPrinter("あ")
+            mwMarginBottom = mtOption(644).Result * 56.7 / doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip) + GetTextHeightPrinter("あ")
 
 
             ' Top and bottom page margins stay zero. The computed values are kept only in
@@ -140,8 +140,8 @@ Friend Class FormPrint
 
             ' ToString turns the divisor into text, which VB converts back to a number for the
             ' division.
-            doc.PageLayout.PageSettings.LeftMargin = mtOption(645).Result * 56.7 / mdlProc.ThatsNullNum(doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)), 0D).ToString()
-            doc.PageLayout.PageSettings.RightMargin = mtOption(646).Result * 56.7 / mdlProc.ThatsNullNum(doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum)), 0D).ToString()
+            doc.PageLayout.PageSettings.LeftMargin = mtOption(645).Result * 56.7 / mdlProc.ThatsNullNum(doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip), 0D).ToString()
+            doc.PageLayout.PageSettings.RightMargin = mtOption(646).Result * 56.7 / mdlProc.ThatsNullNum(doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip), 0D).ToString()
 
 
             doc.Style.FontName = mtOption(631).Contents
@@ -152,8 +152,8 @@ Friend Class FormPrint
 
             .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Top = 0
             .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Bottom = 0
-            .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Left = mtOption(645).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum))
-            .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Right = mtOption(646).Result * 56.7 / doc.ConvertUnit(1, CType(7, C1.C1Preview.UnitTypeEnum))
+            .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Left = mtOption(645).Result * 56.7 / doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip)
+            .PreviewPane.PrinterSettings.DefaultPageSettings.Margins.Right = mtOption(646).Result * 56.7 / doc.ConvertUnit(1, C1.C1Preview.UnitTypeEnum.Twip)
 
             'デフオルト設定
             doc.PageLayout.PageSettings.Color = False
@@ -339,7 +339,7 @@ Friend Class FormPrint
         objTable.Style.GridLines.All = C1.C1Preview.LineDef.Default
         objTable.SplitVertBehavior = CType(2, C1.C1Preview.SplitBehaviorEnum)
         objTable.RepeatGridLinesHorz = True
-        If doc.PageLayout.Kind = CType(9, C1.C1Preview.PageLayoutKindEnum) Then
+        If doc.PageLayout.Kind = C1.C1Preview.PageLayoutKindEnum.A4 Then
             objTable.Style.Font = New Font(prev.PreviewPane.Font.Name, 11)
         Else
             objTable.Style.Font = New Font(prev.PreviewPane.Font.Name, 10)
@@ -388,7 +388,7 @@ Friend Class FormPrint
         objTable2.Style.GridLines.All = C1.C1Preview.LineDef.Default
         objTable2.SplitVertBehavior = CType(2, C1.C1Preview.SplitBehaviorEnum)
         objTable2.RepeatGridLinesHorz = True
-        If doc.PageLayout.Kind = CType(9, C1.C1Preview.PageLayoutKindEnum) Then
+        If doc.PageLayout.Kind = C1.C1Preview.PageLayoutKindEnum.A4 Then
             objTable2.Style.Font = New Font(prev.PreviewPane.Font.Name, 11)
         Else
             objTable2.Style.Font = New Font(prev.PreviewPane.Font.Name, 10)
@@ -483,7 +483,7 @@ Friend Class FormPrint
         objTable3.Style.GridLines.All = C1.C1Preview.LineDef.Default
         objTable3.SplitVertBehavior = CType(2, C1.C1Preview.SplitBehaviorEnum)
         objTable3.RepeatGridLinesHorz = True
-        If doc.PageLayout.Kind = CType(9, C1.C1Preview.PageLayoutKindEnum) Then
+        If doc.PageLayout.Kind = C1.C1Preview.PageLayoutKindEnum.A4 Then
             objTable3.Style.Font = New Font(prev.PreviewPane.Font.Name, 11)
         Else
             objTable3.Style.Font = New Font(prev.PreviewPane.Font.Name, 10)
