@@ -23,13 +23,13 @@ Friend Class DialogFileOpen
 		' down by 24.
 		Dim sw As Integer = lbl.Height
         lbl.Text = msExplain
-        sw = CInt(lbl.Height - sw)
+        sw = lbl.Height - sw
         If sw <> 0 Then
-            Me.Height = CInt(Me.Height + sw)
-            lblPath.Top = CInt(lblPath.Top + sw)
-            lst.Top = CInt(lst.Top + sw)
-            cmdOK.Top = CInt(cmdOK.Top + sw)
-            cmdCancel.Top = CInt(cmdCancel.Top + sw)
+            Me.Height = Me.Height + sw
+            lblPath.Top = lblPath.Top + sw
+            lst.Top = lst.Top + sw
+            cmdOK.Top = cmdOK.Top + sw
+            cmdCancel.Top = cmdCancel.Top + sw
         End If
 
         lblPath.Text = gsAppPath & "File\"
