@@ -270,7 +270,7 @@ Partial Friend Class FormExpCalc
     Private Sub UpdateDataDenryoku()
         ' The first failing update jumps to the exit and skips every later write in this routine.
         ' The error is then cleared, so the caller gets no signal.
-        On Error GoTo Exit_Renamed
+        On Error GoTo ExitHandler
         ' The Kind -1 row for Mdl 2 holds the chosen work-type Sml. It stays 0 when nothing is
         ' marked.
         gclsDbExp.Execute("UPDATE ExpOption SET Result=" & GetGridOptIndex(GridKousyu) & _
@@ -279,7 +279,7 @@ Partial Friend Class FormExpCalc
         UpdateDataJikkouTab(meExpTemp, 1)
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
-Exit_Renamed:
+ExitHandler:
         If Err.Number Then Err.Clear()
     End Sub
     ''' <summary>
@@ -287,7 +287,7 @@ Exit_Renamed:
     ''' 51 to 58, then rounding, image-up, tax and display settings for the same mode.
     ''' </summary>
     Private Sub UpdateDataSuidouSai()
-        On Error GoTo Exit_Renamed
+        On Error GoTo ExitHandler
         gclsDbExp.Execute("UPDATE ExpOption SET Result=" & GetGridOptIndex(GridKousyu) & _
                             " WHERE [Big] = " & meExpTemp & _
                             " AND [Mdl]=2 And [Kind]=-1")
@@ -306,7 +306,7 @@ Exit_Renamed:
         UpdateDataImageUp(meExpTemp)              '2001.12.14
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
-Exit_Renamed:
+ExitHandler:
         If Err.Number Then Err.Clear()
     End Sub
 

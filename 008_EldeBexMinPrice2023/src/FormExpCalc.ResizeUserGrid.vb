@@ -448,7 +448,7 @@ Partial Friend Class FormExpCalc
     ''' The grid is inset 10 px at each side, 16 px at the top below the caption and 6 px at the
     ''' bottom. A 240 x 80 group gives a 220 x 58 grid.
     ''' </summary>
-    Private Sub ResizeGrid(ByRef fra As GroupBox, ByRef grid As C1FlexGrid, Optional ByRef AutoSize_Renamed As Boolean = True)
+    Private Sub ResizeGrid(ByRef fra As GroupBox, ByRef grid As C1FlexGrid, Optional ByRef bAutoSize As Boolean = True)
         Dim pos As Rectangle
 
         On Error Resume Next
@@ -459,7 +459,7 @@ Partial Friend Class FormExpCalc
         pos.Width = fra.Width - pos.X * 2
         grid.SetBounds(pos.X, pos.Y, pos.Width, pos.Height)
         
-        If AutoSize_Renamed Then
+        If bAutoSize Then
             SetGridRowHeightAuto(grid)
         End If
         

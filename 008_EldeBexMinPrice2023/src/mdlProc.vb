@@ -793,15 +793,15 @@ L0:
         If Err.Number <> 0 Then Err.Clear()
     End Function
 
-    Friend Function DelApiNullChar(ByVal Str_Renamed As String) As String
+    Friend Function DelApiNullChar(ByVal sValue As String) As String
         On Error Resume Next
         Dim NullPoint As Short
         ' Text is cut at the first Chr(0), as in a fixed-size buffer filled by a Win32 call.
-        NullPoint = CType(InStr(Str_Renamed, Chr(0)), Short)
+        NullPoint = CType(InStr(sValue, Chr(0)), Short)
         If NullPoint > 0 Then
-            DelApiNullChar = Left(Str_Renamed, NullPoint - 1)
+            DelApiNullChar = Left(sValue, NullPoint - 1)
         Else
-            DelApiNullChar = Str_Renamed
+            DelApiNullChar = sValue
         End If
         If Err.Number <> 0 Then Err.Clear()
     End Function
