@@ -351,7 +351,7 @@ L0:
         Dim nTenNum As Integer
         Dim nIsMinus As Short
         Dim StrBuff As String, StrAns As String, StrBuff2 As String
-        Dim digi As Short
+        Dim nDotPos As Short
         StrAns = ""
         Try
             If vValue Is Nothing Then
@@ -378,19 +378,19 @@ L0:
                     If StrBuff.Substring(0, 1) = "-" Then
                         nIsMinus = 1
                     End If
-                    digi = StrBuff.IndexOf(".")
-                    If digi >= 0 Then
-                        If digi = 0 Then
+                    nDotPos = StrBuff.IndexOf(".")
+                    If nDotPos >= 0 Then
+                        If nDotPos = 0 Then
                             ' A value such as ".5" gets a leading "0" first, so the integer part
                             ' is never empty.
                             StrBuff = "0" & StrBuff
-                            digi = StrBuff.IndexOf(".")
+                            nDotPos = StrBuff.IndexOf(".")
                         End If
                         ' Only the integer part gets thousands separators. The decimal digits are
                         ' kept as typed, minus trailing zeros: "1234.500" gives "1,234.5" and
                         ' "1.000" gives "1,234" style output with no fraction, here "1".
-                        StrBuff2 = Format(ThatsNullNum(StrBuff.Substring(0, digi)), "#,##0")
-                        StrBuff = StrBuff.Substring(digi + 1, StrBuff.Length - (digi + 1))
+                        StrBuff2 = Format(ThatsNullNum(StrBuff.Substring(0, nDotPos)), "#,##0")
+                        StrBuff = StrBuff.Substring(nDotPos + 1, StrBuff.Length - (nDotPos + 1))
                         For nTenNum = StrBuff.Length - 1 To 0 Step -1
                             If StrBuff.Substring(nTenNum, 1) = "0" Then
                                 StrBuff = StrBuff.Substring(0, nTenNum)
@@ -456,7 +456,7 @@ L0:
 
         ' In Shift_JIS, ASCII and half-width kana count 1 byte each, and most full-width
         ' characters count 2.
-        Return Encoding.GetEncoding("Shift_JIS").GetByteCount(CStr(sValue))
+        Return Encoding.GetEncoding("Shift_JIS").GetByteCount(sValue)
         If Err.Number <> 0 Then Err.Clear()
     End Function
 
@@ -793,15 +793,15 @@ L0:
         If Err.Number <> 0 Then Err.Clear()
     End Function
 
-    Friend Function DelApiNullChar(ByVal Str_Renamed As String) As String
+    Friend Function DelApiNullChar(ByVal sValue As String) As String
         On Error Resume Next
         Dim NullPoint As Short
         ' Text is cut at the first Chr(0), as in a fixed-size buffer filled by a Win32 call.
-        NullPoint = CType(InStr(Str_Renamed, Chr(0)), Short)
+        NullPoint = CType(InStr(sValue, Chr(0)), Short)
         If NullPoint > 0 Then
-            DelApiNullChar = Left(Str_Renamed, NullPoint - 1)
+            DelApiNullChar = Left(sValue, NullPoint - 1)
         Else
-            DelApiNullChar = Str_Renamed
+            DelApiNullChar = sValue
         End If
         If Err.Number <> 0 Then Err.Clear()
     End Function
@@ -1009,7 +1009,7 @@ L0:
                     If Minus = True Then
                         If nTargetType = 0 Then
                             Index = objTxtTarget.SelectionStart
-                            If CType(Left$(strBuff, 1), String) = "-" Then
+                            If Left$(strBuff, 1) = "-" Then
                                 objTxtTarget.Text = Right$(strBuff, Len(strBuff) - 1)
                                 Index = Index - 1
                             Else
@@ -1022,7 +1022,7 @@ L0:
                         Else
 
                             Index = objCboTarget.SelectionStart
-                            If CType(Left$(strBuff, 1), String) = "-" Then
+                            If Left$(strBuff, 1) = "-" Then
                                 objCboTarget.Text = Right$(strBuff, Len(strBuff) - 1)
                                 Index = Index - 1
                             Else
