@@ -16,7 +16,7 @@ Partial Friend Class ClassCmap
         'octal is xxx/yyy example NormalSizeNum (use ordinaly count 1 to 256 ) 
         'if baseEncode is StandardEncoding then use like below
         Dim iNCode As Integer
-        Dim mikouzi(2) As Integer
+        Dim iOctal(2) As Integer
 
         ' ReDim without Preserve discards whatever an earlier call stored, so no stale entries
         ' carry over.
@@ -25,15 +25,15 @@ Partial Friend Class ClassCmap
         For iNCode = 0 To 255
             ' Splits the code into its three octal digits. The first is 0 to 3 and the others are
             ' 0 to 7. For example, 65 gives 1, 0, 1.
-            mikouzi(0) = Int(iNCode / 64)
-            mikouzi(1) = Int((iNCode - mikouzi(0) * 64) / 8)
-            mikouzi(2) = iNCode - mikouzi(0) * 64 - mikouzi(1) * 8
+            iOctal(0) = Int(iNCode / 64)
+            iOctal(1) = Int((iNCode - iOctal(0) * 64) / 8)
+            iOctal(2) = iNCode - iOctal(0) * 64 - iOctal(1) * 8
 
             Dim msExtend As String
             ' The key is the octal digits written as a decimal number, so leading zeros vanish.
             ' Code 32 gives 0, 4, 0 and matches "40", not "040". Codes below octal 40 give one- or
             ' two-digit keys that no case lists, so they take the fallback.
-            Select Case CStr(mikouzi(0) * 100 + mikouzi(1) * 10 + mikouzi(2))
+            Select Case CStr(iOctal(0) * 100 + iOctal(1) * 10 + iOctal(2))
                 ' Each case gives the target character's value as octal digits. An empty result
                 ' means the code has no mapping.
                 Case "101" : msExtend = "101"
