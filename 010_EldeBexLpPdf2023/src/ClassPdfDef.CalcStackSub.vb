@@ -65,7 +65,7 @@ Partial Friend Class ClassPdfDef
                     SplitStackValue(CStr(vStackValue(1, j)), sLeft, sRight)
                     Select Case sLeft
                         Case "REP"
-                            vStack(lStackPoint) = CInt(mcoToId(0)(sRight))
+                            vStack(lStackPoint) = CInt(mcoToId(EnumIndex.eiReport)(sRight))
                         Case "MUSI"
                             Select Case sRight
                                 Case "NONE"
