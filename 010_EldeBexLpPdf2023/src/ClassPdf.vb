@@ -72,10 +72,8 @@ Public Class ClassPdf
 
 		gfrmParent = frmParent
 
-		'JX002 20150209 contain work  -----
 		gsConvertPackageName = ""
 		gsConvertSpecialName = ""
-		'JX002 20150209 contain work  +++++
 
 		Dim clsPdfDef_ As ClassPdfDef
 		LoadPdfDefInitValue(sDefFileName)
@@ -395,14 +393,12 @@ Public Class ClassPdf
 
 								lTf = clsStream("Tfs", 1)
 								vItem = clsStream(eLastOpe, 0)
-								'JX020 20130512 WSXH0202 Add-S ==========
 								Dim cmX1_old As Decimal
 								Dim cmY1_old As Decimal
 								Dim wBrank As Boolean = False
 								Dim cmX1_d As Decimal = 100000
 								Dim cmY1_d As Decimal = 100000
 
-								'JX020 20130512 WSXH0202 Add-E ==========
 								For jj = 0 To CInt(clsStream("TjCnt", 0)) - 1
 									If Len(ThatsNull(vItem(ClassStream.GEnumTjItem.etjiX1, jj))) > 0 Then
 
@@ -416,7 +412,6 @@ Public Class ClassPdf
 											End If
 
 										End If
-										'JX020 20130512 WSXH0202 Add-S ==========
 
 										cmX1_d = Math.Round(ThatsNullNum(vItem(ClassStream.GEnumTjItem.etjiX1, jj), 0), 4)
 										cmY1_d = ThatsNullNum(vItem(ClassStream.GEnumTjItem.etjiY1, jj), 0)
@@ -436,7 +431,6 @@ Public Class ClassPdf
 										If wBrank And testBrank And ((cmX1_d - cmX1_old) < 10) And cmY1_d = cmY1_old Then
 											GoTo eXit_For_1
 										End If
-										'JX020 20130512 WSXH0202 Add-E ==========
 										dr_ = gdtTj.NewRow
 										dr_("PageNo") = i + lStartPage
 										dr_("ReportID") = lID
@@ -453,7 +447,6 @@ eXit_For_1:
 										wBrank = testBrank
 										cmX1_old = cmX1_d
 										cmY1_old = cmY1_d
-										'JX020 20130512 WSXH0202 Add-E ==========
 									End If
 								Next
 
@@ -655,7 +648,6 @@ eXit_For_1:
 			txt = ThatsNull(rReturn(i).Item("Text"))
 
 			If Math.Abs(x1 - x) < 1 And Math.Abs(y - y1) < 1 Then
-				'JX020 20130405 WSXH0202 Mod-S ==========
 
 				If txt_old = txt Then
 					rReturn(i).Delete()
@@ -671,7 +663,6 @@ eXit_For_1:
 
 					End If
 				End If
-				'JX020 20130405 WSXH0202 Mod-E ==========
 			End If
 
 			' Also updated after a delete, so the next row is compared with the values of the
@@ -887,7 +878,6 @@ eXit_For_1:
 		End Set
 	End Property
 
-	'JX002 20150209 contain work  -----
 	Public ReadOnly Property ConvertPackageName() As String
 		Get
 			On Error Resume Next
@@ -906,7 +896,6 @@ eXit_For_1:
 			End If
 		End Get
 	End Property
-	'JX002 20150209 contain work  +++++
 
 	Public Sub ProcInitialize()
 
@@ -1083,7 +1072,6 @@ eXit_For_1:
 			End If
 		Loop
 
-		'JX015 20140718 Add-S ==========
 		lCon = CalcZokuseiValue(i, "/Root", 0)
 		If IsNothing(lCon) Then
 			ShowError()
@@ -1093,7 +1081,6 @@ eXit_For_1:
 		If lObjIdRoot < 0 Then
 			ShowError()
 		End If
-		'JX015 20140718 Add-E ==========
 
 		lPercent = lPercent + (10 * lPercentPer1)
 		gclsPdf.RaiseEventProgress("設計書ファイルを読込中...", vbNullString, lPercent)
@@ -1904,9 +1891,9 @@ eXit_For_1:
 							Case "CONVERTPACKAGENAME"
 								' Takes everything after the first "=", so these values may
 								' themselves contain "=".
-								gsConvertPackageName = tmp_(i).Substring(tmp_(i).IndexOf("=") + 1)      'JX002 20150209 contain work 
+								gsConvertPackageName = tmp_(i).Substring(tmp_(i).IndexOf("=") + 1)
 							Case "CONVERTSPECIALNAME"
-								gsConvertSpecialName = tmp_(i).Substring(tmp_(i).IndexOf("=") + 1)      'JX002 20150209 contain work 
+								gsConvertSpecialName = tmp_(i).Substring(tmp_(i).IndexOf("=") + 1)
 						End Select
 					Next
 
@@ -1976,9 +1963,7 @@ eXit_For_1:
 					rReturn(i).Delete()
 				Else
 					oldPageNo = rReturn(i)("PageNo")
-					'JX020 20130319 WSXH0202 Mod-S ==========
 					oldX1 = Math.Round(rReturn(i).Item("x1"), 2)
-					'JX020 20130319 WSXH0202 Mod-E ==========
 					oldY1 = rReturn(i).Item("y1")
 				End If
 			Next
@@ -2232,7 +2217,6 @@ eXit_For_1:
 					  Replace(sPdfFileNames(iFoundCount - 1), m(j), wk(j))
 				Next
 
-				'JX020 20130502 Add ========================================
 				'       get FilePath
 				Dim FilePath As String = _
 				  sPdfFileNames(iFoundCount - 1).Substring(0, sPdfFileNames(iFoundCount - 1).LastIndexOf("\"))
@@ -2246,7 +2230,6 @@ eXit_For_1:
 				'       equals numbers
 				If ary.Length > 0 Then
 					'         set Return
-					'JX020 20130509 Mod
 					For j2 = 0 To iFoundCount - 2
 						If sPdfFileNames(j2) = ary(0) Then
 							Exit For
@@ -2271,12 +2254,10 @@ eXit_For_1:
 							sPdfFileNames(iFoundCount - 1) = ary(jj2)
 						End If
 					Next jj2
-					'JX020 20130509 Mod ========================================
 				Else
 					' An empty entry stands for no file; PdfToMdb skips empty names.
 					sPdfFileNames(iFoundCount - 1) = ""
 				End If
-				'JX020 20130502 Add ========================================
 
 			Next jj
 
@@ -2285,7 +2266,6 @@ eXit_For_1:
 				ReDim sPdfFileNames(0)
 				sPdfFileNames(0) = sOrginalFileName
 			Else
-				'JX020 20130509 ========================================
 				For jj = 0 To UBound(sPdfFileNames)
 					' Duplicates are blanked rather than removed, so indexes stay stable.
 					For jj2 = jj + 1 To UBound(sPdfFileNames)
@@ -2605,13 +2585,9 @@ eXit_For_1:
 			Dim sabun As Decimal
 			Dim i As Integer
 			For i = 0 To rReturn.Length - 1
-				'JX020 20130110 WSXH0202 Mod-S ==========
 				sabun = ThatsNullNum(rReturn(i).Item("y1"), 0) - y1_old
-				'JX020 20130110 WSXH0202 Mod-E ==========
 				If sabun <> 0 And sabun <= gcInitValueIntensiveRoundY Then
-					'JX020 20130509 WSXH0202 Mod-S ==========
 					rReturn(i).Item("y1") = y1_old
-					'JX020 20130509 WSXH0202 Mod-E ==========
 				End If
 				y1_old = ThatsNullNum(rReturn(i).Item("y1"), 0)
 			Next

@@ -236,7 +236,6 @@ Partial Friend Class ClassPdfDef
                 Else
 
                     '2024-06-19【標準単価：】と「合計」と単位当りのレベルアップ
-                    '#4045 変更ログを残す⑩の指摘事項
                     If ATrim(ThatsNull(drHead(i)("hStand"))).IndexOf("＊合計＊") > -1 _
                      OrElse ATrim(ThatsNull(drHead(i)("hStand"))).IndexOf("＊単位当たり＊") > -1 _
                      OrElse ATrim(ThatsNull(drHead(i)("hName"))).EndsWith("当り") Then
