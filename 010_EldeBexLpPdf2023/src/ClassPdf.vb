@@ -75,7 +75,7 @@ Public Class ClassPdf
 		gsConvertPackageName = ""
 		gsConvertSpecialName = ""
 
-		Dim clsPdfDef_ As ClassPdfDef
+		Dim clsPdfDef As ClassPdfDef
 		LoadPdfDefInitValue(sDefFileName)
 
 		If gbDebugMultiBookAutoSelect Then
@@ -172,20 +172,20 @@ Public Class ClassPdf
 		If bTjExist And mbLoadOnly = False Then
 			gdtHead.Clear()
 
-			clsPdfDef_ = New ClassPdfDef
-			clsPdfDef_.LoadPdfDefFile(sDefFileName)
+			clsPdfDef = New ClassPdfDef
+			clsPdfDef.LoadPdfDefFile(sDefFileName)
 			'2019.02.07 UPD START
 			'書式ファイルのIDと比較して一致しないと、メッセージは出るが解析は途中終了するのを暫定で防ぐため、
 			'gvPdfDefJokenValue関係はスタッフモードの時のみ処理を行うように変更
 			If gbStaffMode Then
-				clsPdfDef_.GetJokenValue(gvPdfDefJokenValue)
+				clsPdfDef.GetJokenValue(gvPdfDefJokenValue)
 			End If
-			If clsPdfDef_.SetMdbPdfStreamTjToReportId() = True Then
-				clsPdfDef_.SetMdbStreamTjToMdbStreamHead()
+			If clsPdfDef.SetMdbPdfStreamTjToReportId() = True Then
+				clsPdfDef.SetMdbStreamTjToMdbStreamHead()
 			Else
 				msErrorMessage = "書式ファイルで定義されている情報と一致しなかったため、" & vbNewLine & "変換できませんでした。"
 			End If
-			clsPdfDef_ = Nothing
+			clsPdfDef = Nothing
 		End If
 
 		' A definition mismatch message takes precedence over a runtime error.
