@@ -422,7 +422,7 @@ Partial Friend Class ClassPdfDef
         ' Header rows sorted by UserCode fix the page order: each listed report, with all its
         ' rows, becomes erepDaika3 report 1, 2, ... A second header for a report already moved
         ' still uses up a page number.
-        rowHead = gdtHead.Select("(ReportId=" & EnumReport.erepEnd & " OR ReportId=" & EnumReport.erepDaika3 _
+        rowHead = gdtHead.Select("(ReportId=" & mlMUSI_ON_THIS_FIRST & " OR ReportId=" & 9 _
                          & ") AND LineNo=0", "UserCode")
         If Not rowHead Is Nothing Then
             If rowHead.Length > 0 Then
