@@ -1,6 +1,6 @@
 -- LpVal.mdb: the unit-price (代価) master that 001 代価管理 edits (tables and columns its code reads and writes).
 -- Every Val### table has one layout and every Val###s table another (001 copies rows between them with SELECT *); the
--- Val### column order is the one 007 writes new rows by (LpSpe, formSpe.13.vb), with MakeDay, Search3, Message1/2, ChangeCode.
+-- Val### column order is the one 007 writes new rows by (LpSpe, FormSpe.ValOutput.vb), with MakeDay, Search3, Message1/2, ChangeCode.
 CREATE TABLE [Version] ([Ver] TEXT(255));
 INSERT INTO [Version] ([Ver]) VALUES ('2023,1,0');
 CREATE TABLE [Val_Ind_Top] ([Val_Index] INTEGER, [Index] TEXT(255));
