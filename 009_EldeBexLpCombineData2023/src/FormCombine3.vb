@@ -282,20 +282,20 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpVal.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpVal.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Dim sCopyTable() = {"AutoSave", "AutoSaves", "Book", "JJDat", "PlantTable", "Pole_Ind",
                 "SpeExe", "SpeHistory",
@@ -348,14 +348,14 @@ Public Class FormCombine3
                 "Woody_Ind"}
             For lp1 = 0 To sCopyTable.Length - 1
                 Call SetLabelText("歩掛データ　基準データ( " & (lp1 + 1).ToString & " / " & sCopyTable.Length.ToString & " )")
-                CopyTable(csTao, csTat, sCopyTable(lp1), "", "")
+                CopyTable(clsDbSource, clsDbTarget, sCopyTable(lp1), "", "")
             Next
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -366,44 +366,44 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpVal.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpVal.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Dim sCopyTable() = {"Val190", "Val190_Ind", "Val190s"}
             ' ↑市場単価外の代価
             For lp1 = 0 To sCopyTable.Length - 1
                 ' The total of 5 counts the three tables here plus the two SpeExe passes below.
                 Call SetLabelText("歩掛データ　市場単価データ( " & (lp1 + 1).ToString & " / " & (sCopyTable.Length + 2).ToString & " )")
-                CopyTable(csTao, csTat, sCopyTable(lp1), "", "")
+                CopyTable(clsDbSource, clsDbTarget, sCopyTable(lp1), "", "")
             Next
 
             ' ↓市場単価版
             Call SetLabelText("歩掛データ　市場単価データ( 4 / 5 )")
             ' SpeExe is copied twice with different filters: first the rows whose Special starts
             ' with 120000, then those starting with 190.
-            CopyTable(csTao, csTat, "SpeExe", "MID(Special, 1, 6)='120000'", "")
+            CopyTable(clsDbSource, clsDbTarget, "SpeExe", "MID(Special, 1, 6)='120000'", "")
 
             ' ↓変動単価版
             Call SetLabelText("歩掛データ　市場単価データ( 5 / 5 )")
-            CopyTable(csTao, csTat, "SpeExe", "MID(Special, 1, 3)='190'", "")
+            CopyTable(clsDbSource, clsDbTarget, "SpeExe", "MID(Special, 1, 3)='190'", "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -415,34 +415,34 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpVal.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpVal.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Dim sCopyTable() = {"Special_Package",
                 "Val770", "Val770_Ind", "Val770s",
                 "Val870", "Val870_Ind", "Val870s"}
             For lp1 = 0 To sCopyTable.Length - 1
                 Call SetLabelText("歩掛データ　施工パッケージデータ( " & (lp1 + 1).ToString & " / " & sCopyTable.Length.ToString & " )")
-                CopyTable(csTao, csTat, sCopyTable(lp1), "", "")
+                CopyTable(clsDbSource, clsDbTarget, sCopyTable(lp1), "", "")
             Next
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -453,8 +453,8 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
         Dim sKikan As String
         Dim sChStrtCode As String
         Dim sChCodeS As String
@@ -463,13 +463,13 @@ Public Class FormCombine3
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             ' The labour, material, machine and market routines pick Cri rows by code prefix. The
             ' index tables get the same filter on StrtCode and the relation tables on CodeS.
@@ -480,21 +480,21 @@ Public Class FormCombine3
             sChCodeS = Replace(sKikan, "Code", "CodeS")
 
             Call SetLabelText("単価データ　労務単価データ( 1 / 5 )")
-            CopyTable(csTao, csTat, "Cri", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri", sKikan, "")
             Call SetLabelText("単価データ　労務単価データ( 2 / 5 )")
-            CopyTable(csTao, csTat, "RoumuHosei", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "RoumuHosei", "", "")
             Call SetLabelText("単価データ　労務単価データ( 3 / 5 )")
-            CopyTableCriInd(csTao, csTat, "Cri_Ind", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_Ind", sChStrtCode)
             Call SetLabelText("単価データ　労務単価データ( 4 / 5 )")
-            CopyTable(csTao, csTat, "Cri_IndRelation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_IndRelation", sChCodeS, "")
             Call SetLabelText("単価データ　労務単価データ( 5 / 5 )")
-            CopyTable(csTao, csTat, "Cri_Relation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Relation", sChCodeS, "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -505,8 +505,8 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
         Dim sKikan As String
         Dim sChStrtCode As String
         Dim sChCodeS As String
@@ -515,13 +515,13 @@ Public Class FormCombine3
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             ' Material codes are 0001–8099, 85, 87 and 8900–9599. Machine codes are 8200–8499, 86
             ' and 88, labour is 81 and market is 96. These ranges must not overlap, or one set's
@@ -533,33 +533,33 @@ Public Class FormCombine3
             sChCodeS = Replace(sKikan, "Code", "CodeS")
 
             Call SetLabelText("単価データ　資材単価データ( 1 / 11 )")
-            CopyTable(csTao, csTat, "Cri", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri", sKikan, "")
             Call SetLabelText("単価データ　資材単価データ( 2 / 11 )")
-            CopyTable(csTao, csTat, "Cri_KB", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_KB", sKikan, "")
             Call SetLabelText("単価データ　資材単価データ( 3 / 11 )")
-            CopyTable(csTao, csTat, "Cri_Memo", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Memo", sKikan, "")
             Call SetLabelText("単価データ　資材単価データ( 4 / 11 )")
-            CopyTable(csTao, csTat, "Woody", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Woody", "", "")
             Call SetLabelText("単価データ　資材単価データ( 5 / 11 )")
-            CopyTable(csTao, csTat, "Woody_Index", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Woody_Index", "", "")
             Call SetLabelText("単価データ　資材単価データ( 6 / 11 )")
-            CopyTable(csTao, csTat, "Woody_KB", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Woody_KB", "", "")
             Call SetLabelText("単価データ　資材単価データ( 7 / 11 )")
-            CopyTable(csTao, csTat, "WoodySub", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "WoodySub", "", "")
             Call SetLabelText("単価データ　資材単価データ( 8 / 11 )")
-            CopyTableCriInd(csTao, csTat, "Cri_Ind", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_Ind", sChStrtCode)
             Call SetLabelText("単価データ　資材単価データ( 9 / 11 )")
-            CopyTableCriInd(csTao, csTat, "Cri_IndKB", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_IndKB", sChStrtCode)
             Call SetLabelText("単価データ　資材単価データ( 10 / 11 )")
-            CopyTable(csTao, csTat, "Cri_IndRelation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_IndRelation", sChCodeS, "")
             Call SetLabelText("単価データ　資材単価データ( 11 / 11 )")
-            CopyTable(csTao, csTat, "Cri_Relation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Relation", sChCodeS, "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -570,8 +570,8 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
         Dim sKikan As String
         Dim sChStrtCode As String
         Dim sChCodeS As String
@@ -580,13 +580,13 @@ Public Class FormCombine3
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             sKikan = "(MID(Code, 1, 4)>='8200' And MID(Code, 1, 4)<'8500') OR " &
                 "MID(Code, 1, 2) = '86' OR MID(Code, 1, 2) = '88'"
@@ -594,23 +594,23 @@ Public Class FormCombine3
             sChCodeS = Replace(sKikan, "Code", "CodeS")
 
             Call SetLabelText("単価データ　機械損料データ( 1 / 6 )")
-            CopyTable(csTao, csTat, "Cri", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri", sKikan, "")
             Call SetLabelText("単価データ　機械損料データ( 2 / 6 )")
-            CopyTable(csTao, csTat, "ChangeCode", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "ChangeCode", "", "")
             Call SetLabelText("単価データ　機械損料データ( 3 / 6 )")
-            CopyTableCriInd(csTao, csTat, "Cri_Ind", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_Ind", sChStrtCode)
             Call SetLabelText("単価データ　機械損料データ( 4 / 6 )")
-            CopyTable(csTao, csTat, "Cri_IndRelation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_IndRelation", sChCodeS, "")
             Call SetLabelText("単価データ　機械損料データ( 5 / 6 )")
-            CopyTable(csTao, csTat, "Cri_Relation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Relation", sChCodeS, "")
             Call SetLabelText("単価データ　機械損料データ( 6 / 6 )")
-            CopyTable(csTao, csTat, "AutoSave", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "AutoSave", "", "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -621,8 +621,8 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
         Dim sKikan As String
         Dim sChStrtCode As String
         Dim sChCodeS As String
@@ -631,36 +631,36 @@ Public Class FormCombine3
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             sKikan = "MID(Code, 1, 2) = '96'"
             sChStrtCode = Replace(sKikan, "Code", "StrtCode")
             sChCodeS = Replace(sKikan, "Code", "CodeS")
 
             Call SetLabelText("単価データ　市場単価データ( 1 / 6 )")
-            CopyTable(csTao, csTat, "Cri", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri", sKikan, "")
             Call SetLabelText("単価データ　市場単価データ( 2 / 6 )")
-            CopyTable(csTao, csTat, "Cri_KB", sKikan, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_KB", sKikan, "")
             Call SetLabelText("単価データ　市場単価データ( 3 / 6 )")
-            CopyTableCriInd(csTao, csTat, "Cri_Ind", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_Ind", sChStrtCode)
             Call SetLabelText("単価データ　市場単価データ( 4 / 6 )")
-            CopyTableCriInd(csTao, csTat, "Cri_IndKB", sChStrtCode)
+            CopyTableCriInd(clsDbSource, clsDbTarget, "Cri_IndKB", sChStrtCode)
             Call SetLabelText("単価データ　市場単価データ( 5 / 6 )")
-            CopyTable(csTao, csTat, "Cri_IndRelation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_IndRelation", sChCodeS, "")
             Call SetLabelText("単価データ　市場単価データ( 6 / 6 )")
-            CopyTable(csTao, csTat, "Cri_Relation", sChCodeS, "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Relation", sChCodeS, "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -671,29 +671,29 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpCri.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Call SetLabelText("単価データ　施工パッケージデータ")
-            CopyTable(csTao, csTat, "Cri_PackageStand", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_PackageStand", "", "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -705,30 +705,30 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpCri.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpCri.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Call SetLabelText("単価データ　県単価データ")
-            CopyTable(csTao, csTat, "Cri_Base", "", "")
-            CopyTable(csTao, csTat, "Cri_Base_Ind", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Base", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Cri_Base_Ind", "", "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
@@ -739,37 +739,37 @@ Public Class FormCombine3
         On Error Resume Next
         Dim sPath As String
         Dim sSaki As String
-        Dim csTao As New ClassHandleDatabase
-        Dim csTat As New ClassHandleDatabase
+        Dim clsDbSource As New ClassHandleDatabase
+        Dim clsDbTarget As New ClassHandleDatabase
 
         sPath = sSourcePath & "LpExp.mdb"
         If Not File.Exists(sPath) Then
             Exit Sub
         End If
-        csTao.ConnectionPath = sPath
-        csTao.ConnectionOpen()
+        clsDbSource.ConnectionPath = sPath
+        clsDbSource.ConnectionOpen()
 
         sSaki = sTargetPath & "LpExp.mdb"
         If File.Exists(sSaki) Then
-            csTat.ConnectionPath = sSaki
-            csTat.ConnectionOpen()
+            clsDbTarget.ConnectionPath = sSaki
+            clsDbTarget.ConnectionOpen()
 
             Call SetLabelText("経費データ( 1 / 5 )")
-            CopyTable(csTao, csTat, "Exp_Ind", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Exp_Ind", "", "")
             Call SetLabelText("経費データ( 2 / 5 )")
-            CopyTable(csTao, csTat, "Exp_Marume", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Exp_Marume", "", "")
             Call SetLabelText("経費データ( 3 / 5 )")
-            CopyTable(csTao, csTat, "Expenses", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "Expenses", "", "")
             Call SetLabelText("経費データ( 4 / 5 )")
-            CopyTable(csTao, csTat, "ExpOption", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "ExpOption", "", "")
             Call SetLabelText("経費データ( 5 / 5 )")
-            CopyTable(csTao, csTat, "MinPrice", "", "")
+            CopyTable(clsDbSource, clsDbTarget, "MinPrice", "", "")
 
-            csTat.ConnectionClose()
-            csTat.ConnectionDispose()
+            clsDbTarget.ConnectionClose()
+            clsDbTarget.ConnectionDispose()
         End If
-        csTao.ConnectionClose()
-        csTao.ConnectionDispose()
+        clsDbSource.ConnectionClose()
+        clsDbSource.ConnectionDispose()
 
         If Err().Number Then
             Err().Clear()
