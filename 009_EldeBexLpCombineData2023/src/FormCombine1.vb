@@ -51,16 +51,16 @@ Public Class FormCombine1
             Exit Sub
         End If
 
-        Dim bFlag_Arrey As Boolean '２８．１１．２７（ＵＰＤ）
+        Dim bNameUsed As Boolean '２８．１１．２７（ＵＰＤ）
         For nRow = 0 To gridUsedName.Rows.Count - 1
             ' The entered text is compared both as typed and as GetZenkakuFileName converts it below.
             If txtName.Text = ThatsNull(gridUsedName(nRow, 0)) OrElse GetZenkakuFileName(ThatsNull(txtName.Text)) = ThatsNull(gridUsedName(nRow, 0)) Then
-                bFlag_Arrey = True
+                bNameUsed = True
                 Exit For
             End If
         Next
 
-        If bFlag_Arrey = True Then
+        If bNameUsed = True Then
             '２８．１１．２７（ＵＰＤ）
             MsgBox("その名称はすでに使用されています。" + vbCrLf + _
                    "歩掛・経費データの名称を変更してください。",, "確認メッセージ")

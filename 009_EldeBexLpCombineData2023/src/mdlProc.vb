@@ -723,8 +723,8 @@ GETFIELDLIST_ERROR1:
             Loc = InStr(Buf, Keys(i))
             While Loc > 0
                 '前に来てるの、ピリオド、!は問題にしない
-                Dim sZenkaku As String = Mid(Buf, Loc - 1, 1)
-                If sZenkaku = "." Or sZenkaku = "!" Then
+                Dim sPrevChar As String = Mid(Buf, Loc - 1, 1)
+                If sPrevChar = "." Or sPrevChar = "!" Then
                     'OK
                     Loc = Loc + 1
                 Else
