@@ -205,7 +205,7 @@ Public Class FormCombine2
 
                     End Select
 
-                    If CInt(iTarget) <> 0 Then
+                    If iTarget <> genumGridData.eFixed Then
                         'パッケージ選択時は、値・単価を同じ取得元にする
                         Dim iIndex As Integer
                         ' The package value row and the package price row always share one source;

@@ -193,7 +193,7 @@ Module mdlProc
         If sSokuti.Length > 0 Then
             ArrVer(i) = sSokuti
         End If
-        sTempVer = CStr(Format(ArrVer(0), "0000")) & CStr(Format(ArrVer(1), "00")) & CStr(Format(ArrVer(2), "00")) & CStr(Format(ArrVer(3), "00"))
+        sTempVer = Format(ArrVer(0), "0000") & Format(ArrVer(1), "00") & Format(ArrVer(2), "00") & Format(ArrVer(3), "00")
         FormatVersion = CInt(sTempVer)
 
         If Err.Number Then
