@@ -45,17 +45,17 @@ Friend Class FormWait
             Err.Clear()
         End If
     End Sub
-    Dim h As Integer
+    Dim mnShownPercent As Integer
     Friend Sub SetPercent(ByVal nPercent As Integer)
 
         On Error Resume Next
 
         ' Redraws only on a changed value, but zero or below always redraws, so the load-time
-        ' reset shows although h starts at 0.
-        If (nPercent <= 0) Or (h <> nPercent) Then
+        ' reset shows although mnShownPercent starts at 0.
+        If (nPercent <= 0) Or (mnShownPercent <> nPercent) Then
 
             msPer = nPercent.ToString & "％ 完了"
-            h = nPercent
+            mnShownPercent = nPercent
 
             LabelMessage1.Text = GetMessage()
             LabelMessage1.Refresh()

@@ -1293,7 +1293,7 @@ PROC_ERR:
   End Function
 
   Friend Function IsValidFilePath2(ByVal sFilePath As String, ByRef sError As String) As Boolean
-    Dim e As String
+    Dim sErrorWord As String
     Try
       Call IO.Path.GetFullPath(sFilePath)
     Catch ex As ArgumentException
@@ -1309,11 +1309,11 @@ PROC_ERR:
       sError = "パス名が長すぎます。"
       Return False
     End Try
-    e = ""
-    If IsValidPathShiftJis(sFilePath, e) = False Then
+    sErrorWord = ""
+    If IsValidPathShiftJis(sFilePath, sErrorWord) = False Then
       sError = "ファイル名やファイルパスに扱えない文字が使用されています。" & vbCrLf & _
                          " ? で表示されている文字を変更してください。" & vbCrLf & vbCrLf & _
-                         " " & e
+                         " " & sErrorWord
       Return False
     End If
     ' Single quotes and semicolons are refused even though Windows allows them in file names.
