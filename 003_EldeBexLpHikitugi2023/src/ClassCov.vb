@@ -579,14 +579,13 @@ Err_Renamed:
         ' extra breaks.
         Dim nCr As Integer = CountCr(sTemp)
 
-        Dim goRepGraphic As C1.C1Preview.C1PrintDocument = doc
         Dim sFontName As String = "ＭＳ 明朝"
         If ThatsNull(dr.Item("Font")).Length > 0 Then sFontName = ThatsNull(dr.Item("Font"))
 
         ' A null or non-positive FontSize keeps the document's current size.
         Dim sFontSize As Single = doc.Style.FontSize
         If ThatsNullNum(dr.Item("FontSize")) > 0 Then
-            sFontSize = CDbl(CDbl(ThatsNullNum(dr.Item("FontSize")))) * nIrumeX
+            sFontSize = CDbl(ThatsNullNum(dr.Item("FontSize"))) * nIrumeX
         End If
 
         Call SetDocStyleFont(sFontName, sFontSize, CBool(ThatsNullNum(dr.Item("太字"))),
@@ -655,7 +654,6 @@ Err_Renamed:
             clsDbTarget.Execute(sql)
         End If
 
-        goRepGraphic = Nothing
     End Sub
 
     '改行数を返す

@@ -161,10 +161,10 @@ Friend Class FormTargetFile1
 
         ' --------------------------------------------------------------
         'タイトル表示
-        Me.Text = gsCaption & CInt(2023).ToString
+        Me.Text = gsCaption & gnCurrentYear.ToString
 
         'メッセージセット
-        lblMsg.Text = "引き継ぎたいデータにチェックをつけてください。" & vbCrLf & "引き継がれたデータは" & CInt(2023).ToString & "年度フォルダ内のデータベースに保存されます。"
+        lblMsg.Text = "引き継ぎたいデータにチェックをつけてください。" & vbCrLf & "引き継がれたデータは" & gnCurrentYear.ToString & "年度フォルダ内のデータベースに保存されます。"
 
         '再表示(Enable状態は保持)
         RefreshChkAll(True)
@@ -263,7 +263,7 @@ Friend Class FormTargetFile1
     'Cancel_Click
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
-        Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, gsCaption & CInt(2023).ToString)
+        Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, gsCaption & gnCurrentYear.ToString)
             Case MsgBoxResult.Yes
                 gbShowedCancelMessage = True
                 ' The flag is set before Close, because Close raises FormClosing and its result
