@@ -242,7 +242,7 @@ Friend Class ClassVal
                 OldToNewFrom2002(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
             Case 2003 To 2022
                 OldToNewFrom2003(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
-            Case 2023
+            Case gnCurrentYear
                 OldToNewFromCurrent(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
         End Select
 

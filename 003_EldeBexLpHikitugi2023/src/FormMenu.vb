@@ -13,7 +13,7 @@ Friend Class FormMenu
         ' Called before the texts below read gsAppName.
         Call Main()
 
-        Me.Text = "データの引継・復元" & 2023.ToString()
+        Me.Text = "データの引継・復元" & gnCurrentYear.ToString()
 
         lblMove0.Text = gsAppName & 2023.ToString() & "のデータに旧バージョンで作成した" & vbCrLf & _
                         "データ(表紙・設定・経費・単価・代価)を引き継ぎます。"

@@ -10,7 +10,7 @@ Friend Class FormTargetDir
         Static mbInitHikitugi As Boolean
         Static mbInitFukugen As Boolean
         On Error Resume Next
-        Me.Text = gsCaption & 2023.ToString
+        Me.Text = gsCaption & gnCurrentYear.ToString
         LabelMsg.Text = "旧バージョン(" & gsAppName & "2000～" & 2022.ToString & ")から" & vbCrLf & "表紙・設定・経費・単価・代価の各データを引き継ぐことができます。"
         Select Case geHikitugiType
             Case genmHikitugiType.insHikitugi
@@ -385,7 +385,7 @@ ErrorHandler:
                         gsSourceAppPath = gsTargetAppPath
                         gsSourceDataPath = gsTargetDataPath
                         msSourcePath = gsSourceDataPath
-                        gnSourceYear = 2023
+                        gnSourceYear = gnCurrentYear
                         If ListFukugen.Items.Count > 0 Then
                             ' The displayed timestamp is turned back into the digits from the
                             ' backup file name. For example, "2023/01/02 15:30" becomes
@@ -411,7 +411,7 @@ ErrorHandler:
 
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
         On Error Resume Next
-        Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, gsCaption & 2023.ToString)
+        Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, gsCaption & gnCurrentYear.ToString)
             Case MsgBoxResult.Yes
                 gbShowedCancelMessage = True
                 DisposeFormInstance(Me)

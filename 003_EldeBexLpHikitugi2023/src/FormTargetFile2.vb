@@ -5,7 +5,7 @@ Friend Class FormTargetFile2
 
     Friend Sub Disp()
 		On Error Resume Next
-		Text = gsCaption & 2023.ToString()
+		Text = gsCaption & gnCurrentYear.ToString()
 
 		chkAll.Text = gsAppName & 2022.ToString() & "の全てのデータを引き継ぐ"
 		lblMsg.Text = gsAppName & 2022.ToString() & "で使用していたデータベースをそのまま全て引き継ぎ、" & vbCrLf & "使用していた環境を利用できるようにします。" & vbCrLf & "引き継がれたデータは" & 2022.ToString() & "年度フォルダ内のデータベースに保存されます。"
@@ -42,7 +42,7 @@ Friend Class FormTargetFile2
 	End Sub
 
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, gsCaption & 2023.ToString())
+		Select Case MsgBox(gsCaption & "を中止しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, gsCaption & gnCurrentYear.ToString())
 			Case MsgBoxResult.Yes
 				gbShowedCancelMessage = True
 				DisposeFormInstance(Me)

@@ -8,7 +8,7 @@ Friend Class FormWait
 
         Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        Text = (gsCaption + (2023).ToString)
+        Text = (gsCaption + gnCurrentYear.ToString)
 		LabelMessage0.Text = ""
 		LabelMessage1.Text = ""
 

@@ -236,7 +236,7 @@ Module mdlHikitugi
         clsEst.WorkSourcePath = gsSourceAppPath & "File\" & "LpEstWork" & gsToday & ".old" '"LpEstWorkYYYYMMDD.old"
         clsEst.WorkTargetPath = gsTargetAppPath & "File\" & "LpEstWork.mdb" 'LpEstWork.mdb"
         clsEst.SourceYear = gnSourceYear
-        clsEst.TargetYear = 2023
+        clsEst.TargetYear = gnCurrentYear
 
         'MOD START 2016/06/30
         If IsNumeric(gsCommand) = False Then
@@ -300,7 +300,7 @@ ErrHandle:
         clsEst.WorkSourcePath = gsSourceAppPath & "File\" & "LpEstWork.mdb" 'LpEstWork.mdb"
         clsEst.WorkTargetPath = gsTargetAppPath & "File\" & "LpEstWork.mdb" 'LpEstWork.mdb"
         clsEst.SourceYear = gnSourceYear
-        clsEst.TargetYear = 2023
+        clsEst.TargetYear = gnCurrentYear
 
         'MOD START 2016/06/30
         '▽ファイルのバックアップ作成
@@ -359,7 +359,7 @@ ErrHandle:
         'フォルダパスの設定（台帳）
         clsSet.SourceYear = gnSourceYear
         clsSet.SourcePath = gsSourceAppPath & "File\" & "LpSet" & gsToday & ".old"
-        clsSet.TargetYear = 2023
+        clsSet.TargetYear = gnCurrentYear
         clsSet.TargetPath = gsTargetAppPath & "File\" & "LpSet.mdb"
         'To LandSetting.xml設定のパス(2021) STR
         clsSet.OldSettingFilePath = gsSourceAppPath & "LandSetting" & gsToday & ".old"
@@ -441,7 +441,7 @@ ErrHandle:
         'フォルダパスの設定（台帳）
         clsSet.SourceYear = gnSourceYear
         clsSet.SourcePath = gsSourceAppPath & "File\" & "LpSet.mdb"
-        clsSet.TargetYear = 2023
+        clsSet.TargetYear = gnCurrentYear
         clsSet.TargetPath = gsTargetAppPath & "File\" & "LpSet.mdb"
 
         '2004年に対応する物件ヘッダファイル名設定(2021) STR
@@ -590,7 +590,7 @@ ErrHandle:
         Dim clsCri As New ClassCri
         'フォルダパスの設定（台帳）
         clsCri.SourceYear = gnSourceYear
-        clsCri.TargetYear = 2023
+        clsCri.TargetYear = gnCurrentYear
 
         'ファイル数の確認
         Dim strFile() As String
@@ -662,9 +662,9 @@ ErrHandle:
         clsCri.SourcePath = gsSourceDataPath & "LpCri.mdb" 'LpCri.mdb
 
         '♂START add 2019/07/18　No46
-        clsCri.TargetYearLastYear = 2023
+        clsCri.TargetYearLastYear = gnCurrentYear
         clsCri.TargetPathLastYear = gsTargetDataPathLastYear & "LpCri.mdb"
-        clsCri.TargetYear = 2023
+        clsCri.TargetYear = gnCurrentYear
         clsCri.TargetPath = gsTargetDataPath & "LpCri.mdb" 'LpCri.mdb
         ' The last-year CD source depends on the app type, e.g. gsCdDir &
         ' "Land2023D\File\2022年度\LpCri.mdb" for appDoboku. Any other app type leaves
@@ -753,7 +753,7 @@ ErrHandle:
 
         Dim clsVal As New ClassVal
         clsVal.SourceYear = gnSourceYear
-        clsVal.TargetYear = 2023
+        clsVal.TargetYear = gnCurrentYear
 
         ' Restore passes all three parts as True, unlike the flag-driven HikitugiVal.
         clsVal.IsHikitugiUserVal = True
@@ -826,7 +826,7 @@ ErrHandle:
         '▽前年度総合修正対応
         If gbSaveAllLastYear = True Then
             '元：gbSaveVal OrElse gbSavePlantManure OrElse gbSavePlantBugakari を追加
-            clsVal.TargetYearLastYear = 2023
+            clsVal.TargetYearLastYear = gnCurrentYear
             clsVal.TargetPathLastYear = gsTargetDataPathLastYear & "LpVal.mdb"
             If geAppType = genmAppType.appZouen Then
                 clsVal.SourceCDPathLastYear = gsCdDir & "Land" & 2023.ToString() & "\File\" & 2022.ToString() & "年度" & "\" & "LpVal.mdb"
@@ -835,7 +835,7 @@ ErrHandle:
             End If
         End If
 
-        clsVal.TargetYear = 2023
+        clsVal.TargetYear = gnCurrentYear
         clsVal.TargetPath = gsTargetDataPath & "LpVal.mdb"
 
         clsVal.OldLpSet = gsSourceAppPath & "File\" & "LpSet.mdb"
@@ -916,7 +916,7 @@ ErrHandle:
 
         Dim clsExp As New ClassExp
         clsExp.SourceYear = gnSourceYear
-        clsExp.TargetYear = 2023
+        clsExp.TargetYear = gnCurrentYear
 
         'ファイル数の確認
         Dim strFile() As String
@@ -982,7 +982,7 @@ ErrHandle:
 
         '▽全年度修正対応
         If gbSaveAllLastYear = True Then
-            clsExp.TargetYearLastYear = 2023
+            clsExp.TargetYearLastYear = gnCurrentYear
             clsExp.TargetPathLastYear = gsTargetDataPathLastYear & "LpExp.mdb"
 
             If geAppType = genmAppType.appZouen Then
@@ -997,7 +997,7 @@ ErrHandle:
         If gbSaveExp = True Then
             ' The current-year target is set only when gbSaveExp is set, the same condition under
             ' which OldToNew runs below.
-            clsExp.TargetYear = 2023
+            clsExp.TargetYear = gnCurrentYear
             clsExp.TargetPath = gsTargetDataPath & "LpExp.mdb" 'LpExp.mdb
         End If
 
@@ -1071,7 +1071,7 @@ ErrHandle:
         clsBox.SourcePath = gsSourceDataPath & "LpBox.mdb" 'LpBox.mdb
 
         '▽前年度総合修正対応
-        clsBox.TargetYearLastYear = 2023
+        clsBox.TargetYearLastYear = gnCurrentYear
         clsBox.TargetPathLastYear = gsTargetDataPathLastYear & "LpBox.mdb"
         If geAppType = genmAppType.appZouen Then
             clsBox.SourceCDPathLastYear = gsCdDir & "Land" & 2023.ToString() & "\File\" & 2022.ToString() & "年度" & "\" & "LpBox.mdb"
@@ -1079,7 +1079,7 @@ ErrHandle:
             clsBox.SourceCDPathLastYear = gsCdDir & "Land" & 2023.ToString() & "D\File\" & 2022.ToString() & "年度" & "\" & "LpBox.mdb"
         End If
 
-        clsBox.TargetYear = 2023
+        clsBox.TargetYear = gnCurrentYear
         clsBox.TargetPath = gsTargetDataPath & "LpBox.mdb" 'LpBox.mdb
 
         If gbSaveAllLastYear = True Then
@@ -1144,7 +1144,7 @@ ErrHandle:
         Dim clsBox As New ClassBox
         'フォルダパスの設定（台帳）
         clsBox.SourceYear = gnSourceYear
-        clsBox.TargetYear = 2023
+        clsBox.TargetYear = gnCurrentYear
 
         'ファイル数の確認
         Dim strFile() As String
@@ -1209,7 +1209,7 @@ ErrHandle:
         'フォルダパスの設定（台帳）
         clsCov.SourceYear = gnSourceYear
         clsCov.SourcePath = gsSourceAppPath & "Cover\" & "LpCover" & gsToday & ".old" 'LpCoverYYYYMMDD.old
-        clsCov.TargetYear = 2023
+        clsCov.TargetYear = gnCurrentYear
         clsCov.TargetPath = gsTargetAppPath & "Cover\" & "LpCover.mdb" 'LpCover.mdb
 
         'MOD START 2016/06/30
@@ -1270,7 +1270,7 @@ ErrHandle:
         'フォルダパスの設定（台帳）
         clsCov.SourceYear = gnSourceYear
         clsCov.SourcePath = gsSourceAppPath & "Cover\" & "LpCover.mdb"
-        clsCov.TargetYear = 2023
+        clsCov.TargetYear = gnCurrentYear
         clsCov.TargetPath = gsTargetAppPath & "Cover\" & "LpCover.mdb"
 
         'MOD START 2016/06/30
@@ -1331,7 +1331,7 @@ ErrHandle:
         Dim clsFind As New ClassFind
         'フォルダパスの設定（台帳）
         clsFind.SourceYear = gnSourceYear
-        clsFind.TargetYear = 2023
+        clsFind.TargetYear = gnCurrentYear
 
         'ファイル数の確認
         Dim strFile() As String
@@ -1396,7 +1396,7 @@ ErrHandle:
         clsFind.SourcePath = gsSourceDataPath & "LpFind.mdb" 'LpFind.mdb
 
         If gbSaveAllLastYear = True Then
-            clsFind.TargetYearLastYear = 2023
+            clsFind.TargetYearLastYear = gnCurrentYear
             clsFind.TargetPathLastYear = gsTargetDataPathLastYear & "LpFind.mdb"
             If geAppType = genmAppType.appZouen Then
                 clsFind.SourceCDPathLastYear = gsCdDir & "Land" & 2023.ToString() & "\File\" & 2022.ToString() & "年度" & "\" & "LpFind.mdb"
@@ -1407,7 +1407,7 @@ ErrHandle:
 
         ' The current-year target is set only under the same flag that runs OldToNew below.
         If gbSaveFindDic = True Then
-            clsFind.TargetYear = 2023
+            clsFind.TargetYear = gnCurrentYear
             clsFind.TargetPath = gsTargetDataPath & "LpFind.mdb" 'LpFind.mdb
         End If
 
