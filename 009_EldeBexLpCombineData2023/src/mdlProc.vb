@@ -293,9 +293,9 @@ Module mdlProc
         'Variables
         Dim i As Integer
         Dim nUpper As Integer
-        Dim nUpperFile() As String
-        Dim nUpperDirName() As String
-        Dim nUpperDirSaki() As String
+        Dim sFiles() As String
+        Dim sMotoFileSubDirs() As String
+        Dim sSakiFileSubDirs() As String
         Dim sMotoPath As String
         Dim sMotoFileName As String
 
@@ -313,44 +313,44 @@ Module mdlProc
 
 
         'Preset
-        ReDim nUpperDirName(0)
-        ReDim nUpperDirSaki(0)
+        ReDim sMotoFileSubDirs(0)
+        ReDim sSakiFileSubDirs(0)
 
 
         'Deleting Previous Files
         nUpper = 0
-        nUpperFile = Directory.GetFiles(sSakiFileFullDir)
-        If Not nUpperFile Is Nothing Then
-            For i = 0 To nUpperFile.GetUpperBound(0)
-                If nUpperFile(i) <> "." And nUpperFile(i) <> ".." Then
-                    If Directory.Exists(nUpperFile(i)) Then
+        sFiles = Directory.GetFiles(sSakiFileFullDir)
+        If Not sFiles Is Nothing Then
+            For i = 0 To sFiles.GetUpperBound(0)
+                If sFiles(i) <> "." And sFiles(i) <> ".." Then
+                    If Directory.Exists(sFiles(i)) Then
 
                     Else
-                        File.Delete(nUpperFile(i))
+                        File.Delete(sFiles(i))
                     End If
                 End If
             Next i
-            Erase nUpperFile
+            Erase sFiles
         End If
 
         'File Copy
-        nUpperFile = Directory.GetFiles(sMotoPath, sMotoFileName)
-        If Not nUpperFile Is Nothing Then
-            For i = 0 To nUpperFile.GetUpperBound(0)
+        sFiles = Directory.GetFiles(sMotoPath, sMotoFileName)
+        If Not sFiles Is Nothing Then
+            For i = 0 To sFiles.GetUpperBound(0)
                 Dim sDummy As String
-                sDummy = GetFileName(nUpperFile(i))
+                sDummy = GetFileName(sFiles(i))
                 If Not Directory.Exists(sSakiFileFullDir & sDummy) Then
                     If bShowMessage = True Then
                         ' Refresh repaints the label at once, since the copy loop does not give
                         ' the form a chance to repaint.
-                        frmCombine3.ProgressLabel.Text = nUpperFile(i) & "をインストール中..."
+                        frmCombine3.ProgressLabel.Text = sFiles(i) & "をインストール中..."
                         frmCombine3.Refresh()
                     End If
                     File.Copy(sMotoPath & sDummy, sSakiFileFullDir & sDummy, True)
                 End If
             Next i
         End If
-        Erase nUpperFile
+        Erase sFiles
 
         If bSubDir = True Then
             'When specified:
@@ -358,32 +358,32 @@ Module mdlProc
             '        To "multi-file copy"
             '        Additional copy of the sub-directory
             '        And call this procedure recursively.
-            nUpperFile = Directory.GetDirectories(sMotoPath)
-            If Not nUpperFile Is Nothing Then
-                For i = 0 To nUpperFile.GetUpperBound(0)
+            sFiles = Directory.GetDirectories(sMotoPath)
+            If Not sFiles Is Nothing Then
+                For i = 0 To sFiles.GetUpperBound(0)
                     Dim sDummy As String
-                    sDummy = GetFileName(nUpperFile(i))
-                    If Not Directory.Exists(sSakiFileFullDir & nUpperFile(i)) Then
+                    sDummy = GetFileName(sFiles(i))
+                    If Not Directory.Exists(sSakiFileFullDir & sFiles(i)) Then
                         ' Subdirectories are collected first and copied after this loop. Each
                         ' array keeps one empty spare slot at the end, so the recursion loop stops
                         ' at UBound - 1.
-                        nUpperDirName(nUpper) = sMotoPath & AddYenMark(sDummy) & sMotoFileName
-                        nUpperDirSaki(nUpper) = sSakiFileFullDir & AddYenMark(sDummy)
-                        ReDim Preserve nUpperDirName(nUpper + 1)
-                        ReDim Preserve nUpperDirSaki(nUpper + 1)
+                        sMotoFileSubDirs(nUpper) = sMotoPath & AddYenMark(sDummy) & sMotoFileName
+                        sSakiFileSubDirs(nUpper) = sSakiFileFullDir & AddYenMark(sDummy)
+                        ReDim Preserve sMotoFileSubDirs(nUpper + 1)
+                        ReDim Preserve sSakiFileSubDirs(nUpper + 1)
                         nUpper = nUpper + 1
                     End If
                 Next i
             End If
-            Erase nUpperFile
+            Erase sFiles
 
             'In excess of the folder, copy the missing files.
-            For i = 0 To UBound(nUpperDirName) - 1
-                MultiFileCopy(nUpperDirName(i), nUpperDirSaki(i), bSubDir, bShowMessage)
+            For i = 0 To UBound(sMotoFileSubDirs) - 1
+                MultiFileCopy(sMotoFileSubDirs(i), sSakiFileSubDirs(i), bSubDir, bShowMessage)
             Next i
         End If
-        Erase nUpperDirName
-        Erase nUpperDirSaki
+        Erase sMotoFileSubDirs
+        Erase sSakiFileSubDirs
 
         'Error
         If Err.Number Then
@@ -405,13 +405,13 @@ Module mdlProc
 
         'Variables
         Dim i As Integer
-        Dim nUpperFile() As String
-        Dim nUpperDirName() As String
+        Dim sFiles() As String
+        Dim sSubDirs() As String
         Dim nUpper As Integer
 
 
         'Preset
-        ReDim nUpperDirName(0)
+        ReDim sSubDirs(0)
 
 
         'Substance
@@ -420,32 +420,32 @@ Module mdlProc
         End If
 
         nUpper = 0
-        ReDim nUpperDirName(nUpper)
-        nUpperFile = Directory.GetDirectories(sSakiFileFullDir)
-        For i = 0 To nUpperFile.GetUpperBound(0)
-            If Directory.Exists(nUpperFile(i)) Then
-                nUpperDirName(nUpper) = AddYenMark(nUpperFile(i))
-                ReDim Preserve nUpperDirName(nUpper + 1)
+        ReDim sSubDirs(nUpper)
+        sFiles = Directory.GetDirectories(sSakiFileFullDir)
+        For i = 0 To sFiles.GetUpperBound(0)
+            If Directory.Exists(sFiles(i)) Then
+                sSubDirs(nUpper) = AddYenMark(sFiles(i))
+                ReDim Preserve sSubDirs(nUpper + 1)
                 nUpper = nUpper + 1
             End If
         Next i
-        Erase nUpperFile
+        Erase sFiles
 
         'Delete No Longer Existing Files
-        nUpperFile = Directory.GetFiles(sSakiFileFullDir)
-        For i = 0 To nUpperFile.GetUpperBound(0)
-            If File.Exists(nUpperFile(i)) Then
-                File.Delete(nUpperFile(i))
+        sFiles = Directory.GetFiles(sSakiFileFullDir)
+        For i = 0 To sFiles.GetUpperBound(0)
+            If File.Exists(sFiles(i)) Then
+                File.Delete(sFiles(i))
             End If
         Next i
-        Erase nUpperFile
+        Erase sFiles
 
         'Delete sub-folder
-        For i = 0 To UBound(nUpperDirName) - 1
-            MultiRmDir(nUpperDirName(i))
+        For i = 0 To UBound(sSubDirs) - 1
+            MultiRmDir(sSubDirs(i))
         Next i
 
-        Erase nUpperDirName
+        Erase sSubDirs
 
 
         'Error
@@ -1487,7 +1487,7 @@ GETFIELDLIST_ERROR1:
         'Variables
         Dim i As Integer
         Dim nCounter As Integer = 0
-        Dim nUpperFolder() As String
+        Dim sDirs() As String
 
 
         'Preset
@@ -1497,17 +1497,17 @@ GETFIELDLIST_ERROR1:
 
 
         'Substance
-        nUpperFolder = Directory.GetDirectories(sCheckPath)
-        For i = 0 To nUpperFolder.GetUpperBound(0)
-            If nUpperFolder(i) <> "." And nUpperFolder(i) <> ".." Then
-                If Directory.Exists(nUpperFolder(i)) Then
+        sDirs = Directory.GetDirectories(sCheckPath)
+        For i = 0 To sDirs.GetUpperBound(0)
+            If sDirs(i) <> "." And sDirs(i) <> ".." Then
+                If Directory.Exists(sDirs(i)) Then
                     nCounter = nCounter + 1
                     ReDim Preserve sFolders(nCounter)
-                    sFolders(nCounter) = nUpperFolder(i)
+                    sFolders(nCounter) = sDirs(i)
                 End If
             End If
         Next
-        Erase nUpperFolder
+        Erase sDirs
 
 
         'Error
