@@ -145,14 +145,14 @@ Public Class FormBeforeVal
         'グリッド
         GridMakeVal.SetBounds(lm, LabelMakeValStandLine.Top + LabelMakeValStandLine.Height + 13, ClientSize.Width - lm * 2, ClientSize.Height - LabelMakeValStandLine.Top - lm * 2)
 
-        Dim old_col As Integer = 0
+        Dim iFixedColsWidth As Integer = 0
         For i As Integer = 2 To GridMakeVal.Cols.Count - 1
-            old_col += GridMakeVal.Cols(i).WidthDisplay
+            iFixedColsWidth += GridMakeVal.Cols(i).WidthDisplay
         Next
 
         ' Example: a grid client width of 356, columns 2 and 3 at 40 each and a 17-pixel scroll
         ' bar gives (356 - 80 - 17) \ 2 = 129 per column.
-        GridMakeVal.Cols(0).Width = (GridMakeVal.ClientSize.Width - old_col - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth) \ 2
+        GridMakeVal.Cols(0).Width = (GridMakeVal.ClientSize.Width - iFixedColsWidth - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth) \ 2
         GridMakeVal.Cols(1).Width = GridMakeVal.Cols(0).WidthDisplay
     End Sub
 
@@ -195,7 +195,7 @@ Public Class FormBeforeVal
     '　機能： フォームの Resize イベントプロシージャ
     '==========================================================================================
     Private Sub FormBeforeVal_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
-        Const g_name As String = "Other"
+        Const SETTING_SECTION As String = "Other"
 
         On Error Resume Next
 
@@ -205,8 +205,8 @@ Public Class FormBeforeVal
             ' Only a visible, normal-state size is saved, so minimized or maximized sizes never
             ' overwrite the stored size.
             If Me.Visible AndAlso Me.WindowState = System.Windows.Forms.FormWindowState.Normal Then
-                PutLocalSetting(g_name, "SpeInfoBeforeValWidth", Me.Width.ToString, False)
-                PutLocalSetting(g_name, "SpeInfoBeforeValHeight", Me.Height.ToString, False)
+                PutLocalSetting(SETTING_SECTION, "SpeInfoBeforeValWidth", Me.Width.ToString, False)
+                PutLocalSetting(SETTING_SECTION, "SpeInfoBeforeValHeight", Me.Height.ToString, False)
             End If
         End If
 
