@@ -329,7 +329,7 @@ PROC_ERR:
     End Using
 
     If nWorkCount > 0 Then
-      Dim spKeys2 As String
+      Dim sInsertSql As String
 
       If sKey.Length > 0 Then
         spKeys = Split(sKey, ",")
@@ -353,12 +353,12 @@ PROC_ERR:
 
       ' With "*" on the target side the INSERT has no column list, and values land by position.
       If spFieldList(0) = "*" Then
-        spKeys2 = "INSERT INTO [" & sTables(1) & "] SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
+        sInsertSql = "INSERT INTO [" & sTables(1) & "] SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
       Else
-        spKeys2 = "INSERT INTO [" & sTables(1) & "] (" & spFieldList(0) & ") SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
+        sInsertSql = "INSERT INTO [" & sTables(1) & "] (" & spFieldList(0) & ") SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
       End If
 
-      clsDbTarget.Execute(spKeys2)
+      clsDbTarget.Execute(sInsertSql)
     End If
     clsDbTarget.CommitTrans()
 
