@@ -478,22 +478,22 @@ PROC_ERR:
   Friend Function GetWhereNormalize(ByVal sWhere As String, ByVal sTable As String, ByVal sKey As String) as String
     On Error GoTo PROC_ERR
     Dim nKeyCount As Integer
-    Dim nTanbunCount As Integer
+    Dim nKeyPos As Integer
     Dim sAns As String = sWhere
     Dim sSplits As String() = Split(sKey, ",")
     For nKeyCount = 0 To UBound(sSplits)
-      nTanbunCount = InStr(sAns, sSplits(nKeyCount))
-      Do While nTanbunCount > 0
+      nKeyPos = InStr(sAns, sSplits(nKeyCount))
+      Do While nKeyPos > 0
         ' A key at the very first character makes Mid fail, and the handler returns sWhere
         ' unchanged.
-        Select Case Mid(sAns, nTanbunCount - 1, 1)
+        Select Case Mid(sAns, nKeyPos - 1, 1)
           Case ".", "!"
-            nTanbunCount = nTanbunCount + 1
+            nKeyPos = nKeyPos + 1
           Case Else
-            sAns = Left(sAns, nTanbunCount - 1) & sTable & "." & Right(sAns, Len(sAns) - nTanbunCount + 1)
-            nTanbunCount = nTanbunCount + Len(sTable & ".") + 1
+            sAns = Left(sAns, nKeyPos - 1) & sTable & "." & Right(sAns, Len(sAns) - nKeyPos + 1)
+            nKeyPos = nKeyPos + Len(sTable & ".") + 1
         End Select
-        nTanbunCount = InStr(nTanbunCount, sAns, sSplits(nKeyCount))
+        nKeyPos = InStr(nKeyPos, sAns, sSplits(nKeyCount))
       Loop
     Next nKeyCount
     Return sAns
