@@ -381,7 +381,6 @@ PROC_ERR:
     Dim i As Integer, n As Integer
 
     Dim nSameFieldCount As Integer
-    Dim ictr(1) As Integer
 
     On Error GoTo PROC_ERR
 
