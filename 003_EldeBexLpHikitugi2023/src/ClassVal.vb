@@ -1079,9 +1079,9 @@ L_ERR_OldToNewFrom2002_ValInd:
         On Error Resume Next
 
         Dim sSQL As String
-        Dim sSQLs() As String
+        Dim sCodes() As String
         Dim nCnt As Integer
-        Dim bR As Boolean
+        Dim bChanged As Boolean
 
         '検索条件文
         'ハスワリストについてはランドデータを全て品種に足すことからすることになった 2020/03/25
@@ -1093,21 +1093,21 @@ L_ERR_OldToNewFrom2002_ValInd:
         Using datTableSyokusai = clsDbTarget.DataTable(sSQL)
             For nRecordCnt = 0 To datTableSyokusai.Rows.Count - 1
 
-                bR = False
+                bChanged = False
                 ' Code may hold several codes separated by ';'. Each numeric part of 18 or more
                 ' characters gets '97000' in front, so '123456789012345678;ABC' becomes
                 ' '97000123456789012345678;ABC'. The row is written back only if a part changed,
                 ' and it is found again by Kind, Col and HC.
-                sSQLs = Split(ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Code")), ";")
-                For nCnt = LBound(sSQLs) To UBound(sSQLs)
-                    If IsNumeric(sSQLs(nCnt)) And Len(sSQLs(nCnt)) >= 18 Then
-                        sSQLs(nCnt) = "97000" & sSQLs(nCnt)
-                        bR = True
+                sCodes = Split(ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Code")), ";")
+                For nCnt = LBound(sCodes) To UBound(sCodes)
+                    If IsNumeric(sCodes(nCnt)) And Len(sCodes(nCnt)) >= 18 Then
+                        sCodes(nCnt) = "97000" & sCodes(nCnt)
+                        bChanged = True
                     End If
                 Next
 
-                If bR = True Then
-                    clsDbTarget.Execute("UPDATE PlantTable SET Code='" & SqlText(Join(sSQLs, ";")) & "' WHERE Kind='" & SqlText(ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Kind"))) & "' AND Col=" & ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Col")) & " AND HC=" & ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("HC")) & ";")
+                If bChanged = True Then
+                    clsDbTarget.Execute("UPDATE PlantTable SET Code='" & SqlText(Join(sCodes, ";")) & "' WHERE Kind='" & SqlText(ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Kind"))) & "' AND Col=" & ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("Col")) & " AND HC=" & ThatsNull(datTableSyokusai.Rows(nRecordCnt).Item("HC")) & ";")
                 End If
 
             Next
