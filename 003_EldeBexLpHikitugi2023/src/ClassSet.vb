@@ -540,8 +540,8 @@ Friend Class ClassSet
             sTable = "CorpoName" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(30)
-            sFName = "Environ" : sSc = "ID=1" : sTable = ""
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "Environ" : sSc = "ID=1" : sFName = ""
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             'ファイル履歴も移行
             Call OldToNewFileOpenHistory(clsSour, clsDest)
 
@@ -566,8 +566,8 @@ Friend Class ClassSet
                 ShowPercent(40)
                 'キーワード 単語テーブル
                 If mbHikitugiKousyu Then
-                    sFName = "SumWord" : sSc = "" : sTable = "ID"
-                    CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                    sTable = "SumWord" : sSc = "" : sFName = "ID"
+                    CopyTable(clsSour, clsDest, sTable, sSc, sFName)
                 End If
 
                 ShowPercent(60)
@@ -580,8 +580,8 @@ Friend Class ClassSet
                 ShowPercent(80)
                 '摘要
                 If mbHikitugiKousyu Then
-                    sFName = "Word" : sSc = "" : sTable = ""
-                    CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                    sTable = "Word" : sSc = "" : sFName = ""
+                    CopyTable(clsSour, clsDest, sTable, sSc, sFName)
                 End If
         End Select
 
@@ -639,8 +639,8 @@ ErrorHand:
             ShowPercent(15)
             '摘要定型 摘要
             If mbHikitugiKousyu Then
-                sFName = "Word" : sSc = "" : sTable = ""
-                CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                sTable = "Word" : sSc = "" : sFName = ""
+                CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             End If
             ShowPercent(20)
             '対象固有区分
@@ -652,15 +652,15 @@ ErrorHand:
         If mbHikitugiSettei Then
             ShowPercent(25)
             '積算データ 積算データ
-            sFName = "190SetData" : sSc = "" : sTable = "SCode"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "190SetData" : sSc = "" : sFName = "SCode"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(30)
             sTable = "Chart" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(35)
             '会社名
-            sFName = "CorpoName" : sSc = "" : sTable = ""
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "CorpoName" : sSc = "" : sFName = ""
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(40)
             '設定 環境設定
             sTable = "Environ" : sSc = "(ID=1)" : sFName = ""
@@ -668,16 +668,16 @@ ErrorHand:
             'ファイル履歴も移行
             Call OldToNewFileOpenHistory(clsSour, clsDest)
 
-            sFName = "Environ" : sSc = "(ID>=41 AND ID<=50)" : sTable = "ID"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "Environ" : sSc = "(ID>=41 AND ID<=50)" : sFName = "ID"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(45)
             'エディットカバー表サイズ
             sTable = "SetEditCover" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(50)
             '全体キーワード単語定型 キーワード単語
-            sFName = "SumWord" : sSc = "" : sTable = "ID"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "SumWord" : sSc = "" : sFName = "ID"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(55)
             'オプション選択
             sTable = "SetOption" : sSc = "" : sFName = "ID"
@@ -726,8 +726,8 @@ ErrorHand:
             ShowPercent(75)
             'オプション確認
             If clsSour.IsExistTable("SetOptions") Then
-                sFName = "SetOptions" : sSc = "" : sTable = ""
-                CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                sTable = "SetOptions" : sSc = "" : sFName = ""
+                CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             Else
                 strSQL = ""
                 strSQL = strSQL & "UPDATE "
@@ -918,16 +918,16 @@ ErrorHand:
         If mbHikitugiSettei Then
             ShowPercent(15)
             'クロス集計定型 クロス集計
-            sFName = "190SetData" : sSc = "" : sTable = "SCode"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "190SetData" : sSc = "" : sFName = "SCode"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(20)
             '単位
             sTable = "Chart" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(25)
             '会社名
-            sFName = "CorpoName" : sSc = "" : sTable = ""
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "CorpoName" : sSc = "" : sFName = ""
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(30)
             ' Within the same year all of Environ is copied. Across years only row 1, the file
             ' history and rows 41 to 50 carry over.
@@ -936,8 +936,8 @@ ErrorHand:
                 sTable = "Environ" : sSc = "" : sFName = "ID"
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             Else
-                sFName = "Environ" : sSc = "ID=1" : sTable = ""
-                CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                sTable = "Environ" : sSc = "ID=1" : sFName = ""
+                CopyTable(clsSour, clsDest, sTable, sSc, sFName)
 
                 'ファイル履歴も移行
                 Call OldToNewFileOpenHistory(clsSour, clsDest)
@@ -948,8 +948,8 @@ ErrorHand:
 
             ShowPercent(40)
             '見出し単位(見出し単位)
-            sFName = "FileOpenFind" : sSc = "" : sTable = "ID"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "FileOpenFind" : sSc = "" : sFName = "ID"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             If nSourceYear >= 2006 Then
                 ShowPercent(50)
                 'データベースファイルオープン履歴
@@ -958,23 +958,23 @@ ErrorHand:
             End If
             ShowPercent(55)
             '書式設定
-            sFName = "SetPlace" : sSc = "" : sTable = "FormName"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "SetPlace" : sSc = "" : sFName = "FormName"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(60)
             'エディットカバー表サイズ
             sTable = "SetEditCover" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(65)
             'キーワード単語定型(キーワード)
-            sFName = "SumWord" : sSc = "" : sTable = "ID"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "SumWord" : sSc = "" : sFName = "ID"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(70)
             'オプション選択(オプション選択)
             sTable = "SetOption" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             'オプション確認(オプション確認)
-            sFName = "SetOptions" : sSc = "" : sTable = "Ptn,ID"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "SetOptions" : sSc = "" : sFName = "Ptn,ID"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(80)
             '名前付き(桁数指定)
             Dim strSQL As String
@@ -1010,16 +1010,16 @@ ErrorHand:
             If nSourceYear >= 2018 Then
                 ' Each of these tables is copied only when the source has it.
                 If clsSour.IsExistTable("FavoriteCriIndex") Then
-                    sFName = "FavoriteCriIndex" : sSc = "" : sTable = ""
-                    CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                    sTable = "FavoriteCriIndex" : sSc = "" : sFName = ""
+                    CopyTable(clsSour, clsDest, sTable, sSc, sFName)
                 End If
                 If clsSour.IsExistTable("FavoriteValIndex") Then
                     sTable = "FavoriteValIndex" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
                 End If
                 If clsSour.IsExistTable("FavoriteSpecial") Then
-                    sFName = "FavoriteSpecial" : sSc = "" : sTable = ""
-                    CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+                    sTable = "FavoriteSpecial" : sSc = "" : sFName = ""
+                    CopyTable(clsSour, clsDest, sTable, sSc, sFName)
                 End If
             End If
         End If
@@ -1030,8 +1030,8 @@ ErrorHand:
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
             ShowPercent(90)
             '目次インデックス
-            sFName = "WordIndex" : sSc = "" : sTable = ""
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "WordIndex" : sSc = "" : sFName = ""
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
         End If
         ShowPercent(95)
         clsSour.ConnectionClose()
@@ -1160,8 +1160,8 @@ ErrorHand:
         ' is left out.
         If nSourceYear = nTargetYear Then
             '制限価格参照DB設定
-            sFName = "Setting" : sSc = "" : sTable = "Type,Name"
-            CopyTable(clsSour, clsDest, sFName, sSc, sTable)
+            sTable = "Setting" : sSc = "" : sFName = "Type,Name"
+            CopyTable(clsSour, clsDest, sTable, sSc, sFName)
         Else
             '制限価格参照DB設定
             sTable = "Setting" : sSc = "Name<>'制限価格DbPath2'" : sFName = "Type,Name"
