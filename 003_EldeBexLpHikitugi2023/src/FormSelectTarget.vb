@@ -16,7 +16,7 @@ Friend Class FormSelectTarget
     ''' </summary>
     Private Sub RefreshSource()
         On Error Resume Next
-        Dim Ary(0) As String
+        Dim sDirNames(0) As String
 
         ListSource.Items.Clear()
 
@@ -32,29 +32,29 @@ Friend Class FormSelectTarget
             If sDirs(iCnt2).Length > 0 Then
                 sDirName = Path.GetFileName(sDirs(iCnt2))
                 iFileCnt = iFileCnt + 1
-                ReDim Preserve Ary(iFileCnt - 1)
+                ReDim Preserve sDirNames(iFileCnt - 1)
                 ' The trailing backslash lets the entry be joined directly to a file name and
                 ' compared with gsTargetDataPath, which must also end with one to match.
-                Ary(iFileCnt - 1) = sDirName & "\"
+                sDirNames(iFileCnt - 1) = sDirName & "\"
             End If
         Next iCnt2
 
         For iCnt2 = 0 To iFileCnt - 1
             Dim iCntTemp As Integer
             iCntTemp = 0
-            If File.Exists(gsTargetAppPath & "File\" & Ary(iCnt2) & "LpCri.mdb") = True Then
+            If File.Exists(gsTargetAppPath & "File\" & sDirNames(iCnt2) & "LpCri.mdb") = True Then
                 iCntTemp = iCntTemp + 1
             End If
-            If File.Exists(gsTargetAppPath & "File\" & Ary(iCnt2) & "LpExp.mdb") = True Then
+            If File.Exists(gsTargetAppPath & "File\" & sDirNames(iCnt2) & "LpExp.mdb") = True Then
                 iCntTemp = iCntTemp + 1
             End If
-            If File.Exists(gsTargetAppPath & "File\" & Ary(iCnt2) & "LpVal.mdb") = True Then
+            If File.Exists(gsTargetAppPath & "File\" & sDirNames(iCnt2) & "LpVal.mdb") = True Then
                 iCntTemp = iCntTemp + 1
             End If
             If iCntTemp > 0 Then
-                ListSource.Items.Add(Ary(iCnt2))
+                ListSource.Items.Add(sDirNames(iCnt2))
                 ' This is an exact, case-sensitive string match.
-                If gsTargetAppPath & "File\" & Ary(iCnt2) = gsTargetDataPath Then
+                If gsTargetAppPath & "File\" & sDirNames(iCnt2) = gsTargetDataPath Then
                     ListSource.SelectedIndex = ListSource.Items.Count - 1
                 End If
             End If
