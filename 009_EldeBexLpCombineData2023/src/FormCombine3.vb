@@ -821,14 +821,12 @@ Public Class FormCombine3
             csTargetDao.ConnectionPath = sPath
             csTargetDao.ConnectionOpen()
 
-            Dim sSql As String
             Dim lMinID As Integer
             Dim lMinIDB As Integer
             Dim lForward As Integer
             Dim lMaxID As Integer
             Dim dtTable As DataTable
             Dim sCriInd As String
-            Dim lAddID As Integer
             Dim lNewID As Integer
             Dim lOldID As Integer
 
