@@ -329,7 +329,7 @@ PROC_ERR:
     End Using
 
     If nWorkCount > 0 Then
-      Dim spKeys2 As String
+      Dim sInsertSql As String
 
       If sKey.Length > 0 Then
         spKeys = Split(sKey, ",")
@@ -353,12 +353,12 @@ PROC_ERR:
 
       ' With "*" on the target side the INSERT has no column list, and values land by position.
       If spFieldList(0) = "*" Then
-        spKeys2 = "INSERT INTO [" & sTables(1) & "] SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
+        sInsertSql = "INSERT INTO [" & sTables(1) & "] SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
       Else
-        spKeys2 = "INSERT INTO [" & sTables(1) & "] (" & spFieldList(0) & ") SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
+        sInsertSql = "INSERT INTO [" & sTables(1) & "] (" & spFieldList(0) & ") SELECT " & spFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";"
       End If
 
-      clsDbTarget.Execute(spKeys2)
+      clsDbTarget.Execute(sInsertSql)
     End If
     clsDbTarget.CommitTrans()
 
@@ -381,7 +381,6 @@ PROC_ERR:
     Dim i As Integer, n As Integer
 
     Dim nSameFieldCount As Integer
-    Dim ictr(1) As Integer
 
     On Error GoTo PROC_ERR
 
@@ -478,22 +477,22 @@ PROC_ERR:
   Friend Function GetWhereNormalize(ByVal sWhere As String, ByVal sTable As String, ByVal sKey As String) as String
     On Error GoTo PROC_ERR
     Dim nKeyCount As Integer
-    Dim nTanbunCount As Integer
+    Dim nKeyPos As Integer
     Dim sAns As String = sWhere
     Dim sSplits As String() = Split(sKey, ",")
     For nKeyCount = 0 To UBound(sSplits)
-      nTanbunCount = InStr(sAns, sSplits(nKeyCount))
-      Do While nTanbunCount > 0
+      nKeyPos = InStr(sAns, sSplits(nKeyCount))
+      Do While nKeyPos > 0
         ' A key at the very first character makes Mid fail, and the handler returns sWhere
         ' unchanged.
-        Select Case Mid(sAns, nTanbunCount - 1, 1)
+        Select Case Mid(sAns, nKeyPos - 1, 1)
           Case ".", "!"
-            nTanbunCount = nTanbunCount + 1
+            nKeyPos = nKeyPos + 1
           Case Else
-            sAns = Left(sAns, nTanbunCount - 1) & sTable & "." & Right(sAns, Len(sAns) - nTanbunCount + 1)
-            nTanbunCount = nTanbunCount + Len(sTable & ".") + 1
+            sAns = Left(sAns, nKeyPos - 1) & sTable & "." & Right(sAns, Len(sAns) - nKeyPos + 1)
+            nKeyPos = nKeyPos + Len(sTable & ".") + 1
         End Select
-        nTanbunCount = InStr(nTanbunCount, sAns, sSplits(nKeyCount))
+        nKeyPos = InStr(nKeyPos, sAns, sSplits(nKeyCount))
       Loop
     Next nKeyCount
     Return sAns
@@ -1293,7 +1292,7 @@ PROC_ERR:
   End Function
 
   Friend Function IsValidFilePath2(ByVal sFilePath As String, ByRef sError As String) As Boolean
-    Dim e As String
+    Dim sErrorWord As String
     Try
       Call IO.Path.GetFullPath(sFilePath)
     Catch ex As ArgumentException
@@ -1309,11 +1308,11 @@ PROC_ERR:
       sError = "パス名が長すぎます。"
       Return False
     End Try
-    e = ""
-    If IsValidPathShiftJis(sFilePath, e) = False Then
+    sErrorWord = ""
+    If IsValidPathShiftJis(sFilePath, sErrorWord) = False Then
       sError = "ファイル名やファイルパスに扱えない文字が使用されています。" & vbCrLf & _
                          " ? で表示されている文字を変更してください。" & vbCrLf & vbCrLf & _
-                         " " & e
+                         " " & sErrorWord
       Return False
     End If
     ' Single quotes and semicolons are refused even though Windows allows them in file names.
