@@ -21,7 +21,7 @@ Partial Friend Class FormTop
 		If mtSelectCtrNo.Length - 1 = 0 Then
             Exit Sub
         End If
-        ' Raised for the whole loop and lowered before ShowprOp runs.
+        ' Raised for the whole loop and lowered before ShowProp runs.
         mbNoRefreshMode = True
         For i = 1 To mtSelectCtrNo.Length - 1
             Dim flgUCovers As Boolean
@@ -148,7 +148,7 @@ Partial Friend Class FormTop
 FinishEdit:
         mbNoRefreshMode = False
 
-        Call ShowprOp()
+        Call ShowProp()
 
         ' cUCover is the last selected item here, so its kind alone picks the handle set.
         If cUCover.Kind = genumCoverItemKind.eGridT Then
@@ -327,7 +327,7 @@ FinishEdit:
 
         '2000/06/01
         Call MoveEdgeOther(lX, lY)
-        Call ShowprOp()
+        Call ShowProp()
         glNeedSave0 = 1 '2001/08/22
         If Err.Number Then Err.Clear()
 
