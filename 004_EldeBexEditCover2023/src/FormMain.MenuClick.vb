@@ -150,7 +150,7 @@ Partial Friend Class FormMain
 	Friend Sub mnuFilePreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFilePreview.Click
 		On Error Resume Next
 
-		ChangeForm(2)
+		ChangeForm(genumWorkMode.ePreview)
 
 		If Err.Number Then Err.Clear()
 
@@ -569,19 +569,19 @@ Partial Friend Class FormMain
 		If Not frmTop.picPaper.Visible Then frmTop.picPaper.Visible = True
 
 		Select Case nIndex
-			Case 0
+			Case genumWorkMode.eDesign
 
 				frmPrint.Visible = False
 				frmTop.ShowDispDesign()		'デザインコントロール表示
 				frmTop.Visible = True : frmTop.BringToFront()
 
-			Case 1
+			Case genumWorkMode.eInput
 
 				frmPrint.Visible = False
 				frmTop.ShowDispInput()
 				frmTop.Visible = True : frmTop.BringToFront()
 
-			Case 2
+			Case genumWorkMode.ePreview
 
 				' frmTop is hidden before ShowDispPreview runs, and frmPrint is shown last.
 				frmTop.Visible = False

@@ -23,7 +23,7 @@ Partial Friend Class FormMain
                     Case genumWorkMode.eDesign
                         ' In design mode PRINT does not print; it calls ChangeForm(2). Only
                         ' preview mode runs the print handler, and input mode does nothing.
-                        ChangeForm(2)
+                        ChangeForm(genumWorkMode.ePreview)
                     Case genumWorkMode.ePreview
                         Me.mnuFilePrint_Click(Me.mnuFilePrint, New System.EventArgs())
                 End Select
@@ -38,7 +38,7 @@ Partial Friend Class FormMain
             Case "EDITNEW"
                 Me.mnuFileNew_Click(Me.mnuFileNew, New System.EventArgs())
             Case "RETURN"
-                ChangeForm(0)
+                ChangeForm(genumWorkMode.eDesign)
             Case "HELP"
                 ' Help is reached by sending an F1 keystroke to the focused control; SendWait
                 ' blocks until the key has been processed.

@@ -492,7 +492,7 @@ Partial Friend Class FormMain
                 End Select
             Case Else
                 ' Outside preview, this command switches to form 2 instead of printing.
-                ChangeForm(2)
+                ChangeForm(genumWorkMode.ePreview)
         End Select
 
         If Err.Number <> 0 Then Err.Clear()
@@ -503,7 +503,7 @@ Partial Friend Class FormMain
 
         On Error Resume Next
 
-        ChangeForm(0) 'プレビューを終了する
+        ChangeForm(genumWorkMode.eDesign) 'プレビューを終了する
 
         If Err.Number <> 0 Then Err.Clear()
 

@@ -608,7 +608,7 @@ Friend Class FormPrint
                                               uCoverTarget.FontBold)
 
             ' Flg = 3 draws a rectangle X2Inch wide and Y2Inch high from X1Inch, Y1Inch.
-            If uCoverTarget.Flg = 3 Then 'rectangle
+            If uCoverTarget.Flg = genumCoverItemLineFlg.eBox Then 'rectangle
 
                 .RenderDirectRectangle(uCoverTarget.X1Inch,
                                        uCoverTarget.Y1Inch,

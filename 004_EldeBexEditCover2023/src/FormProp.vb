@@ -302,7 +302,7 @@ Friend Class FormProp
 
 
             ' Kind 0 relabels the font section and the bold row for lines.
-            If nKind = 0 Then
+            If nKind = mdlMain.genumCoverItemKind.eLine Then
                 .Item(mtTitle(2).Row, 1) = "線"   'eFont
                 .Item(mtValue(9).Row, 1) = "太線"  'eFontBold
             Else
@@ -313,7 +313,7 @@ Friend Class FormProp
             Select Case nKind
                 ' Kind 98 turns the data row into a file picker. The "..." list gives the cell a
                 ' button, handled in grid_CellButtonClick.
-                Case 98
+                Case mdlMain.genumCoverItemKind.ePicture
                     .Item(mtValue(6).Row, 1) = "ファイル名"
                     mtValue(6).ComboList = "..."
                 Case Else
@@ -565,7 +565,7 @@ LoopNext:
 		Dim bIme As Boolean
 		' Only kind 99 text and data rows get Hiragana input after an edit; everything else
 		' switches IME off.
-		If mdlProc.ThatsNullInt(mtValue(5).Value) = 99 Then
+		If mdlProc.ThatsNullInt(mtValue(5).Value) = mdlMain.genumCoverItemKind.eText Then
 			Select Case p(0)
 				Case mdlMain.genumCovProp.eData, mdlMain.genumCovProp.eSData1 To mdlMain.genumCovProp.eSData4
 					bIme = True
@@ -1223,7 +1223,7 @@ LEXIT:
 			Case mdlMain.genumCovProp.eY1Twip
 				' For kind 97 the top limit subtracts the bottom margin and a 20-pixel band. Other
 				' kinds subtract the value held in slot 40.
-				If mdlProc.ThatsNullInt(mtValue(5).Value) <> 97 Then
+				If mdlProc.ThatsNullInt(mtValue(5).Value) <> mdlMain.genumCoverItemKind.eGridT Then
 					lMin = 0
 					lMax = mdlProc.GetScalePixelsToTwips(((mdlMain.frmTop.picPaper.ClientRectangle.Height - mdlProc.ThatsNullInt(mtValue(40).Value)) / mdlMain.gcZoomEditPer))
 				Else
@@ -1246,7 +1246,7 @@ LEXIT:
 				 mdlProc.ThatsNullInt(mtValue(35).Value)				  'eX2mm
 			Case mdlMain.genumCovProp.eY1mm
 				' Same rule as the twip case, in millimetres.
-				If mdlProc.ThatsNullInt(mtValue(5).Value) <> 97 Then
+				If mdlProc.ThatsNullInt(mtValue(5).Value) <> mdlMain.genumCoverItemKind.eGridT Then
 					lMin = 0
 					lMax = mdlProc.GetScalePixelsToMm(((mdlMain.frmTop.picPaper.ClientRectangle.Height - mdlProc.ThatsNullInt(mtValue(40).Value)) / mdlMain.gcZoomEditPer))
 				Else
@@ -1318,7 +1318,7 @@ L2:
 		Dim eSyubetu As mdlMain.genumCoverItemKind = mdlProc.ClassifyKind(nKind)
 		Select Case eSyubetu
 			' Flag 2 is a straight line; any other flag is a rectangle.
-			Case mdlMain.genumCoverItemKind.eLine : If nFlg = 2 Then Return "線（直線）" Else Return "線（四角）"
+			Case mdlMain.genumCoverItemKind.eLine : If nFlg = mdlMain.genumCoverItemLineFlg.eLine Then Return "線（直線）" Else Return "線（四角）"
 			Case mdlMain.genumCoverItemKind.eTextDB : Return mdlMain.gclsCover.Title(nKind, nFlg)
 			Case mdlMain.genumCoverItemKind.eGridT : Return "内訳書"
 			Case mdlMain.genumCoverItemKind.ePicture : Return "ピクチャー"

@@ -658,7 +658,7 @@ Partial Friend Class FormTop
 
         ' Entry 0 of uCovers is never read, because items start at 1.
         For i = 1 To uCovers.Length - 1
-            If ThatsNullInt(uCovers(i).Kind) = 99 Then
+            If ThatsNullInt(uCovers(i).Kind) = genumCoverItemKind.eText Then
                 If ThatsNullInt(uCovers(i).FontSize) >= 1 AndAlso ThatsNullInt(uCovers(i).FontSize) <= 50 Then
                     aryCurrentSize(ThatsNullInt(uCovers(i).FontSize)) = aryCurrentSize(ThatsNullInt(uCovers(i).FontSize)) + 1
                 End If

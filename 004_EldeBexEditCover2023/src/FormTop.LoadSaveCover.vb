@@ -170,10 +170,10 @@ Partial Friend Class FormTop
         Select Case geAppMode
             Case genumAppMode.eDesign
                 objRadio = frmMain.optWorkMode0
-                iMode = 0
+                iMode = genumWorkMode.eDesign
             Case genumAppMode.ePrint
                 objRadio = frmMain.optWorkMode2
-                iMode = 2
+                iMode = genumWorkMode.ePreview
         End Select
 
         If Not (objRadio Is Nothing) Then

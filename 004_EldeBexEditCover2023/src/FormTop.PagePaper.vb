@@ -313,7 +313,7 @@ Partial Friend Class FormTop
                     Case genumCoverItemKind.eLine
                         wItems(0, i) = uCover.ID
                         wItems(1, i) = 4000 + i
-                        If uCover.Flg = 2 Then
+                        If uCover.Flg = genumCoverItemLineFlg.eLine Then
                             sItem(i) = "線（直線）"
                         Else
                             sItem(i) = "線（四角）"

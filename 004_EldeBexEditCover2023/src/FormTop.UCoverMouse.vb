@@ -151,13 +151,13 @@ Partial Friend Class FormTop
                 ' for a box. uCover_MouseMove passes Flg on to the drag frame.
                 Case genumToolButton.eLine
                     .Kind = genumCoverItemKind.eLine
-                    .Flg = 2
+                    .Flg = genumCoverItemLineFlg.eLine
                     .X2mm = 30
                     .Y2mm = 0
                     .SData5 = 0
                 Case genumToolButton.eRect
                     .Kind = genumCoverItemKind.eLine
-                    .Flg = 3
+                    .Flg = genumCoverItemLineFlg.eBox
                     .X2mm = 30
                     .Y2mm = 30
                     .SData5 = 0
@@ -229,7 +229,7 @@ Partial Friend Class FormTop
             lSelect = ThatsNullInt(Mid(ThatsNull(v.Tag), 7, 3))
             ' Kind 99 addresses one item by index. Any other kind updates the first item with that
             ' kind and flag, and always the shared gclsCover value, even when no item matches.
-            If nKind <> 99 Then
+            If nKind <> genumCoverItemKind.eText Then
                 l = uCovers.Length - 1
                 For i = 1 To l
                     If ThatsNullInt(uCovers(i).Kind) = nKind Then

@@ -1551,7 +1551,7 @@ Friend Class UserCover
                 Else
                     ' Items with Flg 2 get one extra pixel each way for the right and bottom
                     ' border.
-                    If mnFlg = 2 Then
+                    If mnFlg = mdlMain.genumCoverItemLineFlg.eLine Then
                         Width = mcX2ShowPos + 1
 
                         If mcY2 >= 0 Then Height = mcY2ShowPos + 1
