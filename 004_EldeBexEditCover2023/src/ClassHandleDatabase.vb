@@ -848,7 +848,7 @@ Public Class ClassHandleDatabase
                                 ' FieldType receives the OLE DB type code from the schema.
                                 ' FieldNotNull is the inverse of IS_NULLABLE. Non-text columns
                                 ' have no maximum length in the schema.
-                                FieldType = ThatsNullInt(CType(DR.Item("data_type").ToString, Object))
+                                FieldType = ThatsNullInt(DR.Item("data_type").ToString)
                                 FieldNotNull = Not ThatsNullBln(DR("IS_NULLABLE"), False)
                                 FieldMaxSize = ThatsNullInt(DR("CHARACTER_MAXIMUM_LENGTH"))
                                 bRet = True

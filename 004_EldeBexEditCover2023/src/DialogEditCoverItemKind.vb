@@ -87,8 +87,8 @@ Friend Class DialogEditCoverItemKind
 
         ' ヘルププロバイダー 共通設定
         hlp.HelpNamespace = gsAppPath & "Help\EditCover.chm"
-        hlp.SetHelpNavigator(CType(Me, Control), Windows.Forms.HelpNavigator.TopicId)
-        hlp.SetHelpKeyword(CType(Me, Control), ThatsNullNum(genumHelpId.eEditCoverItemKind).ToString)
+        hlp.SetHelpNavigator(Me, Windows.Forms.HelpNavigator.TopicId)
+        hlp.SetHelpKeyword(Me, ThatsNullNum(genumHelpId.eEditCoverItemKind).ToString)
 
         Call InitGrid()
         If Err.Number Then Err.Clear()

@@ -303,10 +303,10 @@ L0:
 					Case 1009
 						' IDs 1009 and 1010 are always written as -1 and are not read back by
 						' InitOptionData.
-						cNumeric = CInt(-1)
+						cNumeric = -1
 						sExplain = "-"
 					Case 1010
-						cNumeric = CInt(-1)
+						cNumeric = -1
 						sExplain = "-"
 					Case 1011
 						cNumeric = CInt(mbShowGrid)

@@ -297,9 +297,9 @@ ExitSub:
                             gbNowLoading = False
                             If glReturnPage > .Items.Count Then
                                 glReturnPage = .Items.Count
-                                .SelectedIndex = CInt(glReturnPage) - 1
+                                .SelectedIndex = glReturnPage - 1
                             Else
-                                .SelectedIndex = CInt(glReturnPage) - 1
+                                .SelectedIndex = glReturnPage - 1
                             End If
                         Else
                             .SelectedIndex = 0
@@ -383,9 +383,9 @@ ExitSub:
                 If bInit = True Then gbNowLoading = False
                 If glReturnPage > .Items.Count Then
                     glReturnPage = .Items.Count
-                    .SelectedIndex = CInt(glReturnPage) - 1
+                    .SelectedIndex = glReturnPage - 1
                 Else
-                    .SelectedIndex = CInt(glReturnPage) - 1
+                    .SelectedIndex = glReturnPage - 1
                 End If
             Else
                 .SelectedIndex = 0

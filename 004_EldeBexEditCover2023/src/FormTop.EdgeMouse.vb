@@ -180,7 +180,7 @@ Partial Friend Class FormTop
                     Loop
                 End If
                 ' The pen is freed even if drawing fails.
-                If GridPen IsNot Nothing Then DirectCast(GridPen, IDisposable).Dispose()
+                If GridPen IsNot Nothing Then GridPen.Dispose()
         End If
 
         If Err.Number <> 0 Then

@@ -699,7 +699,7 @@ Partial Friend Class FormTop
                             .Value(genumCovProp.ePtn1) = dlgStyle.Ptn1
                         End If
                         .ID = GetCtrMaxID()
-                        Call SetCtrBorder(CInt(iKind))
+                        Call SetCtrBorder(iKind)
                         Call SetCtrColor(iKind)
 
                         'コントロールの表示

@@ -918,11 +918,11 @@ ErrLine:
 
         If TypeOf objTarget Is TextBox Then
             txtTarget = TryCast(objTarget, TextBox)
-            bErr = CBool(txtTarget Is Nothing)
+            bErr = txtTarget Is Nothing
             TargetKind = 0
         ElseIf TypeOf objTarget Is ComboBox Then
             cboTarget = TryCast(objTarget, ComboBox)
-            bErr = CBool(cboTarget Is Nothing)
+            bErr = cboTarget Is Nothing
             TargetKind = 1
         Else
             bErr = True
