@@ -3015,8 +3015,8 @@ Friend Class UserCover
         skyBrush = New Drawing.SolidBrush(ColorTranslator.FromOle(mnForeColor))
 
 
-        ' CSDHK-1974で暫定対処のためコメント化 2012/02/09
-        'CSDHK-1705 文字のない場合サイズを4ピクセル固定にする
+        ' 暫定対処のためコメント化 2012/02/09
+        '文字のない場合サイズを4ピクセル固定にする
         If sData.Length = 0 Then
 
 

@@ -537,14 +537,14 @@ ErrorTrap:
         e得意先担当 = 16
         e社内担当 = 17
         e摘要 = 18
-        '  Start 2009.07.12 F250 DATEEDIT追加
+        '  Start 2009.07.12 DATEEDIT追加
         e日付元号 = 19
         e日付年 = 20
         e日付月 = 21
         e日付日 = 22
-        '  End 2009.07.12 F250 DATEEDIT追加
-        eコメント = 23      ' Start 2010.07.02 F700 見積書コメント
-        e敬称 = 24          ' Start 2011.10.06 F891 敬称
+        '  End 2009.07.12 DATEEDIT追加
+        eコメント = 23      ' Start 2010.07.02 見積書コメント
+        e敬称 = 24          ' Start 2011.10.06 敬称
 
         ''' <summary>
         ''' These IDs lie above eEnd = 30, so they fall outside the 0..29 run that eEnd closes.
