@@ -403,11 +403,11 @@ Friend Class UserTextBox
         On Error Resume Next
         Dim lHeight As Integer
         Dim lWidth As Integer
-        Dim lLeft1 As Integer
-        Dim lZero1 As Integer
-        Dim lZero2 As Integer
-        Dim lLeft2 As Integer
-        Dim l2WayHeight As Integer
+        Dim lSourceWidth As Integer
+        Dim lTxt0Width As Integer
+        Dim lSourceHeight As Integer
+        Dim lExtraWidth As Integer
+        Dim lTotalWidth As Integer
         ' Calling SetBounds on the control below raises Resize again. This flag makes that nested
         ' call return at once. Because errors resume at the next line, the flag is still cleared
         ' at the end.
@@ -419,51 +419,51 @@ Friend Class UserTextBox
         ' less what the previous layout added). Either way 4 is
         ' added: a source of 100 x 19 gives fields 104 wide and 23 high.
         If mlSourceCtrHeight = 0 Then
-            lZero2 = Height()
+            lSourceHeight = Height()
         Else
-            lZero2 = mlSourceCtrHeight
+            lSourceHeight = mlSourceCtrHeight
         End If
-        If lZero2 < 0 Then
-            lZero2 = 0
+        If lSourceHeight < 0 Then
+            lSourceHeight = 0
         Else
-            lHeight = lZero2 + 4
+            lHeight = lSourceHeight + 4
         End If
-        If mlSourceCtrWidth = 0 Then lLeft1 = Width - mlAddedWidth Else lLeft1 = mlSourceCtrWidth
-        If lLeft1 < 0 Then lWidth = 0 Else lWidth = lLeft1 + 4
+        If mlSourceCtrWidth = 0 Then lSourceWidth = Width - mlAddedWidth Else lSourceWidth = mlSourceCtrWidth
+        If lSourceWidth < 0 Then lWidth = 0 Else lWidth = lSourceWidth + 4
         ' The extra width grows by 20 for the close button in eDesign mode and by the scroll bar
         ' width when multi-line. The control becomes lWidth plus this extra, for example 104 + 20
         ' = 124.
         If meMode = genumUserTextMode.eDesign Then
-            lLeft2 = mlHideButtonWidth
+            lExtraWidth = mlHideButtonWidth
         End If
-        If mbMultiLine Then lLeft2 = lLeft2 + SystemInformation.VerticalScrollBarWidth   '// +縦スクロールバー
-        l2WayHeight = lWidth + lLeft2
-        mlAddedWidth = l2WayHeight - lLeft1
+        If mbMultiLine Then lExtraWidth = lExtraWidth + SystemInformation.VerticalScrollBarWidth   '// +縦スクロールバー
+        lTotalWidth = lWidth + lExtraWidth
+        mlAddedWidth = lTotalWidth - lSourceWidth
         If mbMultiLine = True Then
             txt2.SetBounds(0, 0, lWidth + SystemInformation.VerticalScrollBarWidth, lHeight)
-            SetBounds(Left, Top, l2WayHeight, txt2.Height)
+            SetBounds(Left, Top, lTotalWidth, txt2.Height)
         Else
             If mbTextVisible(0) = True Then
                 If mbTextVisible(1) = True Then
                     ' txt0 keeps its current width, and txt1 starts right after it and takes the
                     ' rest. With lWidth 240 and txt0 117 wide, txt1 sits at x = 117 and is 123
                     ' wide.
-                    lZero1 = txt0.Width
-                    lWidth = lWidth - lZero1
+                    lTxt0Width = txt0.Width
+                    lWidth = lWidth - lTxt0Width
                     If lWidth < 0 Then lWidth = 0
                     txt0.Height = lHeight
-                    txt1.SetBounds(lZero1, 0, lWidth, lHeight)
+                    txt1.SetBounds(lTxt0Width, 0, lWidth, lHeight)
                 Else
                     txt0.SetBounds(0, 0, lWidth, lHeight)
                 End If
                 ' The control's height is taken from the field's actual height after SetBounds,
                 ' which may differ from lHeight.
-                SetBounds(Left, Top, l2WayHeight, txt0.Height)
+                SetBounds(Left, Top, lTotalWidth, txt0.Height)
             Else
                 If mbTextVisible(1) = True Then
                     txt1.SetBounds(0, 0, lWidth, lHeight)
                 End If
-                SetBounds(Left, Top, l2WayHeight, txt1.Height)
+                SetBounds(Left, Top, lTotalWidth, txt1.Height)
             End If
         End If
         mbResizing = False
