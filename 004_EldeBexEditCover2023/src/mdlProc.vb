@@ -1185,9 +1185,9 @@ ErrLine:
         Dim lnCnt As Integer
         Dim vC1FlGrid As C1FlexGrid
 
-        Dim ClientWidth As Integer ' 隠れない基準幅のサイズ
+        Dim ClientHeight As Integer ' 隠れない基準高さのサイズ
 
-        ClientWidth = 0
+        ClientHeight = 0
 
         vC1FlGrid = gridTarget
 
@@ -1195,14 +1195,14 @@ ErrLine:
 
             If (vC1FlGrid.Rows(lnCnt).Visible = True) Then
 
-                ClientWidth = ClientWidth + vC1FlGrid.Rows(lnCnt).HeightDisplay
+                ClientHeight = ClientHeight + vC1FlGrid.Rows(lnCnt).HeightDisplay
 
             End If
 
         Next lnCnt
 
         ' This is the vertical counterpart: visible row heights plus the non-client height.
-        GetTotalRowHeight = ClientWidth + vC1FlGrid.Height - vC1FlGrid.ClientSize.Height
+        GetTotalRowHeight = ClientHeight + vC1FlGrid.Height - vC1FlGrid.ClientSize.Height
 
         vC1FlGrid = Nothing
 
