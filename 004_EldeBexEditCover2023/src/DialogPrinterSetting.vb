@@ -116,14 +116,14 @@ Public Class DialogPrinterSetting
         Dim hPrinter As IntPtr = IntPtr.Zero
         Dim hDevMode As IntPtr = IntPtr.Zero
         Dim DevModeIn As IntPtr = IntPtr.Zero
-        Dim arrange As Integer
+        Dim nRetCode As Integer
         Dim size As Integer
 
         ' プリンタを開く
-        arrange = ClassHandleNativeMethodsPrinter.OpenPrinter(moPreviewPane.PrinterSettings.PrinterName, hPrinter, IntPtr.Zero)
+        nRetCode = ClassHandleNativeMethodsPrinter.OpenPrinter(moPreviewPane.PrinterSettings.PrinterName, hPrinter, IntPtr.Zero)
 
         ' 失敗
-        If arrange = 0 OrElse hPrinter = IntPtr.Zero Then
+        If nRetCode = 0 OrElse hPrinter = IntPtr.Zero Then
             Return False
         End If
 
@@ -143,11 +143,11 @@ Public Class DialogPrinterSetting
 
             Try
                 ' プロパティダイアログを表示する
-                arrange = ClassHandleNativeMethodsPrinter.DocumentProperties(Me.Handle, hPrinter, moPreviewPane.PrinterSettings.PrinterName, _
+                nRetCode = ClassHandleNativeMethodsPrinter.DocumentProperties(Me.Handle, hPrinter, moPreviewPane.PrinterSettings.PrinterName, _
                     pDevMode, DevModeIn, 14)
                 ' Only a result of 1 writes pDevMode back; any other result leaves PrinterSettings
                 ' untouched.
-                If arrange = 1 Then
+                If nRetCode = 1 Then
                     '設定が変更されたときは変更を書き戻す
                     moPreviewPane.PrinterSettings.SetHdevmode(pDevMode)
 
