@@ -55,15 +55,20 @@ Friend Module ModuleZip
   ''' <summary>
   ''' Returns True when any exception was raised, and False otherwise.
   ''' </summary>
-  Friend Function Decompress(compressedStream() As Byte) As Boolean
+  Friend Function Decompress(ByRef compressedStream() As Byte) As Boolean
 
     Dim rVal As Boolean = False
 
     Try
-      Dim oSize As Integer = compressedStream.Length - 1
-      Dim tmpBuffer() As Byte = Nothing
+      ' zlib keeps no original size: start from the compressed length and double it while the output does not fit.
+      Dim oSize As Integer = compressedStream.Length
+      Dim nRet As Integer = DecompressData(compressedStream, oSize)
 
-      DeCompressBytes(compressedStream, oSize, tmpBuffer)
+      Do While nRet = Z_BUF_ERROR
+        oSize = oSize * 2
+        nRet = DecompressData(compressedStream, oSize)
+      Loop
+      If nRet <> Z_OK Then Throw New ZLibDecompressException()
 
     Catch ex As IO.FileNotFoundException
       rVal = True
