@@ -153,7 +153,7 @@ Friend Module ModuleZip
     Dim rVal As Integer = uncompress(tmpBuffer, bufferSize, TheData, UBound(TheData) + 1)
 
     ' The copy runs only when the status is Z_OK, so callers must check the returned value.
-    If rVal = Z_OK AndAlso bufferSize > 0 Then
+    If rVal = Z_OK Then
       ' resize the original array and copy back the bytes
       ReDim Preserve TheData(bufferSize - 1)
       System.Array.Copy(tmpBuffer, TheData, bufferSize)
