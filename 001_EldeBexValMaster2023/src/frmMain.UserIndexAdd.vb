@@ -183,7 +183,7 @@ Partial Friend Class frmMain
         arrGrid(2) = gridSmlValIndex
 
         ' When the chosen grid has no data rows, the add always proceeds as a middle-level add. A
-        ' row holding the new start code goes into the middle grid and becomes its current row.
+        ' row holding the first ID, 10001, goes into the middle grid and becomes its current row.
         If arrGrid(cIdx).Rows.Count <= arrGrid(cIdx).Rows.Fixed Then
             '現在１行もない場合
             cIdx = 1
@@ -206,7 +206,7 @@ Partial Friend Class frmMain
             lEndNoStr = ThatsNull(decWkEndCode)
 
             '採番
-            arrGrid(cIdx).AddItem(decWkStartCode.ToString())
+            arrGrid(cIdx).AddItem("10001")
             arrGrid(cIdx).Row = arrGrid(cIdx).Rows.Count - 1
         Else
             '見えてる行にデータがある場合

@@ -262,6 +262,14 @@ Public Class JobTests
             Ctl(Of Button)(f, "cmdIndexDelete3").PerformClick()
             Assert.Equal(2L, count())
             Assert.Equal(0L, CLng(Live("SELECT COUNT(*) FROM Val160_Ind WHERE SmlIndex='新しい小分類'")))
+            ' With the big group gone the index is empty; 追加 starts it again at ID 10001.
+            ui.Answers.Enqueue(DialogResult.Yes)
+            Ctl(Of Button)(f, "cmdIndexDelete1").PerformClick()
+            Assert.Equal(0L, count())
+            ui.Messages.Clear()
+            Ctl(Of Button)(f, "cmdIndexAdd1").PerformClick()
+            Assert.Empty(ui.Messages)
+            Assert.Equal(10001L, CLng(Live("SELECT ID FROM Val160_Ind")))
         End Using
     End Sub
 
