@@ -341,9 +341,9 @@ L0:
 		
 		Dim cMm As Decimal
 		
-		' Keeps one decimal of the offset and then halves it, so 1.23 becomes Int(12.3) * 0.5 =
-		' 6.0; any caller's offset is scaled this way before it is added in millimetres.
-		cPlusMM = Int(cPlusMM * 10) * 0.5
+		' Keeps one decimal of the offset, so 1.23 becomes Int(12.3) * 0.1 = 1.2 before it is
+		' added in millimetres.
+		cPlusMM = Int(cPlusMM * 10) * 0.1
 		
 		' Snapping needs both a unit above zero and the flag, which also keeps a zero unit out of
 		' the division below.

@@ -110,8 +110,11 @@ Public Class JobTests
             Assert.Equal(x, u.X1Twip)
             Click(u)
             Dim y = u.Y1Twip
+            Dim ymm = u.Y1mm
             Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Down))
             Assert.True(u.Y1Twip > y)
+            ' An arrow key moves by one 5 mm grid step (at most: the item first snaps to the grid).
+            Assert.InRange(u.Y1mm - ymm, 0.5D, 5.5D)
             Dim w = u.Width
             Dim edge = frmTop.picPaper.Controls.OfType(Of Label)().First(Function(l) TypeOf l.Tag Is Integer AndAlso CInt(l.Tag) = 3)
             ' Room right of the handle, off the scrolling margin, in a corner of the screen that the windows of other
