@@ -107,10 +107,11 @@ Module mdlProc
     ''' 値が0以下の場合0に変換する
     ''' </summary>
     ''' <remarks></remarks>
-    Friend Sub LetToZeroIjou(ParamArray vpAry() As Object)
+    Friend Sub LetToZeroIjou(ByRef vp0 As Object, ByRef vp1 As Object)
 
         On Error Resume Next
 
+        Dim vpAry() As Object = {vp0, vp1}
         Dim nNo As Integer
 
         For nNo = 0 To UBound(vpAry)
@@ -122,6 +123,7 @@ Module mdlProc
                 vpAry(nNo) = 0
             End If
         Next nNo
+        vp0 = vpAry(0) : vp1 = vpAry(1)
 
         If (Err.Number) Then
             Err.Clear()

@@ -277,6 +277,11 @@ Public Class JobTests
             Assert.False(frmTool.Visible OrElse frmProp.Visible OrElse frmBar.Visible)
             frmMain.mnuViewTool_Click(Nothing, EventArgs.Empty)
             Assert.True(frmTool.Visible AndAlso frmProp.Visible)
+            ' A main window so narrow that the paper pane is thinner than a scroll bar keeps the bar inside it.
+            frmMain.Width -= frmTop.ClientSize.Width - 10
+            Application.DoEvents()
+            Assert.InRange(frmTop.ClientSize.Width, 1, SystemInformation.VerticalScrollBarWidth - 1)
+            Assert.Equal(0, Ctl(Of VScrollBar)(frmTop, "scrV").Left)
             Quit()
         End Using
     End Sub
