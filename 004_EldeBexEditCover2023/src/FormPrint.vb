@@ -652,7 +652,7 @@ Friend Class FormPrint
         Dim i As Integer
         Dim x As Double
         Dim y As Double
-        Dim aColWidth(6) As Integer
+        Dim aColWidth(6) As Double
         Dim aColText(6) As String
         Dim wWidth As Double
         Dim wHeight As Double

@@ -2558,7 +2558,7 @@ Friend Class UserCover
         Dim twLeft As Integer
         Dim n As Integer
         Dim m As Integer
-        Dim lColWidth(6) As Integer
+        Dim lColWidth(6) As Double
         Dim sColText(6) As String
         Dim lTextWidth As Integer
         Dim lTextHeight As Integer
@@ -2666,7 +2666,7 @@ Friend Class UserCover
     '■　表の列の幅を取得
     '　機能：Tableのカラム(幅)の列挙されたデータを各列の分割数に従って配列に順次格納する
     '■■■■■■■■■■■■■■■■■■■■
-    Friend Sub SetTableCol(ByRef lColWidth() As Integer, ByRef sColText() As String, ByVal lWidth As Double)
+    Friend Sub SetTableCol(ByRef lColWidth() As Double, ByRef sColText() As String, ByVal lWidth As Double)
         ' Both strings hold seven "|"-separated fields, and both arrays need indexes 0 to 6.
         ' Widths are percentages of lWidth: "10|20|..." with lWidth 500 gives 50 and 100. When a
         ' string has fewer fields, the index error is skipped and that element keeps its previous
