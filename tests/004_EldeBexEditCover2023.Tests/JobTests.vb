@@ -110,8 +110,11 @@ Public Class JobTests
             Assert.Equal(x, u.X1Twip)
             Click(u)
             Dim y = u.Y1Twip
+            Dim ymm = u.Y1mm
             Raise(frmTop, "KeyDown", New KeyEventArgs(Keys.Down))
             Assert.True(u.Y1Twip > y)
+            ' An arrow key moves by one 5 mm grid step (at most: the item first snaps to the grid).
+            Assert.InRange(u.Y1mm - ymm, 0.5D, 5.5D)
             Dim w = u.Width
             Dim edge = frmTop.picPaper.Controls.OfType(Of Label)().First(Function(l) TypeOf l.Tag Is Integer AndAlso CInt(l.Tag) = 3)
             ' Room right of the handle, off the scrolling margin, in a corner of the screen that the windows of other
@@ -274,6 +277,11 @@ Public Class JobTests
             Assert.False(frmTool.Visible OrElse frmProp.Visible OrElse frmBar.Visible)
             frmMain.mnuViewTool_Click(Nothing, EventArgs.Empty)
             Assert.True(frmTool.Visible AndAlso frmProp.Visible)
+            ' A main window so narrow that the paper pane is thinner than a scroll bar keeps the bar inside it.
+            frmMain.Width -= frmTop.ClientSize.Width - 10
+            Application.DoEvents()
+            Assert.InRange(frmTop.ClientSize.Width, 1, SystemInformation.VerticalScrollBarWidth - 1)
+            Assert.Equal(0, Ctl(Of VScrollBar)(frmTop, "scrV").Left)
             Quit()
         End Using
     End Sub
