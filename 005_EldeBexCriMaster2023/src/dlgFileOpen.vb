@@ -159,7 +159,8 @@ Friend Class dlgFileOpen
 
         vPath = gsAppPath & "File\" & lst.Text & "\"
 
-        ' A nonzero result from the version check leaves msMdbDir and mbCancel unchanged.
+        ' A nonzero result from the version check leaves msMdbDir and mbCancel unchanged, and the
+        ' dialog open for another folder (cmdOK carries no DialogResult).
         If CheckMdbVersion(vPath) <> 0 Then Exit Sub
 
         ' Stores the folder name alone; callers rebuild the path under gsAppPath & "File\".

@@ -292,14 +292,25 @@ Public Class JobTests
     <Fact>
     Public Sub OpenOtherYearSet()
         For Each f As String In {"LpCri", "LpVal", "LpBox"}
-            Directory.CreateDirectory(Path.Combine(DataDir, "2024年度"))
-            File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(DataDir, "2024年度", f & ".mdb"), True)
+            For Each y As String In {"2024年度", "2019年度"}
+                Directory.CreateDirectory(Path.Combine(DataDir, y))
+                File.Copy(Path.Combine(DataDir, "2023年度", f & ".mdb"), Path.Combine(DataDir, y, f & ".mdb"), True)
+            Next
         Next
+        ' A year of another version is refused, and the dialog stays open for another choice.
+        Exec(Path.Combine(DataDir, "2019年度", "LpCri.mdb"), "UPDATE Version SET Ver='2019,1,0'")
+        Dim said As List(Of String) = Nothing
         WhenShown(Of dlgFileOpen)(Sub(d)
-                                      Ctl(Of ListBox)(d, "lst").SelectedItem = "2024年度"
+                                      Ctl(Of ListBox)(d, "lst").SelectedItem = "2019年度"
+                                      said = Answer(DialogResult.OK)
                                       Click(d, "cmdOK")
+                                      WhenShown(Of dlgFileOpen)(Sub(d2)
+                                                                    Ctl(Of ListBox)(d2, "lst").SelectedItem = "2024年度"
+                                                                    Click(d2, "cmdOK")
+                                                                End Sub)
                                   End Sub)
         main.mnuFileOpen.PerformClick()
+        Assert.Contains("バージョンが違う", said.Single())
         Assert.Equal("2024年度", gsMdbDir)
         Assert.EndsWith("2024年度\LpCri.mdb", gclsDbCri.ConnectionPath)
     End Sub
