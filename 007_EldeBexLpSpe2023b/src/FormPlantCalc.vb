@@ -515,7 +515,8 @@ ErrorHandler:
             If ComboConditionA(lCboA).Visible Then
                 If LabelConditionA(lCboA).Text = "施工規模" Then
                     Dim wk1 As String
-                    wk1 = FormatPaddingZero(CType(ComboConditionA(lCboA).Items.Item(ComboConditionA(lCboA).SelectedIndex), ClassComboBoxItem).ItemData * 100, "000000")
+                    ' Combo A holds plain strings and can be typed in, so the scale is the number in its text.
+                    wk1 = FormatPaddingZero(ThatsNullNum(ComboConditionA(lCboA).Text, 0D) * 100, "000000")
                     sAutoCalcCodePrg = sAutoCalcCodePrg & ";S1;GC1" & wk1 & ";SM1" & wk1 & ";SM2000000;ME1" & wk1 & ";LA1000000;PO1" & wk1 & ";PO2" & wk1 & ";"
                 Else
                     ' An entry is written only when the text differs from the first option, which

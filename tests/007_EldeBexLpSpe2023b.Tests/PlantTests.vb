@@ -30,6 +30,30 @@ Public Class PlantTests
         Assert.Equal({"8100000001 0.5", "9700000001 0.1", "8100000002 0.2", "8100000003 0.3", "9700000002 0.4"}, Query(sVal, "SELECT Code & ' ' & Quantity FROM Val150s WHERE ValCode='" & sCode & "' AND Code > '1' ORDER BY ID"))
     End Sub
 
+    <Fact>
+    Public Sub Planting_ScaleTypedInComboA_GoesIntoTheCondition()
+        Dim sDir As String = MakeDatabases()
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")}
+        db.Execute("INSERT INTO PlantTable (Kind, HC, Col, Code, [Number], Disp, Zappi) VALUES ('0100', 0, 51, 'GC;本', '2;50;100;300', '施工規模;本;100;NUM', ''), ('0100', 3.0, 51, '8101000001', '0;0;0', '', '')")
+        db.ConnectionDispose()
+        Dim sCondition As String = "", ex As Exception = Nothing
+        OnForm(Of FormPlantCalc)(Sub(f)
+                                     Ctl(Of ComboBox)(f, "ComboConditionA0").Text = "300"
+                                     Try
+                                         Click(f, "ButtonOK")
+                                         sCondition = f.AutoCalcCondition
+                                     Catch e As Exception
+                                         ex = e
+                                         Click(f, "ButtonCancel")
+                                     End Try
+                                 End Sub)
+        Using parent As New Form
+            NewSpe(sDir).ShowForm("000000090100", "15010000030000001", parent, "", "", 0, "", "")
+        End Using
+        Assert.Null(ex)
+        Assert.Equal(";S1;GC1030000;SM1030000;SM2000000;ME1030000;LA1000000;PO1030000;PO2030000;", sCondition)
+    End Sub
+
 End Class
 
 Public Class ErrorPathTests
