@@ -8,8 +8,7 @@ Partial Public Class FormPackageSpe
     ' OKボタンクリック
     '----------------------------------------------------------------
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
-        ' A statement that raises an error is skipped and the next one runs. The check at the end
-        ' only clears the error and shows nothing.
+        ' Until the save starts, a statement that raises an error is skipped and the next one runs.
         On Error Resume Next
 
         Dim sKmeiHosei As String
@@ -320,6 +319,9 @@ PROC_OK:
         '----------------------------------------------------------------
         ' コードの取得
         '----------------------------------------------------------------
+        ' From here on a failure stops the save: SAVE_ERR rolls it back and ends the dialog as on
+        ' Cancel, so no half-written item and no code of one reaches the caller.
+        On Error GoTo SAVE_ERR
         Dim sValCode As String
         Dim sCode As String
         ' The code is the base code followed by the 5-digit DataOrder; DataOrder 123 adds "00123".
@@ -376,6 +378,7 @@ PROC_OK:
 
         ' Deletes and inserts into the item table, the component table and SpeHistory are
         ' committed together.
+        gclsDbVal.ClearErr()
         gclsDbVal.BeginTrans()
 
         '----------------------------------------------------------------
@@ -787,6 +790,8 @@ PROC_OK:
             gclsDbVal.AddUpdate()
         End If
 
+        ' A failed insert is kept for GetLastErrNumber instead of raised, so it is raised here.
+        If gclsDbVal.GetLastErrNumber <> 0 Then Err.Raise(gclsDbVal.GetLastErrNumber, , gclsDbVal.GetLastErrDescription)
         gclsDbVal.CommitTrans()
 
         '----------------------------------------------------------------
@@ -796,9 +801,13 @@ PROC_OK:
         ' The caller reads the new item code from msResultCode.
         msResultCode = sCode
 
-        ' The error is cleared without a message; DialogResult and msResultCode are already set.
         If Err.Number <> 0 Then
             Err.Clear()
         End If
+        Exit Sub
+SAVE_ERR:
+        gclsDbVal.Rollback()
+        MsgBox("保存できませんでした。" & vbCrLf & Err.Description, , "確認メッセージ")
+        Call ButtonCancel_Click(ButtonCancel, Nothing)
     End Sub
 End Class

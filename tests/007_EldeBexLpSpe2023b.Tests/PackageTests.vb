@@ -21,6 +21,29 @@ Public Class PackageTests
     End Sub
 
     <Fact>
+    Public Sub Package_BaseItemMissing_SavesNothingAndEndsAsCancel()
+        Dim sDir As String = MakeDatabases()
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        Dim sMessage As String = ""
+        OnForm(Of FormPackageSpe)(Sub(f)
+                                      Dim cbo As ComboBox = FindAll(Of ComboBox)(f).Single()
+                                      cbo.SelectedIndex = cbo.Items.IndexOf("岩塊")
+                                      OnForm(Of Form)(Sub(m)
+                                                          sMessage = m.Text
+                                                          m.DialogResult = DialogResult.OK
+                                                      End Sub, f)   ' 保存できませんでした
+                                      Click(f, "ButtonOK")
+                                  End Sub)
+        Using parent As New Form
+            Assert.Equal("-2", NewSpe(sDir).ShowForm("P00001", "15010000004000009", parent, "", "", 0, "", ""))   ' no Val150 row of this code
+        End Using
+        Assert.Equal("確認メッセージ", sMessage)
+        Assert.Empty(Query(sVal, "SELECT Code FROM Val150 WHERE LEN(Code) > 17"))
+        Assert.Empty(Query(sVal, "SELECT ValCode FROM Val150s WHERE LEN(ValCode) > 17"))
+        Assert.Empty(Query(sVal, "SELECT Code FROM SpeHistory WHERE LEN(Code) > 17"))
+    End Sub
+
+    <Fact>
     Public Sub Package_AnswersThatNoRowHas_SaveNothing()
         Dim sDir As String = MakeDatabases()
         Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
