@@ -311,6 +311,7 @@ PROC_ERR:
     MakeLinkTable(clsDbSource, clsDbTarget, sTables(0), "LinkHikitugi")
 
 
+    clsDbTarget.ClearErr()
     clsDbTarget.BeginTrans()
 
     ' sWhere is ByRef, so the caller's variable also gains the prefix; "ID=1" becomes "WHERE
@@ -360,6 +361,8 @@ PROC_ERR:
 
       clsDbTarget.Execute(sInsertSql)
     End If
+    ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
     clsDbTarget.CommitTrans()
 
     If clsDbTarget.IsExistTable("LinkHikitugi") Then
@@ -368,6 +371,7 @@ PROC_ERR:
     Exit Sub
 
 PROC_ERR:
+    clsDbTarget.Rollback()
     If Err.Number<>0 Then Err.Clear()
     Exit Sub
 

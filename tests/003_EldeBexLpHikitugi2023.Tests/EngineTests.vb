@@ -35,6 +35,19 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub EstimateIndex_ATableTheNewSchemaRefusesKeepsItsRows()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+        ' The new install's table has a required column that the old one lacks, so the old rows can't go in.
+        Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);" &
+             "INSERT INTO EstCoverItem VALUES (1, '新項目', 0);")
+        SaveAll(False)
+        gbSaveSetting = True
+        Carry(src, tgt)
+        Assert.Equal("新項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
+    End Sub
+
+    <Fact>
     Public Sub EstimateIndex_From2019_ReadsEachEstimateFileInAWorkerTask()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(src & "見積.ml8", "CREATE TABLE SaveData ([ID] INTEGER, Field1 TEXT(255), Field2 TEXT(255), Field3 TEXT(255));" &
