@@ -33,6 +33,7 @@ Module mdlProc
     MakeLinkTable(clsDbSource, clsDbTarget, sTables(0), "LinkHikitugi")
 
 
+    clsDbTarget.ClearErr()
     clsDbTarget.BeginTrans()
 
     For Each sOneSql In sSql
@@ -41,6 +42,8 @@ Module mdlProc
       End If
     Next sOneSql
 
+    ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
     clsDbTarget.CommitTrans()
     ' The link is dropped only after a successful commit. On the error path it stays until the
     ' next MakeLinkTable drops it.
@@ -50,6 +53,7 @@ Module mdlProc
 
     Exit Sub
 PROC_ERR:
+    clsDbTarget.Rollback()
     If Err.Number<>0 Then Err.Clear()
     Exit Sub
   End Sub

@@ -48,6 +48,21 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub ExecuteSql_AStatementThatFailsUndoesTheOnesBeforeIt()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(tgt & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (1, '新項目');")
+        Dim h1 As New ClassHandleDatabase, h2 As New ClassHandleDatabase
+        h1.ConnectionPath = src & "File/LpEstIndex.mdb" : h1.ConnectionOpen()
+        h2.ConnectionPath = tgt & "File/LpEstIndex.mdb" : h2.ConnectionOpen()
+        ' The second statement repeats the key 1.
+        ExecuteSQL(h1, h2, "EstCoverItem", "UPDATE EstCoverItem SET Title='変更';", "INSERT INTO EstCoverItem (CoverID, Title) VALUES (1, '重複');")
+        Assert.NotEqual(0, h2.GetLastErrNumber)
+        h1.ConnectionClose() : h1.ConnectionDispose()
+        h2.ConnectionClose() : h2.ConnectionDispose()
+        Assert.Equal("新項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
+    End Sub
+
+    <Fact>
     Public Sub EstimateIndex_From2019_ReadsEachEstimateFileInAWorkerTask()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(src & "見積.ml8", "CREATE TABLE SaveData ([ID] INTEGER, Field1 TEXT(255), Field2 TEXT(255), Field3 TEXT(255));" &
