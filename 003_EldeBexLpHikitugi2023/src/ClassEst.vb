@@ -110,8 +110,8 @@ Friend Class ClassEst
     End Sub
 
     ''' <summary>
-    ''' Copies every table but VERSION into the target database, filling 0-60 of the bar. Any error
-    ''' closes both connections and is cleared, not rethrown.
+    ''' Copies every table but VERSION into the target database, filling 0-60 of the bar. Any error,
+    ''' or a table that fails to copy, closes both connections and is passed on to the caller.
     ''' </summary>
     Private Sub OldToNewFrom2006(ByRef nSourceYear As Integer,
                                  ByRef nTargetYear As Integer,
@@ -151,6 +151,7 @@ Friend Class ClassEst
                     '更新しない
                 Case Else
                     Call CopyTable(h1, h2, Tbls(i), "", "")
+                    If h2.GetLastErrNumber <> 0 Then Err.Raise(h2.GetLastErrNumber, , h2.GetLastErrDescription)
             End Select
         Next i
 
@@ -165,6 +166,7 @@ Friend Class ClassEst
 
         Exit Sub
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
         If Not h1 Is Nothing Then
             h1.ConnectionClose()
             h1.ConnectionDispose()
@@ -175,7 +177,7 @@ Err_Renamed:
         End If
 
         ShowPercent(60)
-        Err.Clear()
+        Throw exErr
     End Sub
     ''' <summary>
     ''' Fills 60-100 of the bar, continuing from where the table copy stopped.

@@ -48,6 +48,22 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub EstimateIndex_ATableThatFailsToCopyFailsTheConversion()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+        Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);")
+        Dim est As New ClassEst With {.SourcePath = src & "File\LpEstIndex.mdb", .TargetPath = tgt & "File\LpEstIndex.mdb",
+                                      .WorkSourcePath = src & "File\LpEstWork.mdb", .WorkTargetPath = tgt & "File\LpEstWork.mdb",
+                                      .SourceYear = 2022, .TargetYear = 2023}
+        frmWait = New FormWait()
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() est.OldToNew())
+        Finally
+            frmWait.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExecuteSql_AStatementThatFailsUndoesTheOnesBeforeIt()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(tgt & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (1, '新項目');")
