@@ -209,6 +209,7 @@ Err_Renamed:
                     '更新しない
                 Case Else
                     Call CopyTable(h1, h2, Tbls(i), "", "")
+                    If h2.GetLastErrNumber <> 0 Then Err.Raise(h2.GetLastErrNumber, , h2.GetLastErrDescription)
             End Select
         Next i
 
@@ -220,6 +221,7 @@ Err_Renamed:
         ShowPercent(100)
         Exit Sub
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
         If Not h1 Is Nothing Then
             h1.ConnectionClose()
             h1.ConnectionDispose()
@@ -230,7 +232,7 @@ Err_Renamed:
         End If
 
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ''' <summary>

@@ -58,6 +58,12 @@ Public Class EngineTests
         frmWait = New FormWait()
         Try
             Assert.ThrowsAny(Of Exception)(Sub() est.OldToNew())
+            ' The same for the work index, once the index itself copies.
+            Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255));")
+            Exec(src & "File/LpEstWork.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+            Exec(tgt & "File/LpEstWork.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);")
+            Assert.ThrowsAny(Of Exception)(Sub() est.OldToNew())
+            Assert.Equal("旧項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
         Finally
             frmWait.Dispose()
         End Try
