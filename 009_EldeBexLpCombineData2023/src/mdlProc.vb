@@ -877,6 +877,8 @@ MS_WHERENORMALIZE_ERROR1:
 
         'Rev 10
         If nRecordCountB <> 0 Then
+            clsDbTarget.ClearErr()
+            clsDbTarget.BeginTrans()
             '(削除処理)
             '  前処理（重複削除）
             If sKey.Length > 0 Then
@@ -923,6 +925,9 @@ MS_WHERENORMALIZE_ERROR1:
             Else
                 clsDbTarget.Execute("INSERT INTO " & "[" & sTables(1) & "] (" & sFieldList(0) & ") SELECT " & sFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";")
             End If
+            ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+            If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
+            clsDbTarget.CommitTrans()
         End If
         ' An error jumps past this DROP. MakeLinkTable drops any leftover LinkHikitugi before
         ' linking again.
@@ -932,6 +937,8 @@ MS_WHERENORMALIZE_ERROR1:
 
 COPYTABLE_ERROR1:
         If Err.Number Then
+            ' The rows deleted above come back when the copy fails.
+            clsDbTarget.Rollback()
             Err.Clear()
         End If
     End Sub

@@ -69,6 +69,27 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub Combine_ACategoryThatFailsToCopyKeepsTheBaseRows()
+        Dim sFile As String = Start()
+        ' The base's Expenses has a required column that the older set's lacks, so the older rows can't go in.
+        Exec(sFile & "2023年度/LpExp.mdb", "ALTER TABLE Expenses RENAME TO E0; CREATE TABLE [Expenses] ([ID] INTEGER PRIMARY KEY, [Big] INTEGER, [Mdl] INTEGER, [Sml] INTEGER," &
+             "[Field1] TEXT(255), [Field2] TEXT(255), [Field3] TEXT(255), [Field4] TEXT(255), [Field5] TEXT(255), [Field6] TEXT(255), [Field7] TEXT(255)," &
+             "[Name1] TEXT(255), [Name2] TEXT(255), [Name3] TEXT(255), [Name4] TEXT(255), [Line] INTEGER," &
+             "[経費Name] TEXT(255), [経費ToolTip] TEXT(255), [式Name] TEXT(255), [経費環境] BIT, [Kind] INTEGER NOT NULL);" &
+             "INSERT INTO Expenses SELECT *, 0 FROM E0; DROP TABLE E0;")
+        Try
+            Dim f2 As FormCombine2 = ToStep2("経費")
+            f2.cboStandard.SelectedItem = "2023年度"
+            f2.gridData(10, 2) = "2023年度旧版"
+            Answer(DialogResult.Yes, DialogResult.OK)
+            f2.cmdNext.PerformClick()
+            Assert.Equal(Rows(sFile & "2023年度/LpExp.mdb", "SELECT group_concat([ID]) FROM Expenses"), Rows(sFile & "経費/LpExp.mdb", "SELECT group_concat([ID]) FROM Expenses"))
+        Finally
+            Quit()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Cancel_AsksFirstThenClosesTheWizard()
         Start()
         Try
