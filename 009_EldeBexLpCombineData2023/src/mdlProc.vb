@@ -1004,6 +1004,8 @@ COPYTABLE_ERROR1:
         If nRecordCountB <> 0 Then
             ' Unlike CopyTable, there is no key comparison here. Every target row matching sWhere
             ' is removed before the source rows are added.
+            clsDbTarget.ClearErr()
+            clsDbTarget.BeginTrans()
             clsDbTarget.Execute("DELETE * FROM " & "[" & sTable & "] " & sWhere & ";")
 
             'LinkHikitugiからTargetTableへの更新系(LinkHikitugiがデータの新しい方)
@@ -1026,6 +1028,9 @@ COPYTABLE_ERROR1:
             Else
                 clsDbTarget.Execute("INSERT INTO " & "[" & sTable & "] (" & sFieldList(0) & ") SELECT " & sFieldList(1) & " FROM [LinkHikitugi] " & sWhere & ";")
             End If
+            ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+            If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
+            clsDbTarget.CommitTrans()
 
         End If
         If clsDbTarget.IsExistTable("LinkHikitugi") = True Then
@@ -1034,6 +1039,8 @@ COPYTABLE_ERROR1:
 
 COPYTABLE_ERROR1:
         If Err.Number Then
+            ' The rows deleted above come back when the copy fails.
+            clsDbTarget.Rollback()
             Err.Clear()
         End If
     End Sub

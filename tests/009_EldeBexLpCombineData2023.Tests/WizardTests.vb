@@ -77,13 +77,20 @@ Public Class WizardTests
              "[Name1] TEXT(255), [Name2] TEXT(255), [Name3] TEXT(255), [Name4] TEXT(255), [Line] INTEGER," &
              "[経費Name] TEXT(255), [経費ToolTip] TEXT(255), [式Name] TEXT(255), [経費環境] BIT, [Kind] INTEGER NOT NULL);" &
              "INSERT INTO Expenses SELECT *, 0 FROM E0; DROP TABLE E0;")
+        ' The same for the labour index rows (Cri_Ind), which are copied on their own way.
+        Exec(sFile & "2023年度/LpCri.mdb", "ALTER TABLE Cri_Ind RENAME TO I0; CREATE TABLE [Cri_Ind] ([ID] INTEGER PRIMARY KEY, [StrtCode] TEXT(20), [EndCode] TEXT(20)," &
+             "[BigIndex] TEXT(255), [MdlIndex] TEXT(255), [SmlIndex] TEXT(255), [Kind] INTEGER NOT NULL); INSERT INTO Cri_Ind SELECT *, 0 FROM I0; DROP TABLE I0;")
         Try
             Dim f2 As FormCombine2 = ToStep2("経費")
             f2.cboStandard.SelectedItem = "2023年度"
+            f2.gridData(4, 2) = "2023年度旧版"
             f2.gridData(10, 2) = "2023年度旧版"
             Answer(DialogResult.Yes, DialogResult.OK)
             f2.cmdNext.PerformClick()
             Assert.Equal(Rows(sFile & "2023年度/LpExp.mdb", "SELECT group_concat([ID]) FROM Expenses"), Rows(sFile & "経費/LpExp.mdb", "SELECT group_concat([ID]) FROM Expenses"))
+            Dim sLabour As String = "SELECT group_concat(StrtCode) FROM Cri_Ind WHERE StrtCode LIKE '81%'"
+            Assert.NotEqual("", Rows(sFile & "2023年度/LpCri.mdb", sLabour))
+            Assert.Equal(Rows(sFile & "2023年度/LpCri.mdb", sLabour), Rows(sFile & "経費/LpCri.mdb", sLabour))
         Finally
             Quit()
         End Try
