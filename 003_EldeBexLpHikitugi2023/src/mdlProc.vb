@@ -33,6 +33,7 @@ Module mdlProc
     MakeLinkTable(clsDbSource, clsDbTarget, sTables(0), "LinkHikitugi")
 
 
+    clsDbTarget.ClearErr()
     clsDbTarget.BeginTrans()
 
     For Each sOneSql In sSql
@@ -41,6 +42,8 @@ Module mdlProc
       End If
     Next sOneSql
 
+    ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
     clsDbTarget.CommitTrans()
     ' The link is dropped only after a successful commit. On the error path it stays until the
     ' next MakeLinkTable drops it.
@@ -50,6 +53,7 @@ Module mdlProc
 
     Exit Sub
 PROC_ERR:
+    clsDbTarget.Rollback()
     If Err.Number<>0 Then Err.Clear()
     Exit Sub
   End Sub
@@ -311,6 +315,7 @@ PROC_ERR:
     MakeLinkTable(clsDbSource, clsDbTarget, sTables(0), "LinkHikitugi")
 
 
+    clsDbTarget.ClearErr()
     clsDbTarget.BeginTrans()
 
     ' sWhere is ByRef, so the caller's variable also gains the prefix; "ID=1" becomes "WHERE
@@ -360,6 +365,8 @@ PROC_ERR:
 
       clsDbTarget.Execute(sInsertSql)
     End If
+    ' clsDbTarget records a failed statement instead of raising it; it stays recorded for the caller.
+    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
     clsDbTarget.CommitTrans()
 
     If clsDbTarget.IsExistTable("LinkHikitugi") Then
@@ -368,6 +375,7 @@ PROC_ERR:
     Exit Sub
 
 PROC_ERR:
+    clsDbTarget.Rollback()
     If Err.Number<>0 Then Err.Clear()
     Exit Sub
 

@@ -35,6 +35,56 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub EstimateIndex_ATableTheNewSchemaRefusesKeepsItsRows()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+        ' The new install's table has a required column that the old one lacks, so the old rows can't go in.
+        Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);" &
+             "INSERT INTO EstCoverItem VALUES (1, '新項目', 0);")
+        SaveAll(False)
+        gbSaveSetting = True
+        Carry(src, tgt)
+        Assert.Equal("新項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
+    End Sub
+
+    <Fact>
+    Public Sub EstimateIndex_ATableThatFailsToCopyFailsTheConversion()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+        Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);")
+        Dim est As New ClassEst With {.SourcePath = src & "File\LpEstIndex.mdb", .TargetPath = tgt & "File\LpEstIndex.mdb",
+                                      .WorkSourcePath = src & "File\LpEstWork.mdb", .WorkTargetPath = tgt & "File\LpEstWork.mdb",
+                                      .SourceYear = 2022, .TargetYear = 2023}
+        frmWait = New FormWait()
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() est.OldToNew())
+            ' The same for the work index, once the index itself copies.
+            Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255));")
+            Exec(src & "File/LpEstWork.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+            Exec(tgt & "File/LpEstWork.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);")
+            Assert.ThrowsAny(Of Exception)(Sub() est.OldToNew())
+            Assert.Equal("旧項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
+        Finally
+            frmWait.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteSql_AStatementThatFailsUndoesTheOnesBeforeIt()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(tgt & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (1, '新項目');")
+        Dim h1 As New ClassHandleDatabase, h2 As New ClassHandleDatabase
+        h1.ConnectionPath = src & "File/LpEstIndex.mdb" : h1.ConnectionOpen()
+        h2.ConnectionPath = tgt & "File/LpEstIndex.mdb" : h2.ConnectionOpen()
+        ' The second statement repeats the key 1.
+        ExecuteSQL(h1, h2, "EstCoverItem", "UPDATE EstCoverItem SET Title='変更';", "INSERT INTO EstCoverItem (CoverID, Title) VALUES (1, '重複');")
+        Assert.NotEqual(0, h2.GetLastErrNumber)
+        h1.ConnectionClose() : h1.ConnectionDispose()
+        h2.ConnectionClose() : h2.ConnectionDispose()
+        Assert.Equal("新項目", Scalar(tgt & "File/LpEstIndex.mdb", "SELECT group_concat(Title) FROM EstCoverItem"))
+    End Sub
+
+    <Fact>
     Public Sub EstimateIndex_From2019_ReadsEachEstimateFileInAWorkerTask()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(src & "見積.ml8", "CREATE TABLE SaveData ([ID] INTEGER, Field1 TEXT(255), Field2 TEXT(255), Field3 TEXT(255));" &
