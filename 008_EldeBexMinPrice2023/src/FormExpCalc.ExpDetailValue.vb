@@ -245,6 +245,10 @@ Partial Friend Class FormExpCalc
 
     Private Sub ButtonRenewal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRenewal.Click
         On Error Resume Next
+        ' The writers' rows go in one transaction. A writer raises its own error to here, and a failed
+        ' statement is kept for GetLastErrNumber; either one undoes the whole save.
+        gclsDbExp.ClearErr()
+        gclsDbExp.BeginTrans()
         Select Case meExpTemp
             Case GEnumExpCalcMode.eDenryoku
                 UpdateDataDenryoku()
@@ -261,6 +265,13 @@ Partial Friend Class FormExpCalc
             Case Else
                 UpdateDataEtc()
         End Select
+        If Err.Number <> 0 OrElse gclsDbExp.GetLastErrNumber <> 0 Then
+            gclsDbExp.Rollback()
+            MsgBox("保存に失敗しました。", MsgBoxStyle.OkOnly, "確認メッセージ")
+            Err.Clear()
+            Exit Sub
+        End If
+        gclsDbExp.CommitTrans()
         ButtonOK.Focus()
         ' Saving disables Renewal and moves focus to OK.
         ButtonRenewal.Enabled = False

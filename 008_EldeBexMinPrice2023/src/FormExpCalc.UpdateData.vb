@@ -16,8 +16,8 @@ Partial Friend Class FormExpCalc
     Private Sub UpdateDataEtc()
 
         ' Any failure jumps to ErrorHandler and skips every later update, including rounding, tax
-        ' and output order. No transaction is opened here, so rows already written stay written,
-        ' and the error is cleared without being reported.
+        ' and output order. The error is raised again to ButtonRenewal_Click, which rolls back the
+        ' rows already written in its transaction.
         On Error GoTo ErrorHandler
 
         '項目表示テーブル更新
@@ -26,7 +26,7 @@ Partial Friend Class FormExpCalc
         gclsDbExp.Execute("UPDATE ExpOption SET Result=" & GetGridOptIndex(Me.GridMaebarai) & " WHERE [Big] = " & CInt(meExpTemp) & " AND [Mdl]=7 And [Kind]=-1")
         gclsDbExp.Execute("UPDATE ExpOption SET Result=" & GetGridOptIndex(Me.GridKeiyaku) & " WHERE [Big] = " & CInt(meExpTemp) & " AND [Mdl]=10 And [Kind]=-1")
         ' Mdl 40 is written in two statements, Result for the line choice and LclStr1 for the
-        ' rounding position. If the second fails, the first is kept.
+        ' rounding position. If the second fails, the caller rolls back the first as well.
         gclsDbExp.Execute("UPDATE ExpOption SET Result=" & VB.IIf(mbHosyoSeparateLine = True, 1, 0) & " WHERE [Big] = " & CInt(meExpTemp) & " AND [Mdl]=40 And [Kind]=-1")
         gclsDbExp.Execute("UPDATE ExpOption SET LclStr1=" & mbHosyoRoundPos.ToString & " WHERE [Big] = " & CInt(meExpTemp) & " AND [Mdl]=40 And [Kind]=-1")
         Select Case meExpTemp
@@ -172,9 +172,9 @@ Partial Friend Class FormExpCalc
         UpdateDataExpDisp(meExpTemp)
 
 ' Normal completion also falls through to this label. Err.Number is then zero and nothing is
-' cleared.
+' raised.
 ErrorHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
 
     End Sub
 
