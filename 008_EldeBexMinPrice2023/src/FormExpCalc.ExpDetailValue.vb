@@ -280,7 +280,7 @@ Partial Friend Class FormExpCalc
 
     Private Sub UpdateDataDenryoku()
         ' The first failing update jumps to the exit and skips every later write in this routine.
-        ' The error is then cleared, so the caller gets no signal.
+        ' The error is then raised again to the caller, which rolls the save back.
         On Error GoTo ExitHandler
         ' The Kind -1 row for Mdl 2 holds the chosen work-type Sml. It stays 0 when nothing is
         ' marked.
@@ -291,7 +291,7 @@ Partial Friend Class FormExpCalc
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
 ExitHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
     End Sub
     ''' <summary>
     ''' Stores the work-type and site choices as the Kind -1 rows for Mdl 2 and 5, then detail codes
@@ -318,7 +318,7 @@ ExitHandler:
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
 ExitHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
     End Sub
 
 End Class

@@ -218,7 +218,7 @@ ErrorHandler:
         UpdateDataExpDisp(meExpTemp)
 
 ErrorHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
 
     End Sub
 
@@ -246,7 +246,7 @@ ErrorHandler:
         UpdateDataExpDisp(meExpTemp)
 
 ErrorHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
 
     End Sub
 
@@ -275,7 +275,7 @@ ErrorHandler:
         UpdateDataExpDisp(meExpTemp)
 
 ErrorHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
 
     End Sub
 
