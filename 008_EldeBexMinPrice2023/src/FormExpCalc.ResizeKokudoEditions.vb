@@ -37,9 +37,10 @@ Partial Friend Class FormExpCalc
         GroupBasyo.SetBounds(oRect.X, oRect.Y, oRect.Width, oRect.Height)
         ResizeGrid(GroupBasyo, GridBasyo, True)
         If ThatsNull(ComboDaitoshi.Tag) = "1" Then
-            ' The combo sits over row 0 of GridBasyo, 165px right of column 0, centred on the
-            ' row's height, and stretches to 10px short of the group's right edge.
-            ComboDaitoshi.SetBounds(GridBasyo.Left + GridBasyo.Cols(0).Left + 165, GridBasyo.Top + (GridBasyo.Rows(0).HeightDisplay - ComboDaitoshi.Height) / 2, GroupBasyo.Width - (GridBasyo.Left + GridBasyo.Cols(0).Left + 165) - 10, GridBasyo.Rows(0).HeightDisplay)
+            ' The combo sits over row 0 of GridBasyo, 80px right of column 0 (this group is only
+            ' 170px wide), centred on the row's height, and stretches to 10px short of the group's
+            ' right edge.
+            ComboDaitoshi.SetBounds(GridBasyo.Left + GridBasyo.Cols(0).Left + 80, GridBasyo.Top + (GridBasyo.Rows(0).HeightDisplay - ComboDaitoshi.Height) / 2, GroupBasyo.Width - (GridBasyo.Left + GridBasyo.Cols(0).Left + 80) - 10, GridBasyo.Rows(0).HeightDisplay)
         End If
 
         '[前払金等] ---------------------------------------

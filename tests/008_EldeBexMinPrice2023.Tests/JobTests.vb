@@ -485,6 +485,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub MetropolitanComboSitsInThePlaceGroup()
+        Dim f As FormHead = Start()
+        Try
+            ' The standard offers the 大都市 correction (Mdl 27) and keeps the 2019 layout, whose place group is 170px wide.
+            Exec(AppDir & "File/2023年度/LpExp.mdb", "INSERT INTO Expenses (ID, Big, Mdl, Sml, 経費Name, 経費ToolTip, Field1) VALUES (80, 1, 27, -1, '大都市補正', '', ''), (81, 1, 27, 0, 'なし', '', ''), (82, 1, 27, 1, 'あり', '', '')")
+            ConstInfo(f, "10000000")
+            Dim combo As Drawing.Rectangle, group As Drawing.Size, shown As Boolean, needed As Integer
+            ExpMain(f, Sub(x)
+                           Dim c As ComboBox = Ctl(Of ComboBox)(x, "ComboDaitoshi")
+                           shown = c.Visible
+                           combo = c.Bounds
+                           group = Ctl(Of GroupBox)(x, "GroupBasyo").ClientSize
+                           needed = TextRenderer.MeasureText("大都市", c.Font).Width + SystemInformation.VerticalScrollBarWidth
+                       End Sub)
+            ' Shown, inside its group and wide enough for 大都市 beside its drop-down button.
+            Assert.True(shown)
+            Assert.True(combo.Width >= needed)
+            Assert.True(New Drawing.Rectangle(Drawing.Point.Empty, group).Contains(combo))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CorrectionChecksChangeTheRatesTheyFeed()
         Dim f As FormHead = Start()
         Try
