@@ -149,10 +149,10 @@ Partial Friend Class FormExpCalc
         GroupBasyo.SetBounds(MyRect.X, MyRect.Y, MyRect.Width, MyRect.Height)
         ResizeGrid(GroupBasyo, GridBasyo, True)
         If ThatsNull(ComboDaitoshi.Tag) = "1" Then
-            ' Placed over row 0 of the location grid, 165 px right of column 0's left edge. It is
-            ' centred vertically in that row and stretched to 10 px short of the group's right
-            ' edge.
-            ComboDaitoshi.SetBounds(GridBasyo.Left + GridBasyo.Cols(0).Left + 165, GridBasyo.Top + (GridBasyo.Rows(0).HeightDisplay - ComboDaitoshi.Height) / 2, GroupBasyo.Width - (GridBasyo.Left + GridBasyo.Cols(0).Left + 165) - 10, GridBasyo.Rows(0).HeightDisplay)
+            ' Placed over row 0 of the location grid, 80 px right of column 0's left edge (this
+            ' group is only 180 px wide). It is centred vertically in that row and stretched to
+            ' 10 px short of the group's right edge.
+            ComboDaitoshi.SetBounds(GridBasyo.Left + GridBasyo.Cols(0).Left + 80, GridBasyo.Top + (GridBasyo.Rows(0).HeightDisplay - ComboDaitoshi.Height) / 2, GroupBasyo.Width - (GridBasyo.Left + GridBasyo.Cols(0).Left + 80) - 10, GridBasyo.Rows(0).HeightDisplay)
         End If
 
         '前払グループ

@@ -484,12 +484,21 @@ Public Class JobTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub MetropolitanComboSitsInThePlaceGroup()
+    <Theory>
+    <InlineData(1)>
+    <InlineData(5)>
+    Public Sub MetropolitanComboSitsInThePlaceGroup(big As Integer)
         Dim f As FormHead = Start()
         Try
-            ' The standard offers the 大都市 correction (Mdl 27) and keeps the 2019 layout, whose place group is 170px wide.
-            Exec(AppDir & "File/2023年度/LpExp.mdb", "INSERT INTO Expenses (ID, Big, Mdl, Sml, 経費Name, 経費ToolTip, Field1) VALUES (80, 1, 27, -1, '大都市補正', '', ''), (81, 1, 27, 0, 'なし', '', ''), (82, 1, 27, 1, 'あり', '', '')")
+            Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
+            If big = 5 Then
+                ' 土地改良, listed first: 国土交通省's rows, and Mdl 4 Sml 7 for its 2020 layout (place group 180px wide).
+                Exec(exp, "INSERT INTO Exp_Ind (ID, Big, Name, Visible) VALUES (0, 5, '土地改良', -1)")
+                Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name, 経費ToolTip, Name1, Field1, Field2, Field3, Field4, Field5, Field6, 式Name) SELECT 5, Mdl, Sml, 経費Name, 経費ToolTip, Name1, Field1, Field2, Field3, Field4, Field5, Field6, 式Name FROM Expenses WHERE Big = 1")
+                Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name) VALUES (5, 4, 7, '')")
+            End If
+            ' The standard offers the 大都市 correction (Mdl 27); 国土交通省 keeps its 2019 layout (place group 170px wide).
+            Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name, 経費ToolTip, Field1) VALUES (" & big & ", 27, -1, '大都市補正', '', ''), (" & big & ", 27, 0, 'なし', '', ''), (" & big & ", 27, 1, 'あり', '', '')")
             ConstInfo(f, "10000000")
             Dim combo As Drawing.Rectangle, group As Drawing.Size, shown As Boolean, needed As Integer
             ExpMain(f, Sub(x)
