@@ -176,46 +176,43 @@ Public Class classDataUsedCri
     ''' accepts fall through to Case Else and change nothing.
     ''' </summary>
     Public Sub SetData(ByVal sFieldName As String, ByVal oValue As Object)
-        ' Assigning an Object to a Decimal, Double, Integer or Boolean property converts it at run
-        ' time, so this needs Option Strict Off. If the conversion throws, for example on DBNull
-        ' or non-numeric text, Resume Next skips the assignment and the field keeps its old value
-        ' without any error.
+        ' Numbers and flags pass through the ThatsNull helpers, as the rows read from UsedEntry do,
+        ' so DBNull or non-numeric text gives 0 or False instead of leaving the field's old value.
         On Error Resume Next
 
         Select Case sFieldName
             ' All string fields, including AreaName1–4, NewNowCode, NewCriCode1–2 and RoumuHosei,
             ' pass through ThatsNull.
             Case "Code" : Me.Code = ThatsNull(oValue)
-            ' HC and the price fields take oValue as given. Text such as "1200" is parsed by VB
-            ' conversion rules. A value that cannot be converted leaves the field unchanged, as
-            ' noted above.
-            Case "HC" : Me.HC = oValue
+            ' HC and the price fields pass through ThatsNullNum. Text such as "1200" is parsed, and
+            ' a null or a value that cannot be converted gives 0.
+            Case "HC" : Me.HC = ThatsNullNum(oValue)
             Case "Name" : Me.Name = ThatsNull(oValue)
             Case "Stand" : Me.Stand = ThatsNull(oValue)
             Case "Stand2" : Me.Stand2 = ThatsNull(oValue)
             Case "Unit" : Me.Unit = ThatsNull(oValue)
-            Case "UsedPrice1" : Me.UsedPrice1 = oValue
-            Case "UsedPrice2" : Me.UsedPrice2 = oValue
-            Case "UsedPrice3" : Me.UsedPrice3 = oValue
-            Case "UsedPrice4" : Me.UsedPrice4 = oValue
+            Case "UsedPrice1" : Me.UsedPrice1 = ThatsNullNum(oValue)
+            Case "UsedPrice2" : Me.UsedPrice2 = ThatsNullNum(oValue)
+            Case "UsedPrice3" : Me.UsedPrice3 = ThatsNullNum(oValue)
+            Case "UsedPrice4" : Me.UsedPrice4 = ThatsNullNum(oValue)
 
-            Case "FUsedPrice1" : Me.FUsedPrice1 = oValue
-            Case "FUsedPrice2" : Me.FUsedPrice2 = oValue
-            Case "FUsedPrice3" : Me.FUsedPrice3 = oValue
-            Case "FUsedPrice4" : Me.FUsedPrice4 = oValue
+            Case "FUsedPrice1" : Me.FUsedPrice1 = ThatsNullNum(oValue)
+            Case "FUsedPrice2" : Me.FUsedPrice2 = ThatsNullNum(oValue)
+            Case "FUsedPrice3" : Me.FUsedPrice3 = ThatsNullNum(oValue)
+            Case "FUsedPrice4" : Me.FUsedPrice4 = ThatsNullNum(oValue)
 
-            Case "SUsedPrice1" : Me.SUsedPrice1 = oValue
-            Case "SUsedPrice2" : Me.SUsedPrice2 = oValue
-            Case "SUsedPrice3" : Me.SUsedPrice3 = oValue
-            Case "SUsedPrice4" : Me.SUsedPrice4 = oValue
+            Case "SUsedPrice1" : Me.SUsedPrice1 = ThatsNullNum(oValue)
+            Case "SUsedPrice2" : Me.SUsedPrice2 = ThatsNullNum(oValue)
+            Case "SUsedPrice3" : Me.SUsedPrice3 = ThatsNullNum(oValue)
+            Case "SUsedPrice4" : Me.SUsedPrice4 = ThatsNullNum(oValue)
 
-            Case "ZUsedPrice1" : Me.ZUsedPrice1 = oValue
-            Case "ZUsedPrice2" : Me.ZUsedPrice2 = oValue
-            Case "ZUsedPrice3" : Me.ZUsedPrice3 = oValue
-            Case "ZUsedPrice4" : Me.ZUsedPrice4 = oValue
+            Case "ZUsedPrice1" : Me.ZUsedPrice1 = ThatsNullNum(oValue)
+            Case "ZUsedPrice2" : Me.ZUsedPrice2 = ThatsNullNum(oValue)
+            Case "ZUsedPrice3" : Me.ZUsedPrice3 = ThatsNullNum(oValue)
+            Case "ZUsedPrice4" : Me.ZUsedPrice4 = ThatsNullNum(oValue)
 
-            Case "EntPrice1" : Me.EntPrice1 = oValue
-            Case "EntPrice2" : Me.EntPrice2 = oValue
+            Case "EntPrice1" : Me.EntPrice1 = ThatsNullNum(oValue)
+            Case "EntPrice2" : Me.EntPrice2 = ThatsNullNum(oValue)
             Case "EntPriceDay" : Me.EntPriceDay = ThatsNull(oValue)
 
             Case "Outline1" : Me.Outline1 = ThatsNull(oValue)
@@ -227,9 +224,9 @@ Public Class classDataUsedCri
             Case "Outline7" : Me.Outline7 = ThatsNull(oValue)
             Case "Outline8" : Me.Outline8 = ThatsNull(oValue)
             Case "ChangeCode" : Me.ChangeCode = ThatsNull(oValue)
-            ' The conversion to Integer can overflow or fail. In either case CriKind keeps its
-            ' previous value.
-            Case "CriKind" : Me.CriKind = oValue
+            ' ThatsNullInt gives 0 for a null, for text that is not a number and for a value
+            ' outside the Integer range.
+            Case "CriKind" : Me.CriKind = ThatsNullInt(oValue)
             ' These string fields pass through ThatsNull like the other string fields.
             Case "AreaName1" : Me.AreaName1 = ThatsNull(oValue)
             Case "AreaName2" : Me.AreaName2 = ThatsNull(oValue)
@@ -238,21 +235,21 @@ Public Class classDataUsedCri
             Case "NewNowCode" : Me.NewNowCode = ThatsNull(oValue)
             Case "NewCriCode1" : Me.NewCriCode1 = ThatsNull(oValue)
             Case "NewCriCode2" : Me.NewCriCode2 = ThatsNull(oValue)
-            Case "KUsedPrice1" : Me.KUsedPrice1 = oValue
-            Case "KUsedPrice2" : Me.KUsedPrice2 = oValue
-            Case "KUsedPrice3" : Me.KUsedPrice3 = oValue
-            Case "KUsedPrice4" : Me.KUsedPrice4 = oValue
+            Case "KUsedPrice1" : Me.KUsedPrice1 = ThatsNullNum(oValue)
+            Case "KUsedPrice2" : Me.KUsedPrice2 = ThatsNullNum(oValue)
+            Case "KUsedPrice3" : Me.KUsedPrice3 = ThatsNullNum(oValue)
+            Case "KUsedPrice4" : Me.KUsedPrice4 = ThatsNullNum(oValue)
             Case "RoumuHosei" : Me.RoumuHosei = ThatsNull(oValue)
-            ' These flags use VB Boolean conversion, so a number is True when it is non-zero. A
-            ' value that cannot be converted leaves the flag unchanged.
-            Case "CheckFactory" : Me.CheckFactory = oValue
-            Case "CheckProvide" : Me.CheckProvide = oValue
-            Case "CheckSyobun" : Me.CheckSyobun = oValue
-            Case "CheckKiki" : Me.CheckKiki = oValue
-            Case "CheckGenka" : Me.CheckGenka = oValue
-            Case "CheckGijyutu" : Me.CheckGijyutu = oValue
-            Case "CheckScrap" : Me.CheckScrap = oValue
-            Case "CheckKanzai" : Me.CheckKanzai = oValue
+            ' These flags pass through ThatsNullBln, so a number is True when it is non-zero, and a
+            ' null or a value that cannot be converted gives False.
+            Case "CheckFactory" : Me.CheckFactory = ThatsNullBln(oValue)
+            Case "CheckProvide" : Me.CheckProvide = ThatsNullBln(oValue)
+            Case "CheckSyobun" : Me.CheckSyobun = ThatsNullBln(oValue)
+            Case "CheckKiki" : Me.CheckKiki = ThatsNullBln(oValue)
+            Case "CheckGenka" : Me.CheckGenka = ThatsNullBln(oValue)
+            Case "CheckGijyutu" : Me.CheckGijyutu = ThatsNullBln(oValue)
+            Case "CheckScrap" : Me.CheckScrap = ThatsNullBln(oValue)
+            Case "CheckKanzai" : Me.CheckKanzai = ThatsNullBln(oValue)
 
             ' Unknown names are ignored silently, so a misspelled name loses its value without an
             ' error.
