@@ -116,20 +116,21 @@ Partial Public Class classDataHead
         Dim i As Integer
         For i = 0 To dtHead.Rows.Count - 1
             strSQL = ""
-            ' With &, a DBNull value becomes an empty string, so null cells export as empty fields
-            ' rather than throwing.
+            ' With & (and in CsvField), a DBNull value becomes an empty string, so null cells export
+            ' as empty fields rather than throwing. Text fields go through CsvField, which quotes a
+            ' value holding a comma, a quote or a line break.
             strSQL = strSQL & dtHead.Rows(i).Item("HeadNo") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("ID") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Code") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("ReCode") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("NowCode") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Level0") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Level1") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Level2") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Level3") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("hName") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("hStand") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("hUnit") & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Code")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("ReCode")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("NowCode")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Level0")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Level1")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Level2")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Level3")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("hName")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("hStand")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("hUnit")) & ","
             strSQL = strSQL & dtHead.Rows(i).Item("Quantity1") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("Price1") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("Total1") & ","
@@ -166,21 +167,21 @@ Partial Public Class classDataHead
             strSQL = strSQL & dtHead.Rows(i).Item("ZTotal3") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("ZPrice4") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("ZTotal4") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline1") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline2") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline3") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline4") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline5") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline6") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline7") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Outline8") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("hStand1") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("hStand2") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("UserCode") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Reference") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("Makeday") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("NewReCode") & ","
-            strSQL = strSQL & dtHead.Rows(i).Item("NewNowCode") & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline1")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline2")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline3")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline4")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline5")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline6")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline7")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Outline8")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("hStand1")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("hStand2")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("UserCode")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Reference")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("Makeday")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("NewReCode")) & ","
+            strSQL = strSQL & CsvField(dtHead.Rows(i).Item("NewNowCode")) & ","
             strSQL = strSQL & dtHead.Rows(i).Item("ChangeFlg") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("表示") & ","
             strSQL = strSQL & dtHead.Rows(i).Item("UKPrice1") & ","
@@ -201,12 +202,21 @@ Partial Public Class classDataHead
             strSQL = strSQL & dtHead.Rows(i).Item("KTotal4") & ","
 
             ' Only CR+LF pairs are replaced, so text such as "A" & vbCrLf & "B" exports as "A B"
-            ' and the record stays on one line. A lone CR or LF is not replaced.
+            ' and the record stays on one line. A lone CR or LF is not replaced; CsvField has quoted
+            ' its field, so the record still reads as one.
             strSQL = Replace(strSQL, vbCrLf, " ") & vbCrLf
             ' Append is True, so each row is added after the header and earlier rows.
             My.Computer.FileSystem.WriteAllText(strFile, strSQL, True)
         Next
 
     End Sub
+
+    Private Function CsvField(vValue As Object) As String
+        Dim sValue As String = ThatsNull(vValue)
+        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & sValue.Replace("""", """""") & """"
+        End If
+        Return sValue
+    End Function
 
 End Class
