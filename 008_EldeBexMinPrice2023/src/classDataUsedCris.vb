@@ -2200,8 +2200,9 @@ Public Class classDataUsedCris
 	'************************************************************************
 	Public Sub SaveFile()
 		' Writes all records to a fixed file name on the desktop and replaces any file already
-		' there. Values are joined with commas without quoting, and every line, the header
-		' included, ends with a trailing comma.
+		' there. Values are joined with commas, text values through CsvField, which quotes one
+		' holding a comma, a quote or a line break; every line, the header included, ends with a
+		' trailing comma.
 		Dim SaveFilePath As String
 		Dim buffer As String
 		Dim i As Integer
@@ -2271,12 +2272,12 @@ Public Class classDataUsedCris
         ' データ部
         For i = 0 To mlUsedCriCount - 1
             buffer = ""
-            buffer = buffer & mclsUsedCris(i).Code & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Code) & ","
             buffer = buffer & mclsUsedCris(i).HC & ","
-            buffer = buffer & mclsUsedCris(i).Name & ","
-            buffer = buffer & mclsUsedCris(i).Stand & ","
-            buffer = buffer & mclsUsedCris(i).Stand2 & ","
-            buffer = buffer & mclsUsedCris(i).Unit & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Name) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Stand) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Stand2) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Unit) & ","
             buffer = buffer & mclsUsedCris(i).UsedPrice1 & ","
             buffer = buffer & mclsUsedCris(i).UsedPrice2 & ","
             buffer = buffer & mclsUsedCris(i).UsedPrice3 & ","
@@ -2295,26 +2296,26 @@ Public Class classDataUsedCris
             buffer = buffer & mclsUsedCris(i).ZUsedPrice4 & ","
             buffer = buffer & mclsUsedCris(i).EntPrice1 & ","
             buffer = buffer & mclsUsedCris(i).EntPrice2 & ","
-            buffer = buffer & mclsUsedCris(i).EntPriceDay & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).EntPriceDay) & ","
             buffer = buffer & mclsUsedCris(i).KUsedPrice1 & ","
             buffer = buffer & mclsUsedCris(i).KUsedPrice2 & ","
             buffer = buffer & mclsUsedCris(i).KUsedPrice3 & ","
             buffer = buffer & mclsUsedCris(i).KUsedPrice4 & ","
-            buffer = buffer & mclsUsedCris(i).RoumuHosei & ","
-            buffer = buffer & mclsUsedCris(i).Outline1 & ","
-            buffer = buffer & mclsUsedCris(i).Outline2 & ","
-            buffer = buffer & mclsUsedCris(i).Outline3 & ","
-            buffer = buffer & mclsUsedCris(i).Outline4 & ","
-            buffer = buffer & mclsUsedCris(i).Outline5 & ","
-            buffer = buffer & mclsUsedCris(i).Outline6 & ","
-            buffer = buffer & mclsUsedCris(i).Outline7 & ","
-            buffer = buffer & mclsUsedCris(i).Outline8 & ","
-            buffer = buffer & mclsUsedCris(i).ChangeCode & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).RoumuHosei) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline1) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline2) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline3) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline4) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline5) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline6) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline7) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).Outline8) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).ChangeCode) & ","
             buffer = buffer & mclsUsedCris(i).CriKind & ","
-            buffer = buffer & mclsUsedCris(i).AreaName1 & ","
-            buffer = buffer & mclsUsedCris(i).AreaName2 & ","
-            buffer = buffer & mclsUsedCris(i).AreaName3 & ","
-            buffer = buffer & mclsUsedCris(i).AreaName4 & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).AreaName1) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).AreaName2) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).AreaName3) & ","
+            buffer = buffer & CsvField(mclsUsedCris(i).AreaName4) & ","
             buffer = buffer & mclsUsedCris(i).CheckFactory & ","
             buffer = buffer & mclsUsedCris(i).CheckProvide & ","
             buffer = buffer & mclsUsedCris(i).CheckSyobun & ","
@@ -2332,6 +2333,14 @@ Public Class classDataUsedCris
 
         Next
     End Sub
+
+    Private Function CsvField(sValue As String) As String
+        If sValue Is Nothing Then Return ""
+        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & sValue.Replace("""", """""") & """"
+        End If
+        Return sValue
+    End Function
 	
 	'****************************************************************************
 	'*  @Method Name  : Init
