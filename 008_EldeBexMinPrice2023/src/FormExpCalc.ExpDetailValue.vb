@@ -245,6 +245,10 @@ Partial Friend Class FormExpCalc
 
     Private Sub ButtonRenewal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRenewal.Click
         On Error Resume Next
+        ' The writers' rows go in one transaction. A writer raises its own error to here, and a failed
+        ' statement is kept for GetLastErrNumber; either one undoes the whole save.
+        gclsDbExp.ClearErr()
+        gclsDbExp.BeginTrans()
         Select Case meExpTemp
             Case GEnumExpCalcMode.eDenryoku
                 UpdateDataDenryoku()
@@ -261,6 +265,13 @@ Partial Friend Class FormExpCalc
             Case Else
                 UpdateDataEtc()
         End Select
+        If Err.Number <> 0 OrElse gclsDbExp.GetLastErrNumber <> 0 Then
+            gclsDbExp.Rollback()
+            MsgBox("保存に失敗しました。", MsgBoxStyle.OkOnly, "確認メッセージ")
+            Err.Clear()
+            Exit Sub
+        End If
+        gclsDbExp.CommitTrans()
         ButtonOK.Focus()
         ' Saving disables Renewal and moves focus to OK.
         ButtonRenewal.Enabled = False
@@ -269,7 +280,7 @@ Partial Friend Class FormExpCalc
 
     Private Sub UpdateDataDenryoku()
         ' The first failing update jumps to the exit and skips every later write in this routine.
-        ' The error is then cleared, so the caller gets no signal.
+        ' The error is then raised again to the caller, which rolls the save back.
         On Error GoTo ExitHandler
         ' The Kind -1 row for Mdl 2 holds the chosen work-type Sml. It stays 0 when nothing is
         ' marked.
@@ -280,7 +291,7 @@ Partial Friend Class FormExpCalc
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
 ExitHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
     End Sub
     ''' <summary>
     ''' Stores the work-type and site choices as the Kind -1 rows for Mdl 2 and 5, then detail codes
@@ -307,7 +318,7 @@ ExitHandler:
         UpdateDataTax(meExpTemp)
         UpdateDataExpDisp(meExpTemp)
 ExitHandler:
-        If Err.Number Then Err.Clear()
+        If Err.Number Then Err.Raise(Err.Number, , Err.Description)
     End Sub
 
 End Class

@@ -484,6 +484,39 @@ Public Class JobTests
         End Try
     End Sub
 
+    <Theory>
+    <InlineData(1)>
+    <InlineData(5)>
+    Public Sub MetropolitanComboSitsInThePlaceGroup(big As Integer)
+        Dim f As FormHead = Start()
+        Try
+            Dim exp As String = AppDir & "File/2023年度/LpExp.mdb"
+            If big = 5 Then
+                ' 土地改良, listed first: 国土交通省's rows, and Mdl 4 Sml 7 for its 2020 layout (place group 180px wide).
+                Exec(exp, "INSERT INTO Exp_Ind (ID, Big, Name, Visible) VALUES (0, 5, '土地改良', -1)")
+                Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name, 経費ToolTip, Name1, Field1, Field2, Field3, Field4, Field5, Field6, 式Name) SELECT 5, Mdl, Sml, 経費Name, 経費ToolTip, Name1, Field1, Field2, Field3, Field4, Field5, Field6, 式Name FROM Expenses WHERE Big = 1")
+                Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name) VALUES (5, 4, 7, '')")
+            End If
+            ' The standard offers the 大都市 correction (Mdl 27); 国土交通省 keeps its 2019 layout (place group 170px wide).
+            Exec(exp, "INSERT INTO Expenses (Big, Mdl, Sml, 経費Name, 経費ToolTip, Field1) VALUES (" & big & ", 27, -1, '大都市補正', '', ''), (" & big & ", 27, 0, 'なし', '', ''), (" & big & ", 27, 1, 'あり', '', '')")
+            ConstInfo(f, "10000000")
+            Dim combo As Drawing.Rectangle, group As Drawing.Size, shown As Boolean, needed As Integer
+            ExpMain(f, Sub(x)
+                           Dim c As ComboBox = Ctl(Of ComboBox)(x, "ComboDaitoshi")
+                           shown = c.Visible
+                           combo = c.Bounds
+                           group = Ctl(Of GroupBox)(x, "GroupBasyo").ClientSize
+                           needed = TextRenderer.MeasureText("大都市", c.Font).Width + SystemInformation.VerticalScrollBarWidth
+                       End Sub)
+            ' Shown, inside its group and wide enough for 大都市 beside its drop-down button.
+            Assert.True(shown)
+            Assert.True(combo.Width >= needed)
+            Assert.True(New Drawing.Rectangle(Drawing.Point.Empty, group).Contains(combo))
+        Finally
+            Finish(f)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CorrectionChecksChangeTheRatesTheyFeed()
         Dim f As FormHead = Start()
