@@ -211,12 +211,4 @@ Partial Public Class classDataHead
 
     End Sub
 
-    Private Function CsvField(vValue As Object) As String
-        Dim sValue As String = ThatsNull(vValue)
-        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
-            Return """" & sValue.Replace("""", """""") & """"
-        End If
-        Return sValue
-    End Function
-
 End Class

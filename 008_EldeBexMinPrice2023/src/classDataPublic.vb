@@ -690,13 +690,5 @@ Public Class classDataPublic
 
     End Sub
 
-    Private Function CsvField(sValue As String) As String
-        If sValue Is Nothing Then Return ""
-        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
-            Return """" & sValue.Replace("""", """""") & """"
-        End If
-        Return sValue
-    End Function
-
 End Class
 ' clsPublic

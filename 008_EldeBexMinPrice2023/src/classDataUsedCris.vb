@@ -2333,14 +2333,6 @@ Public Class classDataUsedCris
 
         Next
     End Sub
-
-    Private Function CsvField(sValue As String) As String
-        If sValue Is Nothing Then Return ""
-        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
-            Return """" & sValue.Replace("""", """""") & """"
-        End If
-        Return sValue
-    End Function
 	
 	'****************************************************************************
 	'*  @Method Name  : Init

@@ -1244,6 +1244,17 @@ L0:
         Return result
     End Function
 
+    ''' <summary>
+    ''' A CSV field: text holding a comma, a double quote or a line break is quoted, its quotes doubled.
+    ''' </summary>
+    Friend Function CsvField(ByVal vValue As Object) As String
+        Dim sValue As String = ThatsNull(vValue)
+        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return """" & sValue.Replace("""", """""") & """"
+        End If
+        Return sValue
+    End Function
+
     Private Sub CompareFormat(ByVal MethodName As String, ByVal result As String, ByVal o As Object, ByVal ZeroFormat As String)
     End Sub
 End Module
