@@ -6,20 +6,9 @@ Public Class DumpTests
         h.Add()
         h.hName = "土工,掘削"
         h.Outline1 = "幅""2m"""
-        Dim csv As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "clsHead.csv")
-        Directory.CreateDirectory(Path.GetDirectoryName(csv))
-        Try
-            h.SaveFile()
-            Using p As New FileIO.TextFieldParser(csv)
-                p.SetDelimiters(",")
-                Dim head As String() = p.ReadFields(), row As String() = p.ReadFields()
-                Assert.Equal(head.Length, row.Length)
-                Assert.Equal("土工,掘削", row(Array.IndexOf(head, "hName")))
-                Assert.Equal("幅""2m""", row(Array.IndexOf(head, "Outline1")))
-            End Using
-        Finally
-            File.Delete(csv)
-        End Try
+        Dim field As Func(Of String, String) = Dumped("clsHead.csv", AddressOf h.SaveFile)
+        Assert.Equal("土工,掘削", field("hName"))
+        Assert.Equal("幅""2m""", field("Outline1"))
     End Sub
 
     <Fact>
@@ -28,19 +17,25 @@ Public Class DumpTests
         u.Add("A0001")
         u.Name = "鉄筋,加工"
         u.Outline1 = "幅""2m"""
-        Dim csv As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "clsUsedCri.csv")
+        Dim field As Func(Of String, String) = Dumped("clsUsedCri.csv", AddressOf u.SaveFile)
+        Assert.Equal("鉄筋,加工", field("Name"))
+        Assert.Equal("幅""2m""", field("Outline1"))
+    End Sub
+
+    ''' <summary>Runs the dump and reads its first row back: as many fields as headings, each found by its heading.</summary>
+    Private Shared Function Dumped(sFile As String, save As Action) As Func(Of String, String)
+        Dim csv As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), sFile)
         Directory.CreateDirectory(Path.GetDirectoryName(csv))
         Try
-            u.SaveFile()
+            save()
             Using p As New FileIO.TextFieldParser(csv)
                 p.SetDelimiters(",")
                 Dim head As String() = p.ReadFields(), row As String() = p.ReadFields()
                 Assert.Equal(head.Length, row.Length)
-                Assert.Equal("鉄筋,加工", row(Array.IndexOf(head, "Name")))
-                Assert.Equal("幅""2m""", row(Array.IndexOf(head, "Outline1")))
+                Return Function(sName) row(Array.IndexOf(head, sName))
             End Using
         Finally
             File.Delete(csv)
         End Try
-    End Sub
+    End Function
 End Class
