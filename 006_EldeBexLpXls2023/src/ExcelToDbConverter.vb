@@ -225,7 +225,9 @@ Public Class ExcelToDbConverter
                 lLineNo = lLineNo + 1
 
                 l1 = l1 + 2
-                If l1 Mod 32 = 0 Then       '下に余白が1行
+                ' Entries run from row 3 to row 30 of a 32-row page. After 29 the index reaches the
+                ' blank row 31, and 4 more rows put it on row 3 of the next page.
+                If l1 Mod 32 = 31 Then       '下に余白が1行
                     lPageNo = lPageNo + 1
                     l1 = l1 + 4
                 End If

@@ -69,6 +69,17 @@ Public Class DefinitionTests
         Assert.Equal({"5 1 0 1|擁壁工||m|10|1|5", "5 1 1 1|型枠||m2|5|0|0"}, got.Where(Function(l) l.StartsWith("5 1 ")))
     End Sub
 
+    ''' <summary>
+    ''' 9271401's 経費計算 in 32-row pages (3 header rows, two-row entries, one blank row below): the second page's
+    ''' entry is page 2 and its header rows are no lines.
+    ''' </summary>
+    <Fact>
+    Sub ReadsTheOverheadSheetsSecondPage()
+        Dim got = Lines(Convert(Book(TempDir() & "a.xls", "経費計算!0,2=経費計算書", "経費計算!2,2=名称", "経費計算!3,2=直接工事費", "経費計算!4,4=式", "経費計算!4,6=1",
+            "経費計算!32,2=経費計算書", "経費計算!34,2=名称", "経費計算!35,2=現場管理費", "経費計算!36,4=式", "経費計算!36,6=1"), "9271401"))
+        Assert.Equal({"4 1 1 1|直接工事費||式|1|0|0", "4 1 15 2|現場管理費||式|1|0|0"}, got.Where(Function(l) l.StartsWith("4 1 ")))
+    End Sub
+
     <Fact>
     Sub ConvertsTheCsv()
         Dim f As String = TempDir() & "a.csv"
