@@ -671,7 +671,7 @@ Module ModuleSpe
     ''' <summary>
     ''' Builds a planting composite price breakdown from a base code and a calculation condition. It
     ''' then saves the result under a new code that encodes the applied options, and returns that
-    ''' code, or "-1" when the base code is not found.
+    ''' code, or "-1" when the base code is not found or the save fails.
     ''' </summary>
     Public Function MakePlantValData( _
                     ByVal sValCode As String, _
@@ -1614,6 +1614,9 @@ NextFor1:
 
         ' The header and detail rows for the code are deleted and rewritten in one transaction, so
         ' repeating the same input replaces rather than duplicates.
+        ' A failure in the save goes to ErrProc, which rolls it back and returns "-1".
+        On Error GoTo ErrProc
+        gclsDbVal.ClearErr()
         gclsDbVal.BeginTrans()
         gclsDbVal.Execute("DELETE * FROM " & sTable & " WHERE Code = '" & Replace(sp, "'", "''") & "';")
 
@@ -1659,11 +1662,15 @@ NextFor1:
             End If
 
         Next
+        ' A failed insert is kept for GetLastErrNumber instead of raised, so it is raised here.
+        If gclsDbVal.GetLastErrNumber <> 0 Then Err.Raise(gclsDbVal.GetLastErrNumber, , gclsDbVal.GetLastErrDescription)
         gclsDbVal.CommitTrans()
         Pt.Code = sp
         MakePlantValData = sp
         Exit Function
 ErrProc:
+        gclsDbVal.Rollback()
+        MsgBox("保存できませんでした。" & vbCrLf & Err.Description, , "確認メッセージ")
         Err.Clear()
         MakePlantValData = "-1" : Exit Function
     End Function

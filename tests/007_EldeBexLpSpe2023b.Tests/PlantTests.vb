@@ -16,6 +16,29 @@ Public Class PlantTests
     End Sub
 
     <Fact>
+    Public Sub Planting_DetailRowRefused_SavesNothingAndReturnsFailure()
+        Dim sDir As String = MakeDatabases()
+        Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = sVal}
+        db.Execute("CREATE TRIGGER RefuseRow BEFORE INSERT ON Val150s BEGIN SELECT RAISE(ABORT, 'refused'); END")   ' the breakdown table refuses its rows
+        db.ConnectionDispose()
+        Dim sMessage As String = ""
+        OnForm(Of FormPlantCalc)(Sub(f)
+                                     OnForm(Of Form)(Sub(m)
+                                                         sMessage = m.Text
+                                                         m.DialogResult = DialogResult.OK
+                                                     End Sub, f)   ' 保存できませんでした
+                                     Ctl(Of CheckBox)(f, "CheckCondition0").Checked = True   ' 夜間作業
+                                     Click(f, "ButtonOK")
+                                 End Sub)
+        Using parent As New Form
+            Assert.Equal("-1", NewSpe(sDir).ShowForm("000000090100", "15010000030000001", parent, "", "", 0, "", ""))
+        End Using
+        Assert.Equal("確認メッセージ", sMessage)
+        Assert.Empty(Query(sVal, "SELECT Code FROM Val150 WHERE Code='15010000030000001000000000000000002'"))
+    End Sub
+
+    <Fact>
     Public Sub Planting_RateRowAmongBaseRows_KeepsEveryBaseRow()
         Dim sDir As String = MakeDatabases()
         Dim sVal As String = IO.Path.Combine(sDir, "2023年度", "LpVal.mdb")
