@@ -20,10 +20,12 @@ Module mdlHikitugi
     '返値：無し
     '----------------------------------------------------------------------
     Friend Sub HikitugiFukugen()
-        ' On Error Resume Next keeps one failing step from stopping the steps after it, and Err is
-        ' cleared at the end so no caller ever sees an error. Each step also traps its own errors
-        ' with On Error GoTo ErrHandle. A failure inside a step ends only that step, skips its
-        ' closing SetPercent, and the run goes on with the next step.
+        ' Each step traps its own errors with On Error GoTo ErrHandle and passes them on. A failure
+        ' inside a step ends only that step and skips its closing SetPercent; StepErr keeps the
+        ' first one and the run goes on with the next step. That error's message then takes the
+        ' place of the end dialog. Outside the steps errors are skipped, and Err is cleared at the
+        ' end so no caller ever sees an error.
+        Dim exStepErr As Exception = Nothing
         On Error Resume Next
 
         ' Taken once, before any step, so every backup written in this run shares one suffix.
@@ -43,6 +45,7 @@ Module mdlHikitugi
                 '表示(2021) STR
                 frmWait.Show(frmTargetFile2)
                 '表示(2021) STR
+                On Error GoTo StepErr
 
                 '表紙データ（LpCover.mdb）（LpCoverUser.mdb）**********************
                 HikitugiCov()
@@ -111,6 +114,7 @@ Module mdlHikitugi
                 '表示(2021) STR
                 frmWait.Show()
                 '表示(2021) STR
+                On Error GoTo StepErr
 
                 '表紙データ（LpCover.mdb）（LpCoverUser.mdb）**********************
                 FukugenCov()
@@ -172,6 +176,7 @@ Module mdlHikitugi
                 '関連語句データ（LpFind.mdb）
                 '*****************************************************************
         End Select
+        On Error Resume Next
 
         'ウィンドウオブジェクトの破棄(2021) STR
         frmWait.Close()
@@ -179,13 +184,23 @@ Module mdlHikitugi
         frmWait.Dispose()
         'ウィンドウオブジェクトの破棄(2021) STR
 
+        ' NoMessage shows neither the end dialog nor the error.
         If gbCommandNoMessage = False Then
-            Call EndMsg()
+            If exStepErr Is Nothing Then
+                Call EndMsg()
+            Else
+                MsgBox(exStepErr.Message, MsgBoxStyle.Critical, "エラーメッセージ")
+            End If
         End If
 
         If Err.Number <> 0 Then
             Err.Clear()
         End If
+        Exit Sub
+
+StepErr:
+        If exStepErr Is Nothing Then exStepErr = Err.GetException()
+        Resume Next
     End Sub
     ''' <summary>
     ''' Shows the end dialog modally and may start one program from the target install. Any error in
@@ -274,9 +289,9 @@ Module mdlHikitugi
         Exit Sub
 
 ErrHandle:
-        ' A failure anywhere in the step lands here. The error is dropped and the step's final
-        ' SetPercent and release of its object are skipped.
-        Err.Clear()
+        ' A failure anywhere in the step lands here. The error is passed on to HikitugiFukugen and
+        ' the step's final SetPercent and release of its object are skipped.
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -337,7 +352,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -421,7 +436,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -569,7 +584,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -638,7 +653,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -734,7 +749,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
 
@@ -801,7 +816,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -898,7 +913,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -959,7 +974,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1048,7 +1063,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1125,7 +1140,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1187,7 +1202,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
 
@@ -1249,7 +1264,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1311,7 +1326,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1374,7 +1389,7 @@ ErrHandle:
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
     '----------------------------------------------------------------------
@@ -1384,6 +1399,7 @@ ErrHandle:
     '----------------------------------------------------------------------
     Private Sub HikitugiFind()
         ' Last-year and current-year parts are gated by gbSaveAllLastYear and gbSaveFindDic.
+        Dim exLastYear As Exception = Nothing
         On Error GoTo ErrHandle
 
         'ウィンドウオブジェクトのテキスト設定
@@ -1426,9 +1442,11 @@ ErrHandle:
             clsFind.PerRange1 = 90
             clsFind.PerRange2 = 95
 
-            ' A failed last-year part ends only that part; the current-year part below still runs.
+            ' A failed last-year part ends only that part; the current-year part below still runs,
+            ' and the last-year error is passed on after it.
             On Error Resume Next
             clsFind.OldToNewLastYear()
+            If Err.Number <> 0 Then exLastYear = Err.GetException()
             On Error GoTo ErrHandle
         End If
 
@@ -1459,10 +1477,11 @@ ErrHandle:
         'ウィンドウオブジェクトのパーセント設定
         frmWait.SetPercent(100)
 
+        If exLastYear IsNot Nothing Then Throw exLastYear
         Exit Sub
 
 ErrHandle:
-        Err.Clear()
+        Throw Err.GetException()
 
     End Sub
 

@@ -70,6 +70,64 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub AStepThatFails_IsToldInsteadOfTheEndDialog()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        Exec(src & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (2, '旧項目');")
+        Exec(tgt & "File/LpEstIndex.mdb", "DROP TABLE EstCoverItem; CREATE TABLE EstCoverItem ([CoverID] INTEGER PRIMARY KEY, [Title] TEXT(255), [Kind] INTEGER NOT NULL);")
+        Exec(src & "File/2022年度/LpCri.mdb", "INSERT INTO Cri (Code, cName) VALUES ('U00000000001', '旧単価');")
+        SaveAll(False)
+        gbSaveSetting = True
+        gbSaveCri = True
+        Dim ended As Boolean
+        WhenShown(Of FormEndMsg)(Sub(m)
+                                     ended = True
+                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
+                                 End Sub)
+        Dim said As List(Of String) = Answer(DialogResult.OK)
+        Carry(src, tgt, endDialog:=True)
+        StopWaiting()
+        Assert.False(ended)
+        Assert.Single(said)
+        ' The steps after the failed one still ran.
+        Assert.Equal("旧単価", Scalar(tgt & "File/2023年度/LpCri.mdb", "SELECT cName FROM Cri WHERE Code='U00000000001'"))
+    End Sub
+
+    <Fact>
+    Public Sub AllLastYearData_ADatabaseMissingFromTheMediaIsTold()
+        Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+        ' The install media: Land2023\File\2022年度\ with every data file but LpFind.mdb.
+        Dim cd As String = TempDir()
+        Install(Path.Combine(RepoRoot, "File"), cd & "Land2023/File", Function(rel) rel.Replace("2023年度", "2022年度"))
+        File.Delete(cd & "Land2023/File/2022年度/LpFind.mdb")
+        SaveAll(False)
+        gbSaveFindDic = True
+        Dim ended As Boolean
+        WhenShown(Of FormEndMsg)(Sub(m)
+                                     ended = True
+                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
+                                 End Sub)
+        Dim said As List(Of String) = Answer(DialogResult.OK)
+        UseTarget(tgt)
+        geHikitugiType = genmHikitugiType.insHikitugi
+        gsCaption = "データの引き継ぎ"
+        gnSourceYear = 2022
+        gsSourceAppPath = src
+        gsSourceDataPath = src & "File\2022年度\"
+        gbCommandNoMessage = False
+        gbSaveAllLastYear = True
+        gsCdDir = cd
+        Try
+            HikitugiFukugen()
+        Finally
+            StopWaiting()
+            gbSaveAllLastYear = False
+        End Try
+        Assert.True(File.Exists(tgt & "File/2022年度/LpCri.mdb"))
+        Assert.False(ended)
+        Assert.Single(said)
+    End Sub
+
+    <Fact>
     Public Sub ExecuteSql_AStatementThatFailsUndoesTheOnesBeforeIt()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
         Exec(tgt & "File/LpEstIndex.mdb", "INSERT INTO EstCoverItem VALUES (1, '新項目');")
