@@ -1247,9 +1247,9 @@ Friend Class formPrint
         frmMain.Enabled = True
 
         'エラー発生時の処理
+        ' A file that could not be written (a full disk) leaves Err set for the caller, which tells the user.
         If Err.Number <> 0 Then
             If (gbStaffMode) Then MsgBox(Err.Description, MsgBoxStyle.Critical, "MakeCsv")
-            Err.Clear()
         End If
 
     End Sub

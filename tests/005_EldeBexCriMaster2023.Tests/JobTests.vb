@@ -477,6 +477,27 @@ Public Class JobTests
         Assert.True(main.Enabled)
     End Sub
     <Fact>
+    Public Sub CsvExportToAFullDiskSaysNotSaved()
+        Pick(frmTop.gridGroup0, "ユーザー設定")
+        frmTop.gridGroup3.Row = 1
+        ' A small file system filled up: the CSV file is made, and every line written to it fails.
+        Dim full As String = Path.Combine(DataDir, "full")
+        Directory.CreateDirectory(full)
+        Process.Start("mount", "-t tmpfs -o size=64k tmpfs """ & full & """").WaitForExit()
+        Try
+            Process.Start("dd", "if=/dev/zero of=""" & Path.Combine(full, "filler") & """ bs=4k").WaitForExit()
+            Using ui As New Ui
+                AnswerFileDialog(Path.Combine(full, "user.csv"))
+                ui.OnDialog(Of dlgPrintSet)(Sub(d) Click(d, "cmdSaveCSV"))
+                main.mnuFilePrint.PerformClick()
+                Assert.Contains("ファイルを保存できませんでした", ui.Messages.Last())
+            End Using
+        Finally
+            Process.Start("umount", """" & full & """").WaitForExit()
+        End Try
+        Assert.True(main.Enabled)
+    End Sub
+    <Fact>
     Public Sub UserIndexRename()
         Pick(frmTop.gridGroup0, "ユーザー設定")
         frmTop.gridGroup3.Row = 1
