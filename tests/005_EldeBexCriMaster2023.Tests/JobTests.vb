@@ -485,7 +485,7 @@ Public Class JobTests
         Directory.CreateDirectory(full)
         Process.Start("mount", "-t tmpfs -o size=64k tmpfs """ & full & """").WaitForExit()
         Try
-            Process.Start("dd", "if=/dev/zero of=""" & Path.Combine(full, "filler") & """ bs=4k").WaitForExit()
+            Process.Start("dd", "if=/dev/zero of=""" & Path.Combine(full, "filler") & """ bs=4k count=16").WaitForExit()
             Using ui As New Ui
                 AnswerFileDialog(Path.Combine(full, "user.csv"))
                 ui.OnDialog(Of dlgPrintSet)(Sub(d) Click(d, "cmdSaveCSV"))
