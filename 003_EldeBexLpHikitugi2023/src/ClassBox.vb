@@ -172,8 +172,8 @@ Friend Class ClassBox
         Dim oclsHandleTo As New ClassHandleDatabase
 
 
-        ' Any error jumps to L0. There both connections are closed, 100 is shown and the error is
-        ' cleared, so the caller returns normally and NeedCompact stays as it was.
+        ' Any error, or a table that fails to copy, jumps to L0. There both connections are closed,
+        ' 100 is shown and the error is passed on to the caller; NeedCompact stays as it was.
         On Error GoTo L0
 
         ShowPercent(0)
@@ -203,6 +203,7 @@ Friend Class ClassBox
                 Case "VERSION"
                 Case Else
                     Call CopyTable(oclsHandleFrom, oclsHandleTo, otblnames(i), "", "")
+                    If oclsHandleTo.GetLastErrNumber <> 0 Then Err.Raise(oclsHandleTo.GetLastErrNumber, , oclsHandleTo.GetLastErrDescription)
             End Select
         Next
         ShowPercent(90)
@@ -219,6 +220,7 @@ Friend Class ClassBox
         Exit Sub
 
 L0:
+        Dim exErr As Exception = Err.GetException()
         If oclsHandleFrom IsNot Nothing Then
             oclsHandleFrom.ConnectionClose()
             oclsHandleFrom.ConnectionDispose()
@@ -228,7 +230,7 @@ L0:
             oclsHandleTo.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
 End Class

@@ -191,6 +191,7 @@ Friend Class ClassCov
         sSql = sSql & "SET " & sSql2 & ";"
 
         Call ExecuteSQL(clsDb, clsDbNew, sTableName, New String() {sSql})
+        If clsDbNew.GetLastErrNumber <> 0 Then Err.Raise(clsDbNew.GetLastErrNumber, , clsDbNew.GetLastErrDescription)
 
         'v14以降より、内容/手数料欄に関しては、指定行出力にはじく必要がない。
         'v14より、[13:内容] [14:手数料] は、[15:内容A] [16:内容] [17:手数料] に分離
@@ -201,6 +202,7 @@ Friend Class ClassCov
         Const sTableName2 As String = "印刷"
         ' Rows with Ptn1 of 2 or more and Ptn3 equal to 2 are not copied.
         Call CopyTable(clsDb, clsDbNew, sTableName2, "NOT (Ptn1>=2 AND Ptn3=2)", "")
+        If clsDbNew.GetLastErrNumber <> 0 Then Err.Raise(clsDbNew.GetLastErrNumber, , clsDbNew.GetLastErrDescription)
 
         Call ShowPercent(90)
 
@@ -268,6 +270,7 @@ Err_Renamed:
         ' The copy must come first. The two conversions below add CoverID 81, 83 and 85 only when
         ' the copied table lacks them.
         Call CopyTable(clsDb, clsDbNew, sTableName, "", "")
+        If clsDbNew.GetLastErrNumber <> 0 Then Err.Raise(clsDbNew.GetLastErrNumber, , clsDbNew.GetLastErrDescription)
 
         Call ConvertCoverItemTo2017(clsDbNew)
         Call ConvertCoverItemTo2023(clsDbNew)
@@ -277,6 +280,7 @@ Err_Renamed:
         Const sTableName2 As String = "印刷"
         '14以降で種別のの項目に対し変更がある為、ワードラップの改行チェックを行う
         Call CopyTable(clsDb, clsDbNew, sTableName2, "", "")
+        If clsDbNew.GetLastErrNumber <> 0 Then Err.Raise(clsDbNew.GetLastErrNumber, , clsDbNew.GetLastErrDescription)
         ' Runs after the 印刷 copy, so it rewrites the copied rows in the target database.
         Call CheckCoverWordWrap(clsDbNew)
 
@@ -287,7 +291,7 @@ Err_Renamed:
         Call clsDbNew.ConnectionClose()
         Call clsDbNew.ConnectionDispose()
 
-        ' Set before the user cover step. A failure there is swallowed and does not change this
+        ' Set before the user cover step. A failure there is passed on and does not change this
         ' flag.
         bNeedCompact = True
 
@@ -499,6 +503,7 @@ Err_Renamed:
             Case Else
                 Call CopyTable(clsDb, clsDbNew, "印刷", "", "")
         End Select
+        If clsDbNew.GetLastErrNumber <> 0 Then Err.Raise(clsDbNew.GetLastErrNumber, , clsDbNew.GetLastErrDescription)
 
         Call clsDb.ConnectionClose()
         Call clsDb.ConnectionDispose()
@@ -507,6 +512,7 @@ Err_Renamed:
         Exit Sub
 
 Err_Renamed:
+        Dim exErr As Exception = Err.GetException()
         If Not clsDb Is Nothing Then
             Call clsDb.ConnectionClose()
             Call clsDb.ConnectionDispose()
@@ -517,7 +523,7 @@ Err_Renamed:
         End If
         ' Reached only on error. On success the caller shows 100 after this returns.
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ''' <summary>

@@ -306,6 +306,7 @@ Friend Class ClassCri
                     ' Unlike the 2003 and 2004 routines, this also copies CRI_BASE and
                     ' Cri_Base_Ind.
                     CopyTable(clsDbSource, clsDbTarget, sTableNames(i), "", "")
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
             End Select
         Next
 
@@ -329,9 +330,10 @@ Friend Class ClassCri
 
         Exit Sub
 
-' Any error closes both connections, shows 100 and clears the error. The caller gets no error, and
-' the compaction flag stays as it was.
+' Any error, or a table that fails to copy, closes both connections, shows 100 and is passed on to
+' the caller, and the compaction flag stays as it was.
 ErrorExit:
+        Dim exErr As Exception = Err.GetException()
         '進行状況
         If Not clsDbSource Is Nothing Then
             clsDbSource.ConnectionClose()
@@ -342,7 +344,7 @@ ErrorExit:
             clsDbTarget.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
     ''' <summary>
     ''' Same as the 2005 routine, except that CRI_BASE, Cri_Base_Ind and Version are not copied and
@@ -416,6 +418,7 @@ ErrorExit:
                     '更新履歴は含まない
                 Case Else
                     CopyTable(clsDbSource, clsDbTarget, sTableNames(i), "", "")
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
             End Select
         Next
 
@@ -440,6 +443,7 @@ ErrorExit:
         Exit Sub
 
 ErrorExit:
+        Dim exErr As Exception = Err.GetException()
         '進行状況
         If Not clsDbSource Is Nothing Then
             clsDbSource.ConnectionClose()
@@ -450,7 +454,7 @@ ErrorExit:
             clsDbTarget.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ''' <summary>
@@ -571,6 +575,7 @@ ErrorExit:
                     End If
                 Case Else
                     CopyTable(clsDbSource, clsDbTarget, sTableNames(i), "", "")
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
             End Select
         Next
 
@@ -595,6 +600,7 @@ ErrorExit:
         Exit Sub
 
 ErrorExit:
+        Dim exErr As Exception = Err.GetException()
         '進行状況
         If Not clsDbSource Is Nothing Then
             clsDbSource.ConnectionClose()
@@ -609,7 +615,7 @@ ErrorExit:
             clsDbSet1.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     Private Sub OldToNewFrom2004(ByRef nSourceYear As Integer, ByRef nTargetYear As Integer, ByRef sSourcePath As String, ByRef sTargetPath As String, ByRef bNeedCompact As Boolean)
@@ -654,8 +660,10 @@ ErrorExit:
 
         'CriとCri_KBが存在する場合
         CopyTable(clsDbSource, clsDbTarget, "Cri", "(LEN(Code)=12 OR LEN(Code)=13)", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
         '　標準比較項目はコピー
         CopyTable(clsDbSource, clsDbTarget, "Cri", "(Code>='00000000401' AND Code<='00000000450')", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(24)
@@ -725,6 +733,7 @@ ErrorExit:
                     sqlCopyAutoHitugi = sqlCopyAutoHitugi & "SET " & sPriceList & ";"
 
                     ExecuteSQL(clsDbSource, clsDbTarget, sTblName, {sqlCopyAutoHitugi})
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
                 End If
             End If
         Next
@@ -753,6 +762,7 @@ ErrorExit:
                         sqlCopyAutoHitugi = sqlCopyAutoHitugi & "      LinkHikitugi.Price" & i + 1 & ">0 AND "
                         sqlCopyAutoHitugi = sqlCopyAutoHitugi & "      LEN(LinkHikitugi.PriceDay)>0;"
                         ExecuteSQL(clsDbSource, clsDbTarget, sTblName, {sqlCopyAutoHitugi})
+                        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
                     End If
                 Next
             End If
@@ -765,6 +775,7 @@ ErrorExit:
         '-Woodyテーブルをすべてコピー
 
         CopyTable(clsDbSource, clsDbTarget, "Woody", "(LEN(Code)=12 OR LEN(Code)=13)", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(44)
@@ -826,6 +837,7 @@ ErrorExit:
                     sqlCopyAutoHitugi = sqlCopyAutoHitugi & "SET " & sPriceList & ";"
 
                     ExecuteSQL(clsDbSource, clsDbTarget, sTblName, {sqlCopyAutoHitugi})
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
                 End If
             End If
         Next
@@ -850,6 +862,7 @@ ErrorExit:
                         sqlCopyAutoHitugi = sqlCopyAutoHitugi & "      LinkHikitugi.Price" & i + 1 & ">0 AND "
                         sqlCopyAutoHitugi = sqlCopyAutoHitugi & "      LEN(LinkHikitugi.PriceDay)>0;"
                         ExecuteSQL(clsDbSource, clsDbTarget, sTblName, {sqlCopyAutoHitugi})
+                        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
                     End If
                 Next
             End If
@@ -860,6 +873,7 @@ ErrorExit:
 
         '-WoodySubテーブルをすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "WoodySub", "(LEN(Code)=12 OR LEN(Code)=13) ", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(60)
@@ -879,6 +893,7 @@ ErrorExit:
         sqlInsCriInd = sqlInsCriInd & "WHERE LinkHikitugi.StrtCode>='9850000000' AND LinkHikitugi.EndCode<='9900000000';"
 
         ExecuteSQL(clsDbSource, clsDbTarget, "Cri_Ind", {sqlInsCriInd})
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         'minusのまま他でコピーされないように元に戻します
         RenumberCriIndexIDAfter(clsDbTarget)
@@ -888,6 +903,7 @@ ErrorExit:
 
         '-積上表をすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "AutoSave", "", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(80)
@@ -900,6 +916,7 @@ ErrorExit:
 
         '-メモテーブルをすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "Cri_Memo", "", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         'パッケージを単価表と一緒に入れる
 
@@ -938,6 +955,7 @@ ErrorExit:
         Exit Sub
 
 ErrorExit:
+        Dim exErr As Exception = Err.GetException()
         '進行状況
         If Not clsDbSource Is Nothing Then
             clsDbSource.ConnectionClose()
@@ -948,7 +966,7 @@ ErrorExit:
             clsDbTarget.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
     ''' <summary>
     ''' For sources from 2000–2003, only Cri, WoodySub, Woody, AutoSave and the in-range Cri_Ind
@@ -994,12 +1012,14 @@ ErrorExit:
             Case Else
                 CopyTable(clsDbSource, clsDbTarget, "Cri", "(LEN(Code)=12 OR LEN(Code)=13)", "Code")
         End Select
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(30)
 
         '-WoodySubテーブルをすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "WoodySub", "(LEN(Code)=12 OR LEN(Code)=13) AND Code>='1400000000'", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(40)
@@ -1024,6 +1044,7 @@ ErrorExit:
         End If
 
         ExecuteSQL(clsDbSource, clsDbTarget, "Cri_Ind", {sqlInsCriInd})
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '単価表とMinusの同じCriIndexがある時、この手法だと成功しない
         'また、下の手法でも、新規テーブル作成時同じものが作成される
@@ -1035,12 +1056,14 @@ ErrorExit:
 
         '-Woodyテーブルをすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "Woody", "(LEN(Code)=12 OR LEN(Code)=13)", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '進行状況
         ShowPercent(60)
 
         '-AutoSaveテーブルをすべてコピー
         CopyTable(clsDbSource, clsDbTarget, "AutoSave", "", "Code")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         '-CriIndex(施工情報追加時)エラー時
         'ID<-10000000でみせかけのIndexを作ったmdbなので元に戻す
@@ -1066,6 +1089,7 @@ ErrorExit:
         Exit Sub
 
 ErrorExit:
+        Dim exErr As Exception = Err.GetException()
         '進行状況
         If Not clsDbSource Is Nothing Then
             clsDbSource.ConnectionClose()
@@ -1076,7 +1100,7 @@ ErrorExit:
             clsDbTarget.ConnectionDispose()
         End If
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
     ''' <summary>
     ''' Walks Cri_Ind in ID order and finds the first block whose StrtCode and EndCode lie inside

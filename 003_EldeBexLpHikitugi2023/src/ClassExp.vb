@@ -159,7 +159,8 @@ Friend Class ClassExp
                                 ByRef sSourcePath As String, ByRef sTargetPath As String, ByRef bNeedCompact As Boolean)
         Dim lAttributes As FileAttributes
 
-        On Error Resume Next
+        ' Any failing step raises its error to the caller, so the later steps do not run.
+        On Error GoTo 0
         ' The existing target is moved to LpExp<gsToday>.Old in the same folder, and only when
         ' gsToday is set. Any backup already made that day is deleted first, because File.Move
         ' fails when the destination exists.
@@ -182,8 +183,8 @@ Friend Class ClassExp
             Call gclsHandleDao.ChangeMdb(sTargetPath)
         End If
 
-        ' Only sources from 2005 on are carried over. Any error is cleared at the end, so a
-        ' failure leaves the target as far as it got.
+        ' Only sources from 2005 on are carried over. A failure leaves the target as far as it got
+        ' and is passed on to the caller.
         Select Case nSourceYear
             Case 2005 To 2008
                 Call OldToNewFrom2005(nSourceYear, nTargetYear, sSourcePath, sTargetPath, bNeedCompact)
@@ -276,6 +277,7 @@ Friend Class ClassExp
         If clsDbTarget.IsExistTable("LinkHikitugi") Then
             Call clsDbTarget.Execute("DROP Table LinkHikitugi;")
         End If
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         Call clsDbSource.ConnectionClose()
         Call clsDbSource.ConnectionDispose()
@@ -288,6 +290,7 @@ Friend Class ClassExp
         Exit Sub
 
 Err_:
+        Dim exErr As Exception = Err.GetException()
         If clsDbSource IsNot Nothing Then
             Call clsDbSource.ConnectionClose()
             Call clsDbSource.ConnectionDispose()
@@ -297,7 +300,7 @@ Err_:
             Call clsDbTarget.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ' 2003→2003に新ExpOptionに更新
@@ -377,6 +380,7 @@ Err_:
         If clsDb.IsExistTable("LinkHikitugi") Then
             Call clsDb.Execute("DROP Table LinkHikitugi;")
         End If
+        If clsDb.GetLastErrNumber <> 0 Then Err.Raise(clsDb.GetLastErrNumber, , clsDb.GetLastErrDescription)
 
         Call ShowPercent(90)
         Call clsDb.ConnectionClose()
@@ -388,12 +392,13 @@ Err_:
         Exit Sub
 
 Err_:
+        Dim exErr As Exception = Err.GetException()
         If clsDb IsNot Nothing Then
             Call clsDb.ConnectionClose()
             Call clsDb.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     '''=========================================================================
@@ -455,6 +460,7 @@ Err_:
         If clsDbTarget.IsExistTable("LinkHikitugi") Then
             Call clsDbTarget.Execute("DROP Table LinkHikitugi;")
         End If
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         Call ShowPercent(90)
         Call clsDbSource.ConnectionClose()
@@ -468,6 +474,7 @@ Err_:
         Exit Sub
 
 Err_:
+        Dim exErr As Exception = Err.GetException()
         If clsDbSource IsNot Nothing Then
             Call clsDbSource.ConnectionClose()
             Call clsDbSource.ConnectionDispose()
@@ -477,7 +484,7 @@ Err_:
             Call clsDbTarget.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
 
@@ -573,6 +580,7 @@ Err_:
         If clsDbTarget.IsExistTable("LinkHikitugi") Then
             Call clsDbTarget.Execute("DROP Table LinkHikitugi;")
         End If
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         Call ShowPercent(80)
         ' For the same year MinPrice is replaced entirely. Otherwise the merge keeps target-only
@@ -580,6 +588,7 @@ Err_:
         If nSourceYear = nTargetYear Then
             Call clsDbTarget.Execute("DELETE FROM MinPrice")
             Call CopyTable(clsDbSource, clsDbTarget, "MinPrice", "", "")
+            If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
         Else
             Call OldToNewFrom2009MinPrice(clsDbSource, clsDbTarget)
         End If
@@ -596,6 +605,7 @@ Err_:
         Exit Sub
 
 Err_:
+        Dim exErr As Exception = Err.GetException()
         If clsDbSource IsNot Nothing Then
             Call clsDbSource.ConnectionClose()
             Call clsDbSource.ConnectionDispose()
@@ -605,7 +615,7 @@ Err_:
             Call clsDbTarget.ConnectionDispose()
         End If
         Call ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
 #Region "共通処理"
@@ -770,6 +780,7 @@ Err_:
 
         '今年度テーブルの初期化
         Call CopyTable(clsDbSource, clsDbTarget, "MinPrice", "", "")
+        If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
 
         If dtMinPrice Is Nothing = False Then
             ' BigStart and SortOrder start from the largest values the freshly copied table holds,
@@ -817,6 +828,7 @@ Err_:
             Call clsDbTarget.AddLoopEnd()
             Call clsDbTarget.Execute("UPDATE MinPrice SET Text1='" & BigStart.ToString & "' WHERE Big=-1 AND Mdl=0 AND Sml=0;")
             Call dtMinPrice.Dispose()
+            If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
         End If
 
 ' This label is reached both after a normal run and on any error.

@@ -206,10 +206,12 @@ Friend Class ClassFind
             ' Here CopyTable is given the condition (DefaultValue=False) for FindDictionary.
             Call CopyTable(clsSource, clsTarget, sTName, sCon, sOption)
         End If
+        If clsTarget.GetLastErrNumber <> 0 Then Err.Raise(clsTarget.GetLastErrNumber, , clsTarget.GetLastErrDescription)
         Call ShowPercent(50)
 
         sTName = "Option" : sCon = "" : sOption = ""
         Call CopyTable(clsSource, clsTarget, sTName, sCon, sOption)
+        If clsTarget.GetLastErrNumber <> 0 Then Err.Raise(clsTarget.GetLastErrNumber, , clsTarget.GetLastErrDescription)
         Call ShowPercent(80)
 
 

@@ -164,7 +164,9 @@ Friend Class ClassSet
     'PURPOSE:移行の実行
     '--------------------------------------------------------------------
     Friend Sub OldToNew()
-        ' Every later step still runs when an earlier one fails. The error is cleared at the end.
+        ' Every later step still runs when an earlier one fails. The first error of the two
+        ' database steps is passed on at the end.
+        Dim exErr As Exception = Nothing
         On Error Resume Next
         '-----------------------------------------------------------
         '２００２までの旧バージョン支払明細DB情報の移行
@@ -178,6 +180,7 @@ Friend Class ClassSet
             Case 2005 To 2099
                 OldToNewFrom2005(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
         End Select
+        If Err.Number <> 0 Then exErr = Err.GetException()
         '-----------------------------------------------------------
         '２００５までの旧バージョン用設定ＤＢにコード等の情報を移行
         '-----------------------------------------------------------
@@ -210,9 +213,11 @@ Friend Class ClassSet
             Case 2012 To 2099
                 Call OldToNewSetMinPriceFrom2012(mnSourceYear, mnTargetYear, msOldSetMinPrice, msNewSetMinPrice)
         End Select
+        If Err.Number <> 0 AndAlso exErr Is Nothing Then exErr = Err.GetException()
         ' Runs for every source year and works on the folders that hold the two settings files.
         CopySettingLpNetIni(msOldSettingFile, msNewSettingFile)
-        If Err.Number <> 0 Then Err.Clear()
+        On Error GoTo 0
+        If exErr IsNot Nothing Then Throw exErr
     End Sub
 
     '--------------------------------------------------------------------
@@ -539,14 +544,17 @@ Friend Class ClassSet
             ' CopyTable call sets their role: table name, then filter, then the last argument.
             sTable = "CorpoName" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(30)
             sTable = "Environ" : sSc = "ID=1" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             'ファイル履歴も移行
             Call OldToNewFileOpenHistory(clsSour, clsDest)
 
             sTable = "Environ" : sSc = "(ID>=41 AND ID<=50)" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             '設定名の変換
             sql = clsDest.ExecuteScalarString("SELECT SetName FROM Environ WHERE [ID]=1;")
             ' Upper-cases the first character of SetName in row 1, so "abc" becomes "Abc". An
@@ -568,6 +576,7 @@ Friend Class ClassSet
                 If mbHikitugiKousyu Then
                     sTable = "SumWord" : sSc = "" : sFName = "ID"
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
 
                 ShowPercent(60)
@@ -575,6 +584,7 @@ Friend Class ClassSet
                 If mbHikitugiKousyu Then
                     sTable = "WordIndex" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
 
                 ShowPercent(80)
@@ -582,6 +592,7 @@ Friend Class ClassSet
                 If mbHikitugiKousyu Then
                     sTable = "Word" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
         End Select
 
@@ -593,13 +604,14 @@ Friend Class ClassSet
         ShowPercent(100)
         bNeedCompact = True
         Exit Sub
-' Any failure closes both connections, fills the progress range and returns. bNeedCompact is set
-' only by a run that reaches the end.
+' Any failure closes both connections, fills the progress range and is passed on to the caller.
+' bNeedCompact is set only by a run that reaches the end.
 ErrorHand:
+        Dim exErr As Exception = Err.GetException()
         If Not clsSour Is Nothing Then clsSour.ConnectionClose() : clsSour.ConnectionDispose()
         If Not clsDest Is Nothing Then clsDest.ConnectionClose() : clsDest.ConnectionDispose()
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     '--------------------------------------------------------------------
@@ -641,12 +653,14 @@ ErrorHand:
             If mbHikitugiKousyu Then
                 sTable = "Word" : sSc = "" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             End If
             ShowPercent(20)
             '対象固有区分
             If mbHikitugiKousyu Then
                 sTable = "WordIndex" : sSc = "" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             End If
         End If
         If mbHikitugiSettei Then
@@ -654,34 +668,42 @@ ErrorHand:
             '積算データ 積算データ
             sTable = "190SetData" : sSc = "" : sFName = "SCode"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(30)
             sTable = "Chart" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(35)
             '会社名
             sTable = "CorpoName" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(40)
             '設定 環境設定
             sTable = "Environ" : sSc = "(ID=1)" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             'ファイル履歴も移行
             Call OldToNewFileOpenHistory(clsSour, clsDest)
 
             sTable = "Environ" : sSc = "(ID>=41 AND ID<=50)" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(45)
             'エディットカバー表サイズ
             sTable = "SetEditCover" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(50)
             '全体キーワード単語定型 キーワード単語
             sTable = "SumWord" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(55)
             'オプション選択
             sTable = "SetOption" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             clsDest.Execute("UPDATE SetOption SET Result=1 WHERE [ID]=611 AND Result=0;")
             clsDest.Execute("UPDATE SetOption SET Result=70 WHERE [ID]=639 AND Result>300;")
             clsDest.Execute("UPDATE SetOption SET Result=100 WHERE [ID]=665 AND Result>300;")
@@ -728,6 +750,7 @@ ErrorHand:
             If clsSour.IsExistTable("SetOptions") Then
                 sTable = "SetOptions" : sSc = "" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             Else
                 strSQL = ""
                 strSQL = strSQL & "UPDATE "
@@ -763,6 +786,7 @@ ErrorHand:
                     Next
                     sTable = "PrintWidth"
                     Call ExecuteSQL(clsSour, clsDest, sTable, {strSQL})
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 Case Else
                     ShowPercent(90)
                     ' For these sources each PrintWidth row is remapped into the target's column
@@ -858,6 +882,7 @@ ErrorHand:
             If clsSour.IsExistTable("PrintWidths") Then
                 sTable = "PrintWidths" : sSc = "" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             Else
                 strSQL = ""
                 strSQL = strSQL & "UPDATE "
@@ -880,11 +905,12 @@ ErrorHand:
         bNeedCompact = True
         Exit Sub
 ErrorHand:
+        Dim exErr As Exception = Err.GetException()
         If nFileNum <> 0 Then FileClose(nFileNum)
         If Not clsSour Is Nothing Then clsSour.ConnectionClose() : clsSour.ConnectionDispose()
         If Not clsDest Is Nothing Then clsDest.ConnectionClose() : clsDest.ConnectionDispose()
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     '--------------------------------------------------------------------
@@ -920,14 +946,17 @@ ErrorHand:
             'クロス集計定型 クロス集計
             sTable = "190SetData" : sSc = "" : sFName = "SCode"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(20)
             '単位
             sTable = "Chart" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(25)
             '会社名
             sTable = "CorpoName" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(30)
             ' Within the same year all of Environ is copied. Across years only row 1, the file
             ' history and rows 41 to 50 carry over.
@@ -935,46 +964,56 @@ ErrorHand:
                 '設定 環境設定
                 sTable = "Environ" : sSc = "" : sFName = "ID"
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             Else
                 sTable = "Environ" : sSc = "ID=1" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
 
                 'ファイル履歴も移行
                 Call OldToNewFileOpenHistory(clsSour, clsDest)
 
                 sTable = "Environ" : sSc = "(ID>=41 AND ID<=50)" : sFName = "ID"
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             End If
 
             ShowPercent(40)
             '見出し単位(見出し単位)
             sTable = "FileOpenFind" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             If nSourceYear >= 2006 Then
                 ShowPercent(50)
                 'データベースファイルオープン履歴
                 sTable = "FileOpenHistory" : sSc = "" : sFName = ""
                 CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             End If
             ShowPercent(55)
             '書式設定
             sTable = "SetPlace" : sSc = "" : sFName = "FormName"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(60)
             'エディットカバー表サイズ
             sTable = "SetEditCover" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(65)
             'キーワード単語定型(キーワード)
             sTable = "SumWord" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(70)
             'オプション選択(オプション選択)
             sTable = "SetOption" : sSc = "" : sFName = "ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             'オプション確認(オプション確認)
             sTable = "SetOptions" : sSc = "" : sFName = "Ptn,ID"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(80)
             '名前付き(桁数指定)
             Dim strSQL As String
@@ -998,13 +1037,16 @@ ErrorHand:
             End Using
             sTable = "PrintWidth" : sFName = "Ptn,ID"
             CopyTable(clsSour, clsDest, sTable, strSQL, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             sTable = "PrintWidths" : sFName = "Ptn,ID"
             ' PrintWidths uses the same filter as PrintWidth.
             CopyTable(clsSour, clsDest, sTable, strSQL, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(83)
             '単価摘要 見出し内容指定
             sTable = "Setting" : sSc = "" : sFName = "Type,Name"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
 
             '２０１８ フィルタ宣言
             If nSourceYear >= 2018 Then
@@ -1012,14 +1054,17 @@ ErrorHand:
                 If clsSour.IsExistTable("FavoriteCriIndex") Then
                     sTable = "FavoriteCriIndex" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
                 If clsSour.IsExistTable("FavoriteValIndex") Then
                     sTable = "FavoriteValIndex" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
                 If clsSour.IsExistTable("FavoriteSpecial") Then
                     sTable = "FavoriteSpecial" : sSc = "" : sFName = ""
                     CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+                    If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
                 End If
             End If
         End If
@@ -1028,10 +1073,12 @@ ErrorHand:
             '摘要マスタ
             sTable = "Word" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
             ShowPercent(90)
             '目次インデックス
             sTable = "WordIndex" : sSc = "" : sFName = ""
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+            If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
         End If
         ShowPercent(95)
         clsSour.ConnectionClose()
@@ -1042,10 +1089,11 @@ ErrorHand:
         bNeedCompact = True
         Exit Sub
 ErrorHand:
+        Dim exErr As Exception = Err.GetException()
         If Not clsSour Is Nothing Then clsSour.ConnectionClose() : clsSour.ConnectionDispose()
         If Not clsDest Is Nothing Then clsDest.ConnectionClose() : clsDest.ConnectionDispose()
         ShowPercent(100)
-        Err.Clear()
+        Throw exErr
     End Sub
 
     Private Sub OldToNewFileOpenHistory(ByRef clsDbSource As ClassHandleDatabase, ByRef clsDbTarget As ClassHandleDatabase)
@@ -1156,6 +1204,7 @@ ErrorHand:
         '-----------------------------------------------------------
         sTable = "SetOption" : sSc = "" : sFName = "ID"
         CopyTable(clsSour, clsDest, sTable, sSc, sFName)
+        If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
         ' Within the same year all Setting rows are copied. Across years the row named 制限価格DbPath2
         ' is left out.
         If nSourceYear = nTargetYear Then
@@ -1167,6 +1216,7 @@ ErrorHand:
             sTable = "Setting" : sSc = "Name<>'制限価格DbPath2'" : sFName = "Type,Name"
             CopyTable(clsSour, clsDest, sTable, sSc, sFName)
         End If
+        If clsDest.GetLastErrNumber <> 0 Then Err.Raise(clsDest.GetLastErrNumber, , clsDest.GetLastErrDescription)
 
         clsSour.ConnectionClose()
         clsSour.ConnectionDispose()
@@ -1174,9 +1224,10 @@ ErrorHand:
         clsDest.ConnectionDispose()
         Exit Sub
 ErrorHand:
+        Dim exErr As Exception = Err.GetException()
         If Not clsSour Is Nothing Then clsSour.ConnectionClose() : clsSour.ConnectionDispose()
         If Not clsDest Is Nothing Then clsDest.ConnectionClose() : clsDest.ConnectionDispose()
-        Err.Clear()
+        Throw exErr
     End Sub
 
     ''' <summary>

@@ -233,10 +233,8 @@ Friend Class ClassVal
     End Sub
 
     Friend Sub OldToNew()
-        On Error Resume Next
-
-        ' Errors from any step are swallowed. Each routine sets mbNeedCompact only at its end, so
-        ' a failed step leaves it unchanged. Source years outside 2000 to 2023 do nothing.
+        ' Errors from any step are passed on to the caller. Each routine sets mbNeedCompact only at
+        ' its end, so a failed step leaves it unchanged. Source years outside 2000 to 2023 do nothing.
         Select Case mnSourceYear
             Case 2000 To 2002
                 OldToNewFrom2002(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
@@ -245,8 +243,6 @@ Friend Class ClassVal
             Case gnCurrentYear
                 OldToNewFromCurrent(mnSourceYear, mnTargetYear, msSourcePath, msTargetPath, mbNeedCompact)
         End Select
-
-        If Err.Number <> 0 Then Err.Clear()
 
     End Sub
 
@@ -337,6 +333,7 @@ Friend Class ClassVal
                 Case Else
                     'そのまま移行（フィールド追加・取り除き・名称変更 対策をとる）
                     CopyTable(clsDbSource, clsDbTarget, vSource(nCnt), "", "")
+                    If clsDbTarget.GetLastErrNumber <> 0 Then Err.Raise(clsDbTarget.GetLastErrNumber, , clsDbTarget.GetLastErrDescription)
             End Select
         Next
         ' This runs after the copy loop so that copied rows are covered too. The field check keeps
@@ -368,6 +365,7 @@ Friend Class ClassVal
         Exit Sub
 
 L_ERR_OldToNewLastYear_2003To2099:
+        Dim exErr As Exception = Err.GetException()
 
         If clsDbSource Is Nothing = False Then
             clsDbSource.ConnectionClose()
@@ -378,11 +376,10 @@ L_ERR_OldToNewLastYear_2003To2099:
             clsDbTarget.ConnectionDispose()
         End If
 
-        ' Progress is forced to 100 even on failure and the error is cleared, so the caller cannot
-        ' tell that this step failed.
+        ' Progress is forced to 100 even on failure, and the error is passed on to the caller.
         ShowPercent(100)
 
-        Err.Clear()
+        Throw exErr
 
     End Sub
 
@@ -435,6 +432,7 @@ L_ERR_OldToNewLastYear_2003To2099:
                 ' Kind is text, so the range is compared as text: '12' and '1500A' fall inside it,
                 ' while '11' and '1600' do not.
                 CopyTable(clsDbHikitugiSet, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE [Kind]>='1100' AND [Kind]<='1599')", "")
+                If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                 clsDbHikitugiSet.ConnectionClose()
                 clsDbHikitugiSet.ConnectionDispose()
 
@@ -459,6 +457,7 @@ L_ERR_OldToNewLastYear_2003To2099:
                 clsDbHikitugiSet.ConnectionPath = msOldLpSet
                 clsDbHikitugiSet.ConnectionOpen()
                 CopyTable(clsDbHikitugiSet, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE LEFT(Kind,1)='9')", "")
+                If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                 clsDbDoboku.Execute("UPDATE PlantTable SET HC=ROUND(HC,2) WHERE LEFT(Kind,1)='9';")
                 clsDbHikitugiSet.ConnectionClose()
                 clsDbHikitugiSet.ConnectionDispose()
@@ -536,6 +535,7 @@ L_ERR_OldToNewLastYear_2003To2099:
         Exit Sub
 
 HIKITUGI_ERR:
+        Dim exErr As Exception = Err.GetException()
 
         If clsDbSource Is Nothing = False Then
             clsDbSource.ConnectionClose()
@@ -552,7 +552,7 @@ HIKITUGI_ERR:
 
         ShowPercent(100)
 
-        Err.Clear()
+        Throw exErr
 
     End Sub
 
@@ -594,6 +594,7 @@ HIKITUGI_ERR:
         If mbHikitugiSyokusai = True Then
             '2019/09/17 LpSpecialHistoryのパス参照を外す
             CopyTable(clsDbSource, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE [Kind]>='1100' AND [Kind]<='1599')", "")
+            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
 
             ' Here plants come straight from the source database, with the same text range on Kind
             ' and the same HC rounding as the 2002 route.
@@ -612,6 +613,7 @@ HIKITUGI_ERR:
 
             ' '2017 LpSpecialHistoryのパス参照を外す
             CopyTable(clsDbSource, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE LEFT(Kind,1)='9')", "")
+            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
             clsDbDoboku.Execute("UPDATE PlantTable SET HC=ROUND(HC,2) WHERE LEFT(Kind,1)='9';")
 
             '2004年 JW客土→7コード
@@ -648,6 +650,7 @@ HIKITUGI_ERR:
         Exit Sub
 
 HIKITUGI_ERR:
+        Dim exErr As Exception = Err.GetException()
 
         If clsDbSource Is Nothing = False Then
             clsDbSource.ConnectionClose()
@@ -660,7 +663,7 @@ HIKITUGI_ERR:
 
         ShowPercent(100)
 
-        Err.Clear()
+        Throw exErr
 
     End Sub
 
@@ -704,11 +707,14 @@ HIKITUGI_ERR:
                         OldToNewFromCurrent_ValInd(clsDbSource, clsDbDoboku)
                     Case "AUTOSAVE", "VAL160", "VAL950", "VAL960", "VAL970"
                         CopyTable(clsDbSource, clsDbDoboku, vSource(nCnt), "", "Code")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                         ' 2010以降、データベース連携　2012.5.15
                     Case "AUTOSAVES", "VAL160S", "VAL950S", "VAL960S", "VAL970S"
                         CopyTable(clsDbSource, clsDbDoboku, vSource(nCnt), "ValCode IN (SELECT ValCode FROM LinkHikitugi)", "")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                     Case "VAL160_IND", "VAL950_IND", "VAL960_IND", "VAL970_IND"
                         CopyTable(clsDbSource, clsDbDoboku, vSource(nCnt), "", "ID")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                     ' VB Select Case does not fall through. PLANTTABLE and VAL_INDEXPLAIN do
                     ' nothing here, and only SPEHISTORY reaches the copy below. PlantTable is
                     ' handled after this block by the plant and amendment flags.
@@ -717,6 +723,7 @@ HIKITUGI_ERR:
                     Case "SPEHISTORY"
 
                         CopyTable(clsDbSource, clsDbDoboku, vSource(nCnt), "Code IN (SELECT Code FROM LinkHikitugi)", "")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                     Case Else
                         ' "VAL###" matches VAL plus exactly three digits, for example VAL123 but
                         ' not VAL12 or VAL123S, and names listed above never get here. Existing
@@ -728,13 +735,16 @@ HIKITUGI_ERR:
                             sSQL(0) = sSQL(0) & "ON (" & vSource(nCnt) & ".Code=LinkHikitugi.Code) "
                             sSQL(0) = sSQL(0) & "SET " & vSource(nCnt) & ".ValPrice1=LinkHikitugi.ValPrice1," & vSource(nCnt) & ".ValPrice2=LinkHikitugi.ValPrice2," & vSource(nCnt) & ".UserCode=LinkHikitugi.UserCode," & vSource(nCnt) & ".JPer=LinkHikitugi.JPer;"
                             ExecuteSQL(clsDbSource, clsDbDoboku, vSource(nCnt), New String() {sSQL(0)})
+                            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                             sSQL(0) = "UPDATE " & vSource(nCnt) & " INNER JOIN LinkHikitugi "
                             sSQL(0) = sSQL(0) & "ON (" & vSource(nCnt) & ".Code=LinkHikitugi.Code) "
                             sSQL(0) = sSQL(0) & "SET " & vSource(nCnt) & ".Search1=LinkHikitugi.Search1," & vSource(nCnt) & ".Search2=LinkHikitugi.Search2 "
                             sSQL(0) = sSQL(0) & "WHERE NOT ISNULL(LinkHikitugi.MakeDay) AND LinkHikitugi.MakeDay<>'';"
                             ExecuteSQL(clsDbSource, clsDbDoboku, vSource(nCnt), New String() {sSQL(0)})
+                            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
 
                             CopyTable(clsDbSource, clsDbDoboku, vSource(nCnt), "LEN(Code)>=18", "Code")
+                            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                         End If
 
                         ' The three statements run in this order. First, Quantity2 is updated on
@@ -765,6 +775,7 @@ HIKITUGI_ERR:
 
 
                             ExecuteSQL(clsDbSource, clsDbDoboku, vSource(nCnt), New String() {sSQL(0), sSQL(1), sSQL(2)})
+                            If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                         End If
                 End Select
             End If
@@ -776,12 +787,14 @@ HIKITUGI_ERR:
                 Select Case UCase(vSource(nCnt))
                     Case "PLANTTABLE"
                         CopyTable(clsDbSource, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE Kind>='1100' AND Kind<='1599')", "")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                 End Select
             End If
             If mbHikitugiKairyouzai = True Then
                 Select Case UCase(vSource(nCnt))
                     Case "PLANTTABLE"
                         CopyTable(clsDbSource, clsDbDoboku, "PlantTable", "Kind IN (SELECT Kind FROM LinkHikitugi WHERE LEFT(Kind,1)='9')", "")
+                        If clsDbDoboku.GetLastErrNumber <> 0 Then Err.Raise(clsDbDoboku.GetLastErrNumber, , clsDbDoboku.GetLastErrDescription)
                 End Select
             End If
         Next
@@ -800,6 +813,7 @@ HIKITUGI_ERR:
         Exit Sub
 
 HIKITUGI_ERR:
+        Dim exErr As Exception = Err.GetException()
 
         If clsDbSource Is Nothing = False Then
             clsDbSource.ConnectionClose()
@@ -812,7 +826,7 @@ HIKITUGI_ERR:
 
         ShowPercent(100)
 
-        Err.Clear()
+        Throw exErr
 
     End Sub
 

@@ -127,6 +127,76 @@ Public Class EngineTests
         Assert.Single(said)
     End Sub
 
+    ''' <summary>Each data kind's database, the box that carries it over, and a row of the old install's to carry.</summary>
+    Private Shared ReadOnly Kinds As (Db As String, Carry As Action, Row As String)() = {
+        ("Cover/LpCover.mdb", Sub() gbSaveCover = True, "INSERT INTO CoverItem (CoverID, Name) VALUES (102, '旧');"),
+        ("File/LpSet.mdb", Sub() gbSaveSetting = True, "INSERT INTO Setting ([Type], [Name], StrValue) VALUES (1, '旧', 'x');"),
+        ("File/{0}/LpBox.mdb", Sub() gbSaveSetting = True, "INSERT INTO Val (Code) VALUES ('旧');"),
+        ("File/{0}/LpExp.mdb", Sub() gbSaveExp = True, "INSERT INTO Expenses ([ID], Big, Mdl, Sml, Name1) VALUES (900, 11, 1, 1, '旧');"),
+        ("File/{0}/LpCri.mdb", Sub() gbSaveCri = True, "INSERT INTO Cri (Code, cName) VALUES ('U00000000001', '旧');"),
+        ("File/{0}/LpVal.mdb", Sub()
+                                   gbSaveVal = True
+                                   gbSavePlantManure = True
+                               End Sub, "INSERT INTO PlantTable ([ID], Kind, Col, HC, Code) VALUES (50, '901', 1, 0.1, 'A');"),
+        ("File/{0}/LpFind.mdb", Sub() gbSaveFindDic = True, "INSERT INTO FindDictionary ([ID], Word, DefaultValue) VALUES (5, '旧', 0);")}
+
+    ''' <summary>Marks the database file read-only (its header's write version above 2), as a file no one may write is.</summary>
+    Private Shared Sub MakeReadOnly(mdb As String)
+        Using f As New FileStream(mdb, FileMode.Open)
+            f.Position = 18
+            f.WriteByte(3)
+        End Using
+    End Sub
+
+    ''' <summary>Runs the engine with the end dialog; whether that was shown and what message boxes said.</summary>
+    Private Shared Function RunTold(run As Action) As (Ended As Boolean, Said As List(Of String))
+        Dim ended As Boolean
+        WhenShown(Of FormEndMsg)(Sub(m)
+                                     ended = True
+                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
+                                 End Sub)
+        Dim said As List(Of String) = Answer(DialogResult.OK)
+        run()
+        StopWaiting()
+        Return (ended, said)
+    End Function
+
+    <Fact>
+    Public Sub CarryOver_AReadOnlyDatabaseOfAnyDataKindIsTold()
+        For Each k In Kinds
+            Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
+            Exec(src & String.Format(k.Db, "2022年度"), k.Row)
+            MakeReadOnly(tgt & String.Format(k.Db, "2023年度"))
+            SaveAll(False)
+            k.Carry()
+            Dim r = RunTold(Sub() Carry(src, tgt, endDialog:=True))
+            Assert.False(r.Ended, k.Db)
+            Assert.Contains("読み取り専用", r.Said.Single())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Restore_AReadOnlyDatabaseOfAnyDataKindIsTold()
+        For Each k In Kinds
+            Dim tgt As String = MakeInstall("2023年度"), db As String = tgt & String.Format(k.Db, "2023年度")
+            Exec(db, k.Row)
+            File.Copy(db, Path.ChangeExtension(db, Nothing) & "202301021530.old")
+            MakeReadOnly(db)
+            UseTarget(tgt)
+            geHikitugiType = genmHikitugiType.insFukugen
+            gsCaption = "データの復元"
+            gnSourceYear = gnCurrentYear
+            gsSourceAppPath = tgt
+            gsSourceDataPath = gsTargetDataPath
+            gsToday = "202301021530"
+            gbCommandNoMessage = False
+            Dim r = RunTold(AddressOf HikitugiFukugen)
+            gsToday = ""
+            Assert.False(r.Ended, k.Db)
+            Assert.Contains("読み取り専用", r.Said.Single())
+        Next
+    End Sub
+
     <Fact>
     Public Sub ExecuteSql_AStatementThatFailsUndoesTheOnesBeforeIt()
         Dim src As String = MakeSource(), tgt As String = MakeInstall("2023年度")
