@@ -78,16 +78,9 @@ Public Class EngineTests
         SaveAll(False)
         gbSaveSetting = True
         gbSaveCri = True
-        Dim ended As Boolean
-        WhenShown(Of FormEndMsg)(Sub(m)
-                                     ended = True
-                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
-                                 End Sub)
-        Dim said As List(Of String) = Answer(DialogResult.OK)
-        Carry(src, tgt, endDialog:=True)
-        StopWaiting()
-        Assert.False(ended)
-        Assert.Single(said)
+        Dim r = RunTold(Sub() Carry(src, tgt, endDialog:=True))
+        Assert.False(r.Ended)
+        Assert.Single(r.Said)
         ' The steps after the failed one still ran.
         Assert.Equal("旧単価", Scalar(tgt & "File/2023年度/LpCri.mdb", "SELECT cName FROM Cri WHERE Code='U00000000001'"))
     End Sub
@@ -101,30 +94,11 @@ Public Class EngineTests
         File.Delete(cd & "Land2023/File/2022年度/LpFind.mdb")
         SaveAll(False)
         gbSaveFindDic = True
-        Dim ended As Boolean
-        WhenShown(Of FormEndMsg)(Sub(m)
-                                     ended = True
-                                     Ctl(Of Button)(m, "cmdOk").PerformClick()
-                                 End Sub)
-        Dim said As List(Of String) = Answer(DialogResult.OK)
-        UseTarget(tgt)
-        geHikitugiType = genmHikitugiType.insHikitugi
-        gsCaption = "データの引き継ぎ"
-        gnSourceYear = 2022
-        gsSourceAppPath = src
-        gsSourceDataPath = src & "File\2022年度\"
-        gbCommandNoMessage = False
-        gbSaveAllLastYear = True
         gsCdDir = cd
-        Try
-            HikitugiFukugen()
-        Finally
-            StopWaiting()
-            gbSaveAllLastYear = False
-        End Try
+        Dim r = RunTold(Sub() Carry(src, tgt, endDialog:=True, allLastYear:=True))
         Assert.True(File.Exists(tgt & "File/2022年度/LpCri.mdb"))
-        Assert.False(ended)
-        Assert.Single(said)
+        Assert.False(r.Ended)
+        Assert.Single(r.Said)
     End Sub
 
     ''' <summary>Each data kind's database, the box that carries it over, and a row of the old install's to carry.</summary>

@@ -41,7 +41,7 @@ Friend Module Setup
     End Sub
 
     ''' <summary>Runs the engine on a 2022 source as the wizard's last page does (no end dialog unless asked).</summary>
-    Friend Sub Carry(src As String, tgt As String, Optional endDialog As Boolean = False)
+    Friend Sub Carry(src As String, tgt As String, Optional endDialog As Boolean = False, Optional allLastYear As Boolean = False)
         UseTarget(tgt)
         geHikitugiType = genmHikitugiType.insHikitugi
         gsCaption = "データの引き継ぎ"
@@ -49,8 +49,12 @@ Friend Module Setup
         gsSourceAppPath = src
         gsSourceDataPath = src & "File\2022年度\"
         gbCommandNoMessage = Not endDialog
-        gbSaveAllLastYear = False
-        HikitugiFukugen()
+        gbSaveAllLastYear = allLastYear
+        Try
+            HikitugiFukugen()
+        Finally
+            gbSaveAllLastYear = False
+        End Try
     End Sub
 
     Friend Sub SaveAll(b As Boolean)
